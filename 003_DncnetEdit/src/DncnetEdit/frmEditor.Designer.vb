@@ -1,0 +1,6 @@
+Namespace DncnetEdit
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class frmEditor
+
+End Class
+End Namespace

@@ -1,0 +1,18 @@
+using System.Windows.Forms;
+
+namespace syreTix
+{
+    public class PrilevelTreeView : TreeView
+    {
+        
+        /// <summary>
+        /// Starts as DisplayType.None until the owner sets what the tree shows.
+        /// </summary>
+        public DisplayType ViewType { get; set; }
+
+        public PrilevelTreeView()
+        {
+            this.ViewType = DisplayType.None;
+        }
+    }
+}

@@ -1,0 +1,17 @@
+using System.Windows.Forms;
+
+namespace GarbeNex
+{
+    /// <summary>
+    /// Shows the input form and returns its value when it closes.
+    /// </summary>
+    class InputBox
+    {
+        public static string getInputBox(string prompt, string title, string defaultValue, string textOk, string textCancel, Form ownerForm)
+        {
+            InputBoxFrm inputBox = new InputBoxFrm();
+            inputBox.showInputBox(prompt, title, defaultValue, textOk, textCancel, ownerForm);
+            return inputBox.RetVal();
+        }
+    }
+}
