@@ -1,3 +1,4 @@
+using iCAM.Net.Tools.ClassExcel;
 using OfficeOpenXml;
 using System;
 using System.Collections.Generic;
@@ -53,7 +54,7 @@ namespace syreTix
 						// saveFile must finish saving before Invoke returns.
 						using (ExcelPackage excelPackage = new ExcelPackage(outPutStream, inPutStream))
 						{
-							ExcelWorkbookProperties excelWorkbookProperties = excelPackage.Workbook.Properties;
+							OfficeProperties excelWorkbookProperties = excelPackage.Workbook.Properties;
 							ExcelWorksheets excelWorksheets = excelPackage.Workbook.Worksheets;
 							
 							

@@ -2,7 +2,7 @@ using System.Windows.Forms;
 
 namespace syreTix
 {
-    public class PrilevelTreeView : TreeView
+    public class IcamTreeView : TreeView
     {
         
         /// <summary>
@@ -10,7 +10,7 @@ namespace syreTix
         /// </summary>
         public DisplayType ViewType { get; set; }
 
-        public PrilevelTreeView()
+        public IcamTreeView()
         {
             this.ViewType = DisplayType.None;
         }

@@ -14,6 +14,7 @@ namespace syreTix
     /// </summary>
     public enum DbName { IcamNet, Mde, EvdeRex, DradeNor, None, LogExport }
     public enum TypeLine { Dnc, Mde }
+    public enum ErrCode { None, Fatal, Minor }
 
     /// <summary>
     /// Logging contract; withDate decides whether the entry is prefixed with a timestamp.

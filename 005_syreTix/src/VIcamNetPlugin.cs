@@ -171,6 +171,13 @@ namespace syreTix
         }
     }
 
+    /// <summary>
+    /// The host that loads the plugins (brideRia.PluginsManager); plugins cast Host to it.
+    /// </summary>
+    public interface IIcamNetHost
+    {
+    }
+
     public class IcamNetPluginParams
     {
         public object Entreprise { get; set; }
