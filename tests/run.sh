@@ -1,13 +1,14 @@
 #!/bin/bash
-# Builds the solution and runs every test project with xunit.console (net48) under mono and Xvfb.
+# Builds the solution and runs every test project in it with xunit.console (net48) under mono and Xvfb.
 set -e
 cd "$(dirname "$0")/.."
 dotnet build all.sln -nologo -v q
 export MONO_IOMAP=all
 RUNNER=$(ls -d ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48)/xunit.console.exe
 fail=0
-for dll in bin/tests/*/*.Tests.dll; do
-  echo "== $dll"
-  xvfb-run -a mono "$RUNNER" "$dll" -noappdomain -parallel none || fail=1
+for proj in $(grep -oE 'tests[\\/][^"]*\.Tests\.(cs|vb)proj' all.sln | tr '\\' '/'); do
+  name=$(basename "${proj%.*}")
+  echo "== $name"
+  timeout 900 xvfb-run -a mono "$RUNNER" "bin/tests/$name/$name.dll" -noappdomain -parallel none || fail=1
 done
 exit $fail

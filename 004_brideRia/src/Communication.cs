@@ -1,8 +1,6 @@
 using syreTix;
 using System;
 using System.Collections.Generic;
-using System.Diagnostics;
-using System.Net.Sockets;
 namespace brideRia
 {
     public class Communication : IDisposable

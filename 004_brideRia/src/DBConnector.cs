@@ -176,7 +176,7 @@ namespace brideRia
         public bool ReadSmtpCst(out string[] messages)
         {
             string resultat;
-            bool cmdReussie = Globals.SrvComm.SendCommand(syreTix.DbName.ICAMSERVER, "%SMTPCST", "SMTPparams", out resultat, out messages);
+            bool cmdReussie = Globals.SrvComm.SendCommand(syreTix.DbName.None, "%SMTPCST", "SMTPparams", out resultat, out messages);
             if (!cmdReussie)
             {
                 Globals.LogSystem.ShowError(resultat, "DBConnector.ReadSmtpCst");
@@ -191,7 +191,7 @@ namespace brideRia
         public bool SendSmtp(string command)
         {
             string response;
-            bool cmdReussie = Globals.SrvComm.SendCommand(syreTix.DbName.ICAMSERVER, "%SMTPSEND", command, out response);
+            bool cmdReussie = Globals.SrvComm.SendCommand(syreTix.DbName.None, "%SMTPSEND", command, out response);
             if (!cmdReussie)
             {
                 Globals.LogSystem.ShowError(response, "DBConnector.SendSmtp");
@@ -206,7 +206,7 @@ namespace brideRia
         public bool SendSmsMail(string command)
         {
             string response;
-            bool cmdReussie = Globals.SrvComm.SendCommand(syreTix.DbName.ICAMSERVER, "%SMSMAILSEND", command, out response);
+            bool cmdReussie = Globals.SrvComm.SendCommand(syreTix.DbName.None, "%SMSMAILSEND", command, out response);
             if (!cmdReussie)
             {
                 Globals.LogSystem.ShowError(response, "DBConnector.SendSmsMail");
@@ -266,7 +266,7 @@ namespace brideRia
             // give "<instant>%\t3%\tG1%\tM2". A name containing "%\t" would shift the fields that
             // follow it.
             var obj = String.Join("%\t", objects);
-            bool boolResult = Globals.SrvComm.SendCommand(DbName.ICAM, "%GETTEAM", obj, out resultat, out messages);
+            bool boolResult = Globals.SrvComm.SendCommand(DbName.IcamNet, "%GETTEAM", obj, out resultat, out messages);
             if (!boolResult)
             {
                 Globals.LogSystem.ShowError("GetTeam\r\n" + resultat, "DBConnector.GetTeam");

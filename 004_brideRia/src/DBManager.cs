@@ -4,7 +4,7 @@ using syreTix;
 namespace brideRia
 {
     /// <summary>
-    /// Thin layer that always targets DbName.ICAM and the shared Globals.DbConnector context.
+    /// Thin layer that always targets DbName.IcamNet and the shared Globals.DbConnector context.
     /// </summary>
     class DBManager
     {
@@ -40,7 +40,7 @@ namespace brideRia
         /// <returns></returns>
         internal bool AddObject(EntityObject entityObj)
         {
-            bool result = Globals.DbConnector.AddObject(entityObj, syreTix.DbName.ICAM, Globals.DbConnector.DbEntities);
+            bool result = Globals.DbConnector.AddObject(entityObj, syreTix.DbName.IcamNet, Globals.DbConnector.DbEntities);
             return result;
         }
 
@@ -54,7 +54,7 @@ namespace brideRia
             bool result = false;
             entityId = -1;
 
-            if (Globals.DbConnector.AddObject(entityObj, DbName.ICAM, Globals.DbConnector.DbEntities, out string insertId))
+            if (Globals.DbConnector.AddObject(entityObj, DbName.IcamNet, Globals.DbConnector.DbEntities, out string insertId))
             {
                 if (int.TryParse(insertId, out entityId))
                 {
@@ -66,7 +66,7 @@ namespace brideRia
         
         internal bool DeleteObject(EntityObject entityObj)
         {
-            bool result = Globals.DbConnector.DeleteObject(entityObj, syreTix.DbName.ICAM);
+            bool result = Globals.DbConnector.DeleteObject(entityObj, syreTix.DbName.IcamNet);
             return result;
         }
         /// <summary>
@@ -76,7 +76,7 @@ namespace brideRia
         /// <returns></returns>
         internal bool ModifyObject(EntityObject entityObj)
         {
-            bool result = Globals.DbConnector.ModifyObject(entityObj, syreTix.DbName.ICAM);
+            bool result = Globals.DbConnector.ModifyObject(entityObj, syreTix.DbName.IcamNet);
             return result;
         }
 

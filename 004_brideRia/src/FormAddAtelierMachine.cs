@@ -1,7 +1,6 @@
 using System;
 using System.Collections;
 using System.Collections.Generic;
-using System.Data.Objects;
 using System.IO;
 using System.Linq;
 using System.Windows.Forms;
@@ -454,7 +453,7 @@ namespace brideRia
 		/// </summary>
 		private void ReadGroupsAndMachines()
 		{
-			List<String> machines = fDncnetInit.GetMachines(TypeLine.COMPUTER);
+			List<String> machines = fDncnetInit.GetMachines(TypeLine.Dnc);
 			List<String> ateliers = new List<String>();
 			FormAddAtelierMachine.atelierMachineList.Clear();
 
@@ -471,7 +470,7 @@ namespace brideRia
 
 				String paramMachine = string.Empty;
 
-				paramMachine = fDncnetInit.GetParamMachineValue(TypeLine.COMPUTER, machine, 0);
+				paramMachine = fDncnetInit.GetParamMachineValue(TypeLine.Dnc, machine, 0);
 
 				// Drops a leading copy of the machine name, compared case-insensitively. Machine
 				// "M1" with value "m1 COM2 9600" keeps "COM2 9600"; a value where the name is not
@@ -743,7 +742,7 @@ namespace brideRia
 					{
 						// Here the detail is the raw parameter value, without the name stripping
 						// done in ReadGroupsAndMachines.
-						String machDetail = serveur.DncnetInit.GetParamMachineValue(TypeLine.COMPUTER, machine, 0);
+						String machDetail = serveur.DncnetInit.GetParamMachineValue(TypeLine.Dnc, machine, 0);
 
 						availableMachines.Add(new ModelWithChildren { Name = machine, Detail = machDetail, Label = machine, Parent = null, DataForChildren = new ArrayList() });
 					}

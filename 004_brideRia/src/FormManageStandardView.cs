@@ -964,7 +964,7 @@ namespace brideRia
 				list.Add(fHierarchicalItemNode);
 				fHierarchicalItemNodeList.Add(fHierarchicalItemNode);
 				num++;
-				List<string> machines = dncnetInit.GetMachines(TypeLine.Standard);
+				List<string> machines = dncnetInit.GetMachines(TypeLine.Dnc);
 				List<HierarchicalItemNode> list2 = new List<HierarchicalItemNode>();
 				foreach (string machineName in machines)
 				{
@@ -987,7 +987,7 @@ namespace brideRia
 						list2.Add(hierarchicalItemNode);
 						fHierarchicalItemNodeList.Add(hierarchicalItemNode);
 					}
-					string text = dncnetInit.GetParamMachineValue(TypeLine.Standard, machineName, 0);
+					string text = dncnetInit.GetParamMachineValue(TypeLine.Dnc, machineName, 0);
 					// When the detail starts with the machine name, whatever its case, it is
 					// rebuilt as the name, one space and the trimmed rest. Example: name "M1" and
 					// detail "m1   lathe" give "M1 lathe".
@@ -1023,7 +1023,7 @@ namespace brideRia
 					list.Add(fHierarchicalItemNode2);
 					foreach (TreeNode node3 in node2.Nodes)
 					{
-						string paramMachineValue = ((MainServeur)node.Tag).DncnetInit.GetParamMachineValue(TypeLine.Standard, ((MainMachine)node3.Tag).Name, 0);
+						string paramMachineValue = ((MainServeur)node.Tag).DncnetInit.GetParamMachineValue(TypeLine.Dnc, ((MainMachine)node3.Tag).Name, 0);
 						HierarchicalItemNode item = new HierarchicalItemNode(2, ((MainMachine)node3.Tag).MachineID, ((MainMachine)node3.Tag).Name, ((MainMachine)node3.Tag).Position, paramMachineValue, fHierarchicalItemNode2.NodeKey, fHierarchicalItemNode2.ID);
 						list.Add(item);
 					}
@@ -1058,7 +1058,7 @@ namespace brideRia
 					list.Add(fHierarchicalItemNode2);
 					foreach (TreeNode node3 in node2.Nodes)
 					{
-						string paramMachineValue = ((MainServeur)node.Tag).DncnetInit.GetParamMachineValue(TypeLine.Standard, ((MainMachine)node3.Tag).Name, 0);
+						string paramMachineValue = ((MainServeur)node.Tag).DncnetInit.GetParamMachineValue(TypeLine.Dnc, ((MainMachine)node3.Tag).Name, 0);
 						HierarchicalItemNode item = new HierarchicalItemNode(2, ((MainMachine)node3.Tag).MachineID, ((MainMachine)node3.Tag).Name, ((MainMachine)node3.Tag).Position, paramMachineValue, fHierarchicalItemNode2.NodeKey, fHierarchicalItemNode2.ID);
 						list.Add(item);
 					}
@@ -1274,7 +1274,7 @@ namespace brideRia
 						{
 							list3.Add(new HierarchicalItemNode(0, 0, ((MainServeur)node.Tag).Name, 0, string.Empty, string.Empty, 0));
 						}
-						string paramMachineValue = ((MainServeur)node.Tag).DncnetInit.GetParamMachineValue(TypeLine.Standard, item2, 0);
+						string paramMachineValue = ((MainServeur)node.Tag).DncnetInit.GetParamMachineValue(TypeLine.Dnc, item2, 0);
 						// Available machines carry ID 0 and position 0, so once dropped into the
 						// structure they are added, not moved.
 						list2.Add(new HierarchicalItemNode(2, 0, item2, 0, paramMachineValue, ((MainServeur)node.Tag).Name, ((MainServeur)node.Tag).ServeurID));
@@ -1396,7 +1396,7 @@ namespace brideRia
 						{
 							list3.Add(new HierarchicalItemNode(0, 0, ((MainServeur)node.Tag).Name, 0, string.Empty, string.Empty, 0));
 						}
-						string paramMachineValue = ((MainServeur)node.Tag).DncnetInit.GetParamMachineValue(TypeLine.Standard, item2, 0);
+						string paramMachineValue = ((MainServeur)node.Tag).DncnetInit.GetParamMachineValue(TypeLine.Dnc, item2, 0);
 						list2.Add(new HierarchicalItemNode(2, 0, item2, 0, paramMachineValue, ((MainServeur)node.Tag).Name, ((MainServeur)node.Tag).ServeurID));
 					}
 				}

@@ -1,7 +1,5 @@
 using System;
 using System.Collections.Generic;
-using System.DirectoryServices;
-using System.Linq;
 using System.Windows.Forms;
 using syreTix;
 using brideRia.Enumerations;
@@ -261,7 +259,7 @@ namespace brideRia
             arg.Add(path);
             // The server receives "MKDIR%\t" followed by the arguments joined with "%\t", e.g.
             // "MKDIR%\tC:\\x" for one path.
-            return Globals.SrvComm.SendCommand(syreTix.DbName.iCAMVersions, "%CLIENTCOMMAND", string.Format("MKDIR%\t" + string.Join("%\t", arg)), out errMsg);
+            return Globals.SrvComm.SendCommand(syreTix.DbName.None, "%CLIENTCOMMAND", string.Format("MKDIR%\t" + string.Join("%\t", arg)), out errMsg);
         }
     }
 }

@@ -1,4 +1,3 @@
-using syreTix;
 
 namespace brideRia
 {

@@ -1,7 +1,6 @@
 using System;
 using System.ComponentModel;
 using System.Configuration.Install;
-using System.IO;
 using System.Runtime.InteropServices;
 using System.Collections;
 using System.Text;

@@ -1,8 +1,5 @@
 using System;
 using syreTix;
-using System.Net.Sockets;
-using System.Windows.Forms;
-using System.Data.OleDb;
 
 namespace brideRia
 {

@@ -1,3 +1,5 @@
+using syreTix;
+
 namespace brideRia
 {
     /// <summary>

@@ -579,7 +579,7 @@ namespace brideRia
             this.tvStandard.SelectedImageIndex = 0;
             this.tvStandard.Size = new System.Drawing.Size(351, 467);
             this.tvStandard.TabIndex = 0;
-            this.tvStandard.ViewType = syreTix.DisplayType.STANDARD;
+            this.tvStandard.ViewType = syreTix.DisplayType.Standard;
             this.tvStandard.AfterSelect += new System.Windows.Forms.TreeViewEventHandler(this.tv_AfterSelect);
             this.tvStandard.KeyDown += new System.Windows.Forms.KeyEventHandler(this.tvStandard_KeyDown);
             this.tvStandard.MouseDown += new System.Windows.Forms.MouseEventHandler(this.tv_MouseDown);
@@ -628,7 +628,7 @@ namespace brideRia
             this.tvGroupes.SelectedImageIndex = 0;
             this.tvGroupes.Size = new System.Drawing.Size(351, 467);
             this.tvGroupes.TabIndex = 0;
-            this.tvGroupes.ViewType = syreTix.DisplayType.GROUPES;
+            this.tvGroupes.ViewType = syreTix.DisplayType.Groupes;
             this.tvGroupes.AfterSelect += new System.Windows.Forms.TreeViewEventHandler(this.tv_AfterSelect);
             this.tvGroupes.MouseDown += new System.Windows.Forms.MouseEventHandler(this.tv_MouseDown);
             this.tvGroupes.MouseUp += new System.Windows.Forms.MouseEventHandler(this.tv_MouseUp);
@@ -657,7 +657,7 @@ namespace brideRia
             this.tvPotsCommuns.SelectedImageIndex = 0;
             this.tvPotsCommuns.Size = new System.Drawing.Size(351, 467);
             this.tvPotsCommuns.TabIndex = 0;
-            this.tvPotsCommuns.ViewType = syreTix.DisplayType.POTSCOMMUNS;
+            this.tvPotsCommuns.ViewType = syreTix.DisplayType.Pots;
             this.tvPotsCommuns.AfterSelect += new System.Windows.Forms.TreeViewEventHandler(this.tv_AfterSelect);
             this.tvPotsCommuns.MouseDown += new System.Windows.Forms.MouseEventHandler(this.tv_MouseDown);
             this.tvPotsCommuns.MouseUp += new System.Windows.Forms.MouseEventHandler(this.tv_MouseUp);
@@ -686,7 +686,7 @@ namespace brideRia
             this.tvPerso.SelectedImageIndex = 0;
             this.tvPerso.Size = new System.Drawing.Size(351, 467);
             this.tvPerso.TabIndex = 0;
-            this.tvPerso.ViewType = syreTix.DisplayType.PERSO;
+            this.tvPerso.ViewType = syreTix.DisplayType.Perso;
             this.tvPerso.AfterSelect += new System.Windows.Forms.TreeViewEventHandler(this.tv_AfterSelect);
             this.tvPerso.MouseDown += new System.Windows.Forms.MouseEventHandler(this.tv_MouseDown);
             this.tvPerso.MouseUp += new System.Windows.Forms.MouseEventHandler(this.tv_MouseUp);
@@ -712,7 +712,7 @@ namespace brideRia
             this.tvTEM.Name = "tvTEM";
             this.tvTEM.Size = new System.Drawing.Size(357, 473);
             this.tvTEM.TabIndex = 0;
-            this.tvTEM.ViewType = syreTix.DisplayType.TEM;
+            this.tvTEM.ViewType = syreTix.DisplayType.Tem;
             this.tvTEM.AfterSelect += new System.Windows.Forms.TreeViewEventHandler(this.tv_AfterSelect);
             this.tvTEM.MouseDown += new System.Windows.Forms.MouseEventHandler(this.tv_MouseDown);
             this.tvTEM.MouseUp += new System.Windows.Forms.MouseEventHandler(this.tv_MouseUp);

@@ -1,10 +1,7 @@
 using System;
 using System.Collections.Generic;
-using System.Data;
 using System.Data.Objects.DataClasses;
 using System.Diagnostics;
-using System.DirectoryServices;
-using System.DirectoryServices.AccountManagement;
 using System.Drawing;
 using System.IO;
 using System.Linq;
@@ -662,7 +659,7 @@ namespace brideRia
                     string hierarchyStr = GetCurrentNodeHierarchy((sender as TreeView).GetNodeAt(new Point(e.X, e.Y)), (sender as IcamTreeView).ViewType);
                     switch ((sender as IcamTreeView).ViewType)
                     {
-                        case DisplayType.STANDARD:
+                        case DisplayType.Standard:
                             if (!hierarchyStr.Equals(Globals.AppParams.CurrentNodeHierarchyStandard))
                             {
                                 Globals.AppParams.CurrentNodeHierarchyStandard = hierarchyStr;
@@ -676,16 +673,16 @@ namespace brideRia
                                 }
                             }
                             break;
-                        case DisplayType.GROUPES:
+                        case DisplayType.Groupes:
                             Globals.AppParams.CurrentNodeHierarchyGroupes = hierarchyStr;
                             break;
-                        case DisplayType.POTSCOMMUNS:
+                        case DisplayType.Pots:
                             Globals.AppParams.CurrentNodeHierarchyPots = hierarchyStr;
                             break;
-                        case DisplayType.PERSO:
+                        case DisplayType.Perso:
                             Globals.AppParams.CurrentNodeHierarchyPerso = hierarchyStr;
                             break;
-                        case DisplayType.TEM:
+                        case DisplayType.Tem:
                             Globals.AppParams.CurrentNodeHierarchyTem = hierarchyStr;
                             break;
                     }
@@ -1214,7 +1211,7 @@ namespace brideRia
             List<string> hierarchicalList;
             switch (treeView.ViewType)
             {
-                case DisplayType.STANDARD:
+                case DisplayType.Standard:
                     if (string.IsNullOrEmpty(hierarchie)) text = Globals.AppParams.CurrentNodeHierarchyStandard;
                     else text = hierarchie;
                     // dncPluginStartAtServer is cleared on its first use in any of these three
@@ -1227,7 +1224,7 @@ namespace brideRia
                         if ("DNCNet" == actSelectedPlugin) maxLevel = 2;
                     }
                     break;
-                case DisplayType.GROUPES:
+                case DisplayType.Groupes:
                     if (string.IsNullOrEmpty(hierarchie)) text = Globals.AppParams.CurrentNodeHierarchyGroupes;
                     else text = hierarchie;
                     if (dncPluginStartAtServer)
@@ -1236,7 +1233,7 @@ namespace brideRia
                         if ("DNCNet" == actSelectedPlugin) maxLevel = 2;
                     }
                     break;
-                case DisplayType.POTSCOMMUNS:
+                case DisplayType.Pots:
                     if (string.IsNullOrEmpty(hierarchie)) text = Globals.AppParams.CurrentNodeHierarchyPots;
                     else text = hierarchie;
                     if (dncPluginStartAtServer)
@@ -1245,11 +1242,11 @@ namespace brideRia
                         if ("DNCNet" == actSelectedPlugin) maxLevel = 2;
                     }
                     break;
-                case DisplayType.PERSO:
+                case DisplayType.Perso:
                     if (string.IsNullOrEmpty(hierarchie)) text = Globals.AppParams.CurrentNodeHierarchyPerso;
                     else text = hierarchie;
                     break;
-                case DisplayType.TEM:
+                case DisplayType.Tem:
                     if (string.IsNullOrEmpty(hierarchie)) text = Globals.AppParams.CurrentNodeHierarchyTem;
                     else text = hierarchie;
                     if (string.IsNullOrEmpty(text) || (runMode == RunMode.TEM && !string.IsNullOrEmpty(specialConfig.ServerName)))
@@ -1280,15 +1277,15 @@ namespace brideRia
                 if (truncated)
                 {
                     string newHierarchy = string.Join("/", levels);
-                    if (treeView.ViewType == DisplayType.STANDARD && Globals.AppParams.CurrentNodeHierarchyStandard != newHierarchy)
+                    if (treeView.ViewType == DisplayType.Standard && Globals.AppParams.CurrentNodeHierarchyStandard != newHierarchy)
                     {
                         Globals.AppParams.CurrentNodeHierarchyStandard = newHierarchy;
                     }
-                    else if (treeView.ViewType == DisplayType.GROUPES && Globals.AppParams.CurrentNodeHierarchyGroupes != newHierarchy)
+                    else if (treeView.ViewType == DisplayType.Groupes && Globals.AppParams.CurrentNodeHierarchyGroupes != newHierarchy)
                     {
                         Globals.AppParams.CurrentNodeHierarchyGroupes = newHierarchy;
                     }
-                    else if (treeView.ViewType == DisplayType.POTSCOMMUNS && Globals.AppParams.CurrentNodeHierarchyPots != newHierarchy)
+                    else if (treeView.ViewType == DisplayType.Pots && Globals.AppParams.CurrentNodeHierarchyPots != newHierarchy)
                     {
                         Globals.AppParams.CurrentNodeHierarchyPots = newHierarchy;
                     }
@@ -1321,7 +1318,7 @@ namespace brideRia
             TreeNode treeNode = treeView.Nodes[0];
             switch (treeView.ViewType)
             {
-                case DisplayType.STANDARD:
+                case DisplayType.Standard:
                     if (runMode == RunMode.ATELIER)
                     {
                         // In workshop mode, a non-empty workshop path replaces the saved Standard
@@ -1334,14 +1331,14 @@ namespace brideRia
                     else {
                     text = Globals.AppParams.CurrentNodeHierarchyStandard;}
                     break;
-                case DisplayType.GROUPES:
+                case DisplayType.Groupes:
                     text = Globals.AppParams.CurrentNodeHierarchyGroupes; break;
-                case DisplayType.POTSCOMMUNS:
+                case DisplayType.Pots:
                     text = Globals.AppParams.CurrentNodeHierarchyPots; break;
-                case DisplayType.PERSO:
+                case DisplayType.Perso:
                     text = Globals.AppParams.CurrentNodeHierarchyPerso;
                     break;
-                case DisplayType.TEM:
+                case DisplayType.Tem:
                     text = Globals.AppParams.CurrentNodeHierarchyTem;
                     // An empty saved TEM path, or TEM mode with a configured server, starts at
                     // "<root text>/<ServerName>".

@@ -2,8 +2,6 @@ using System;
 using System.Linq;
 using System.Collections.Generic;
 using syreTix;
-using System.Security.Principal;
-using System.DirectoryServices.AccountManagement;
 
 
 
@@ -168,8 +166,8 @@ namespace brideRia
             {
                 try
                 {
-                    fDncParams = dncnetInit.GetParamsMachine(TypeLine.DNC, fName);
-                    fMdeParams = dncnetInit.GetParamsMachine(TypeLine.MDE, fName);
+                    fDncParams = dncnetInit.GetParamsMachine(TypeLine.Dnc, fName);
+                    fMdeParams = dncnetInit.GetParamsMachine(TypeLine.Mde, fName);
                     serveur.AddMachineToGroupe(this, dncnetInit.GetGroupMachine(fName));
                     // Field 4 holds the shared pot names joined by '-', for example "P1-P2"; an
                     // empty or missing field leaves the list empty.

@@ -422,7 +422,7 @@ namespace brideRia
                     }
                 }
 
-                fListMachinesFromDncnetIni = fDncnetInit.GetMachines(TypeLine.DNC);
+                fListMachinesFromDncnetIni = fDncnetInit.GetMachines(TypeLine.Dnc);
                 CreatePotsCommuns();
                 fHasNet1Driver = fDncnetInit.GetNet1DriverAvailability();
 

@@ -1,7 +1,6 @@
 namespace brideRia
 {
     using System;
-    using System.Data.Objects;
     using System.Data.Objects.DataClasses;
     using System.ComponentModel;
     using System.Xml.Serialization;

@@ -1,8 +1,6 @@
 using System;
 using System.Collections.Generic;
-using System.Windows.Forms;
 using syreTix;
-using System.Linq;
 
 namespace brideRia {
     public class SpecialConfig {

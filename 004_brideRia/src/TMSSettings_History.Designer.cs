@@ -11,7 +11,7 @@ namespace brideRia
     /// <summary>
     /// There are no comments for TMSSettings_History in the schema.
     /// </summary>
-    [EdmEntityTypeAttribute(NamespaceName="BrideRia_Model", Name="TMSSettings_History")]
+    [EdmEntityTypeAttribute(NamespaceName="IcamNet_Model", Name="TMSSettings_History")]
     [Serializable()]
     [DataContractAttribute(IsReference=true)]
     public partial class TMSSettings_History : EntityObject

@@ -11,7 +11,7 @@ namespace brideRia {
     /// </summary>
     [Serializable()]
     [DataContractAttribute(IsReference=true)]
-    [EdmEntityTypeAttribute(NamespaceName="BrideRia_Model", Name="T_Atelier")]
+    [EdmEntityTypeAttribute(NamespaceName="IcamNet_Model", Name="T_Atelier")]
     public class T_Atelier : EntityObject, ICloneable {
         /// <summary>
         /// Create a new T_Atelier object.
@@ -92,15 +92,15 @@ namespace brideRia {
         [XmlIgnoreAttribute()]
         [SoapIgnoreAttribute()]
         [DataMemberAttribute()]
-        [EdmRelationshipNavigationPropertyAttribute("BrideRia_Model", "FK_T_Atelier_T_Serveur", "T_Serveur")]
+        [EdmRelationshipNavigationPropertyAttribute("IcamNet_Model", "FK_T_Atelier_T_Serveur", "T_Serveur")]
         public T_Serveur T_Serveur {
             get {
                 // Reading the server goes through the relationship manager; the result is null
                 // when the reference has not been loaded or no server is set.
-                return ((IEntityWithRelationships)(this)).RelationshipManager.GetRelatedReference<T_Serveur>("BrideRia_Model.FK_T_Atelier_T_Serveur", "T_Serveur").Value;
+                return ((IEntityWithRelationships)(this)).RelationshipManager.GetRelatedReference<T_Serveur>("IcamNet_Model.FK_T_Atelier_T_Serveur", "T_Serveur").Value;
             }
             set {
-                ((IEntityWithRelationships)(this)).RelationshipManager.GetRelatedReference<T_Serveur>("BrideRia_Model.FK_T_Atelier_T_Serveur", "T_Serveur").Value = value;
+                ((IEntityWithRelationships)(this)).RelationshipManager.GetRelatedReference<T_Serveur>("IcamNet_Model.FK_T_Atelier_T_Serveur", "T_Serveur").Value = value;
             }
         }
         /// <summary>
@@ -110,13 +110,13 @@ namespace brideRia {
         [DataMemberAttribute()]
         public EntityReference<T_Serveur> T_ServeurReference {
             get {
-                return ((IEntityWithRelationships)(this)).RelationshipManager.GetRelatedReference<T_Serveur>("BrideRia_Model.FK_T_Atelier_T_Serveur", "T_Serveur");
+                return ((IEntityWithRelationships)(this)).RelationshipManager.GetRelatedReference<T_Serveur>("IcamNet_Model.FK_T_Atelier_T_Serveur", "T_Serveur");
             }
             set {
                 // A null assignment is ignored, so deserialization or a caller can never detach
                 // the reference object itself.
                 if ((value != null)) {
-                    ((IEntityWithRelationships)(this)).RelationshipManager.InitializeRelatedReference<T_Serveur>("BrideRia_Model.FK_T_Atelier_T_Serveur", "T_Serveur", value);
+                    ((IEntityWithRelationships)(this)).RelationshipManager.InitializeRelatedReference<T_Serveur>("IcamNet_Model.FK_T_Atelier_T_Serveur", "T_Serveur", value);
                 }
             }
         }
@@ -126,14 +126,14 @@ namespace brideRia {
         [XmlIgnoreAttribute()]
         [SoapIgnoreAttribute()]
         [DataMemberAttribute()]
-        [EdmRelationshipNavigationPropertyAttribute("BrideRia_Model", "FK_T_Machine_T_Atelier", "T_Machine")]
+        [EdmRelationshipNavigationPropertyAttribute("IcamNet_Model", "FK_T_Machine_T_Atelier", "T_Machine")]
         public EntityCollection<T_Machine> T_Machine {
             get {
-                return ((IEntityWithRelationships)(this)).RelationshipManager.GetRelatedCollection<T_Machine>("BrideRia_Model.FK_T_Machine_T_Atelier", "T_Machine");
+                return ((IEntityWithRelationships)(this)).RelationshipManager.GetRelatedCollection<T_Machine>("IcamNet_Model.FK_T_Machine_T_Atelier", "T_Machine");
             }
             set {
                 if ((value != null)) {
-                    ((IEntityWithRelationships)(this)).RelationshipManager.InitializeRelatedCollection<T_Machine>("BrideRia_Model.FK_T_Machine_T_Atelier", "T_Machine", value);
+                    ((IEntityWithRelationships)(this)).RelationshipManager.InitializeRelatedCollection<T_Machine>("IcamNet_Model.FK_T_Machine_T_Atelier", "T_Machine", value);
                 }
             }
         }
@@ -143,14 +143,14 @@ namespace brideRia {
         [XmlIgnoreAttribute()]
         [SoapIgnoreAttribute()]
         [DataMemberAttribute()]
-        [EdmRelationshipNavigationPropertyAttribute("BrideRia_Model", "Note_Atelier", "T_Note")]
+        [EdmRelationshipNavigationPropertyAttribute("IcamNet_Model", "Note_Atelier", "T_Note")]
         public EntityCollection<T_Note> T_Note {
             get {
-                return ((IEntityWithRelationships)(this)).RelationshipManager.GetRelatedCollection<T_Note>("BrideRia_Model.Note_Atelier", "T_Note");
+                return ((IEntityWithRelationships)(this)).RelationshipManager.GetRelatedCollection<T_Note>("IcamNet_Model.Note_Atelier", "T_Note");
             }
             set {
                 if ((value != null)) {
-                    ((IEntityWithRelationships)(this)).RelationshipManager.InitializeRelatedCollection<T_Note>("BrideRia_Model.Note_Atelier", "T_Note", value);
+                    ((IEntityWithRelationships)(this)).RelationshipManager.InitializeRelatedCollection<T_Note>("IcamNet_Model.Note_Atelier", "T_Note", value);
                 }
             }
         }

@@ -10,7 +10,7 @@ namespace brideRia {
     /// </summary>
     [Serializable()]
     [DataContractAttribute(IsReference=true)]
-    [EdmEntityTypeAttribute(NamespaceName="BrideRia_Model", Name="T_Entreprise")]
+    [EdmEntityTypeAttribute(NamespaceName="IcamNet_Model", Name="T_Entreprise")]
     public class T_Entreprise : EntityObject {
         /// <summary>
         /// Create a new T_Entreprise object.
@@ -76,14 +76,14 @@ namespace brideRia {
         [XmlIgnoreAttribute()]
         [SoapIgnoreAttribute()]
         [DataMemberAttribute()]
-        [EdmRelationshipNavigationPropertyAttribute("BrideRia_Model", "FK_T_GroupePerso_T_Entreprise", "T_GroupePerso")]
+        [EdmRelationshipNavigationPropertyAttribute("IcamNet_Model", "FK_T_GroupePerso_T_Entreprise", "T_GroupePerso")]
         public EntityCollection<T_GroupePerso> T_GroupePerso {
             get {
-                return ((IEntityWithRelationships)(this)).RelationshipManager.GetRelatedCollection<T_GroupePerso>("BrideRia_Model.FK_T_GroupePerso_T_Entreprise", "T_GroupePerso");
+                return ((IEntityWithRelationships)(this)).RelationshipManager.GetRelatedCollection<T_GroupePerso>("IcamNet_Model.FK_T_GroupePerso_T_Entreprise", "T_GroupePerso");
             }
             set {
                 if ((value != null)) {
-                    ((IEntityWithRelationships)(this)).RelationshipManager.InitializeRelatedCollection<T_GroupePerso>("BrideRia_Model.FK_T_GroupePerso_T_Entreprise", "T_GroupePerso", value);
+                    ((IEntityWithRelationships)(this)).RelationshipManager.InitializeRelatedCollection<T_GroupePerso>("IcamNet_Model.FK_T_GroupePerso_T_Entreprise", "T_GroupePerso", value);
                 }
             }
         }
@@ -93,14 +93,14 @@ namespace brideRia {
         [XmlIgnoreAttribute()]
         [SoapIgnoreAttribute()]
         [DataMemberAttribute()]
-        [EdmRelationshipNavigationPropertyAttribute("BrideRia_Model", "FK_T_Serveur_T_Entreprise", "T_Serveur")]
+        [EdmRelationshipNavigationPropertyAttribute("IcamNet_Model", "FK_T_Serveur_T_Entreprise", "T_Serveur")]
         public EntityCollection<T_Serveur> T_Serveur {
             get {
-                return ((IEntityWithRelationships)(this)).RelationshipManager.GetRelatedCollection<T_Serveur>("BrideRia_Model.FK_T_Serveur_T_Entreprise", "T_Serveur");
+                return ((IEntityWithRelationships)(this)).RelationshipManager.GetRelatedCollection<T_Serveur>("IcamNet_Model.FK_T_Serveur_T_Entreprise", "T_Serveur");
             }
             set {
                 if ((value != null)) {
-                    ((IEntityWithRelationships)(this)).RelationshipManager.InitializeRelatedCollection<T_Serveur>("BrideRia_Model.FK_T_Serveur_T_Entreprise", "T_Serveur", value);
+                    ((IEntityWithRelationships)(this)).RelationshipManager.InitializeRelatedCollection<T_Serveur>("IcamNet_Model.FK_T_Serveur_T_Entreprise", "T_Serveur", value);
                 }
             }
         }
@@ -110,14 +110,14 @@ namespace brideRia {
         [XmlIgnoreAttribute()]
         [SoapIgnoreAttribute()]
         [DataMemberAttribute()]
-        [EdmRelationshipNavigationPropertyAttribute("BrideRia_Model", "Note_Entreprise", "T_Note")]
+        [EdmRelationshipNavigationPropertyAttribute("IcamNet_Model", "Note_Entreprise", "T_Note")]
         public EntityCollection<T_Note> T_Note {
             get {
-                return ((IEntityWithRelationships)(this)).RelationshipManager.GetRelatedCollection<T_Note>("BrideRia_Model.Note_Entreprise", "T_Note");
+                return ((IEntityWithRelationships)(this)).RelationshipManager.GetRelatedCollection<T_Note>("IcamNet_Model.Note_Entreprise", "T_Note");
             }
             set {
                 if ((value != null)) {
-                    ((IEntityWithRelationships)(this)).RelationshipManager.InitializeRelatedCollection<T_Note>("BrideRia_Model.Note_Entreprise", "T_Note", value);
+                    ((IEntityWithRelationships)(this)).RelationshipManager.InitializeRelatedCollection<T_Note>("IcamNet_Model.Note_Entreprise", "T_Note", value);
                 }
             }
         }

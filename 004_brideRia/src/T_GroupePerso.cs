@@ -11,7 +11,7 @@ namespace brideRia {
     /// </summary>
     [Serializable()]
     [DataContractAttribute(IsReference=true)]
-    [EdmEntityTypeAttribute(NamespaceName="BrideRia_Model", Name="T_GroupePerso")]
+    [EdmEntityTypeAttribute(NamespaceName="IcamNet_Model", Name="T_GroupePerso")]
     public class T_GroupePerso : EntityObject, ICloneable {
         /// <summary>
         /// Create a new T_GroupePerso object.
@@ -70,15 +70,15 @@ namespace brideRia {
         [XmlIgnoreAttribute()]
         [SoapIgnoreAttribute()]
         [DataMemberAttribute()]
-        [EdmRelationshipNavigationPropertyAttribute("BrideRia_Model", "FK_T_GroupePerso_T_Entreprise", "T_Entreprise")]
+        [EdmRelationshipNavigationPropertyAttribute("IcamNet_Model", "FK_T_GroupePerso_T_Entreprise", "T_Entreprise")]
         public T_Entreprise T_Entreprise {
             get {
                 // Gives null until the company reference is loaded or assigned; it does not load
                 // lazily here.
-                return ((IEntityWithRelationships)(this)).RelationshipManager.GetRelatedReference<T_Entreprise>("BrideRia_Model.FK_T_GroupePerso_T_Entreprise", "T_Entreprise").Value;
+                return ((IEntityWithRelationships)(this)).RelationshipManager.GetRelatedReference<T_Entreprise>("IcamNet_Model.FK_T_GroupePerso_T_Entreprise", "T_Entreprise").Value;
             }
             set {
-                ((IEntityWithRelationships)(this)).RelationshipManager.GetRelatedReference<T_Entreprise>("BrideRia_Model.FK_T_GroupePerso_T_Entreprise", "T_Entreprise").Value = value;
+                ((IEntityWithRelationships)(this)).RelationshipManager.GetRelatedReference<T_Entreprise>("IcamNet_Model.FK_T_GroupePerso_T_Entreprise", "T_Entreprise").Value = value;
             }
         }
         /// <summary>
@@ -88,13 +88,13 @@ namespace brideRia {
         [DataMemberAttribute()]
         public EntityReference<T_Entreprise> T_EntrepriseReference {
             get {
-                return ((IEntityWithRelationships)(this)).RelationshipManager.GetRelatedReference<T_Entreprise>("BrideRia_Model.FK_T_GroupePerso_T_Entreprise", "T_Entreprise");
+                return ((IEntityWithRelationships)(this)).RelationshipManager.GetRelatedReference<T_Entreprise>("IcamNet_Model.FK_T_GroupePerso_T_Entreprise", "T_Entreprise");
             }
             set {
                 // A null reference object is ignored, so the existing EntityReference instance
                 // stays in place.
                 if ((value != null)) {
-                    ((IEntityWithRelationships)(this)).RelationshipManager.InitializeRelatedReference<T_Entreprise>("BrideRia_Model.FK_T_GroupePerso_T_Entreprise", "T_Entreprise", value);
+                    ((IEntityWithRelationships)(this)).RelationshipManager.InitializeRelatedReference<T_Entreprise>("IcamNet_Model.FK_T_GroupePerso_T_Entreprise", "T_Entreprise", value);
                 }
             }
         }
@@ -104,19 +104,19 @@ namespace brideRia {
         [XmlIgnoreAttribute()]
         [SoapIgnoreAttribute()]
         [DataMemberAttribute()]
-        [EdmRelationshipNavigationPropertyAttribute("BrideRia_Model", "Machine_GroupePerso", "T_Machine")]
+        [EdmRelationshipNavigationPropertyAttribute("IcamNet_Model", "Machine_GroupePerso", "T_Machine")]
         public EntityCollection<T_Machine> T_Machine {
             get {
                 // The machine relation is Machine_GroupePerso. It is separate from the workshop
                 // relation FK_T_Machine_T_Atelier, so a machine can belong to both a workshop and
                 // a group.
-                return ((IEntityWithRelationships)(this)).RelationshipManager.GetRelatedCollection<T_Machine>("BrideRia_Model.Machine_GroupePerso", "T_Machine");
+                return ((IEntityWithRelationships)(this)).RelationshipManager.GetRelatedCollection<T_Machine>("IcamNet_Model.Machine_GroupePerso", "T_Machine");
             }
             set {
                 // Null is ignored, and the collection instance stays owned by the relationship
                 // manager.
                 if ((value != null)) {
-                    ((IEntityWithRelationships)(this)).RelationshipManager.InitializeRelatedCollection<T_Machine>("BrideRia_Model.Machine_GroupePerso", "T_Machine", value);
+                    ((IEntityWithRelationships)(this)).RelationshipManager.InitializeRelatedCollection<T_Machine>("IcamNet_Model.Machine_GroupePerso", "T_Machine", value);
                 }
             }
         }
@@ -126,14 +126,14 @@ namespace brideRia {
         [XmlIgnoreAttribute()]
         [SoapIgnoreAttribute()]
         [DataMemberAttribute()]
-        [EdmRelationshipNavigationPropertyAttribute("BrideRia_Model", "Note_GroupePerso", "T_Note")]
+        [EdmRelationshipNavigationPropertyAttribute("IcamNet_Model", "Note_GroupePerso", "T_Note")]
         public EntityCollection<T_Note> T_Note {
             get {
-                return ((IEntityWithRelationships)(this)).RelationshipManager.GetRelatedCollection<T_Note>("BrideRia_Model.Note_GroupePerso", "T_Note");
+                return ((IEntityWithRelationships)(this)).RelationshipManager.GetRelatedCollection<T_Note>("IcamNet_Model.Note_GroupePerso", "T_Note");
             }
             set {
                 if ((value != null)) {
-                    ((IEntityWithRelationships)(this)).RelationshipManager.InitializeRelatedCollection<T_Note>("BrideRia_Model.Note_GroupePerso", "T_Note", value);
+                    ((IEntityWithRelationships)(this)).RelationshipManager.InitializeRelatedCollection<T_Note>("IcamNet_Model.Note_GroupePerso", "T_Note", value);
                 }
             }
         }

@@ -1,10 +1,6 @@
 using System;
 using System.Collections.Generic;
-using System.Linq;
-using System.Windows.Forms;
-using System.Data.Entity;
 using System.DirectoryServices;
-using Ionic.Zip;
 namespace brideRia
 {
     class UserAD

@@ -1,5 +1,3 @@
-using brideRia.Enumerations;
-using System;
 
 namespace brideRia
 {

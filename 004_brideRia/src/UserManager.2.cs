@@ -11,7 +11,7 @@ namespace brideRia
 {
     internal static class UserManager
     {
-        public static UserType PRILEVELUsers = UserType.FALSE;
+        public static UserType ICAMUsers = UserType.FALSE;
         // Constants
 
         #region[User Group Features]
@@ -97,7 +97,7 @@ namespace brideRia
         public const string DEFAULT_GROUP_NAME = "DefaultGroup";
         private const string DEFAULT_GROUP_DESCRIPTION = "Default group.";
         public const string DEFAULT_USER_NAME = "default";
-        private const string DEFAULT_USER_FIRST_PASSWORD = "default";
+        internal const string DEFAULT_USER_FIRST_PASSWORD = "default";
         #endregion
 
         #region[User]
@@ -132,7 +132,7 @@ namespace brideRia
         #region[Projet user right]
         internal static void CreateUserRightList(MainEntreprise entreprise)
         {
-            if ((PRILEVELUsers.Equals(UserType.TRUE)) && (LoggedUser != null) || (PRILEVELUsers.Equals(UserType.AD)) && (LoggedUser != null))
+            if ((ICAMUsers.Equals(UserType.TRUE)) && (LoggedUser != null) || (ICAMUsers.Equals(UserType.AD)) && (LoggedUser != null))
             {
                 Dictionary<string, List<string>> machinePotsCommunsDict = new Dictionary<string, List<string>>();
                 foreach (MainServeur serveur in entreprise.ServeurList)
@@ -532,7 +532,7 @@ namespace brideRia
                     new DbType[] { DbType.String, DbType.String, DbType.Int32, DbType.Guid, DbType.Boolean },
                     new object[] { userName, CryptageMD5.Cryptage(password), 0, guid, active });
 
-                if (!Globals.DbConnector.ExecuteSql(DbName.IMAGO, request, true))
+                if (!Globals.DbConnector.ExecuteSql(DbName.IcamNet, request, true))
                     retVal = false;
                 else
                     retVal = true;
@@ -549,7 +549,7 @@ namespace brideRia
                     new string[] { "@0", "@1" },
                     new DbType[] { DbType.String, DbType.String },
                     new object[] { userName, CryptageMD5.Cryptage(password) });
-                retVal = Globals.DbConnector.ExecuteSql(DbName.IMAGO, request, true);
+                retVal = Globals.DbConnector.ExecuteSql(DbName.IcamNet, request, true);
             }
 
             return retVal;
@@ -569,7 +569,7 @@ namespace brideRia
                     new string[] { "@0", "@1" },
                     new DbType[] { DbType.String, DbType.String },
                     new object[] { groupName, description });
-                retVal = Globals.DbConnector.ExecuteSql(DbName.IMAGO, request, true);
+                retVal = Globals.DbConnector.ExecuteSql(DbName.IcamNet, request, true);
             }
 
             return retVal;
@@ -584,7 +584,7 @@ namespace brideRia
                     new string[] { "@0", "@1", "@2" },
                     new DbType[] { DbType.Int32, DbType.String, DbType.String },
                     new object[] { ID, groupName, description });
-                retVal = Globals.DbConnector.ExecuteSql(DbName.IMAGO, request, true);
+                retVal = Globals.DbConnector.ExecuteSql(DbName.IcamNet, request, true);
             }
 
             return retVal;
@@ -603,7 +603,7 @@ namespace brideRia
                     new string[] { "@0", "@1" },
                     new DbType[] { DbType.Int32, DbType.Int32 },
                     new object[] { userGroup.ID, user.ID });
-                if (Globals.DbConnector.ExecuteSql(DbName.IMAGO, request, true))
+                if (Globals.DbConnector.ExecuteSql(DbName.IcamNet, request, true))
                 {
                     didAddUserToGroup = true;
                     return IsUserInGroup(user, userGroup);
@@ -630,7 +630,7 @@ namespace brideRia
                     new string[] { "@0", "@1" },
                     new DbType[] { DbType.Int32, DbType.Int32 },
                     new object[] { userGroup.ID, user.ID });
-                if (Globals.DbConnector.ExecuteSql(DbName.IMAGO, request, true))
+                if (Globals.DbConnector.ExecuteSql(DbName.IcamNet, request, true))
                 {
                     didRemoveUserFromGroup = true;
                     return (!IsUserInGroup(user, userGroup));
@@ -659,13 +659,13 @@ namespace brideRia
                     new string[] { "@0" },
                     new DbType[] { DbType.Int32 },
                     new object[] { userGroup.ID });
-                if (!Globals.DbConnector.ExecuteSql(DbName.IMAGO, request, true))
+                if (!Globals.DbConnector.ExecuteSql(DbName.IcamNet, request, true))
                     retVal = false;
                 request = new SqlReq("DELETE FROM T_UserGroup WHERE T_UserGroup.ID = @0",
                     new string[] { "@0" },
                     new DbType[] { DbType.Int32 },
                     new object[] { userGroup.ID });
-                if (!Globals.DbConnector.ExecuteSql(DbName.IMAGO, request, true))
+                if (!Globals.DbConnector.ExecuteSql(DbName.IcamNet, request, true))
                     retVal = false;
             }
             catch
@@ -698,13 +698,13 @@ namespace brideRia
                     new string[] { "@0" },
                     new DbType[] { DbType.Int32 },
                     new object[] { user.ID });
-                if (!Globals.DbConnector.ExecuteSql(DbName.IMAGO, request, true))
+                if (!Globals.DbConnector.ExecuteSql(DbName.IcamNet, request, true))
                     retVal = false;
                 request = new SqlReq("DELETE FROM T_User WHERE T_User.ID = @0",
                     new string[] { "@0" },
                     new DbType[] { DbType.Int32 },
                     new object[] { user.ID });
-                if (!Globals.DbConnector.ExecuteSql(DbName.IMAGO, request, true))
+                if (!Globals.DbConnector.ExecuteSql(DbName.IcamNet, request, true))
                     retVal = false;
             }
             catch
@@ -861,7 +861,7 @@ namespace brideRia
         public static int GroupRightForFeature(UserGroup userGroup, string feature, out string concernedMachines)
         {
             concernedMachines = "";
-            if (userGroup != null && ((PRILEVELUsers.Equals(UserType.TRUE) || (PRILEVELUsers.Equals(UserType.AD)))))
+            if (userGroup != null && ((ICAMUsers.Equals(UserType.TRUE) || (ICAMUsers.Equals(UserType.AD)))))
             {
                 #region[Query to load Data]
                 if ((fGroupRightForFeatureList == null) || (fGroupRightForFeatureListLastDate < DateTime.Now.AddSeconds(-10)))
@@ -948,7 +948,7 @@ namespace brideRia
 
             int level = 0;
             string concernedMachines = "";
-            if ((PRILEVELUsers.Equals(UserType.TRUE) || (PRILEVELUsers.Equals(UserType.AD))))
+            if ((ICAMUsers.Equals(UserType.TRUE) || (ICAMUsers.Equals(UserType.AD))))
             {
                 if (userGroupFeature != null)
                 {
@@ -1064,7 +1064,7 @@ namespace brideRia
                     new string[] { "@0", "@1" },
                     new DbType[] { DbType.Int32, DbType.Int32 },
                     new object[] { IDUserGroup, userGroupFeature.ID });
-                if (Globals.DbConnector.ExecuteSql(DbName.IMAGO, request, true))
+                if (Globals.DbConnector.ExecuteSql(DbName.IcamNet, request, true))
                     retVal = true;
             }
             else
@@ -1104,7 +1104,7 @@ namespace brideRia
                         new DbType[] { DbType.Int32, DbType.Int32, DbType.Int32, DbType.String },
                         new object[] { IDUserGroup, userGroupFeature.ID, droit, concernedMachines });
                 }
-                if (Globals.DbConnector.ExecuteSql(DbName.IMAGO, request, true))
+                if (Globals.DbConnector.ExecuteSql(DbName.IcamNet, request, true))
                     retVal = true;
             }
             return retVal;
@@ -1113,13 +1113,13 @@ namespace brideRia
         public static bool LookForDefaultAccountCreation()
         {
             bool retVal = true;
-            if (Globals.AppParams.PRILEVELUsersAddWindowsLoginVar)
+            if (Globals.AppParams.ICAMUsersAddWindowsLoginVar)
             {
                 bool didCreateDefaultAccount = false;
                 InternalUser user = GetUser(Environment.UserName);
                 if (user == null)
                 {
-                    if (Globals.AppParams.PRILEVELUsersVar.Equals(UserType.AD))
+                    if (Globals.AppParams.ICAMUsersVar.Equals(UserType.AD))
                     {
                         string adUserName = UserPrincipal.Current.Name;
                         Guid adGuid = UserPrincipal.Current.Guid.GetValueOrDefault();
@@ -1148,7 +1148,7 @@ namespace brideRia
                 }
                 if (didCreateDefaultAccount && (user != null))
                 {
-                    if (Globals.AppParams.PRILEVELUsersAddWindowsLoginToDefaultGroupVar)
+                    if (Globals.AppParams.ICAMUsersAddWindowsLoginToDefaultGroupVar)
                     {
                         UserGroup defaultUserGroup = GetGroup(UserManager.DEFAULT_GROUP_NAME);
                         if (defaultUserGroup != null)
@@ -1159,7 +1159,7 @@ namespace brideRia
                                     new string[] { "@0", "@1" },
                                     new DbType[] { DbType.Int32, DbType.Int32 },
                                     new object[] { defaultUserGroup.ID, user.ID });
-                                if (!Globals.DbConnector.ExecuteSql(DbName.IMAGO, request, true))
+                                if (!Globals.DbConnector.ExecuteSql(DbName.IcamNet, request, true))
                                 {
                                     retVal = false;                                   
                                 }
@@ -1190,7 +1190,7 @@ namespace brideRia
                         new string[] { "@0", "@1" },
                         new DbType[] { DbType.String, DbType.Byte },
                         new object[] { item.Value.Feature, dependMachine });
-                    if (!Globals.DbConnector.ExecuteSql(DbName.IMAGO, request, true))
+                    if (!Globals.DbConnector.ExecuteSql(DbName.IcamNet, request, true))
                         retVal = false;
                     else
                     {

@@ -1,6 +1,4 @@
 using System;
-using System.DirectoryServices.AccountManagement;
-using System.DirectoryServices;
 using System.Collections.Generic;
 
 namespace brideRia

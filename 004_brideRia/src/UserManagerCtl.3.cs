@@ -7,7 +7,6 @@ namespace brideRia
     using System.Drawing;
     using System.IO;
     using System.Windows.Forms;
-    using System.Linq;
 
     internal partial class UserManagerCtl : UserControl
     {

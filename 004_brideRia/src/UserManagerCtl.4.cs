@@ -79,7 +79,7 @@ namespace brideRia
 							Globals.Lang.GetMsg("error"), MessageBoxButtons.OK, MessageBoxIcon.Hand);
 					}
 					else if (myUserLogin.HasRightForFeatureWithPasswordConfirm("UsrRight",
-						(int)syreTix.UserLogin.UserRightsEnum.ChangeRight, confirmtitle, confirmtext))
+						(int)UserManager.FEATURE_USR_RIGHT_SEE_MODIF_ALL, confirmtitle, confirmtext))
 					{
 						bool dataBaseChanged = false;
 						// RemoveUser can succeed without touching the database; the page is
@@ -112,7 +112,7 @@ namespace brideRia
         {
 			// Opening the add form only needs the right, not the password; the password is asked
 			// later, when rights are actually changed.
-			if (myUserLogin.HasRightForFeature("UsrRight", (int)syreTix.UserLogin.UserRightsEnum.ChangeRight))
+			if (myUserLogin.HasRightForFeature("UsrRight", (int)UserManager.FEATURE_USR_RIGHT_SEE_MODIF_ALL))
 			{
 				// Edit mode must be set before filling groupEditCtl, because switching modes
 				// rebuilds the tab pages and docks the edit control.
@@ -177,7 +177,7 @@ namespace brideRia
                 UserGroup group = UserManager.GetGroup(tagArray[1]);
                 if (group != null)
                 {
-                    if (myUserLogin.HasRightForFeature("UsrRight", (int)syreTix.UserLogin.UserRightsEnum.ChangeRight))
+                    if (myUserLogin.HasRightForFeature("UsrRight", (int)UserManager.FEATURE_USR_RIGHT_SEE_MODIF_ALL))
                     {
                         SetViewModeGroup(ViewMode.Edit);
 
@@ -428,7 +428,7 @@ namespace brideRia
 							confirmtitle, MessageBoxButtons.OK, MessageBoxIcon.Hand);
 					}
 					else if (myUserLogin.HasRightForFeatureWithPasswordConfirm("UsrRight",
-						(int)syreTix.UserLogin.UserRightsEnum.ChangeRight, confirmtitle, confirmtext))
+						(int)UserManager.FEATURE_USR_RIGHT_SEE_MODIF_ALL, confirmtitle, confirmtext))
 					{
                         // if the user loggued will have his rights changed, then redisplay it
 						bool redisplayUser = UserManager.IsUserInGroup(UserManager.LoggedUser, group);
@@ -479,7 +479,7 @@ namespace brideRia
                         , new string[5] { tagArray[1], tagArray[2], oldRights, confirmMsg, "\n\n" });
 
 				if (myUserLogin.HasRightForFeatureWithPasswordConfirm("UsrRight",
-					(int)syreTix.UserLogin.UserRightsEnum.ChangeRight, confirmtitle, confirmtext))
+					(int)UserManager.FEATURE_USR_RIGHT_SEE_MODIF_ALL, confirmtitle, confirmtext))
 				{
 					bool dataBaseChanged = false;
 					if (UserManager.AddUserToGroup(user, group, out dataBaseChanged))
@@ -569,7 +569,7 @@ namespace brideRia
 						confirmtitle, MessageBoxButtons.OK, MessageBoxIcon.Hand);
 				}
 				else if (myUserLogin.HasRightForFeatureWithPasswordConfirm("UsrRight",
-					(int)syreTix.UserLogin.UserRightsEnum.ChangeRight, confirmtitle, confirmtext))
+					(int)UserManager.FEATURE_USR_RIGHT_SEE_MODIF_ALL, confirmtitle, confirmtext))
 				{
 					bool dataBaseChanged = false;
 					if (UserManager.RemoveUserFromGroup(user, group, out dataBaseChanged))
@@ -820,7 +820,7 @@ namespace brideRia
 									confirmtitle, MessageBoxButtons.OK, MessageBoxIcon.Hand);
 							}
 							else if (myUserLogin.HasRightForFeatureWithPasswordConfirm("UsrRight",
-								(int)syreTix.UserLogin.UserRightsEnum.ChangeRight, confirmtitle, confirmtext))
+								(int)UserManager.FEATURE_USR_RIGHT_SEE_MODIF_ALL, confirmtitle, confirmtext))
 							{
 								if (UserManager.ChangeGroupRight(group.ID, fct, newRightMask, oldRightMaskToolTipText))
 								{

@@ -1,14 +1,6 @@
 using System;
 using System.Collections.Generic;
-using System.ComponentModel;
-using System.Linq;
 using System.Windows.Forms;
-using System.DirectoryServices;
-using System.DirectoryServices.AccountManagement;
-using System.DirectoryServices.ActiveDirectory;
-using System.Security.Principal;
-using System.Security.AccessControl;
-using BrightIdeasSoftware;
 
 namespace brideRia
 {

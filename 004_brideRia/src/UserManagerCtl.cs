@@ -1,14 +1,6 @@
 using System;
 using System.Collections.Generic;
-using System.ComponentModel;
 using System.Windows.Forms;
-using System.Data.OleDb;
-using System.Drawing;
-using System.Security.Principal;
-using System.DirectoryServices.AccountManagement;
-using System.DirectoryServices;
-using System.Runtime.Serialization.Formatters.Binary;
-using Ionic.Zip;
 
 namespace brideRia
 {
@@ -21,12 +13,11 @@ namespace brideRia
 	internal partial class UserManagerCtl : UserControl
 	{
 		/// <summary>
-		/// Show lists the data; Edit means an edit control is open. The user and group pages each
+		/// View lists the data; Edit means an edit control is open. The user and group pages each
 		/// keep their own mode.
 		/// </summary>
-		enum ViewMode {Show, Edit};
-		ViewMode viewModeUser = ViewMode.Show;
-		ViewMode viewModeGroup = ViewMode.Show;
+		ViewMode viewModeUser = ViewMode.View;
+		ViewMode viewModeGroup = ViewMode.View;
 
 		/// <summary>
 		/// Set while the view mode is changed in code, so the tab change this triggers does not
@@ -125,7 +116,6 @@ namespace brideRia
 		private Label lblGroupUsersTitle;
 		private Label lblGroupUsers;
 		private Label lblGroupSelected;
-		private IContainer components;
 		private ToolTip toolTip1;
 		private ContextMenuStrip ContextMenuStripChangeUserGroupLink;
 		private syreTix.EditCtl userEditCtl;
@@ -308,10 +298,10 @@ namespace brideRia
 			// When this application parameter is set, the management pages require read-write on
 			// UsrRight; otherwise read access is enough. Without it, only editing of one's own
 			// account is offered.
-			if (Globals.AppParams.PRILEVELUsersTabManagementUsers)
-				groupManageVisible = myUserLogin.HasRightForFeature("UsrRight", UserManager.UserGroupFeatureRight.Can_read_and_write);
+			if (Globals.AppParams.ICAMUsersTabManagementUsers)
+				groupManageVisible = myUserLogin.HasRightForFeature("UsrRight", UserManager.FEATURE_USR_RIGHT_SEE_MODIF_USR);
 			else
-				groupManageVisible = myUserLogin.HasRightForFeature("UsrRight", UserManager.UserGroupFeatureRight.Can_read);
+				groupManageVisible = myUserLogin.HasRightForFeature("UsrRight", UserManager.FEATURE_USR_RIGHT_SEE_ONLY);
 			
 			panelGroupManage.Visible = groupManageVisible;
 		}

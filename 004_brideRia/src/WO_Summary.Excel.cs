@@ -3,7 +3,6 @@ namespace brideRia
     using System;
     using System.Data.Objects.DataClasses;
     using System.Runtime.Serialization;
-    using System.Xml.Serialization;
     
     /// <summary>
     /// Every non-nullable column is part of the entity key: WorkOrderID, WorkOrderName,

@@ -5,7 +5,7 @@ namespace brideRia
     /// IsReference makes the data contract serializer write each shared entity once and refer to it
     /// afterwards. This lets graphs reached through the navigation properties below be serialized.
     /// </summary>
-    [global::System.Data.Objects.DataClasses.EdmEntityTypeAttribute(NamespaceName="BrideRia_Model", Name="T_Serveur")]
+    [global::System.Data.Objects.DataClasses.EdmEntityTypeAttribute(NamespaceName="IcamNet_Model", Name="T_Serveur")]
     [global::System.Runtime.Serialization.DataContractAttribute(IsReference=true)]
     [global::System.Serializable()]
     public class T_Serveur: global::System.Data.Objects.DataClasses.EntityObject, ICloneable
@@ -115,12 +115,12 @@ namespace brideRia
         [global::System.Xml.Serialization.XmlIgnoreAttribute()]
         [global::System.Xml.Serialization.SoapIgnoreAttribute()]
         [global::System.Runtime.Serialization.DataMemberAttribute()]
-        [global::System.Data.Objects.DataClasses.EdmRelationshipNavigationPropertyAttribute("BrideRia_Model", "FK_T_Atelier_T_Serveur", "T_Atelier")]
+        [global::System.Data.Objects.DataClasses.EdmRelationshipNavigationPropertyAttribute("IcamNet_Model", "FK_T_Atelier_T_Serveur", "T_Atelier")]
         public global::System.Data.Objects.DataClasses.EntityCollection<T_Atelier> T_Atelier
         {
             get
             {
-                return ((global::System.Data.Objects.DataClasses.IEntityWithRelationships)this).RelationshipManager.GetRelatedCollection<T_Atelier>("BrideRia_Model.FK_T_Atelier_T_Serveur", "T_Atelier");
+                return ((global::System.Data.Objects.DataClasses.IEntityWithRelationships)this).RelationshipManager.GetRelatedCollection<T_Atelier>("IcamNet_Model.FK_T_Atelier_T_Serveur", "T_Atelier");
             }
             set
             {
@@ -128,7 +128,7 @@ namespace brideRia
                 // replaces the collection. Remove items from it instead.
                 if ((value != null))
                 {
-                    ((global::System.Data.Objects.DataClasses.IEntityWithRelationships)this).RelationshipManager.InitializeRelatedCollection<T_Atelier>("BrideRia_Model.FK_T_Atelier_T_Serveur", "T_Atelier", value);
+                    ((global::System.Data.Objects.DataClasses.IEntityWithRelationships)this).RelationshipManager.InitializeRelatedCollection<T_Atelier>("IcamNet_Model.FK_T_Atelier_T_Serveur", "T_Atelier", value);
                 }
             }
         }
@@ -136,20 +136,20 @@ namespace brideRia
         [global::System.Xml.Serialization.XmlIgnoreAttribute()]
         [global::System.Xml.Serialization.SoapIgnoreAttribute()]
         [global::System.Runtime.Serialization.DataMemberAttribute()]
-        [global::System.Data.Objects.DataClasses.EdmRelationshipNavigationPropertyAttribute("BrideRia_Model", "FK_T_Serveur_T_Entreprise", "T_Entreprise")]
+        [global::System.Data.Objects.DataClasses.EdmRelationshipNavigationPropertyAttribute("IcamNet_Model", "FK_T_Serveur_T_Entreprise", "T_Entreprise")]
         public T_Entreprise T_Entreprise
         {
             get
             {
                 // Returns null when no T_Entreprise is linked or when the reference has not been
                 // loaded. Check T_EntrepriseReference.IsLoaded before treating null as no link.
-                return ((global::System.Data.Objects.DataClasses.IEntityWithRelationships)this).RelationshipManager.GetRelatedReference<T_Entreprise>("BrideRia_Model.FK_T_Serveur_T_Entreprise", "T_Entreprise").Value;
+                return ((global::System.Data.Objects.DataClasses.IEntityWithRelationships)this).RelationshipManager.GetRelatedReference<T_Entreprise>("IcamNet_Model.FK_T_Serveur_T_Entreprise", "T_Entreprise").Value;
             }
             // Unlike the collection setters, a null here is passed through to Value and clears the
             // T_Entreprise link.
             set
             {
-                ((global::System.Data.Objects.DataClasses.IEntityWithRelationships)this).RelationshipManager.GetRelatedReference<T_Entreprise>("BrideRia_Model.FK_T_Serveur_T_Entreprise", "T_Entreprise").Value = value;
+                ((global::System.Data.Objects.DataClasses.IEntityWithRelationships)this).RelationshipManager.GetRelatedReference<T_Entreprise>("IcamNet_Model.FK_T_Serveur_T_Entreprise", "T_Entreprise").Value = value;
             }
         }
         [global::System.ComponentModel.BrowsableAttribute(false)]
@@ -158,13 +158,13 @@ namespace brideRia
         {
             get
             {
-                return ((global::System.Data.Objects.DataClasses.IEntityWithRelationships)this).RelationshipManager.GetRelatedReference<T_Entreprise>("BrideRia_Model.FK_T_Serveur_T_Entreprise", "T_Entreprise");
+                return ((global::System.Data.Objects.DataClasses.IEntityWithRelationships)this).RelationshipManager.GetRelatedReference<T_Entreprise>("IcamNet_Model.FK_T_Serveur_T_Entreprise", "T_Entreprise");
             }
             set
             {
                 if ((value != null))
                 {
-                    ((global::System.Data.Objects.DataClasses.IEntityWithRelationships)this).RelationshipManager.InitializeRelatedReference<T_Entreprise>("BrideRia_Model.FK_T_Serveur_T_Entreprise", "T_Entreprise", value);
+                    ((global::System.Data.Objects.DataClasses.IEntityWithRelationships)this).RelationshipManager.InitializeRelatedReference<T_Entreprise>("IcamNet_Model.FK_T_Serveur_T_Entreprise", "T_Entreprise", value);
                 }
             }
         }
@@ -172,18 +172,18 @@ namespace brideRia
         [global::System.Xml.Serialization.XmlIgnoreAttribute()]
         [global::System.Xml.Serialization.SoapIgnoreAttribute()]
         [global::System.Runtime.Serialization.DataMemberAttribute()]
-        [global::System.Data.Objects.DataClasses.EdmRelationshipNavigationPropertyAttribute("BrideRia_Model", "FK_T_Machine_T_Serveur", "T_Machine")]
+        [global::System.Data.Objects.DataClasses.EdmRelationshipNavigationPropertyAttribute("IcamNet_Model", "FK_T_Machine_T_Serveur", "T_Machine")]
         public global::System.Data.Objects.DataClasses.EntityCollection<T_Machine> T_Machine
         {
             get
             {
-                return ((global::System.Data.Objects.DataClasses.IEntityWithRelationships)this).RelationshipManager.GetRelatedCollection<T_Machine>("BrideRia_Model.FK_T_Machine_T_Serveur", "T_Machine");
+                return ((global::System.Data.Objects.DataClasses.IEntityWithRelationships)this).RelationshipManager.GetRelatedCollection<T_Machine>("IcamNet_Model.FK_T_Machine_T_Serveur", "T_Machine");
             }
             set
             {
                 if ((value != null))
                 {
-                    ((global::System.Data.Objects.DataClasses.IEntityWithRelationships)this).RelationshipManager.InitializeRelatedCollection<T_Machine>("BrideRia_Model.FK_T_Machine_T_Serveur", "T_Machine", value);
+                    ((global::System.Data.Objects.DataClasses.IEntityWithRelationships)this).RelationshipManager.InitializeRelatedCollection<T_Machine>("IcamNet_Model.FK_T_Machine_T_Serveur", "T_Machine", value);
                 }
             }
         }
@@ -195,18 +195,18 @@ namespace brideRia
         [global::System.Xml.Serialization.XmlIgnoreAttribute()]
         [global::System.Xml.Serialization.SoapIgnoreAttribute()]
         [global::System.Runtime.Serialization.DataMemberAttribute()]
-        [global::System.Data.Objects.DataClasses.EdmRelationshipNavigationPropertyAttribute("BrideRia_Model", "Note_Serveur", "T_Note")]
+        [global::System.Data.Objects.DataClasses.EdmRelationshipNavigationPropertyAttribute("IcamNet_Model", "Note_Serveur", "T_Note")]
         public global::System.Data.Objects.DataClasses.EntityCollection<T_Note> T_Note
         {
             get
             {
-                return ((global::System.Data.Objects.DataClasses.IEntityWithRelationships)this).RelationshipManager.GetRelatedCollection<T_Note>("BrideRia_Model.Note_Serveur", "T_Note");
+                return ((global::System.Data.Objects.DataClasses.IEntityWithRelationships)this).RelationshipManager.GetRelatedCollection<T_Note>("IcamNet_Model.Note_Serveur", "T_Note");
             }
             set
             {
                 if ((value != null))
                 {
-                    ((global::System.Data.Objects.DataClasses.IEntityWithRelationships)this).RelationshipManager.InitializeRelatedCollection<T_Note>("BrideRia_Model.Note_Serveur", "T_Note", value);
+                    ((global::System.Data.Objects.DataClasses.IEntityWithRelationships)this).RelationshipManager.InitializeRelatedCollection<T_Note>("IcamNet_Model.Note_Serveur", "T_Note", value);
                 }
             }
         }
@@ -229,7 +229,7 @@ namespace brideRia
 
     }
     
-    [global::System.Data.Objects.DataClasses.EdmEntityTypeAttribute(NamespaceName="BrideRia_Model", Name="T_Type")]
+    [global::System.Data.Objects.DataClasses.EdmEntityTypeAttribute(NamespaceName="IcamNet_Model", Name="T_Type")]
     [global::System.Runtime.Serialization.DataContractAttribute(IsReference=true)]
     [global::System.Serializable()]
     public class T_Type: global::System.Data.Objects.DataClasses.EntityObject
@@ -331,18 +331,18 @@ namespace brideRia
         [global::System.Xml.Serialization.XmlIgnoreAttribute()]
         [global::System.Xml.Serialization.SoapIgnoreAttribute()]
         [global::System.Runtime.Serialization.DataMemberAttribute()]
-        [global::System.Data.Objects.DataClasses.EdmRelationshipNavigationPropertyAttribute("BrideRia_Model", "FK_T_Note_T_Type", "T_Note")]
+        [global::System.Data.Objects.DataClasses.EdmRelationshipNavigationPropertyAttribute("IcamNet_Model", "FK_T_Note_T_Type", "T_Note")]
         public global::System.Data.Objects.DataClasses.EntityCollection<T_Note> T_Note
         {
             get
             {
-                return ((global::System.Data.Objects.DataClasses.IEntityWithRelationships)this).RelationshipManager.GetRelatedCollection<T_Note>("BrideRia_Model.FK_T_Note_T_Type", "T_Note");
+                return ((global::System.Data.Objects.DataClasses.IEntityWithRelationships)this).RelationshipManager.GetRelatedCollection<T_Note>("IcamNet_Model.FK_T_Note_T_Type", "T_Note");
             }
             set
             {
                 if ((value != null))
                 {
-                    ((global::System.Data.Objects.DataClasses.IEntityWithRelationships)this).RelationshipManager.InitializeRelatedCollection<T_Note>("BrideRia_Model.FK_T_Note_T_Type", "T_Note", value);
+                    ((global::System.Data.Objects.DataClasses.IEntityWithRelationships)this).RelationshipManager.InitializeRelatedCollection<T_Note>("IcamNet_Model.FK_T_Note_T_Type", "T_Note", value);
                 }
             }
         }
@@ -490,7 +490,7 @@ namespace brideRia
         }
     }
     
-    [global::System.Data.Objects.DataClasses.EdmEntityTypeAttribute(NamespaceName="BrideRia_Model", Name="T_User")]
+    [global::System.Data.Objects.DataClasses.EdmEntityTypeAttribute(NamespaceName="IcamNet_Model", Name="T_User")]
     [global::System.Runtime.Serialization.DataContractAttribute(IsReference=true)]
     [global::System.Serializable()]
     public class T_User: global::System.Data.Objects.DataClasses.EntityObject
@@ -592,18 +592,18 @@ namespace brideRia
         [global::System.Xml.Serialization.XmlIgnoreAttribute()]
         [global::System.Xml.Serialization.SoapIgnoreAttribute()]
         [global::System.Runtime.Serialization.DataMemberAttribute()]
-        [global::System.Data.Objects.DataClasses.EdmRelationshipNavigationPropertyAttribute("BrideRia_Model", "FK_Note_Destinataire_T_User", "Note_Destinataire")]
+        [global::System.Data.Objects.DataClasses.EdmRelationshipNavigationPropertyAttribute("IcamNet_Model", "FK_Note_Destinataire_T_User", "Note_Destinataire")]
         public global::System.Data.Objects.DataClasses.EntityCollection<Note_Destinataire> Note_Destinataire
         {
             get
             {
-                return ((global::System.Data.Objects.DataClasses.IEntityWithRelationships)this).RelationshipManager.GetRelatedCollection<Note_Destinataire>("BrideRia_Model.FK_Note_Destinataire_T_User", "Note_Destinataire");
+                return ((global::System.Data.Objects.DataClasses.IEntityWithRelationships)this).RelationshipManager.GetRelatedCollection<Note_Destinataire>("IcamNet_Model.FK_Note_Destinataire_T_User", "Note_Destinataire");
             }
             set
             {
                 if ((value != null))
                 {
-                    ((global::System.Data.Objects.DataClasses.IEntityWithRelationships)this).RelationshipManager.InitializeRelatedCollection<Note_Destinataire>("BrideRia_Model.FK_Note_Destinataire_T_User", "Note_Destinataire", value);
+                    ((global::System.Data.Objects.DataClasses.IEntityWithRelationships)this).RelationshipManager.InitializeRelatedCollection<Note_Destinataire>("IcamNet_Model.FK_Note_Destinataire_T_User", "Note_Destinataire", value);
                 }
             }
         }
@@ -615,18 +615,18 @@ namespace brideRia
         [global::System.Xml.Serialization.XmlIgnoreAttribute()]
         [global::System.Xml.Serialization.SoapIgnoreAttribute()]
         [global::System.Runtime.Serialization.DataMemberAttribute()]
-        [global::System.Data.Objects.DataClasses.EdmRelationshipNavigationPropertyAttribute("BrideRia_Model", "Note_Createur", "T_Note")]
+        [global::System.Data.Objects.DataClasses.EdmRelationshipNavigationPropertyAttribute("IcamNet_Model", "Note_Createur", "T_Note")]
         public global::System.Data.Objects.DataClasses.EntityCollection<T_Note> T_Note
         {
             get
             {
-                return ((global::System.Data.Objects.DataClasses.IEntityWithRelationships)this).RelationshipManager.GetRelatedCollection<T_Note>("BrideRia_Model.Note_Createur", "T_Note");
+                return ((global::System.Data.Objects.DataClasses.IEntityWithRelationships)this).RelationshipManager.GetRelatedCollection<T_Note>("IcamNet_Model.Note_Createur", "T_Note");
             }
             set
             {
                 if ((value != null))
                 {
-                    ((global::System.Data.Objects.DataClasses.IEntityWithRelationships)this).RelationshipManager.InitializeRelatedCollection<T_Note>("BrideRia_Model.Note_Createur", "T_Note", value);
+                    ((global::System.Data.Objects.DataClasses.IEntityWithRelationships)this).RelationshipManager.InitializeRelatedCollection<T_Note>("IcamNet_Model.Note_Createur", "T_Note", value);
                 }
             }
         }
@@ -637,7 +637,7 @@ namespace brideRia
     /// <summary>
     /// Many-to-many link between T_User and T_UserGroup kept as its own entity.
     /// </summary>
-    [global::System.Data.Objects.DataClasses.EdmEntityTypeAttribute(NamespaceName="BrideRia_Model", Name="T_User_T_UserGroup")]
+    [global::System.Data.Objects.DataClasses.EdmEntityTypeAttribute(NamespaceName="IcamNet_Model", Name="T_User_T_UserGroup")]
     [global::System.Runtime.Serialization.DataContractAttribute(IsReference=true)]
     [global::System.Serializable()]
     public class T_User_T_UserGroup: global::System.Data.Objects.DataClasses.EntityObject
@@ -709,7 +709,7 @@ namespace brideRia
     /// Entity whose key spans ID, Name and Description, so two groups with the same ID but
     /// different names are distinct keys.
     /// </summary>
-    [global::System.Data.Objects.DataClasses.EdmEntityTypeAttribute(NamespaceName="BrideRia_Model", Name="T_UserGroup")]
+    [global::System.Data.Objects.DataClasses.EdmEntityTypeAttribute(NamespaceName="IcamNet_Model", Name="T_UserGroup")]
     [global::System.Runtime.Serialization.DataContractAttribute(IsReference=true)]
     [global::System.Serializable()]
     public class T_UserGroup: global::System.Data.Objects.DataClasses.EntityObject
@@ -799,7 +799,7 @@ namespace brideRia
     
     }
     
-    [global::System.Data.Objects.DataClasses.EdmEntityTypeAttribute(NamespaceName="BrideRia_Model", Name="T_UserGroupFeature")]
+    [global::System.Data.Objects.DataClasses.EdmEntityTypeAttribute(NamespaceName="IcamNet_Model", Name="T_UserGroupFeature")]
     [global::System.Runtime.Serialization.DataContractAttribute(IsReference=true)]
     [global::System.Serializable()]
     public class T_UserGroupFeature: global::System.Data.Objects.DataClasses.EntityObject
@@ -878,7 +878,7 @@ namespace brideRia
     
     }
     
-    [global::System.Data.Objects.DataClasses.EdmEntityTypeAttribute(NamespaceName="BrideRia_Model", Name="T_UserGroupFeatureRight")]
+    [global::System.Data.Objects.DataClasses.EdmEntityTypeAttribute(NamespaceName="IcamNet_Model", Name="T_UserGroupFeatureRight")]
     [global::System.Runtime.Serialization.DataContractAttribute(IsReference=true)]
     [global::System.Serializable()]
     public class T_UserGroupFeatureRight: global::System.Data.Objects.DataClasses.EntityObject
