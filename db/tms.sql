@@ -48,6 +48,8 @@ INSERT INTO [dbo].[TMSLiveTool] ([DataTool01], [DataTool02], [DataTool03], [Data
 VALUES (N'PL-100', N'0003', N'005', N'12', N'150.5', N'0.02', N'TAS1', N'VQZ-A', N'R0.8')
 INSERT INTO [dbo].[TMSLiveTool] ([DataTool01], [DataTool02], [DataTool03], [DataTool04], [DataTool05], [DataTool06], [DataTool07], [DataTool10], [DataTool19])
 VALUES (N'PL-100', N'0003', N'012', N'3', N'98', N'0.01', N'TAS2', N'VQZ-B', N'R0.4')
+INSERT INTO [dbo].[TMSLiveTool] ([DataTool01], [DataTool02], [DataTool03], [DataTool04], [DataTool05], [DataTool06], [DataTool07], [DataTool10], [DataTool19])
+VALUES (N'PL-100', N'0001', N'005', N'12', N'150.5', N'0.02', N'TAS1', N'VQZ-A', N'R0.8')
 GO
 INSERT INTO [dbo].[MACHINE_STATUS_VARIABLE] ([Variable]) VALUES ('DOUBLON')
 INSERT INTO [dbo].[MACHINE_STATUS] ([MachineName], [Variable], [Value]) VALUES ('M1', 'DOUBLON', '2')

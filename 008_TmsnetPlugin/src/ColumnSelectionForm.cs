@@ -1,8 +1,6 @@
 using BrightIdeasSoftware;
 using syreTix;
 using System;
-using System.Collections.Generic;
-using System.ComponentModel;
 using System.Windows.Forms;
 
 namespace TmsnetPlugin
@@ -16,6 +14,11 @@ namespace TmsnetPlugin
         #region Attributs
         public Language Lang { private get; set; }
         #endregion
+
+        public OLVCustom()
+        {
+            InitializeComponent();
+        }
 
         protected override bool HandleHeaderRightClick(int columnIndex)
         {

@@ -1,13 +1,10 @@
 using System;
 using System.Collections.Generic;
 using System.Drawing;
-using System.Linq;
 using System.Windows.Forms;
 using BrightIdeasSoftware;
-using syreTix;
 using System.Collections;
 using brideRia;
-using TmsnetPlugin.Models;
 
 namespace TmsnetPlugin
 {
@@ -52,6 +49,15 @@ namespace TmsnetPlugin
                 this.Translate();
             }
             return;
+        }
+
+        /// <summary>
+        /// Empty list until the first refresh.
+        /// </summary>
+        private void InitializeEmptyList()
+        {
+            OlvToolData.EmptyListMsg = Globals.Lang.GetMsg("EmptyListMsg");
+            OlvToolData.SetObjects(null);
         }
 
         public void Clear(bool clearAll = false)

@@ -3,7 +3,6 @@ using System.Windows.Forms;
 using Microsoft.Office.Interop.Excel;
 using System.Threading;
 using System.Globalization;
-using System.Reflection;
 
 namespace TmsnetPlugin
 {
@@ -17,7 +16,7 @@ namespace TmsnetPlugin
         {
             Guid guid = System.Guid.NewGuid();
             ConvertDocument(guid, path);
-            Url = new Uri(System.Environment.GetFolderPath(System.Environment.SpecialFolder.InternetCache) + guid.ToString() + ".html");
+            Url = new Uri(System.IO.Path.Combine(System.IO.Path.GetTempPath(), System.Environment.GetFolderPath(System.Environment.SpecialFolder.InternetCache) + guid.ToString() + ".html"));
         }
 
         private void ConvertDocument(Guid g, string fileName)
@@ -35,15 +34,14 @@ namespace TmsnetPlugin
                 // even when they fail.
                 Thread.CurrentThread.CurrentCulture = new System.Globalization.CultureInfo("en-US");
 
-                Type typXlApp = Type.GetTypeFromCLSID(new Guid("00024500-0000-0000-C000-000000000046"));
-                objExcelApp = (Microsoft.Office.Interop.Excel.Application)Activator.CreateInstance(typXlApp);
+                objExcelApp = new Microsoft.Office.Interop.Excel.Application();
 
                 // The third argument opens the workbook read-only.
                 xlsWorkbook = objExcelApp.Workbooks.Open(fileName, missing, true, missing, missing,
                   missing, missing, missing, missing, missing,
                   missing, missing, missing, missing, missing);
 
-                Object xlHtml = System.Environment.GetFolderPath(System.Environment.SpecialFolder.InternetCache) + g.ToString() + ".html";
+                Object xlHtml = System.IO.Path.Combine(System.IO.Path.GetTempPath(), System.Environment.GetFolderPath(System.Environment.SpecialFolder.InternetCache) + g.ToString() + ".html");
                 Object objVersion = XlFileFormat.xlHtml;
                 xlsWorkbook.SaveAs(xlHtml, objVersion, missing, missing, missing, missing,
                   XlSaveAsAccessMode.xlExclusive, missing, missing, missing, missing, missing);

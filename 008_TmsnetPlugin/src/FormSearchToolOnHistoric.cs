@@ -5,7 +5,6 @@ using System.Data.SqlClient;
 using System.Drawing;
 using System.Windows.Forms;
 using BrightIdeasSoftware;
-using TmsData.Environment;
 using syreTix;
 using System.IO;
 
@@ -169,68 +168,66 @@ namespace TmsnetPlugin {
                 {
                     TmsToolHistoric tmsTool = new TmsToolHistoric();
                     // DataRow lookup by name ignores case when the name is unambiguous, so these
-                    // upper-case names match the mixed-case aliases in the query. Each direct cast
-                    // needs a non-null value of exactly that type: a DBNull throws
-                    // InvalidCastException, and the counter, failure and team columns must arrive
-                    // as long (SQL bigint).
-                    tmsTool.MachineName = (string)dataRow["MACHINENAME"];
-                    tmsTool.ToolNr = (string)dataRow["TOOLNR"];
-                    tmsTool.LastValuesUpdateDate = (DateTime)dataRow["LASTVALUESUPDATEDATE"];
-                    tmsTool.Value01 = (string)dataRow["VALUE01"];
-                    tmsTool.Value02 = (string)dataRow["VALUE02"];
-                    tmsTool.Value03 = (string)dataRow["VALUE03"];
-                    tmsTool.Value04 = (string)dataRow["VALUE04"];
-                    tmsTool.Value05 = (string)dataRow["VALUE05"];
-                    tmsTool.Value06 = (string)dataRow["VALUE06"];
-                    tmsTool.Value07 = (string)dataRow["VALUE07"];
-                    tmsTool.Value08 = (string)dataRow["VALUE08"];
-                    tmsTool.Value09 = (string)dataRow["VALUE09"];
-                    tmsTool.Value10 = (string)dataRow["VALUE10"];
-                    tmsTool.LastKitNameDetectionDate = (DateTime)dataRow["LASTKITNAMEDETECTIONDATE"];
-                    tmsTool.KitNameDetected = (string)dataRow["KITNAMEDETECTED"];
-                    tmsTool.LastToolLifeUpdateDate = (DateTime)dataRow["LASTTOOLLIFEUPDATEDATE"];
-                    tmsTool.ToolLifeCounter = (long)dataRow["TOOLLIFECOUNTER"];
-                    tmsTool.LastCycleUpdateDate = (DateTime)dataRow["LASTCYCLEUPDATEDATE"];
-                    tmsTool.CycleCounter = (long)dataRow["CYCLECOUNTER"];
-                    tmsTool.LastArticleUpdateDate = (DateTime)dataRow["LASTARTICLEUPDATEDATE"];
-                    tmsTool.ArticlePart01 = (string)dataRow["ARTICLEPART01"];
-                    tmsTool.ArticlePart02 = (string)dataRow["ARTICLEPART02"];
-                    tmsTool.ArticlePart03 = (string)dataRow["ARTICLEPART03"];
-                    tmsTool.ArticlePart04 = (string)dataRow["ARTICLEPART04"];
-                    tmsTool.ArticlePart05 = (string)dataRow["ARTICLEPART05"];
-                    tmsTool.ArticlePart06 = (string)dataRow["ARTICLEPART06"];
-                    tmsTool.ArticlePart07 = (string)dataRow["ARTICLEPART07"];
-                    tmsTool.ArticlePart08 = (string)dataRow["ARTICLEPART08"];
-                    tmsTool.ArticlePart09 = (string)dataRow["ARTICLEPART09"];
-                    tmsTool.ArticlePart10 = (string)dataRow["ARTICLEPART10"];
-                    tmsTool.KitName = (string)dataRow["KITNAME"];
-                    tmsTool.ToolFailure = (long)dataRow["TOOLFAILURE"];
-                    tmsTool.RequestUser = (string)dataRow["REQUESTUSER"];
-                    tmsTool.RequestTeam = (long)dataRow["REQUESTTEAM"];
-                    tmsTool.RequestDate = (DateTime)dataRow["REQUESTDATE"];
-                    tmsTool.ProcessingUser = (string)dataRow["PROCESSINGUSER"];
-                    tmsTool.ProcesingTeam = (long)dataRow["PROCESINGTEAM"];
-                    tmsTool.ProcessingDate = (DateTime)dataRow["PROCESSINGDATE"];
-                    tmsTool.DataTool01 = (string)dataRow["DATATOOL01"];
-                    tmsTool.DataTool02 = (string)dataRow["DATATOOL02"];
-                    tmsTool.DataTool03 = (string)dataRow["DATATOOL03"];
-                    tmsTool.DataTool04 = (string)dataRow["DATATOOL04"];
-                    tmsTool.DataTool05 = (string)dataRow["DATATOOL05"];
-                    tmsTool.DataTool06 = (string)dataRow["DATATOOL06"];
-                    tmsTool.DataTool07 = (string)dataRow["DATATOOL07"];
-                    tmsTool.DataTool08 = (string)dataRow["DATATOOL08"];
-                    tmsTool.DataTool09 = (string)dataRow["DATATOOL09"];
-                    tmsTool.DataTool10 = (string)dataRow["DATATOOL10"];
-                    tmsTool.DataTool11 = (string)dataRow["DATATOOL11"];
-                    tmsTool.DataTool12 = (string)dataRow["DATATOOL12"];
-                    tmsTool.DataTool13 = (string)dataRow["DATATOOL13"];
-                    tmsTool.DataTool14 = (string)dataRow["DATATOOL14"];
-                    tmsTool.DataTool15 = (string)dataRow["DATATOOL15"];
-                    tmsTool.DataTool16 = (string)dataRow["DATATOOL16"];
-                    tmsTool.DataTool17 = (string)dataRow["DATATOOL17"];
-                    tmsTool.DataTool18 = (string)dataRow["DATATOOL18"];
-                    tmsTool.DataTool19 = (string)dataRow["DATATOOL19"];
-                    tmsTool.DataTool20 = (string)dataRow["DATATOOL20"];
+                    // upper-case names match the mixed-case aliases in the query. A DBNull gives
+                    // null; the counter, failure and team columns are SQL int.
+                    tmsTool.MachineName = dataRow["MACHINENAME"] as string;
+                    tmsTool.ToolNr = dataRow["TOOLNR"] as string;
+                    tmsTool.LastValuesUpdateDate = dataRow["LASTVALUESUPDATEDATE"] as DateTime?;
+                    tmsTool.Value01 = dataRow["VALUE01"] as string;
+                    tmsTool.Value02 = dataRow["VALUE02"] as string;
+                    tmsTool.Value03 = dataRow["VALUE03"] as string;
+                    tmsTool.Value04 = dataRow["VALUE04"] as string;
+                    tmsTool.Value05 = dataRow["VALUE05"] as string;
+                    tmsTool.Value06 = dataRow["VALUE06"] as string;
+                    tmsTool.Value07 = dataRow["VALUE07"] as string;
+                    tmsTool.Value08 = dataRow["VALUE08"] as string;
+                    tmsTool.Value09 = dataRow["VALUE09"] as string;
+                    tmsTool.Value10 = dataRow["VALUE10"] as string;
+                    tmsTool.LastKitNameDetectionDate = dataRow["LASTKITNAMEDETECTIONDATE"] as DateTime?;
+                    tmsTool.KitNameDetected = dataRow["KITNAMEDETECTED"] as string;
+                    tmsTool.LastToolLifeUpdateDate = dataRow["LASTTOOLLIFEUPDATEDATE"] as DateTime?;
+                    tmsTool.ToolLifeCounter = dataRow["TOOLLIFECOUNTER"] as int?;
+                    tmsTool.LastCycleUpdateDate = dataRow["LASTCYCLEUPDATEDATE"] as DateTime?;
+                    tmsTool.CycleCounter = dataRow["CYCLECOUNTER"] as int?;
+                    tmsTool.LastArticleUpdateDate = dataRow["LASTARTICLEUPDATEDATE"] as DateTime?;
+                    tmsTool.ArticlePart01 = dataRow["ARTICLEPART01"] as string;
+                    tmsTool.ArticlePart02 = dataRow["ARTICLEPART02"] as string;
+                    tmsTool.ArticlePart03 = dataRow["ARTICLEPART03"] as string;
+                    tmsTool.ArticlePart04 = dataRow["ARTICLEPART04"] as string;
+                    tmsTool.ArticlePart05 = dataRow["ARTICLEPART05"] as string;
+                    tmsTool.ArticlePart06 = dataRow["ARTICLEPART06"] as string;
+                    tmsTool.ArticlePart07 = dataRow["ARTICLEPART07"] as string;
+                    tmsTool.ArticlePart08 = dataRow["ARTICLEPART08"] as string;
+                    tmsTool.ArticlePart09 = dataRow["ARTICLEPART09"] as string;
+                    tmsTool.ArticlePart10 = dataRow["ARTICLEPART10"] as string;
+                    tmsTool.KitName = dataRow["KITNAME"] as string;
+                    tmsTool.ToolFailure = dataRow["TOOLFAILURE"] as int?;
+                    tmsTool.RequestUser = dataRow["REQUESTUSER"] as string;
+                    tmsTool.RequestTeam = dataRow["REQUESTTEAM"] as int?;
+                    tmsTool.RequestDate = dataRow["REQUESTDATE"] as DateTime?;
+                    tmsTool.ProcessingUser = dataRow["PROCESSINGUSER"] as string;
+                    tmsTool.ProcesingTeam = dataRow["PROCESINGTEAM"] as int?;
+                    tmsTool.ProcessingDate = dataRow["PROCESSINGDATE"] as DateTime?;
+                    tmsTool.DataTool01 = dataRow["DATATOOL01"] as string;
+                    tmsTool.DataTool02 = dataRow["DATATOOL02"] as string;
+                    tmsTool.DataTool03 = dataRow["DATATOOL03"] as string;
+                    tmsTool.DataTool04 = dataRow["DATATOOL04"] as string;
+                    tmsTool.DataTool05 = dataRow["DATATOOL05"] as string;
+                    tmsTool.DataTool06 = dataRow["DATATOOL06"] as string;
+                    tmsTool.DataTool07 = dataRow["DATATOOL07"] as string;
+                    tmsTool.DataTool08 = dataRow["DATATOOL08"] as string;
+                    tmsTool.DataTool09 = dataRow["DATATOOL09"] as string;
+                    tmsTool.DataTool10 = dataRow["DATATOOL10"] as string;
+                    tmsTool.DataTool11 = dataRow["DATATOOL11"] as string;
+                    tmsTool.DataTool12 = dataRow["DATATOOL12"] as string;
+                    tmsTool.DataTool13 = dataRow["DATATOOL13"] as string;
+                    tmsTool.DataTool14 = dataRow["DATATOOL14"] as string;
+                    tmsTool.DataTool15 = dataRow["DATATOOL15"] as string;
+                    tmsTool.DataTool16 = dataRow["DATATOOL16"] as string;
+                    tmsTool.DataTool17 = dataRow["DATATOOL17"] as string;
+                    tmsTool.DataTool18 = dataRow["DATATOOL18"] as string;
+                    tmsTool.DataTool19 = dataRow["DATATOOL19"] as string;
+                    tmsTool.DataTool20 = dataRow["DATATOOL20"] as string;
                     tmsTools.Add(tmsTool);
                 }
             }
@@ -324,7 +321,7 @@ namespace TmsnetPlugin {
         /// itself applies no date or article condition.
         /// </summary>
         internal DataSet GetTools() {
-            string connectionString = Globals.DbConnector.DbEntities.Connection.ConnectionString;
+            string connectionString = ((System.Data.EntityClient.EntityConnection)Globals.DbConnector.DbEntities.Connection).StoreConnection.ConnectionString;
 
             SqlConnection objSqlConnection     = new SqlConnection(connectionString);
             objSqlConnection.Open();
@@ -1070,13 +1067,13 @@ namespace TmsnetPlugin {
         }
 
         /// <summary>
-        /// One history row. Property types must match the casts in btnSearch_Click: strings,
-        /// DateTime for the dates, and long for counters, failure and team numbers.
+        /// One history row. Property types follow the reads in btnSearch_Click: strings,
+        /// DateTime? for the dates, and long? for counters, failure and team numbers.
         /// </summary>
         class TmsToolHistoric {
             public string MachineName { get; set; }
             public string ToolNr { get; set; }
-            public DateTime LastValuesUpdateDate { get; set; }
+            public DateTime? LastValuesUpdateDate { get; set; }
             public string Value01 { get; set; }
             public string Value02 { get; set; }
             public string Value03 { get; set; }
@@ -1087,13 +1084,13 @@ namespace TmsnetPlugin {
             public string Value08 { get; set; }
             public string Value09 { get; set; }
             public string Value10 { get; set; }
-            public DateTime LastKitNameDetectionDate { get; set; }
+            public DateTime? LastKitNameDetectionDate { get; set; }
             public string KitNameDetected { get; set; }
-            public DateTime LastToolLifeUpdateDate { get; set; }
-            public long ToolLifeCounter { get; set; }
-            public DateTime LastCycleUpdateDate { get; set; }
-            public long CycleCounter { get; set; }
-            public DateTime LastArticleUpdateDate { get; set; }
+            public DateTime? LastToolLifeUpdateDate { get; set; }
+            public long? ToolLifeCounter { get; set; }
+            public DateTime? LastCycleUpdateDate { get; set; }
+            public long? CycleCounter { get; set; }
+            public DateTime? LastArticleUpdateDate { get; set; }
             public string ArticlePart01 { get; set; }
             public string ArticlePart02 { get; set; }
             public string ArticlePart03 { get; set; }
@@ -1105,13 +1102,13 @@ namespace TmsnetPlugin {
             public string ArticlePart09 { get; set; }
             public string ArticlePart10 { get; set; }
             public string KitName { get; set; }
-            public long ToolFailure { get; set; }
+            public long? ToolFailure { get; set; }
             public string RequestUser { get; set; }
-            public long RequestTeam { get; set; }
-            public DateTime RequestDate { get; set; }
+            public long? RequestTeam { get; set; }
+            public DateTime? RequestDate { get; set; }
             public string ProcessingUser { get; set; }
-            public long ProcesingTeam { get; set; }
-            public DateTime ProcessingDate { get; set; }
+            public long? ProcesingTeam { get; set; }
+            public DateTime? ProcessingDate { get; set; }
             public string DataTool01 { get; set; }
             public string DataTool02 { get; set; }
             public string DataTool03 { get; set; }

@@ -1,6 +1,5 @@
 using System;
 using System.Data.SqlClient;
-using System.Linq;
 using System.Windows.Forms;
 using System.IO;
 using System.Data;

@@ -1,6 +1,6 @@
 using System;
-using System.Data.Entity;
 using System.Windows.Forms;
+using syreTix;
 
 namespace TmsnetPlugin
 {
@@ -32,7 +32,7 @@ namespace TmsnetPlugin
                     Globals.Init(fIcamNetParams);
                     // Non-fatal parameter errors are only shown and loading continues. Only
                     // ErrCode.Fatal blocks the load.
-                    if (Globals.PluginParams.ErrorCode != ErrCode.Normal)
+                    if (Globals.PluginParams.ErrorCode != ErrCode.None)
                     {
                         MessageBox.Show(Globals.PluginParams.ErrorMsg, "Error on " + Name, MessageBoxButtons.OK, MessageBoxIcon.Warning);
                         if (Globals.PluginParams.ErrorCode == ErrCode.Fatal)

@@ -4,11 +4,8 @@ using System.Windows.Forms;
 using syreTix;
 using brideRia;
 using System.IO;
-using System.ComponentModel;
 using System;
 using System.Drawing;
-using System.ComponentModel.Design;
-using System.Reflection;
 using System.Linq;
 using BrightIdeasSoftware;
 using TmsnetPlugin.Properties;
@@ -38,7 +35,8 @@ namespace TmsnetPlugin
         private readonly string[] VIEW_MODULE_LEGACY_NAMES = new string[] {
             /*ETO*/ "TMSRenvevik",
             /*sharpenning*/ "TMSDefault",
-            /*historic sharpening*/ "TMSDefaultHisto"
+            /*historic sharpening*/ "TMSDefaultHisto",
+            /*live tools*/ "TMSLiveTool"
         };
 
         /// <summary>
@@ -160,6 +158,8 @@ namespace TmsnetPlugin
                 string userSelectedViewModule = String.Empty;
 
                 this.btnCO.Visible = Globals.PluginParams.IsCO;
+                // Search and CO share the same place
+                this.btnSearch.Visible = !this.btnCO.Visible;
 
                 Globals.PluginParams.UserInit.TryGetParamValue(USER_SELECTED_VIEW_MODULE_PARAM_NAME, out userSelectedViewModule);
                 
@@ -183,8 +183,8 @@ namespace TmsnetPlugin
                         if (enableViewModules.Contains(paramViewModule.moduleName))
                         {
                             int minRight = paramViewModule.minimalRight;
-                            if (Globals.UserLogin.ICAMUsers.Equals(Enumerations.UserType.iCIM) 
-                                || Globals.UserLogin.ICAMUsers.Equals(Enumerations.UserType.iCOM))
+                            if (Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.TRUE) 
+                                || Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.AD))
                             {
                                 menu.Enabled = (Globals.UserLogin.GetRightForFeature("TmsRight") >= minRight);
                             }
@@ -223,7 +223,7 @@ namespace TmsnetPlugin
                     }
                 }
 
-                if (Globals.UserLogin.ICAMUsers.Equals(Enumerations.UserType.iCIM) || Globals.UserLogin.ICAMUsers.Equals(Enumerations.UserType.iCOM))
+                if (Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.TRUE) || Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.AD))
                 {
                     Globals.UserLogin.LoggedUserChanged += new UserLogin.LoggedUserChangedHandler(this.UserLogin_LoggedUserChanged);
                 }
@@ -527,7 +527,7 @@ namespace TmsnetPlugin
         /// <param name="rightLevel"></param>
         public void setLabelLogin(int rightLevel)
         {
-            if (Globals.UserLogin.ICAMUsers.Equals(Enumerations.UserType.iCIM) || Globals.UserLogin.ICAMUsers.Equals(Enumerations.UserType.iCOM))
+            if (Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.TRUE) || Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.AD))
             {
                 this.lLogin.Text = "Login : TMSNet " + rightLevel;
                 this.toolLogin.SetToolTip(this.lLogin, Globals.UserLogin.GetRightDescriptionForFeature("TmsRight", rightLevel));
@@ -1099,7 +1099,7 @@ namespace TmsnetPlugin
                     }
                 }
             }
-            else if (!lBinDir[0].Equals(string.Empty))
+            else if (lBinDir.Count == 1 && !lBinDir[0].Equals(string.Empty))
             {
                 try
                 {
@@ -1183,6 +1183,7 @@ namespace TmsnetPlugin
                             // move succeeded or not. counter equals the list count only when no
                             // directory had the file.
                             if (!DeleteKit(root, kitPath, potCommun, kitName)) break;
+                            DeleteKitFromDatabase(kitName);
                             break;
                         }
                         counter++;
@@ -1747,6 +1748,10 @@ namespace TmsnetPlugin
             this.ctlLiveTool.TabIndex = 3;
             this.ctlLiveTool.Tag = "\"ToolLiveTool\"";
             this.ctlLiveTool.Visible = false;
+            this.ctlLiveTool.TreatButtonClick += new TmsnetPlugin.CtlToolList.CtlTooListTreatClickHandler(this.ctlMainToolList_TreatButtonClick);
+            this.ctlLiveTool.FormatRow += new System.EventHandler<BrightIdeasSoftware.FormatRowEventArgs>(this.ctlMainToolList_FormatRow);
+            this.ctlLiveTool.FormatCell += new System.EventHandler<BrightIdeasSoftware.FormatCellEventArgs>(this.ctlMainToolList_FormatCell);
+            this.ctlLiveTool.BeforeCreatingGroups += new TmsnetPlugin.CtlToolList.CtlToolListBeforeCreatingGroupsHandler(this.ctlMainToolList_BeforeCreatingGroups);
             // 
             // ctlToolHistoric
             // 
@@ -1758,6 +1763,7 @@ namespace TmsnetPlugin
             this.ctlToolHistoric.TabIndex = 2;
             this.ctlToolHistoric.Tag = "\"ToolHistoric\"";
             this.ctlToolHistoric.Visible = false;
+            this.ctlToolHistoric.TreatButtonClick += new TmsnetPlugin.CtlToolList.CtlTooListTreatClickHandler(this.ctlMainToolList_TreatButtonClick);
             this.ctlToolHistoric.FormatRow += new System.EventHandler<BrightIdeasSoftware.FormatRowEventArgs>(this.ctlMainToolList_FormatRow);
             this.ctlToolHistoric.FormatCell += new System.EventHandler<BrightIdeasSoftware.FormatCellEventArgs>(this.ctlMainToolList_FormatCell);
             this.ctlToolHistoric.BeforeCreatingGroups += new TmsnetPlugin.CtlToolList.CtlToolListBeforeCreatingGroupsHandler(this.ctlMainToolList_BeforeCreatingGroups);
@@ -1772,6 +1778,7 @@ namespace TmsnetPlugin
             this.ctlToolList.TabIndex = 1;
             this.ctlToolList.Tag = "\"ToolList\"";
             this.ctlToolList.Visible = false;
+            this.ctlToolList.TreatButtonClick += new TmsnetPlugin.CtlToolList.CtlTooListTreatClickHandler(this.ctlMainToolList_TreatButtonClick);
             this.ctlToolList.FormatRow += new System.EventHandler<BrightIdeasSoftware.FormatRowEventArgs>(this.ctlMainToolList_FormatRow);
             this.ctlToolList.FormatCell += new System.EventHandler<BrightIdeasSoftware.FormatCellEventArgs>(this.ctlMainToolList_FormatCell);
             this.ctlToolList.BeforeCreatingGroups += new TmsnetPlugin.CtlToolList.CtlToolListBeforeCreatingGroupsHandler(this.ctlMainToolList_BeforeCreatingGroups);

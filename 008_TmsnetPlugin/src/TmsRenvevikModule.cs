@@ -414,8 +414,8 @@ namespace TmsnetPlugin
                     treatFailureForm.OnlyDisplay = onlyDisplay;
 
                     // Gère le nom de l'utilisateur en fonction du droit de l'utilisateur et de son paramétrage
-                    if (Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.ICAMUser)
-                        || Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.TMSAdmin))
+                    if (Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.TRUE)
+                        || Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.AD))
                     {
                         if (!validationWithAnotherUserParam)
                         {

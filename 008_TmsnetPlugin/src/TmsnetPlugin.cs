@@ -10,20 +10,10 @@ namespace TmsnetPlugin
 	using System.Data.Objects.DataClasses;
 	using System.Data.SqlClient;
 	using System.IO;
-	using System.IO.Ports;
-	using System.IO.Compression;
-	using System.Net.Mail;
 	using System.Linq;
-	using System.Linq.Expressions;
-	using System.Runtime;
-	using System.Runtime.CompilerServices;
-	using System.Security.Cryptography;
-	using System.Security.Principal;
-	using System.Windows.Forms;
 
 	using brideRia;
 	using syreTix;
-	using ObjectListViewObj = BrightIdeasSoftware.ObjectListView;
 
 
 
@@ -559,17 +549,17 @@ namespace TmsnetPlugin
 
 		internal bool DeleteObject(EntityObject entityObj)
 		{
-			return Globals.DbConnector.DeleteObject(entityObj, DbName.ICAM);
+			return Globals.DbConnector.DeleteObject(entityObj, DbName.IcamNet);
 		}
 
 		internal bool ModifyObject(EntityObject entityObj)
 		{
-			return Globals.DbConnector.ModifyObject(entityObj, DbName.ICAM);
+			return Globals.DbConnector.ModifyObject(entityObj, DbName.IcamNet);
 		}
 
 		internal void RefreshEntity(object entity)
 		{
-			Globals.DbManager.RefreshEntity(entity);
+			DBAccess.RefreshEntitiesStoreWins(entity);
 		}
 	}
 }

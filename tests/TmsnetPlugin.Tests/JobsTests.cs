@@ -1,0 +1,191 @@
+using System;
+using System.IO;
+using System.Linq;
+using System.Windows.Forms;
+using brideRia;
+using Xunit;
+
+namespace TmsnetPlugin.Tests
+{
+    [CollectionDefinition("plant")]
+    public class PlantCollection : ICollectionFixture<PlantFixture> { }
+
+    [Collection("plant")]
+    public class JobsTests
+    {
+        readonly PlantFixture plant;
+        public JobsTests(PlantFixture plant) { this.plant = plant; }
+
+        TMSSettings_History[] Rows()
+        {
+            var objects = plant.Objects("ctlMainToolList");
+            return objects == null ? new TMSSettings_History[0] : objects.Cast<object>().OfType<TMSSettings_History>().ToArray();
+        }
+
+        /// <summary>Selecting a machine in the tree lists its open tool failures; F5 shows new ones.</summary>
+        [Fact]
+        public void SelectingAMachineListsItsFailuresAndF5RefreshesThem()
+        {
+            Assert.DoesNotContain(plant.Pm.GetAvailablePluginsInfos(), p => p.Contains("Tmsnet")); // no licence code in the sample
+            plant.Select(plant.Machine("M1"));
+            Assert.All(Rows(), r => Assert.Equal("M1", r.MachineName));
+            Assert.Contains(Rows(), r => r.ToolNr == "012" && r.ToolFailure == 2);
+            Assert.Equal(System.Drawing.Color.FromArgb(255, 230, 160).ToArgb(), plant.RowColor("ctlMainToolList", Rows().First(r => r.ToolFailure == 2)).ToArgb());
+
+            plant.Scalar("INSERT INTO TMSSettings_History (MachineName, ToolNr, ToolFailure, RequestDate) VALUES (@p0, @p1, @p2, GETDATE())", "M1", "031", 2);
+            plant.Pm.MainEventOccurs(syreTix.VIcamNetPlugin.REFRESH_F5);
+            Assert.Contains(Rows(), r => r.ToolNr == "031");
+        }
+
+        /// <summary>
+        /// Treat: the kit workbook's values for the tool are shown in the treatment form; validating saves
+        /// the treatment through the plant server (ToolFailure + 1000, user and date) and the list shows it.
+        /// </summary>
+        [Fact]
+        public void TreatingAFailureWithItsKitSavesItThroughTheServer()
+        {
+            plant.Select(plant.Machine("M1"));
+            var tms = Rows().Single(r => r.ToolNr == "005" && r.ToolFailure == 1);
+            string[] shown = null;
+            PlantFixture.OnDialog(f =>
+            {
+                shown = new[] { "tbCorrecteur", "tbLgOut", "tbValCor", "tbRayon", "tbTasseau", "tbVQZ" }.Select(n => f.Controls.Find(n, true)[0].Text).ToArray();
+                ((Button)f.Controls.Find("btnValidate", true)[0]).PerformClick();
+            });
+            plant.Click("ctlMainToolList", tms, "BtnActionTreatment");
+
+            Assert.Equal(new[] { "12", "150.5", "0.02", "R0.8", "TAS1", "VQZ-A" }, shown);
+            Assert.Equal(1001, plant.Scalar("SELECT ToolFailure FROM TMSSettings_History WHERE TMSSettingsHistoryID = @p0", tms.TMSSettingsHistoryID));
+            Assert.Equal("icamUser|12", plant.Scalar("SELECT ProcessingUser + '|' + DataTool10 FROM TMSSettings_History WHERE TMSSettingsHistoryID = @p0 AND ProcessingDate IS NOT NULL", tms.TMSSettingsHistoryID));
+            Assert.Contains(Rows(), r => r.TMSSettingsHistoryID == tms.TMSSettingsHistoryID && r.ToolFailure == 1001);
+        }
+
+        /// <summary>
+        /// A kit given as .csv takes the tool's values from the TMSLiveTool table (EF6); leaving the form
+        /// without validating asks for confirmation and leaves the failure open.
+        /// </summary>
+        [Fact]
+        public void CsvKitReadsTheLiveToolTableAndCancelLeavesTheFailureOpen()
+        {
+            plant.Select(plant.Machine("M2"));
+            var tms = Rows().Single(r => r.KitName == "K-0003");
+            string[] shown = null;
+            PlantFixture.OnDialog(f =>
+            {
+                shown = new[] { "tbCorrecteur", "tbLgOut", "tbValCor", "tbRayon", "tbTasseau", "tbVQZ" }.Select(n => f.Controls.Find(n, true)[0].Text).ToArray();
+                PlantFixture.OnDialog(box => box.DialogResult = DialogResult.Yes);
+                ((Button)f.Controls.Find("btnCancel", true)[0]).PerformClick();
+            });
+            plant.Click("ctlMainToolList", tms, "BtnActionTreatment");
+
+            Assert.Equal(new[] { "3", "98", "0.01", "R0.4", "TAS2", "VQZ-B" }, shown);
+            Assert.Equal(1, plant.Scalar("SELECT ToolFailure FROM TMSSettings_History WHERE TMSSettingsHistoryID = @p0", tms.TMSSettingsHistoryID));
+        }
+
+        /// <summary>A kit with a .pdf of the same name is previewed as that PDF in the treatment form.</summary>
+        [Fact]
+        public void PdfKitIsPreviewedInTheTreatmentForm()
+        {
+            plant.Select(plant.Machine("M1"));
+            var tms = Rows().Single(r => r.KitName == "K-0002");
+            Control preview = null;
+            PlantFixture.OnDialog(f =>
+            {
+                preview = f.Controls.Find("pnlViewer", true)[0].Controls.Cast<Control>().Single();
+                PlantFixture.OnDialog(box => box.DialogResult = DialogResult.Yes);
+                f.Close();
+            });
+            plant.Click("ctlMainToolList", tms, "BtnActionTreatment");
+            Assert.Equal(typeof(WebBrowser), preview.GetType()); // the PDF itself, not the Excel preview
+        }
+
+        /// <summary>Setup > Change font: the chosen font is applied to the list and kept in the user ini.</summary>
+        [Fact]
+        public void ChangeFontIsKeptInTheUserIni()
+        {
+            PlantFixture.OnDialog(f =>
+            {
+                f.GetType().GetProperty("GridFont").SetValue(f, new System.Drawing.Font("DejaVu Sans", 11f));
+                f.DialogResult = DialogResult.OK;
+            });
+            plant.MenuItem("toolStripChangeFont").PerformClick();
+            Assert.Matches("^DejaVu Sans[;,] 11", plant.UserParam("GRIDFONT"));
+        }
+
+        /// <summary>The duplicate counter sums MACHINE_STATUS 'DOUBLON'; a double click resets it.</summary>
+        [Fact]
+        public void DuplicateCounterSumsAndResets()
+        {
+            plant.Scalar("UPDATE MACHINE_STATUS SET Value = @p0 WHERE MachineName = 'M1' AND Variable = 'DOUBLON'", "2");
+            plant.Select(plant.Machine("M1"));
+            var infos = plant.MenuItem("toolStripInfos");
+            Assert.True(infos.Visible);
+            Assert.Contains("3", infos.Text);
+
+            typeof(ToolStripItem).GetMethod("OnDoubleClick", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).Invoke(infos, new object[] { EventArgs.Empty });
+            Assert.Equal(0, plant.Scalar("SELECT SUM(CAST(Value AS INT)) FROM MACHINE_STATUS WHERE Variable = 'DOUBLON'"));
+            Assert.False(infos.Visible);
+        }
+
+        /// <summary>The view module buttons switch lists; leaving the tab saves each list's layout in the user ini.</summary>
+        [Fact]
+        public void ViewModulesSwitchAndLayoutIsSaved()
+        {
+            plant.Select(plant.Machine("M1"));
+            plant.MenuItem("TMSDefault").PerformClick();
+            var settings = plant.Objects("ctlToolList").Cast<TMSSettings>().ToArray();
+            Assert.Equal(new[] { "M1" }, settings.Select(s => s.MachineName).Distinct());
+            Assert.True(((ToolStripMenuItem)plant.MenuItem("TMSDefault")).Checked);
+            Assert.False(((ToolStripMenuItem)plant.MenuItem("TMSRenvevik")).Checked);
+
+            plant.MenuItem("TMSRenvevik").PerformClick();
+            plant.Pm.PluginSelected(new AvailablePlugin("MainClass", "Other.MainClass", "OtherPlugin.dll"));
+            plant.Pm.PluginSelected(plant.Plugin);
+            Assert.False(string.IsNullOrEmpty(plant.UserParam("STATE_TMSRENVEVIK")));
+            Assert.Equal("TMSRenvevik", plant.UserParam("USERSELECTEDVIEWMODULE"));
+        }
+
+        /// <summary>Setup > Manage kit moves the kit's .dnc to DncNet_Trash and drops its tools from TMSLiveTool.</summary>
+        [Fact]
+        public void ManageKitMovesTheKitToTheTrash()
+        {
+            plant.Select(plant.Server);
+            PlantFixture.OnDialog(f =>
+            {
+                f.Controls.Find("tbPotCommun", true)[0].Text = "COMMUN";
+                f.Controls.Find("tbKitName", true)[0].Text = "0001";
+                PlantFixture.OnDialog(box => box.DialogResult = DialogResult.OK);
+                f.DialogResult = DialogResult.OK;
+            });
+            var manageKit = plant.MenuItem("toolStripManageKit");
+            manageKit.Enabled = true; // right 3 (UserLogin_LoggedUserChanged)
+            manageKit.PerformClick();
+            Assert.False(File.Exists(Path.Combine(plant.Plant, "COMMUN", "COMMUN-KIT-0001.dnc")));
+            Assert.Single(Directory.GetFiles(Path.Combine(plant.Plant, "DncNet_Trash"), "COMMUN-0001_*.dnc"));
+            Assert.Equal(0, plant.Scalar("SELECT COUNT(*) FROM TMSLiveTool WHERE DataTool02 = @p0", "0001"));
+        }
+
+        /// <summary>Search on history lists every history row and exports them as CSV.</summary>
+        [Fact]
+        public void SearchOnHistoryListsAndExports()
+        {
+            var search = plant.Find<Button>("btnSearch");
+            Assert.True(search.Visible);
+            search.PerformClick();
+            Form form = Application.OpenForms.Cast<Form>().Last();
+            ((Button)form.Controls.Find("btnSearch", true)[0]).PerformClick();
+            var list = (BrightIdeasSoftware.ObjectListView)form.Controls.Find("olvProductionDate", true)[0];
+            Assert.Equal(plant.Scalar("SELECT COUNT(*) FROM TMSSettings_History"), list.Items.Count);
+
+            string csv = Path.Combine(plant.Root, "TCM_Export.csv");
+            PlantFixture.OnDialog(f =>
+            {
+                f.Controls.OfType<ComboBox>().First(c => c.Text == "TCM_Export.csv").Text = csv;
+                f.Controls.OfType<Button>().First(b => b.Text == "Save").PerformClick();
+            });
+            ((Button)form.Controls.Find("btnExcelReport", true)[0]).PerformClick();
+            form.Close();
+            Assert.Equal(list.Items.Count + 1, File.ReadAllLines(csv).Length);
+        }
+    }
+}
