@@ -2,18 +2,6 @@ Namespace DncnetEdit
 Partial Friend Class DocumentSynchroControl
     Inherits System.Windows.Forms.UserControl
 
-    Public SYNCHRO_COLOR As Drawing.Color
-    Public SYNCHRO_DIAGONAL_COLOR As Drawing.Color
-    Public SYNCHRO_WRONG_COLOR As Drawing.Color
-    Public SYNCHRO_BEGIN_END_COLOR As Drawing.Color
-    Private settingLinesAndSynchroParams As Boolean
-
-    Public WithEvents textControlCanal1 As RichTextBoxDnc.RichTextBoxDnc
-    Public WithEvents textControlCanal2 As RichTextBoxDnc.RichTextBoxDnc
-    Public WithEvents textControlCanal3 As RichTextBoxDnc.RichTextBoxDnc
-    Friend WithEvents LabelSynchroNumber As LabelWithNumber
-    Friend WithEvents LabelDiagonalSynchroNumber As LabelWithNumber
-    Friend WithEvents LabelNotSynchroNumber As LabelWithNumber
 
     ''' <summary>
     ''' If the last line with text has no partners, its text and mark data move into the final slot
@@ -691,10 +679,6 @@ loopEnd:
     End Sub
 
 
-    Private coloredLinesC1() As Integer
-    Private coloredLinesC2() As Integer
-    Private switchcoloredLinesC1() As Integer
-    Private switchcoloredLinesC2() As Integer
 
     Private Sub clearColoredLines()
         ' ReDim (0) leaves one unused element at index 0. The add methods append after UBound, so
@@ -728,8 +712,6 @@ loopEnd:
         switchcoloredLinesC2(UBound(switchcoloredLinesC2)) = aLineNr
     End Sub
 
-    Private ColoredLines1() As Integer
-    Private ColoredLinesColors1() As Drawing.Color
 
     ''' <summary>
     ''' ColoredLines1 and ColoredLinesColors1 grow together, so the same index gives a row and its

@@ -8,8 +8,6 @@ Imports DncnetEdit.RichTextBoxDnc
 Imports System.Windows.Forms.RichTextBox
 Imports System.Windows.Forms
 
-Imports DncnetEditConfig
-Imports DncnetSharedObj
 
 Namespace DncnetEdit
 Partial Friend Class DocumentSynchroControl

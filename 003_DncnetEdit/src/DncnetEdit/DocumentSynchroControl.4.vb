@@ -2,23 +2,6 @@ Namespace DncnetEdit
 Partial Friend Class DocumentSynchroControl
     Inherits System.Windows.Forms.UserControl
 
-    Public WithEvents textControlHead As RichTextBoxDnc.RichTextBoxDnc
-    Public WithEvents textControlFoot As RichTextBoxDnc.RichTextBoxDnc
-    Friend WithEvents ComboBoxFootUnit As System.Windows.Forms.ComboBox
-    Friend WithEvents CheckBoxSynchro As System.Windows.Forms.CheckBox
-
-    Public theFrmDocument As frmDocument
-
-    Private hasJustReactedOnCtrlPlusKey As Boolean
-    Private isRefreshingByPainttextControlFoot As Boolean
-    Private isTextChangeNeedSynchroAfterSelChangeCanal1 As Boolean
-    Private isTextChangeNeedSynchroAfterSelChangeCanal2 As Boolean
-    Private isTextChangeNeedSynchroAfterSelChangeCanal3 As Boolean
-    Private mySynchroSwitchParams As SynchroSwitchingParams
-    Private switchLinesBeforeCanals As String
-    Private switchLinesBetweenCanals As String
-    Private switchLinesAfterCanals As String
-    Private switchCanal2IsBeforeCanal1 As Boolean
 
     Private Sub textControlFoot_Painted(ByVal sender As Object, ByVal e As System.EventArgs) Handles textControlFoot.Painted
         ' Refresh raises Painted again. The flag stops the handler from recursing endlessly.

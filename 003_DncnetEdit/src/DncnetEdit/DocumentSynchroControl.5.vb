@@ -7,45 +7,6 @@ Namespace DncnetEdit
 Partial Class DocumentSynchroControl
     Inherits System.Windows.Forms.UserControl
 
-    Friend WithEvents LabelHeader As System.Windows.Forms.Label
-    Public WithEvents textControlHead As RichTextBoxDnc.RichTextBoxDnc
-    Friend WithEvents LabelCanal1 As System.Windows.Forms.Label
-    Public WithEvents textControlCanal1 As RichTextBoxDnc.RichTextBoxDnc
-    Public WithEvents textControlCanal2 As RichTextBoxDnc.RichTextBoxDnc
-    Friend WithEvents LabelCanal2 As System.Windows.Forms.Label
-    Public WithEvents textControlCanal3 As RichTextBoxDnc.RichTextBoxDnc
-    Friend WithEvents LabelFoot As System.Windows.Forms.Label
-    Public WithEvents textControlFoot As RichTextBoxDnc.RichTextBoxDnc
-    Friend WithEvents LabelCanal3 As System.Windows.Forms.Label
-    Friend WithEvents LabelSynchroNotOk As System.Windows.Forms.Label
-    Friend WithEvents LabelSynchroOk As System.Windows.Forms.Label
-    Friend WithEvents LabelSynchroNumber As LabelWithNumber
-    Friend WithEvents LabelDiagonalSynchroNumber As LabelWithNumber
-    Friend WithEvents LabelNotSynchroNumber As LabelWithNumber
-
-    Public theFrmDocument As frmDocument
-
-    Private ColorSynchroLine As Color
-    Private ColorSwitchBegin As Color
-    Private ColorSwitchDoing As Color
-    Private ColorSwitchEnded As Color
-
-    '#000 349
-    Private coloredLinesC1() As Integer
-    Private coloredLinesC2() As Integer
-
-    '#001 352
-    Private switchcoloredLinesC1() As Integer
-    Private switchcoloredLinesC2() As Integer
-
-    Private ColoredLines1() As Integer
-    Private ColoredLinesColors1() As Color
-    Private ColoredLines2() As Integer
-    Private ColoredLinesColors2() As Color
-    Private ColoredLines3() As Integer
-    Private ColoredLinesColors3() As Color
-
-    Private Const MAX_TEXTLENGTH_SURE_ONE_LINE_ONLY_IN_WORD As Integer = 12
 
     Public Sub printSynchroToWord()
 

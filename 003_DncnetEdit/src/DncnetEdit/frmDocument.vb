@@ -140,7 +140,7 @@ Friend Class frmDocument
         Dim renumForm As frmRenumber = New frmRenumber()
         renumForm.mainForm = mainForm
         renumForm.document = Me
-        renumForm.templateNameToSelect = getCmdLineParam("renumTemplateName")
+        renumForm.templateNameToSelect = getCmdLineParam("renumtemplate")
         renumForm.quick = quick
         renumForm.ShowDialog(Me)
         ' The links are cleared after the modal dialog so it holds no reference to this document
@@ -769,6 +769,7 @@ MyErrorHandler:
             ' The reader detects the encoding from a byte-order mark. The writer uses the
             ' StreamWriter default, which is UTF-8.
             myFileTmpStream = New IO.StreamWriter(theTmpName, False)
+            myFileTmpStream.NewLine = vbCrLf
 
             Dim theLine, theTransformedLine As String
             Dim iLine As Integer = 0

@@ -169,5 +169,11 @@ Friend Class frmFileProperties
 
         Close()
     End Sub
+
+    Private Sub cmdstatistics_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdstatistics.Click
+        Dim statForm As New frmStatistics
+        statForm.Init(Me.theDocument.textControl)
+        statForm.ShowDialog()
+    End Sub
 End Class
 End Namespace

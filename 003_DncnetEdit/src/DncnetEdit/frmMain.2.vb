@@ -86,6 +86,13 @@ Partial Friend Class frmMain
         mnuFileConfirmBackDeletion.Checked = CBool(GetSetting([Assembly].GetExecutingAssembly.GetName().Name, "Settings", "confirmBackFileDeletionOnQuit", False))
         mnuFileConfirmFileSavingIfChanged.Checked = CBool(GetSetting([Assembly].GetExecutingAssembly.GetName().Name, "Settings", "confirmFileSavingIfChanged", True))
 
+        ' Mono merges this menu into the one of a maximized child even when the child has no menu,
+        ' which drops the MenuMerge.Remove items (Windows merges nothing then) and copies the texts
+        ' as they are when the first document opens.
+        For Each aMenuItem As MenuItem In MainMenu1.MenuItems
+            aMenuItem.MergeType = MenuMerge.Add
+        Next
+        loadResStrings()
         HandleCommand(Args)
 
         ' Calling the tick once shows the time at once rather than after the first timer interval.

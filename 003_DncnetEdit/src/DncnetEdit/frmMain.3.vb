@@ -1,6 +1,5 @@
 Option Strict Off
 Option Explicit On
-Imports Microsoft.VisualBasic.Compatibility
 Namespace DncnetEdit
 Partial Friend Class frmMain
 	Inherits System.Windows.Forms.Form

@@ -2,7 +2,6 @@ Option Strict Off
 Option Explicit On
 Imports Microsoft.VisualBasic.FileIO
 Imports VB = Microsoft.VisualBasic
-Imports Microsoft.VisualBasic.Compatibility.VB6
 
 Imports System.Drawing.Printing
 Imports System.Runtime.InteropServices

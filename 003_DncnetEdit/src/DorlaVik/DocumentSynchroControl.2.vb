@@ -4,7 +4,7 @@ Imports System.Windows.Forms
 Imports word = Microsoft.Office.Interop.Word
 
 
-Namespace DorlaVik
+Namespace DncnetEdit
 Partial Friend Class DocumentSynchroControl
 	Inherits System.Windows.Forms.UserControl
 	

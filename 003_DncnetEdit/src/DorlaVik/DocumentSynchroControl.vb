@@ -1,7 +1,7 @@
 Imports System.Math
 Imports ScintillaNET
 
-Namespace DorlaVik
+Namespace DncnetEdit
 Partial Friend Class DocumentSynchroControl
     Inherits System.Windows.Forms.UserControl
 
@@ -9,22 +9,22 @@ Partial Friend Class DocumentSynchroControl
     Private components As System.ComponentModel.IContainer
 
     Friend WithEvents LabelHeader As System.Windows.Forms.Label
-    Public WithEvents textControlHead As DorlaVik.RichTextBoxPelrodor.RichTextBoxPelrodor
+    Public WithEvents textControlHead As RichTextBoxDnc.RichTextBoxDnc
     Friend WithEvents LabelCanal1 As System.Windows.Forms.Label
-    Public WithEvents textControlCanal1 As DorlaVik.RichTextBoxPelrodor.RichTextBoxPelrodor
-    Public WithEvents textControlCanal2 As DorlaVik.RichTextBoxPelrodor.RichTextBoxPelrodor
+    Public WithEvents textControlCanal1 As RichTextBoxDnc.RichTextBoxDnc
+    Public WithEvents textControlCanal2 As RichTextBoxDnc.RichTextBoxDnc
     Friend WithEvents LabelCanal2 As System.Windows.Forms.Label
-    Public WithEvents textControlCanal3 As DorlaVik.RichTextBoxPelrodor.RichTextBoxPelrodor
+    Public WithEvents textControlCanal3 As RichTextBoxDnc.RichTextBoxDnc
     Friend WithEvents LabelFoot As System.Windows.Forms.Label
-    Public WithEvents textControlFoot As DorlaVik.RichTextBoxPelrodor.RichTextBoxPelrodor
+    Public WithEvents textControlFoot As RichTextBoxDnc.RichTextBoxDnc
     Friend WithEvents LabelCanal3 As System.Windows.Forms.Label
     Friend WithEvents LabelSynchroNotOk As System.Windows.Forms.Label
     Friend WithEvents LabelSynchroOk As System.Windows.Forms.Label
     Friend WithEvents btnFootParam As System.Windows.Forms.Button
     Friend WithEvents ComboBoxFootUnit As System.Windows.Forms.ComboBox
-    Friend WithEvents LabelSynchroNumber As DorlaVik.LabelWithNumber
-    Friend WithEvents LabelDiagonalSynchroNumber As DorlaVik.LabelWithNumber
-    Friend WithEvents LabelNotSynchroNumber As DorlaVik.LabelWithNumber
+    Friend WithEvents LabelSynchroNumber As LabelWithNumber
+    Friend WithEvents LabelDiagonalSynchroNumber As LabelWithNumber
+    Friend WithEvents LabelNotSynchroNumber As LabelWithNumber
     Friend WithEvents btnSynchroToWord As System.Windows.Forms.Button
     Friend WithEvents CheckBoxSwitch As System.Windows.Forms.CheckBox
     Friend WithEvents CheckBoxLinesBetweenCanalsSwitch As System.Windows.Forms.CheckBox
@@ -106,13 +106,9 @@ Partial Friend Class DocumentSynchroControl
     Private ColoredLines3(0) As Integer
     Private ColoredLinesColors3(0) As Color
 
-    Private actTextControl As RichTextBoxPelrodor.RichTextBoxPelrodor
-    Private coloring As Boolean
 
 #End Region 'Public declarations
 
-    Private theFoot As DocumentSynchroFoot
-    Private unitIndex As Integer
 
     Private Const MAX_TEXTLENGTH_SURE_ONE_LINE_ONLY_IN_WORD As Integer = 12
 

@@ -1,6 +1,6 @@
 Option Strict Off
 Option Explicit On
-Namespace DorlaVik
+Namespace DncnetEdit
 Partial Public Class DocumentSynchroFoot
 	Inherits System.Windows.Forms.UserControl
 	

@@ -3,7 +3,7 @@ Option Explicit On
 Imports VB = Microsoft.VisualBasic
 Imports System.Windows.Forms
 Imports word = Microsoft.Office.Interop.Word
-Namespace DorlaVik
+Namespace DncnetEdit
 Partial Public Class DocumentSynchroFoot
 	
 	''' <summary>

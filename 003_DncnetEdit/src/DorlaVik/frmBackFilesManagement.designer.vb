@@ -1,5 +1,5 @@
 Imports VB = Microsoft.VisualBasic
-Namespace DorlaVik
+Namespace DncnetEdit
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Public Class frmBackFilesManagement
 	Inherits System.Windows.Forms.Form
@@ -20,7 +20,7 @@ Partial Public Class frmBackFilesManagement
 	Friend WithEvents btnDeleteSelectedBakFile As System.Windows.Forms.Button
 	Friend WithEvents btnDeleteAllBakFiles As System.Windows.Forms.Button
 	Friend WithEvents btnRestoreSelectedBakFile As System.Windows.Forms.Button
-	Friend WithEvents textControl As DorlaVik.RichTextBoxDnc.RichTextBoxDnc
+	Friend WithEvents textControl As DncnetEdit.RichTextBoxDnc.RichTextBoxDnc
     'NOTE: The following procedure is required by the Windows Form Designer
     'It can be modified using the Windows Form Designer.
     'Do not modify it using the code editor.
@@ -30,7 +30,7 @@ Partial Public Class frmBackFilesManagement
         Me.btnDeleteSelectedBakFile = New System.Windows.Forms.Button
         Me.btnDeleteAllBakFiles = New System.Windows.Forms.Button
         Me.btnRestoreSelectedBakFile = New System.Windows.Forms.Button
-        Me.textControl = New DorlaVik.RichTextBoxDnc.RichTextBoxDnc
+        Me.textControl = New DncnetEdit.RichTextBoxDnc.RichTextBoxDnc
         Me.SuspendLayout()
         '
         'ListView1

@@ -1,7 +1,7 @@
 Option Strict Off
 Option Explicit On
 Imports VB = Microsoft.VisualBasic
-Namespace DorlaVik
+Namespace DncnetEdit
 ''' <summary>
 ''' Lists the backup copies of the document in doc, newest first, and previews, deletes or restores
 ''' them. doc must be set before showFiles is called.

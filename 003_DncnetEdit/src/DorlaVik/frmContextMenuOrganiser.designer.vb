@@ -1,4 +1,4 @@
-Namespace DorlaVik
+Namespace DncnetEdit
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class frmContextMenuOrganiser
     Inherits System.Windows.Forms.Form

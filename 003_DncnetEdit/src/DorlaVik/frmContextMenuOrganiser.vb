@@ -3,7 +3,7 @@ Option Explicit On
 Imports VB = Microsoft.VisualBasic
 Imports System.Windows.Forms
 Imports System.Reflection
-Namespace DorlaVik
+Namespace DncnetEdit
 ''' <summary>
 ''' Shows the main menu flattened into a list box; the selected lines become the context menu.
 ''' Selections are stored in the registry as comma-separated 1-based line numbers.

@@ -3,10 +3,9 @@ Option Explicit On
 
 Imports System.IO
 Imports System.Text
-Imports Microsoft.VisualBasic.Compatibility
 Imports System.Windows.Forms
 
-Namespace DorlaVik
+Namespace DncnetEdit
 Partial Friend Class frmMain
 	Inherits System.Windows.Forms.Form
     Implements IMessageFilter
@@ -235,7 +234,7 @@ Partial Friend Class frmMain
     Private Sub setConfirmMenusFromCmdLineParams()
 
         Try
-            Dim zendazoCall As String = getActiveDocument.getCmdLineParam("ZendazoCall")
+            Dim zendazoCall As String = getActiveDocument.getCmdLineParam("DncNetCall")
             If (zendazoCall IsNot Nothing) Then
                 ' A value that CBool cannot parse throws, and the catch leaves both settings
                 ' unchanged. These settings are only ever turned off here, never back on.

@@ -1,0 +1,164 @@
+Imports System.Drawing
+
+' Jobs of the NC editor through its own classes; the data files are the ones shipped beside
+' DncnetEdit.exe (copied beside this test assembly).
+Public Class EditorTests
+    Private Shared ReadOnly dataDir As String = Path.GetDirectoryName(GetType(EditorTests).Assembly.Location)
+
+    Private Shared Function tempDir() As String
+        Dim d As String = Path.Combine(Path.GetTempPath(), "dncnetedit-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(d)
+        Return d
+    End Function
+
+    Private Shared Function sampleCopy(dir As String) As String
+        Dim f As String = Path.Combine(dir, "sample.nc")
+        File.Copy(Path.Combine(dataDir, "sample.nc"), f)
+        Return f
+    End Function
+
+    ' The editor as the program starts it: command line, main window, documents.
+    Private Shared Function openEditor(ParamArray args() As String) As frmMain
+        SaveSetting("DncnetEdit", "Settings", "confirmFileSavingIfChanged", "True")
+        SaveSetting("DncnetEdit", "Settings", "confirmBackFileDeletionOnQuit", "False")
+        ' Main loads the extension list before it opens the main window.
+        GetType(frmMain).Assembly.GetType("DncnetEdit.mMain").GetMethod("loadExtensions", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).Invoke(Nothing, Nothing)
+        Dim f As New frmMain(args)
+        mMain.MainForm = f
+        f.Show()
+        Application.DoEvents()
+        Return f
+    End Function
+
+    <Fact>
+    Public Sub ColoringGivesKeywordsNumbersAndCommentsTheirColour()
+        Dim keywords As New ColoredKeywordCollection
+        keywords.loadFromFile(Path.Combine(dataDir, "extensions", "ColoredKeyWords_nc.xml"))
+        Dim box As New RichTextBoxDnc.RichTextBoxDnc
+        box.Text = "G01 X-15.5 M30" & vbCrLf & "N10 ; X1 G2"
+        Dim colorer As New TextColorerCNC
+        colorer.setColoredKeywordCollection(keywords)
+        colorer.colorText(box)
+        Dim colorAt = Function(pos As Integer) As Color
+                          box.Select(pos, 1)
+                          Return box.SelectionColor
+                      End Function
+        Assert.Equal(Color.Blue.ToArgb, colorAt(2).ToArgb)       ' G01
+        Assert.Equal(Color.DarkGreen.ToArgb, colorAt(9).ToArgb)  ' X-15.5 with its number
+        Assert.Equal(Color.Red.ToArgb, colorAt(13).ToArgb)       ' M30
+        Assert.Equal(Color.Green.ToArgb, colorAt(25).ToArgb)     ' "G2" inside the comment
+    End Sub
+
+    <Fact>
+    Public Sub KeywordFileKeepsCommentBeginsLastAndReadsBack()
+        Dim dir As String = tempDir()
+        Dim keywords As New ColoredKeywordCollection
+        keywords.addItem(New ColoredKeyword With {.theWord = ";", .theColor = Color.Green, .theWordIsCommentBegin = True})
+        keywords.addItem(New ColoredKeyword With {.theWord = "<G>", .theColor = Color.FromArgb(1, 2, 3), .theWordIsFollowedByNumber = True})
+        keywords.saveToFile(Path.Combine(dir, "k.xml"))
+        Dim back As New ColoredKeywordCollection
+        back.loadFromFile(Path.Combine(dir, "k.xml"))
+        Assert.Equal(2, back.countItems)
+        Assert.Equal("<G>", back.getItem(0).theWord)
+        Assert.True(back.getItem(0).theWordIsFollowedByNumber)
+        Assert.Equal(Color.FromArgb(1, 2, 3).ToArgb, back.getItem(0).theColor.ToArgb)
+        Assert.True(back.getItem(1).theWordIsCommentBegin)
+        Assert.False(back.hasChanged)
+        back.getItem(1).theColor = Color.Red
+        Assert.True(back.hasChanged)
+    End Sub
+
+    <Fact>
+    Public Sub SynchroOfTwoCanalsAlignsMarksOrReportsTheirCounts()
+        Dim params As New SynchroFileParams(Path.Combine(dataDir, "synchro", "Synchro2Canals.txt"))
+        Dim view As New DocumentSynchroControl
+        view.SynchroOn3canals = False
+        Dim prog As String = "%|$1|G90|G54|M200|X1|M201|$2|G90|M200|M201|M30"
+        view.setLinesAndSynchroFileParams(Split(prog, "|"), params)
+        Dim c1() As String = Split(view.textControlCanal1.Text, vbCrLf)
+        Dim c2() As String = Split(view.textControlCanal2.Text, vbCrLf)
+        Assert.Equal("%", view.textControlHead.Text)
+        Assert.Equal(Array.IndexOf(c1, "M200"), Array.IndexOf(c2, "M200"))
+        Assert.Equal(Array.IndexOf(c1, "M201"), Array.IndexOf(c2, "M201"))
+        Assert.Equal("%" & vbCrLf & "$1" & vbCrLf & "G90" & vbCrLf & "G54" & vbCrLf & "M200" & vbCrLf & "X1" & vbCrLf & "M201" & vbCrLf & "$2" & vbCrLf & "G90" & vbCrLf & "M200" & vbCrLf & "M201" & vbCrLf & "M30" & vbCrLf, view.getCompleteText())
+
+        view.setLinesAndSynchroFileParams(Split("$1|M200|M201|$2|M200", "|"), params)
+        Assert.EndsWith("(2/1)", view.LabelSynchroNotOk.Text)
+    End Sub
+
+    <Fact>
+    Public Sub SwitchingBlockSplitsTheProgramIntoCanals()
+        Dim sw As New SynchroSwitchingParams
+        For Each l As String In {"<SWITCHING>", "CODE=M9000", "CANAL1BEGIN=$1", "CANAL1END=M30", "CANAL2BEGIN=$2", "CANAL2END=M30", "CANAL1ON=M91"}
+            sw.intitFromFileLine(l)
+        Next
+        Dim before, between, after, c1, c2 As String
+        Dim c2First As Boolean
+        sw.separateTextToCanals(Split("%|$2|A|M30|B|$1|C|M30|%", "|"), c2First, before, between, after, c1, c2)
+        Assert.True(c2First)
+        Assert.Equal({"%", "B", "%"}, {before, between, after})
+        Assert.Equal("$1" & vbCrLf & "C" & vbCrLf & "M30", c1)
+        Assert.Equal("$2" & vbCrLf & "A" & vbCrLf & "M30", c2)
+        Assert.Equal("M9000", sw.SwitchingCode)
+        Assert.True(sw.isCanal1SwitchON(" m91 x"))
+        Assert.False(sw.isCanal2SwitchON("M91"))
+    End Sub
+
+    <Fact>
+    Public Sub SplitByEdtSplitIniNamesSectionsAndJoinsBack()
+        Dim lines() As String = Split("%|O1000 (MAIN)|M98 P9001|M30|O9001|G1 X2|M99|O9002|M99|%", "|")
+        Dim multi As New TMultiProg(Path.Combine(dataDir, "EdtSplit.ini"), lines)
+        Dim sections = multi.GetSections()
+        Assert.Equal({"Header", "O1000 (MAIN)", "O9001", "O9002", "Footer"}, sections.ConvertAll(Function(s) s.Name).ToArray)
+        Assert.Equal(String.Join(Environment.NewLine, lines), multi.JoinSections(sections).TrimEnd())
+    End Sub
+
+    <Fact>
+    Public Sub SpacesFilterRewritesTheFileAndKeepsABackup()
+        Dim dir As String = tempDir()
+        Dim f As String = Path.Combine(dir, "p.nc")
+        File.WriteAllText(f, "%" & vbCrLf & "O1 (A B)" & vbCrLf & "G1 X1 (A B) Y 2" & vbCrLf & "; keep  this" & vbCrLf & "N1 G0 X 5" & vbCrLf)
+        Dim main As frmMain = openEditor(f, "-DncNetCall", "true")
+        main.getActiveDocument().fileTransformation(New LineTransformerSpacesFilter)
+        Assert.Equal({"%", "O1 (A B)", "G1X1(A B)Y2", "; keep  this", "N1G0X5"}, File.ReadAllLines(f))
+        Assert.True(File.Exists(f & "~1~"))
+        Assert.Equal("G1X1(A B)Y2", Split(main.getActiveDocument().textControl.Text, vbCrLf)(2))
+        main.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub QuickRenumberUsesTheTemplateNamedOnTheCommandLine()
+        Dim dir As String = tempDir()
+        Dim templates As String = Path.Combine(dir, "templates")
+        Directory.CreateDirectory(templates)
+        File.Copy(Path.Combine(dataDir, "renumberTemplates", "Standard.renum"), Path.Combine(templates, "Standard.renum"))
+        SaveSetting(Application.ProductName, "Startup", "renumberTemplates", templates & Path.DirectorySeparatorChar)
+        SaveSetting(Application.ProductName, "Startup", "lastUsedRenumberTemplateName", "")
+        Dim f As String = sampleCopy(dir)
+        ' The arguments the DNC plugin passes (PotFile.cs).
+        Dim main As frmMain = openEditor(f, "-renumtemplate", "Standard", "-DncNetCall", "true", "-dncInputDir", dir & "/in", "-dncInputExt")
+        Assert.Equal("Standard", main.getActiveDocument().getCmdLineParam("renumtemplate"))
+        Assert.False(main.isConfirmFileSavingIfChanged())
+        main.getActiveDocument().renumber(True)
+        Dim result() As String = File.ReadAllLines(f)
+        Assert.Equal({"%", "O1000 (SAMPLE)", "$1", "N10 G90 G54", "N20 G00 X100. Z50.", "N30 M200"}, result.Take(6).ToArray)
+        Assert.Equal({"N120 M30", "%"}, result.Skip(15).ToArray)
+        main.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub ClosingMovesTheFileToTheDncInputDirWithTheGivenExtension()
+        Dim dir As String = tempDir()
+        Dim input As String = Path.Combine(dir, "in")
+        Directory.CreateDirectory(input)
+        Dim f As String = Path.Combine(dir, "O100.edt")
+        File.WriteAllText(f, "G1 X1" & vbCrLf)
+        ' Windows paths, as the DNC plugin sends them (MONO_IOMAP maps them).
+        Dim main As frmMain = openEditor(f.Replace("/", "\"), "-DncNetCall", "true", "-dncInputDir", input.Replace("/", "\"), "-dncInputExt", ".dnc")
+        main.getActiveDocument().Close()
+        Application.DoEvents()
+        Assert.False(File.Exists(f))
+        Assert.Equal("G1 X1" & vbCrLf, File.ReadAllText(Path.Combine(input, "O100.dnc")))
+        main.Dispose()
+    End Sub
+End Class
