@@ -1,7 +1,6 @@
 using System;
 using System.Collections.Generic;
 using System.Collections.Concurrent;
-using Tpm;
 using System.ComponentModel;
 using System.Drawing;
 using System.Windows.Forms;

@@ -1,6 +1,5 @@
 using System.Collections.Generic;
 using System.Windows.Forms;
-using iCAMnetPlugin;
 namespace GarbeNex {
     public partial class CalendarTeamProductionCtl : UserControl {
 

@@ -167,7 +167,7 @@ namespace GarbeNex
             }
             try
             {
-                string[] templateNames = Globals.DbManager.CalendarTemplateNames;
+                List<string> templateNames = Globals.DbManager.CalendarTemplateNames;
                 foreach (string s in templateNames)
                 {
                     if (!s.Equals(calendarTemplate, StringComparison.CurrentCultureIgnoreCase))

@@ -195,7 +195,7 @@ namespace GarbeNex
                         "([NR]);";
             try
             {
-                if (Globals.DbConnector.ExecuteSql(DbName.MdeNet, new SqlReq(req, new string[] { }, new DbType[] { }, new object[] { }, serverId), true))
+                if (Globals.DbConnector.ExecuteSql(DbName.Mde, new SqlReq(req, new string[] { }, new DbType[] { }, new object[] { }, serverId), true))
                 {
                     CreateSPForAddLog(serverId);
                     CreateSPForModifArticle(serverId);
@@ -241,7 +241,7 @@ namespace GarbeNex
                           "END";
             try
             {
-                Globals.DbConnector.ExecuteSql(DbName.MdeNet, new SqlReq(req, new string[] { }, new DbType[] { }, new object[] { }, serverId), true);
+                Globals.DbConnector.ExecuteSql(DbName.Mde, new SqlReq(req, new string[] { }, new DbType[] { }, new object[] { }, serverId), true);
             }
             catch (Exception ex)
             {
@@ -298,7 +298,7 @@ namespace GarbeNex
                           "END";
             try
             {
-                Globals.DbConnector.ExecuteSql(DbName.MdeNet, new SqlReq(req, new string[] { }, new DbType[] { }, new object[] { }, serverId), true);
+                Globals.DbConnector.ExecuteSql(DbName.Mde, new SqlReq(req, new string[] { }, new DbType[] { }, new object[] { }, serverId), true);
             }
             catch (Exception ex)
             {
@@ -337,7 +337,7 @@ namespace GarbeNex
                           "END";
             try
             {
-                Globals.DbConnector.ExecuteSql(DbName.MdeNet, new SqlReq(req, new string[] { }, new DbType[] { }, new object[] { }, serverId), true);
+                Globals.DbConnector.ExecuteSql(DbName.Mde, new SqlReq(req, new string[] { }, new DbType[] { }, new object[] { }, serverId), true);
             }
             catch (Exception ex)
             {
@@ -394,7 +394,7 @@ namespace GarbeNex
                           "END";
             try
             {
-                Globals.DbConnector.ExecuteSql(DbName.MdeNet, new SqlReq(req, new string[] { }, new DbType[] { }, new object[] { }, serverId), true);
+                Globals.DbConnector.ExecuteSql(DbName.Mde, new SqlReq(req, new string[] { }, new DbType[] { }, new object[] { }, serverId), true);
             }
             catch (Exception ex)
             {
@@ -443,7 +443,7 @@ namespace GarbeNex
                           "END;";
             try
             {
-                Globals.DbConnector.ExecuteSql(DbName.MdeNet, new SqlReq(req, new string[] { }, new DbType[] { }, new object[] { }, serverId), true);
+                Globals.DbConnector.ExecuteSql(DbName.Mde, new SqlReq(req, new string[] { }, new DbType[] { }, new object[] { }, serverId), true);
             }
             catch (Exception ex)
             {
@@ -1168,7 +1168,7 @@ namespace GarbeNex
                 new string[] { "@user", "@nr", "@year", "@code", "@cause" },
                 new DbType[] { DbType.String, DbType.Int32, DbType.Int32, DbType.Int32, DbType.Int32 },
                 new object[] { user, id, year, code, cause }, serverId);
-            Globals.DbConnector.ExecuteSql(DbName.MdeNet, sqlReq, true);
+            Globals.DbConnector.ExecuteSql(DbName.Mde, sqlReq, true);
 
             //***** update la ligne flaguée des logs concernée
             if (dbTablesYear)
@@ -1181,7 +1181,7 @@ namespace GarbeNex
                 new string[] { "@id", "@code", "@cause" },
                 new DbType[] { DbType.Int32, DbType.Int32, DbType.Int32 },
                 new object[] { id, code, cause }, serverId);
-            return Globals.DbConnector.ExecuteSql(DbName.MdeNet, sqlReq, true);
+            return Globals.DbConnector.ExecuteSql(DbName.Mde, sqlReq, true);
         }
 
         /// <summary>
@@ -1198,7 +1198,7 @@ namespace GarbeNex
                 new string[] { "@user", "@from", "@to", "@code", "@cause", "@machine" },
                 new DbType[] { DbType.String, DbType.DateTime, DbType.DateTime, DbType.Int32, DbType.Int32, DbType.String },
                 new object[] { user, from, to, code, cause, machine }, serverId);
-            res = Globals.DbConnector.ExecuteSql(DbName.MdeNet, sqlReq, true);
+            res = Globals.DbConnector.ExecuteSql(DbName.Mde, sqlReq, true);
 
             if (dbTablesYear)
             {
@@ -1214,7 +1214,7 @@ namespace GarbeNex
                             new string[] { "@code", "@cause", "@machine", "@from" },
                             new DbType[] { DbType.Int32, DbType.Int32, DbType.String, DbType.DateTime },
                             new object[] { code, cause, machine, from }, serverId);
-                    res = Globals.DbConnector.ExecuteSql(DbName.MdeNet, sqlReq, true);
+                    res = Globals.DbConnector.ExecuteSql(DbName.Mde, sqlReq, true);
                     if (res)
                     {
                         sqlReq = new SqlReq("update mde_log_" +
@@ -1223,7 +1223,7 @@ namespace GarbeNex
                             new string[] { "@code", "@cause", "@machine", "@to" },
                             new DbType[] { DbType.Int32, DbType.Int32, DbType.String, DbType.DateTime },
                             new object[] { code, cause, machine, to }, serverId);
-                        res = Globals.DbConnector.ExecuteSql(DbName.MdeNet, sqlReq, true);
+                        res = Globals.DbConnector.ExecuteSql(DbName.Mde, sqlReq, true);
                     }
                 }
                 else
@@ -1238,7 +1238,7 @@ namespace GarbeNex
                             new string[] { "@code", "@cause", "@machine", "@from", "@to" },
                             new DbType[] { DbType.Int32, DbType.Int32, DbType.String, DbType.DateTime, DbType.DateTime },
                             new object[] { code, cause, machine, from, to.AddSeconds(-1) }, serverId);
-                    res = Globals.DbConnector.ExecuteSql(DbName.MdeNet, sqlReq, true);
+                    res = Globals.DbConnector.ExecuteSql(DbName.Mde, sqlReq, true);
                 }
             }
             else
@@ -1247,7 +1247,7 @@ namespace GarbeNex
                             new string[] { "@code", "@cause", "@machine", "@from", "@to" },
                             new DbType[] { DbType.Int32, DbType.Int32, DbType.String, DbType.DateTime, DbType.DateTime },
                             new object[] { code, cause, machine, from, to.AddSeconds(-1) }, serverId);
-                res = Globals.DbConnector.ExecuteSql(DbName.MdeNet, sqlReq, true);
+                res = Globals.DbConnector.ExecuteSql(DbName.Mde, sqlReq, true);
             }
 
             return res;
@@ -1288,14 +1288,14 @@ namespace GarbeNex
                                 log.Res2,
                                 log.Res3
                             }, serverId);
-            if (Globals.DbConnector.ExecuteSql(DbName.MdeNet, sqlReq, true))
+            if (Globals.DbConnector.ExecuteSql(DbName.Mde, sqlReq, true))
             {
                 string user = string.IsNullOrEmpty(Globals.Mdp.Login) ? Environment.UserName : string.Format("{0} / {1}", Globals.Mdp.Login, Environment.UserName);
                 sqlReq = new SqlReq(@"EXEC [LogHistoryForAddLog] @user, @date, @name, @code",
                     new string[] { "@user", "@date", "@name", "@code" },
                     new DbType[] { DbType.String, DbType.DateTime, DbType.String, DbType.Int32 },
                     new object[] { user, log.DateStart, log.MachineName, log.Code }, serverId);
-                Globals.DbConnector.ExecuteSql(DbName.MdeNet, sqlReq, true);
+                Globals.DbConnector.ExecuteSql(DbName.Mde, sqlReq, true);
                 return true;
             }
             return false;
@@ -1315,7 +1315,7 @@ namespace GarbeNex
                 new string[] { "@user", "@from", "@to", "@article", "@machine" },
                 new DbType[] { DbType.String, DbType.DateTime, DbType.DateTime, DbType.String, DbType.String },
                 new object[] { user, from, to, article, machine }, serverId);
-            res = Globals.DbConnector.ExecuteSql(DbName.MdeNet, sqlReq, true);
+            res = Globals.DbConnector.ExecuteSql(DbName.Mde, sqlReq, true);
 
             if (dbTablesYear)
             {
@@ -1330,7 +1330,7 @@ namespace GarbeNex
                                         new string[] { "@machine", "@article", "@from" },
                                         new DbType[] { DbType.String, DbType.String, DbType.DateTime },
                                         new object[] { machine, article, from }, serverId);
-                    res = Globals.DbConnector.ExecuteSql(DbName.MdeNet, sqlReq, true);
+                    res = Globals.DbConnector.ExecuteSql(DbName.Mde, sqlReq, true);
                     if (res)
                     {
                         sqlReq = new SqlReq("update mde_log_" +
@@ -1339,7 +1339,7 @@ namespace GarbeNex
                                         new string[] { "@machine", "@article", "@to" },
                                         new DbType[] { DbType.String, DbType.String, DbType.DateTime },
                                         new object[] { machine, article, to }, serverId);
-                        res = Globals.DbConnector.ExecuteSql(DbName.MdeNet, sqlReq, true);
+                        res = Globals.DbConnector.ExecuteSql(DbName.Mde, sqlReq, true);
                     }
                 }
                 else
@@ -1350,7 +1350,7 @@ namespace GarbeNex
                                         new string[] { "@machine", "@article", "@from", "@to" },
                                         new DbType[] { DbType.String, DbType.String, DbType.DateTime, DbType.DateTime },
                                         new object[] { machine, article, from, to }, serverId);
-                    res = Globals.DbConnector.ExecuteSql(DbName.MdeNet, sqlReq, true);
+                    res = Globals.DbConnector.ExecuteSql(DbName.Mde, sqlReq, true);
                 }
             }
             else
@@ -1359,7 +1359,7 @@ namespace GarbeNex
                                         new string[] { "@machine", "@article", "@from", "@to" },
                                         new DbType[] { DbType.String, DbType.String, DbType.DateTime, DbType.DateTime },
                                         new object[] { machine, article, from, to }, serverId);
-                res = Globals.DbConnector.ExecuteSql(DbName.MdeNet, sqlReq, true);
+                res = Globals.DbConnector.ExecuteSql(DbName.Mde, sqlReq, true);
             }
 
             return res;
@@ -1403,7 +1403,7 @@ namespace GarbeNex
                             }, serverId);
             // The history insert comes first so that it copies the row as it was before the
             // update. Its result is ignored, so the update still runs if the history insert fails.
-            Globals.DbConnector.ExecuteSql(DbName.MdeNet, sqlReq, true);
+            Globals.DbConnector.ExecuteSql(DbName.Mde, sqlReq, true);
 
             // The target table is chosen from the year of the new date. A row whose stored date is
             // in another year is not found there, and the update then affects no row.
@@ -1420,7 +1420,7 @@ namespace GarbeNex
                 new string[] { "@date", "@name", "@code", "@article", "@gpces", "@bpces", "@cycle", "@cause", "@worker", "@eqnr", "@eqdef", "@res1", "@res2", "@res3" },
                 new DbType[] { DbType.DateTime, DbType.String, DbType.Int32, DbType.String, DbType.Int32, DbType.Int32, DbType.Decimal, DbType.Int32, DbType.Int32, DbType.Int32, DbType.String, DbType.String, DbType.String, DbType.String },
                 objects, serverId);
-            return Globals.DbConnector.ExecuteSql(DbName.MdeNet, sqlReq, true);
+            return Globals.DbConnector.ExecuteSql(DbName.Mde, sqlReq, true);
         }
 
         /// <summary>
@@ -1562,7 +1562,7 @@ namespace GarbeNex
                 new string[] { "@from", "@to", "@at" },
                 new DbType[] { DbType.DateTime, DbType.DateTime, DbType.DateTime },
                 new object[] { from, to, at }, serverId);
-            return Globals.DbConnector.ExecuteSql(DbName.MdeNet, sqlReq, true);
+            return Globals.DbConnector.ExecuteSql(DbName.Mde, sqlReq, true);
         }
 
         /// <summary>
@@ -1742,7 +1742,7 @@ namespace GarbeNex
                 new string[] { "@GroupName", "@fromDate", "@toDate" },
                 new DbType[] { DbType.String, DbType.DateTime, DbType.DateTime },
                 new object[] { GroupName, fromDate, toDate }, serverId);
-            return Globals.DbConnector.ExecuteSql(DbName.MdeNet, sqlReq, true);
+            return Globals.DbConnector.ExecuteSql(DbName.Mde, sqlReq, true);
         }
 
         internal bool insertDataCalendarOneTeamBegin(string GroupName, DateTime fromDate, int teamNr, int serverId)
@@ -1756,7 +1756,7 @@ namespace GarbeNex
                 new string[] { "@GroupName", "@fromDate", "@teamNr" },
                 new DbType[] { DbType.String, DbType.DateTime, DbType.Int32 },
                 new object[] { GroupName, fromDate, teamNr }, serverId);
-            return Globals.DbConnector.ExecuteSql(DbName.MdeNet, sqlReq, true);
+            return Globals.DbConnector.ExecuteSql(DbName.Mde, sqlReq, true);
         }
 
         /// <summary>
@@ -1806,7 +1806,7 @@ namespace GarbeNex
                 new string[] { "@GroupName" },
                 new DbType[] { DbType.String },
                 new object[] { GroupName }, serverId);
-            return Globals.DbConnector.ExecuteSql(DbName.MdeNet, sqlReq, true);
+            return Globals.DbConnector.ExecuteSql(DbName.Mde, sqlReq, true);
         }
 
         /// <summary>
@@ -1823,7 +1823,7 @@ namespace GarbeNex
                 if (!dbToolsMde.TableExists("MDE_CALENDAR_PUBLIC_HOLIDAYS"))
                 {
                     string req = "";
-                    if (dbToolsMde.DbProvider == DBProvider.SqlServer)
+                    if (dbToolsMde.DbProvider == DBProvider.Mssql)
                     {
 
                         req = "CREATE TABLE [dbo].[MDE_CALENDAR_PUBLIC_HOLIDAYS]("
@@ -1846,7 +1846,7 @@ namespace GarbeNex
                         // throwing.
                         serverId = int.Parse(Globals.CurrentServer.StrId);
                         SqlReq sqlRequest2 = new SqlReq(req, null, null, null, serverId);
-                        res = Globals.DbConnector.ExecuteSql(DbName.MdeNet, sqlRequest2, true);
+                        res = Globals.DbConnector.ExecuteSql(DbName.Mde, sqlRequest2, true);
                     }
                     catch
                     {
@@ -1878,7 +1878,7 @@ namespace GarbeNex
                     new string[] { "@theDate" },
                     new DbType[] { DbType.DateTime },
                     new object[] { theDate }, serverId);
-                return Globals.DbConnector.ExecuteSql(DbName.MdeNet, sqlReq, true);
+                return Globals.DbConnector.ExecuteSql(DbName.Mde, sqlReq, true);
             }
             catch
             {
@@ -1902,7 +1902,7 @@ namespace GarbeNex
                     new string[] { "@theDate" },
                     new DbType[] { DbType.DateTime },
                     new object[] { theDate }, serverId);
-                return Globals.DbConnector.ExecuteSql(DbName.MdeNet, sqlReq, true);
+                return Globals.DbConnector.ExecuteSql(DbName.Mde, sqlReq, true);
             }
             catch
             {
@@ -1932,7 +1932,7 @@ namespace GarbeNex
                     new string[] { "@dateBegin", "@dateEnd" },
                     new DbType[] { DbType.DateTime, DbType.DateTime },
                     new object[] { dateYearBegin, dateYearEnd }, serverId);
-                return Globals.DbConnector.ExecuteSql(DbName.MdeNet, sqlReq, true);
+                return Globals.DbConnector.ExecuteSql(DbName.Mde, sqlReq, true);
             }
             catch
             {

@@ -1,5 +1,4 @@
 using brideRia;
-using syreTix.ManagingFile;
 using System.Drawing;
 using System.Windows.Forms;
 

@@ -1,7 +1,6 @@
 #region Using Directives
 
 using brideRia;
-using syreTix.ManagingFile;
 using System;
 using System.Collections.Generic;
 using System.Data;

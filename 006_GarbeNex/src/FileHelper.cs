@@ -212,7 +212,7 @@ namespace GarbeNex
 						case 3: // Mode ecriture par un autre serveur
 							// The daemon command puts "%" and a tab between the source and target
 							// paths.
-							result = Globals.SrvComm.SendCommand(syreTix.DbName.iCAMnetDNCTsk, "%DNCCOPY", (sourceFilePath + "%\t" + targetFilePath), out errorMessage);
+							result = Globals.SrvComm.SendCommand(syreTix.DbName.None, "%DNCCOPY", (sourceFilePath + "%\t" + targetFilePath), out errorMessage);
 							break;
 					}
 				}
@@ -240,7 +240,7 @@ namespace GarbeNex
 							break;
 						case 2: // Mode Normal (Write par DNC Daemon)
 						case 3: // Mode ecriture par un autre serveur
-							result = Globals.SrvComm.SendCommand(syreTix.DbName.iCAMnetDNCTsk, "%DNCMOVE", (sourceFilePath + "%\t" + targetFilePath), out errorMessage);
+							result = Globals.SrvComm.SendCommand(syreTix.DbName.None, "%DNCMOVE", (sourceFilePath + "%\t" + targetFilePath), out errorMessage);
 							break;
 					}
 				}
@@ -268,7 +268,7 @@ namespace GarbeNex
 							break;
 						case 2: // Mode Normal (Write par DNC Daemon)
 						case 3: // Mode ecriture par un autre serveur
-							result = Globals.SrvComm.SendCommand(syreTix.DbName.iCAMnetDNCTsk, "%DNCDELETE", filePath, out errorMessage);
+							result = Globals.SrvComm.SendCommand(syreTix.DbName.None, "%DNCDELETE", filePath, out errorMessage);
 							break;
 					}
                 }

@@ -52,7 +52,7 @@ namespace GarbeNex {
 				DateTime dateStart;
 				// In two-day mode the start moves back one day, except in the 24h view. The end is
 				// always derived from dateRef.
-				if (Globals.PluginParams.TwoDaysChecked && drawType != DrawType.D24h) {
+				if (Globals.PluginParams.TwoDaysChecked && drawType != DrawType.Machine) {
 					// on fait un dateDeb -1
 					dateStart = dateRef.AddDays(-1);
 				} else {

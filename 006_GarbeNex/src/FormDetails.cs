@@ -133,7 +133,7 @@ namespace GarbeNex
                 top = 0;
                 foreach (var p in periodLog.LstLogProp)
                 {
-                    if (p.Value.Availability == Availability.Available || p.Value.Availability == Availability.Filterable)
+                    if (p.Value.Availability == Availability.Displayable || p.Value.Availability == Availability.Filterable)
                     {
                         lbl = new Label();
                         lbl.Font = new Font(lbl.Font.FontFamily, 10);
@@ -201,7 +201,7 @@ namespace GarbeNex
 
                 foreach (var p in pointLog.LstLogProp)
                 {
-                    if (p.Value.PointAvailability == PointAvailability.Informative || p.Value.PointAvailability == PointAvailability.Editable)
+                    if (p.Value.PointAvailability == PointAvailability.Displayable || p.Value.PointAvailability == PointAvailability.Editable)
                     {
                         var visible = true;
                         if ((showOperator && p.Key == "number_of_good_pieces") ||
@@ -268,7 +268,7 @@ namespace GarbeNex
                         }
                         // btnModif writes back only boxes that are not read-only, so informative
                         // values are never saved.
-                        txt.ReadOnly = p.Value.PointAvailability == PointAvailability.Informative;
+                        txt.ReadOnly = p.Value.PointAvailability == PointAvailability.Displayable;
                         txt.Key = p.Key;
                         txt.LogProp = p.Value;
                         // Named by key so that comboBoxTmp_SelectedIndexChanged can find the

@@ -3,10 +3,12 @@ using System.Data;
 using System.Collections.Generic;
 using System.Windows.Forms;
 using System.Windows.Forms.DataVisualization.Charting;
+using Cursor = System.Windows.Forms.Cursor;
 using System.Linq;
 using System.Drawing;
 using System.IO;
 
+using iCAM.Net.Tools.ClassExcel;
 using EPPlus = OfficeOpenXml;
 using syreTix;
 

@@ -4,10 +4,7 @@ using System.Data;
 using System.Drawing;
 using System.Linq;
 using System.Windows.Forms;
-using iMdenet;
 using System.IO.Ports;
-using Acl = iMdenet.Language.TlgMessages;
-using Abi.Framework.Persistence;
 
 namespace GarbeNex
 {

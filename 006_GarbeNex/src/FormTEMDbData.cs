@@ -39,7 +39,7 @@ namespace GarbeNex
 				DateTime dayBeginTime = server.SrvParams.GetDateBeginTime(headerLabel.Date);
 				// With two days on in a non-single view, the range starts one day earlier but
 				// still ends at the stop date of the selected day, so two days are listed.
-				if (Globals.PluginParams.TwoDaysChecked && drawType != DrawType.Single)
+				if (Globals.PluginParams.TwoDaysChecked && drawType != DrawType.GroupeOneDay)
 				{
 					dateBeginTime = dayBeginTime.AddDays(-1.0);
 				}

@@ -47,7 +47,7 @@ namespace GarbeNex
         internal static Language Lang { get; set; } // Langue 
         internal static bool LogAdmin { get; set; }
 
-        internal static RunMode RunMode { get; set; } = RunMode.UserAdmin;
+        internal static RunMode RunMode { get; set; } = RunMode.None;
 
         internal static string UserDataPath { get; set; }
         internal static string GeneralConfigPath { get; set; }
@@ -510,7 +510,7 @@ namespace GarbeNex
             paylaod.Add(path);
             // Server commands are built as the command name followed by arguments, each joined
             // with "%\t".
-            return SrvComm.SendCommand(DbName.PLUGIN_MDENET, "%CLIENTCOMMAND", "MKDIR%\t" + string.Join("%\t", paylaod), out errMsg);
+            return SrvComm.SendCommand(DbName.Mde, "%CLIENTCOMMAND", "MKDIR%\t" + string.Join("%\t", paylaod), out errMsg);
         }
 
         internal static bool RemoveDirectoryFromServer(string path, bool recursive, out string errMsg)
@@ -521,7 +521,7 @@ namespace GarbeNex
             if (recursive) paylaod.Add("/S");
             paylaod.Add("/Q");
             paylaod.Add(path);
-            return SrvComm.SendCommand(DbName.PLUGIN_MDENET, "%CLIENTCOMMAND", "RMDIR%\t" + string.Join("%\t", paylaod), out errMsg);
+            return SrvComm.SendCommand(DbName.Mde, "%CLIENTCOMMAND", "RMDIR%\t" + string.Join("%\t", paylaod), out errMsg);
         }
 
         internal static bool RenameDirectoryFromServer(string path, string newName, out string errMsg)
@@ -530,7 +530,7 @@ namespace GarbeNex
             List<string> paylaod = new List<string>();
             paylaod.Add(path);
             paylaod.Add(newName);
-            return SrvComm.SendCommand(DbName.PLUGIN_MDENET, "%CLIENTCOMMAND", "RENAME%\t" + string.Join("%\t", paylaod), out errMsg);
+            return SrvComm.SendCommand(DbName.Mde, "%CLIENTCOMMAND", "RENAME%\t" + string.Join("%\t", paylaod), out errMsg);
         }
 
         /// <summary>

@@ -4,7 +4,6 @@ using System.Data;
 using System.Drawing;
 using System.Linq;
 using System.Windows.Forms.DataVisualization.Charting;
-using iCAM.ClientLibrary;
 
 namespace GarbeNex
 {

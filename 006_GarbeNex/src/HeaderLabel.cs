@@ -117,11 +117,11 @@ namespace GarbeNex
             fRectColor = Color.Transparent;
             switch (drawType)
             {
-                case DrawType.Horizontal:
+                case DrawType.Machine:
                     fText = fDate.ToString("dddd\r\ndd.MM.yyyy");
                     break;
-                case DrawType.Vertical:
-                case DrawType.Overlay:
+                case DrawType.GroupeOneDay:
+                case DrawType.GroupeTwoDays:
                     fText = fMachine.Name;
                     break;
             }
@@ -141,7 +141,7 @@ namespace GarbeNex
             font = new Font("Microsoft Sans Serif", fontSize);
             Left = 2f;
             Height = fontSize * 2;
-            if (drawType == DrawType.Horizontal) Height *= 2;
+            if (drawType == DrawType.Machine) Height *= 2;
             Top = y - Height / 2f;
             Width = 70 * widthRatio;
             StringFormat sFormat = new StringFormat();

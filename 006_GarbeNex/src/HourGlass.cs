@@ -52,4 +52,9 @@ namespace GarbeNex
         }
 
     }
+    /// <summary>
+    /// Windows message and hit-test codes sent by HourGlass (WM_SETCURSOR, HTCLIENT).
+    /// </summary>
+    enum WM { SETCURSOR = 0x0020 }
+    enum HT { CLIENT = 1 }
 }

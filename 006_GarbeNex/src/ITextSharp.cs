@@ -298,7 +298,7 @@ namespace GarbeNex
                                 // The colour has to be set before SetField so the appearance built
                                 // for the value uses it.
                                 formStamper.SetFieldProperty(key, "textcolor",
-                                   Trs >= Objective ? BaseColor.GREEN : ObjectiveLow > 0 && Trs >= ObjectiveLow ? BaseColor.ORANGE : BaseColor.RED, null);
+                                   Trs >= Objective ? BaseColor.Green : ObjectiveLow > 0 && Trs >= ObjectiveLow ? BaseColor.Orange : BaseColor.Red, null);
                                 formStamper.SetField(key, TrsValue);
                                 break;
                             default:

@@ -1,4 +1,5 @@
 using System.Windows.Forms;
+using syreTix;
 
 namespace GarbeNex
 {
@@ -10,8 +11,8 @@ namespace GarbeNex
         public static string getInputBox(string prompt, string title, string defaultValue, string textOk, string textCancel, Form ownerForm)
         {
             InputBoxFrm inputBox = new InputBoxFrm();
-            inputBox.showInputBox(prompt, title, defaultValue, textOk, textCancel, ownerForm);
-            return inputBox.RetVal();
+            inputBox.Show(ownerForm, prompt, title, defaultValue, textOk, textCancel);
+            return inputBox.RetVal;
         }
     }
 }

@@ -143,7 +143,7 @@ namespace GarbeNex
             OnStateChanged(this, state, cause);
         }
 
-        public bool GetStatusLog(bool retry, bool isUdpState, string[] serverMsgParams)
+        public bool GetStatusLog(bool retry = false, bool isUdpState = false, string[] serverMsgParams = null)
         {
             bool isNullOrEmpty = false;
             if (!string.IsNullOrEmpty(MdeIpAdress))

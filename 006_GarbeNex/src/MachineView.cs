@@ -113,7 +113,7 @@ namespace GarbeNex
             pictBox.MouseDown += new MouseEventHandler(pictBox_MouseDown);
             pictBox.MouseMove += new MouseEventHandler(pictBox_MouseMove);
 
-            if (Globals.RunMode == RunMode.MODE_ATELIER)
+            if (Globals.RunMode == RunMode.ATELIER)
             {
                 pictBox.Paint += new PaintEventHandler(pictBox_PaintForRunModeAtelier);
             }

@@ -39,10 +39,12 @@ namespace GarbeNex
 
                     Globals.Init(fIcamNetParams);
 
-                    if (Globals.PluginParams.ErrorCode != ErrCode.No)
+                    if (Globals.PluginParams.ErrorCode != ErrCode.None)
                     {
+                        // GetErrorMsg resets the code: it is kept for the check below.
+                        ErrCode errorCode = Globals.PluginParams.ErrorCode;
                         MessageBox.Show(Globals.PluginParams.GetErrorMsg(), "Error on " + Name, MessageBoxButtons.OK, MessageBoxIcon.Warning);
-                        if (Globals.PluginParams.ErrorCode == ErrCode.Fatal)
+                        if (errorCode == ErrCode.Fatal)
                         {
                             // Only a fatal parameter error blocks loading; other errors are only
                             // shown to the user.
@@ -125,9 +127,9 @@ namespace GarbeNex
                 mdeListInterface.MainEventOccurs(obj, tem);
                 mdeViewInterface.MainEventOccurs(obj, false);
             }
-            else if (obj.Equals(RunMode.MODE_ATELIER))
+            else if (obj.Equals(RunMode.ATELIER))
             {
-                Globals.RunMode = RunMode.MODE_ATELIER;
+                Globals.RunMode = RunMode.ATELIER;
             }
         }
 
@@ -139,7 +141,7 @@ namespace GarbeNex
             Control parent = fMainControl.Parent;
             // The current view is detached before the replacement is added to the same parent.
             parent.Controls.Clear();
-            if (treeView.ViewType == DisplayType.TEMPS_TRAVAIL)
+            if (treeView.ViewType == DisplayType.Tem)
             {
                 fMainControl = mdeTemInterface;
                 try
@@ -168,7 +170,7 @@ namespace GarbeNex
             }
             else
             {
-                if (treeView.ViewType == DisplayType.CARTE_MACHINES)
+                if (treeView.ViewType == DisplayType.Standard)
                 {
                     fMainControl = mdeViewInterface;
                 }

@@ -66,8 +66,8 @@ namespace GarbeNex
         {
             // Only portal users trigger a refresh, with ask_alive false, so no server request is
             // sent.
-            if (Globals.UserLogin.ICAMUsers.Equals(Enumerations.UserType.Operator) ||
-                Globals.UserLogin.ICAMUsers.Equals(Enumerations.UserType.Optimiser))
+            if (Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.TRUE) ||
+                Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.AD))
             {
                 MainEventOccurs(Globals.CurrentServer, false);
             }
@@ -142,7 +142,7 @@ namespace GarbeNex
             }
             else if (node.Tag is MainEntreprise)
             {
-                if ((node.TreeView as IcamTreeView).ViewType == DisplayType.Company)
+                if ((node.TreeView as IcamTreeView).ViewType == DisplayType.Standard)
                     poolMachinesNode = node.FirstNode;
                 else
                     if (node.FirstNode != null)
@@ -215,7 +215,7 @@ namespace GarbeNex
 
             SetLabelLogin();
 
-            mnuLogin.Visible = Globals.Mdp.MdeMdpExists && Globals.UserLogin.ICAMUsers.Equals(Enumerations.UserType.None);
+            mnuLogin.Visible = Globals.Mdp.MdeMdpExists && Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.FALSE);
             pParent.Visible = Globals.CurrentServer is null ? Globals.Mdp.MdeLevel > 0 : Globals.CurrentServer.IsServerMdeVisible();
         }
 
@@ -225,7 +225,7 @@ namespace GarbeNex
         public void SetLabelLogin()
         {
             /// tant que c'est le login portail nul, on vérifie et on met à jour via ce qui vient du système de login mdp dans ini
-            if (Globals.UserLogin.ICAMUsers.Equals(Enumerations.UserType.None))
+            if (Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.FALSE))
             {
                 if (Globals.Mdp.IsMdeLegacyLogged && !logged)
                 {
@@ -291,8 +291,8 @@ namespace GarbeNex
 
             // Portal users (Operator/Optimiser) go through manageLogin so their level is pushed to
             // Mdp. Other users only have the level propagated to the server objects.
-            if (Globals.UserLogin.ICAMUsers.Equals(Enumerations.UserType.Operator) ||
-                Globals.UserLogin.ICAMUsers.Equals(Enumerations.UserType.Optimiser))
+            if (Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.TRUE) ||
+                Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.AD))
             {
                 manageLogin();
             }
@@ -312,19 +312,19 @@ namespace GarbeNex
             // Login
             if (!logged)
             {
-                if (Globals.UserLogin.ICAMUsers.Equals(Enumerations.UserType.Operator) ||
-                    Globals.UserLogin.ICAMUsers.Equals(Enumerations.UserType.Optimiser))
+                if (Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.TRUE) ||
+                    Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.AD))
                 {
                     Globals.Mdp.SetMdeRightLevel(mdeRightLevel);
                 }
                 else
                 {
-                    mdeRightLevel = Globals.Mdp.GetRight(Enumerations.RightType.Mde, "");
+                    mdeRightLevel = Globals.Mdp.GetRight(brideRia.Enumerations.RightType.Mde, "");
                 }
 
                 if (Globals.Mdp.MdeLevelSetByUserLogin ||
-                    (Globals.UserLogin.ICAMUsers.Equals(Enumerations.UserType.Operator) && Globals.UserLogin.IsUserConnected ||
-                     Globals.UserLogin.ICAMUsers.Equals(Enumerations.UserType.Optimiser) && Globals.UserLogin.IsUserConnected))
+                    (Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.TRUE) && Globals.UserLogin.IsUserConnected ||
+                     Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.AD) && Globals.UserLogin.IsUserConnected))
                 {
                     logged = true;
                     mnuLogin.Text = "Logout";
@@ -341,7 +341,7 @@ namespace GarbeNex
                 // The reset is always applied to Mdp. The field takes the reset value only when no
                 // portal user is set, because a portal user's level comes from elsewhere.
                 int resetMdeRight = Globals.Mdp.ResetMdeRight();
-                if (Globals.UserLogin.ICAMUsers.Equals(Enumerations.UserType.None))
+                if (Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.FALSE))
                 {
                     mdeRightLevel = resetMdeRight;
                 }
@@ -350,7 +350,7 @@ namespace GarbeNex
 
             // Only non-portal users push the level down to the server objects here, before
             // SetDisplay reads it back.
-            if (Globals.UserLogin.ICAMUsers.Equals(Enumerations.UserType.None))
+            if (Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.FALSE))
             {
                 SetServerObjectsMdeRights();
             }
@@ -506,8 +506,8 @@ namespace GarbeNex
             bool ok = false;
             // Portal users need level 3 with a password confirmation. Others are prompted for a
             // password.
-            if (Globals.UserLogin.ICAMUsers.Equals(Enumerations.UserType.Operator) ||
-                Globals.UserLogin.ICAMUsers.Equals(Enumerations.UserType.Optimiser))
+            if (Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.TRUE) ||
+                Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.AD))
             {
                 string feature = "MdeRight";
                 string msg = Globals.Lang.GetMsg("mCalendrier") + " - " + Globals.Lang.GetMsg("mCalSetup");
@@ -561,8 +561,8 @@ namespace GarbeNex
             // Search is offered only when the server's BinDir contains an MDENET_INI folder.
             mMdeLogsSearch.Visible = (Globals.CurrentServer != null) && Directory.Exists(string.Format(@"{0}\MDENET_INI", Globals.CurrentServer.BinDir));
 
-            if (Globals.UserLogin.ICAMUsers.Equals(Enumerations.UserType.Operator) ||
-                Globals.UserLogin.ICAMUsers.Equals(Enumerations.UserType.Optimiser))
+            if (Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.TRUE) ||
+                Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.AD))
             {
                 string feature = "MdeRight";
                 mdeLogsEnabled = Globals.UserLogin.HasRightForFeature(feature, 1);

@@ -4,7 +4,7 @@ using System;
 using System.ComponentModel;
 using System.Drawing;
 using System.Windows.Forms;
-using static brideRia.Enumerations;
+using brideRia.Enumerations;
 
 
 
@@ -168,7 +168,7 @@ namespace GarbeNex
                 aPool = node.Tag as IPoolMachines;
                 // Rights are recomputed only for User and Administrator accounts; other account
                 // types keep the previous mdeRightLevel.
-                if (Globals.UserLogin.ICAMUsers.Equals(UserType.User) || Globals.UserLogin.ICAMUsers.Equals(UserType.Administrator))
+                if (Globals.UserLogin.ICAMUsers.Equals(UserType.TRUE) || Globals.UserLogin.ICAMUsers.Equals(UserType.AD))
                 {
                     mdeRightLevel = GetVisibilityServerRightLevel((MainServeur)node.Tag);
                 }
@@ -179,7 +179,7 @@ namespace GarbeNex
                 aPool = nodeParent.Tag as IPoolMachines;
                 if (nodeParent.Tag is DncGroupe)
                 {
-                    if (Globals.UserLogin.ICAMUsers.Equals(UserType.User) || Globals.UserLogin.ICAMUsers.Equals(UserType.Administrator))
+                    if (Globals.UserLogin.ICAMUsers.Equals(UserType.TRUE) || Globals.UserLogin.ICAMUsers.Equals(UserType.AD))
                     {
                         mdeRightLevel = GetVisibilityGroupeRightLevel((DncGroupe)nodeParent.Tag);
                     }

@@ -102,7 +102,7 @@ namespace GarbeNex
 
             // Only Icam and Admin users get their right level from the workshop. For other users,
             // mdeRightLevel keeps its previous value.
-            if (Globals.UserLogin.ICAMUsers.Equals(UserType.Icam) || Globals.UserLogin.ICAMUsers.Equals(UserType.Admin))
+            if (Globals.UserLogin.ICAMUsers.Equals(UserType.TRUE) || Globals.UserLogin.ICAMUsers.Equals(UserType.AD))
             {
                 mdeRightLevel = GetVisibilityAtelierRightLevel(atelier); 
             }

@@ -26,7 +26,7 @@ namespace GarbeNex.Enumerations
     [Serializable]
     public enum TrsCategoryType
     {
-        None, TF, DOAP, DOAI, TC, TS
+        None, TF, DOAP, DOAI, TC, TS, TM
     };
 
     /// <summary>

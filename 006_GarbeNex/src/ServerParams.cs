@@ -938,7 +938,8 @@ namespace GarbeNex
             {
                 if (!string.IsNullOrEmpty(id) && !id.Equals("0"))
                 {
-                    result[i] = Image.FromFile(Globals.GeneralConfigPath + "\\img\\A" + id + ".ico");
+                    // Read as a stream: GDI+ under Mono opens a file path itself, without MONO_IOMAP.
+                    result[i] = Image.FromStream(new System.IO.MemoryStream(System.IO.File.ReadAllBytes(Globals.GeneralConfigPath + "\\img\\A" + id + ".ico")));
                 }
                 else
                 {

@@ -17,6 +17,17 @@ namespace GarbeNex
         #region Consts
 
         /// <summary>
+        /// Values of SmsMode (the mode trackbar of FormSmsMode): 1 always, 2 between the start and
+        /// end times, 3 never.
+        /// </summary>
+        public static class ActivationType
+        {
+            public const int TimeLessThanCycle = 1;
+            public const int TimeBetweenStartEndSchedule = 2;
+            public const int Never = 3;
+        }
+
+        /// <summary>
         /// Default SMS parameters encoding
         /// </summary>
         public static readonly Encoding DEFAULT_ENCODING = Encoding.GetEncoding("Windows-1252");

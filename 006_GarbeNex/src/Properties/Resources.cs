@@ -1,0 +1,28 @@
+namespace GarbeNex.Properties
+{
+    using System.Drawing;
+    using System.Resources;
+
+    /// <summary>
+    /// Strongly typed access to the images of Resources.resx.
+    /// </summary>
+    internal class Resources
+    {
+        private static ResourceManager resourceMan;
+
+        internal static ResourceManager ResourceManager
+        {
+            get
+            {
+                if (resourceMan == null)
+                    resourceMan = new ResourceManager("GarbeNex.Properties.Resources", typeof(Resources).Assembly);
+                return resourceMan;
+            }
+        }
+
+        internal static Bitmap arrow_refresh
+        {
+            get { return (Bitmap)ResourceManager.GetObject("arrow_refresh"); }
+        }
+    }
+}
