@@ -1,6 +1,4 @@
 using System.Windows.Forms;
-using AlraLio.Properties;
-using brideRia;
 
 namespace AlraLio
 {

@@ -1,5 +1,6 @@
 using BrightIdeasSoftware;
 using brideRia;
+using syreTix;
 using System;
 using System.ComponentModel;
 using System.Linq;

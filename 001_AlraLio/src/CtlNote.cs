@@ -316,7 +316,7 @@ namespace AlraLio
                             // With IsIcamDoc, only notes sent to the central note get a distinct
                             // colour. Otherwise both transmission directions have their own
                             // colour.
-                            case T_Type.NoteTypes.TransmissionToCentralNote:
+                            case T_Type.NoteTypes.TransmissionToCN:
                                 convertColor = NoteModel.COLOR_DOCUMENTATION;
                                 break;
                             default:
@@ -334,10 +334,10 @@ namespace AlraLio
                     {
                         switch (noteType.NoteType)
                         {
-                            case T_Type.NoteTypes.TransmissionFromCentralNote:
+                            case T_Type.NoteTypes.TransmissionFromCN:
                                 convertColor = NoteModel.COLOR_TRANSMISSION_FROM_CN;
                                 break;
-                            case T_Type.NoteTypes.TransmissionToCentralNote:
+                            case T_Type.NoteTypes.TransmissionToCN:
                                 convertColor = NoteModel.COLOR_TRANSMISSION_TO_CN;
                                 break;
 
@@ -384,7 +384,7 @@ namespace AlraLio
             {
                 // With IsIcamDoc, a note sent to the central note shows a translated label instead
                 // of its type code.
-                if(IsIcamDoc && noteType.NoteType == T_Type.NoteTypes.TransmissionToCentralNote)
+                if(IsIcamDoc && noteType.NoteType == T_Type.NoteTypes.TransmissionToCN)
                 {
                     convertString = Globals.Lang.GetMsg("msg_63");
                 }
@@ -519,7 +519,7 @@ namespace AlraLio
             }
             else
             {
-                this.rtfNote.Rtf = noteItem.ContentRtf;
+                this.rtfNote.Rtf = noteItem.ContentRtf ?? string.Empty; // Mono: Rtf = null throws
             }
         }
 
@@ -549,7 +549,7 @@ namespace AlraLio
 
                 // Nothing in this method turns ReadOnly back off. Only SetReadOnlyComponent, on a
                 // change of Edition, resets it.
-                if (noteItem == null ||noteItem.NoteType == T_Type.NoteTypes.Document )
+                if (noteItem == null ||noteItem.NoteType == T_Type.NoteTypes.TransmissionToCN )
                 {
                     this.rtfNote.ReadOnly = true;
                 }
@@ -561,7 +561,7 @@ namespace AlraLio
 
                 // A check sheet shows the template while displaying or creating, and the plain
                 // text box in other edit states.
-                if (noteItem.TypeNote.NoteType == T_Type.NoteTypes.CheckSheetNote)
+                if (noteItem.TypeNote.NoteType == T_Type.NoteTypes.Custom)
                 {
                     if (etatEdition == Etat.aff || etatEdition == Etat.nouv)
                     {
@@ -875,7 +875,7 @@ namespace AlraLio
 
                 // A check sheet note takes its content from the template control, and every other
                 // type takes it from the rich text box.
-                if (currentNoteModel.NoteType == T_Type.NoteTypes.CheckSheetNote)
+                if (currentNoteModel.NoteType == T_Type.NoteTypes.Custom)
                 {
                     currentNoteModel.ContentRtf = this.ctlNoteTemplate.ReadData();
                 }

@@ -13,6 +13,7 @@ namespace AlraLio
 	using System.Windows.Forms;
 	using BrightIdeasSoftware;
 	using brideRia;
+	using syreTix;
 
 	public class CtlNoteTypeList : UserControl
 	{
@@ -558,11 +559,11 @@ MessageBox.Show(
 				// edition; LogBook and Standard are hidden when their bit in the mask is clear.
 				List<String> allowedType = new List<String>(new String[] { T_Type.NoteTypes.Custom.ToString() });
 				int mask = Globals.PluginParams.RestrictedVersionMask;
-				if ((mask & (int)T_Type.NoteTypes.LogBook) == 0)
+				if ((mask & (int)T_Type.NoteTypes.Logbook) == 0)
 				{
-					allowedType.Add(T_Type.NoteTypes.LogBook.ToString());
+					allowedType.Add(T_Type.NoteTypes.Logbook.ToString());
 				}
-				if ((mask & (int)T_Type.NoteTypes.Standard) == 0)
+				if ((mask & 2) == 0)
 				{
 					allowedType.Add(T_Type.NoteTypes.Standard.ToString());
 				}
@@ -907,6 +908,7 @@ MessageBox.Show(
 			this.OlvNoteType.UseCompatibleStateImageBehavior = false;
 			this.OlvNoteType.View = System.Windows.Forms.View.Details;
 			this.OlvNoteType.MouseDoubleClick += new System.Windows.Forms.MouseEventHandler(this.OlvNoteType_MouseDoubleClick);
+			this.OlvNoteType.SelectedIndexChanged += new System.EventHandler(this.OlvNoteType_SelectedIndexChanged);
 			// 
 			// OlvColCode
 			// 

@@ -55,9 +55,7 @@ namespace AlraLio
             var valeursNoteTypes = Enum.GetValues(typeof (T_Type.NoteTypes));
             foreach (T_Type.NoteTypes noteType in valeursNoteTypes)
             {
-                if (noteType != T_Type.NoteTypes.MACHINEGLOBAL &&
-                    noteType != T_Type.NoteTypes.MACHINEPROC &&
-                    noteType != T_Type.NoteTypes.MACHINECPE)
+                if (!noteType.ToString().StartsWith("MACHINE"))
                 {
                     listeNoteType.Add(noteType);
                 }
@@ -205,7 +203,7 @@ namespace AlraLio
                     (from alNote in
                          (from alNoteDest in
                               (from noteDest in Globals.DbConnector.DbEntities.Note_Destinataire
-                               where noteDest.IDDestinataire == idUser &&
+                               where noteDest.IDDestinataire == idUser && (noteDest.Quittance == null || noteDest.T_Note.TypeAlarme == 2) &&
                                         // Si l'heure de l'alarme est sur cet horaire là ou sur une date sans heure
                                      ((noteDest.T_Note.TypeAlarme == 1 && noteDest.T_Note.HeureAlarme != null && DateTime.Now.CompareTo(noteDest.T_Note.HeureAlarme.Value) > 0) || (noteDest.T_Note.TypeAlarme == 2))
                                select noteDest)
@@ -521,6 +519,13 @@ namespace AlraLio
         /// <param name="idNotes">Liste des note Id a quittancer</param>
         public static void QuittanceNotes(List<int> idNotes)
         {
+            T_User utilisateur = GetUser(Globals.UserLogin.LoggedUserName);
+            int idUser = (utilisateur == null ? 0 : utilisateur.ID);
+            foreach (Note_Destinataire noteDest in Globals.DbConnector.DbEntities.Note_Destinataire.Where(nd => idNotes.Contains(nd.IDNote) && nd.IDDestinataire == idUser).ToList())
+            {
+                noteDest.Quittance = DateTime.Now;
+                Globals.DbManager.ModifyObject(noteDest);
+            }
         }
 
         /// <summary>
@@ -533,7 +538,7 @@ namespace AlraLio
         /// <returns>Nombre de notes à purger</returns>
         public static int CountNotesAPurger(DateTime dateLimite, bool tous, T_User utilisateur)
         {
-            return Globals.DbConnector.DbEntities.T_Note.Include("T_User_Createur").Where(note => note.DateCreation < dateLimite && (tous == true || note.T_User_Createur.ID == utilisateur.ID) && note.T_Type.NoteType == T_Type.NoteTypes.MESSAGE).Count();
+            return Globals.DbConnector.DbEntities.T_Note.Include("T_User_Createur").Where(note => note.DateCreation < dateLimite && (tous == true || note.T_User_Createur.ID == utilisateur.ID) && note.T_Type.Code == "Standard").Count();
         }
 
         /// <summary>
@@ -551,7 +556,7 @@ namespace AlraLio
         {
             int nbrNotesSuppr = 0;
             bool retVal = true;
-            List<T_Note> _notes = Globals.DbConnector.DbEntities.T_Note.Include("T_User_Createur").Where(note => note.DateCreation < dateLimite && (tous == true || note.T_User_Createur.ID == utilisateur.ID) && note.T_Type.NoteType == T_Type.NoteTypes.MESSAGE).ToList();
+            List<T_Note> _notes = Globals.DbConnector.DbEntities.T_Note.Include("T_User_Createur").Where(note => note.DateCreation < dateLimite && (tous == true || note.T_User_Createur.ID == utilisateur.ID) && note.T_Type.Code == "Standard").ToList();
 
             if (sansObj == true)
             {
@@ -700,7 +705,7 @@ namespace AlraLio
         /// <returns>La liste des notes comprises dans la machine en question</returns>
         public static IQueryable<T_Note> FindNoteByMachine(T_Machine machine)
         {
-            return Globals.DbConnector.DbEntities.T_Note.Include("Note_destinataire").Include("T_User_Createur").Include("T_Machine")
+            return Globals.DbConnector.DbEntities.T_Note.Include("Note_Destinataire").Include("T_User_Createur").Include("T_Machine")
                 .Where(note => note.T_Machine.ID == machine.ID);
         }
 
@@ -711,7 +716,7 @@ namespace AlraLio
         /// <returns>La liste des notes comprises dans l'entreprise en question</returns>
         public static IQueryable<T_Note> FindNoteByEntreprise(T_Entreprise entreprise)
         {
-            return Globals.DbConnector.DbEntities.T_Note.Include("Note_destinataire").Include("T_User_Createur").Include("T_Machine")
+            return Globals.DbConnector.DbEntities.T_Note.Include("Note_Destinataire").Include("T_User_Createur").Include("T_Machine")
                 .Where(note => note.T_Entreprise.ID == entreprise.ID);
         }
 
@@ -735,7 +740,7 @@ namespace AlraLio
                 case DBType.serveur:
                     int serverID = (obj as MainServeur).ServeurID;
                     return Globals.DbConnector.DbEntities.T_Note
-                        .Include("Note_destinataire")
+                        .Include("Note_Destinataire")
                         .Include("T_User_Createur")
                         .Include("T_Serveur")
                         .Where(note => note.T_Serveur.ID == serverID);
@@ -745,14 +750,14 @@ namespace AlraLio
                 case DBType.groupePerso:
                     int grpPersoID = (obj as MainGroupePerso).GroupePersoID;
                     return Globals.DbConnector.DbEntities.T_Note
-                        .Include("Note_destinataire")
+                        .Include("Note_Destinataire")
                         .Include("T_User_Createur")
                         .Include("T_GroupePerso")
                         .Where(note => note.T_GroupePerso.ID == grpPersoID);
                 case DBType.machine:
                     int machineID = (obj as MainMachine).MachineID;
                     return Globals.DbConnector.DbEntities.T_Note
-                        .Include("Note_destinataire")
+                        .Include("Note_Destinataire")
                         .Include("T_User_Createur")
                         .Include("T_Machine")
                         .Where(note => note.T_Machine.ID == machineID);

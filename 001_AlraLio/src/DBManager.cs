@@ -23,7 +23,7 @@ namespace AlraLio
         {
             // The result is whatever the connector reports; true means the save succeeded, and
             // callers must check it because no exception is raised here.
-            return Globals.DbConnector.AddObject(entityObj, syreTix.DbName.ALRALIO, Globals.DbConnector.DbEntities);
+            return Globals.DbConnector.AddObject(entityObj, syreTix.DbName.EvdeRex, Globals.DbConnector.DbEntities);
         }
 
         /// <summary>
@@ -35,7 +35,7 @@ namespace AlraLio
         internal bool AddObject(EntityObject entityObj, out string insertID)
         {
             // insertID is a string, so callers holding a numeric key must parse it themselves.
-            return Globals.DbConnector.AddObject(entityObj, syreTix.DbName.ALRALIO, Globals.DbConnector.DbEntities, out insertID);
+            return Globals.DbConnector.AddObject(entityObj, syreTix.DbName.EvdeRex, Globals.DbConnector.DbEntities, out insertID);
         }
 
         /// <summary>
@@ -47,7 +47,7 @@ namespace AlraLio
         {
             // Unlike AddObject, no entity context is passed here, so the connector decides which
             // context the object is removed from.
-            return Globals.DbConnector.DeleteObject(entityObj, syreTix.DbName.ALRALIO);
+            return Globals.DbConnector.DeleteObject(entityObj, syreTix.DbName.EvdeRex);
         }
 
         /// <summary>
@@ -57,7 +57,7 @@ namespace AlraLio
         /// <returns>True sauvegarde OK</returns>
         internal bool ModifyObject(EntityObject entityObj)
         {
-            return Globals.DbConnector.ModifyObject(entityObj, syreTix.DbName.ALRALIO);
+            return Globals.DbConnector.ModifyObject(entityObj, syreTix.DbName.EvdeRex);
         }
 
         #endregion Public Methods

@@ -69,7 +69,7 @@ namespace AlraLio
             // mailed.
             switch (language)
             {
-                case LangDef.EN:
+                case LangDef.English:
                     // {0:G} prints the send time in the current culture's general date and time
                     // format, not the alarm time.
                     msg = "ALARME ALRALIO iCAMnet " + String.Format("{0:G}", DateTime.Now) + "\r\n\r\n";
@@ -80,7 +80,7 @@ namespace AlraLio
                     msg += "Importance : " + note.NivImportance.ToString() + "\r\n";
                     msg += "Createur : " + note.T_User_Createur.Utilisateur + "\r\n";
                     break;
-                case LangDef.FR:
+                case LangDef.Francais:
                     msg = "ALARME ALRALIO iCAMnet " + String.Format("{0:G}", DateTime.Now) + "\r\n\r\n";
                     msg += "Alarme provenant de :\r\n";
                     msg += note.Titre + "\r\n";
@@ -89,7 +89,7 @@ namespace AlraLio
                     msg += "Importance : " + note.NivImportance.ToString() + "\r\n";
                     msg += "Createur : " + note.T_User_Createur.Utilisateur + "\r\n";
                     break;
-                case LangDef.DE:
+                case LangDef.Deutsch:
                     msg = "ALARME ALRALIO iCAMnet " + String.Format("{0:G}", DateTime.Now) + "\r\n\r\n";
                     msg += "Alarme provenant de :\r\n";
                     msg += note.Titre + "\r\n";
@@ -98,7 +98,7 @@ namespace AlraLio
                     msg += "Importance : " + note.NivImportance.ToString() + "\r\n";
                     msg += "Createur : " + note.T_User_Createur.Utilisateur + "\r\n";
                     break;
-                case LangDef.KO:
+                case LangDef.Italiano:
                     msg = "ALARME ALRALIO iCAMnet " + String.Format("{0:G}", DateTime.Now) + "\r\n\r\n";
                     msg += "Alarme provenant de :\r\n";
                     msg += note.Titre + "\r\n";

@@ -22,7 +22,7 @@ namespace AlraLio
             ConvertDocument(g, path);
 
             //Browse html file
-            Url = new Uri(System.Environment.GetFolderPath(Environment.SpecialFolder.InternetCache) + g.ToString() + ".html");
+            Url = new Uri(System.IO.Path.Combine(System.IO.Path.GetTempPath(), System.Environment.GetFolderPath(Environment.SpecialFolder.InternetCache) + g.ToString() + ".html"));
         }
 
         //Convert Excel workbook to HTML document
@@ -42,13 +42,13 @@ namespace AlraLio
                 Thread.CurrentThread.CurrentCulture = new CultureInfo("en-US");
 
                 //Create Excel application object
-                m_objExcel = (Application)Activator.CreateInstance(System.Runtime.InteropServices.Marshal.GetTypeFromCLSID(new Guid("00024500-0000-0000-C000-000000000046")));
+                m_objExcel = new Microsoft.Office.Interop.Excel.Application();
                 Workbook m_document = m_objExcel.Workbooks.Open(fileName, reference, readOnly,
                   reference, reference, reference, reference, reference, reference,
                   reference, reference, reference, reference, reference, reference);
 
                 //Save Document into Cache folder
-                object m_strFileSave = System.Environment.GetFolderPath(Environment.SpecialFolder.InternetCache) + g.ToString() + ".html";
+                object m_strFileSave = System.IO.Path.Combine(System.IO.Path.GetTempPath(), System.Environment.GetFolderPath(Environment.SpecialFolder.InternetCache) + g.ToString() + ".html");
                 object m_strFormat = XlFileFormat.xlHtml;
                 m_document.SaveAs(m_strFileSave, m_strFormat, reference,
                   reference, reference, reference, XlSaveAsAccessMode.xlExclusive,

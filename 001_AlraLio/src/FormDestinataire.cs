@@ -75,6 +75,14 @@ namespace AlraLio
         }
 
         /// <summary>
+        /// Message affiché tant que la liste des destinataires est vide
+        /// </summary>
+        private void InitializeEmptyListMsg()
+        {
+            this.OlvDestinataire.EmptyListMsg = Globals.Lang.GetMsg("EmptyList");
+        }
+
+        /// <summary>
         /// Méthode permettant de traduire les éléments graphiques de la form
         /// </summary>
         private void Translate()

@@ -142,7 +142,7 @@ namespace AlraLio
 
                 MajListeUsers();
 
-                if (Globals.PluginParams.IsRestrictedVersion)
+                if (!Globals.PluginParams.IsRestrictedVersion)
                 {
                     //vitesse du timer: toutes les 5 minutes
                     actuListeAlarmes.Interval = 5 * 60 * 1000;
@@ -267,6 +267,11 @@ namespace AlraLio
 
         internal void AffDetailNote()
         {
+            // Affiche dans le détail la note de la ligne courante de la grille des alarmes.
+            if (dgAlarmes.CurrentRow != null)
+            {
+                this.RefreshDisplayNote(DBAcces.GetNote((int)dgAlarmes.CurrentRow.Cells[dgAlarmesColID.Name].Value));
+            }
         }
 
         internal void MajNomObj()
@@ -414,27 +419,27 @@ namespace AlraLio
 
             if( !Globals.PluginParams.HasMachineDoc && sender == this.miAjoutNoteTransmFromCN)
             {
-                type = DBAcces.GetType(T_Type.NoteTypes.transmissionFromCN);
+                type = DBAcces.GetType(T_Type.NoteTypes.TransmissionFromCN);
                 titre = Globals.Lang.GetMsg("MainInterface_TitleTransmissionFromCN", new string[] { fMainSelectedObjData.Name });
             }
             else if( !Globals.PluginParams.HasMachineDoc && sender == this.miAjoutNoteTransmToCN)
             {
-                type = DBAcces.GetType(T_Type.NoteTypes.transmissionToCN);
+                type = DBAcces.GetType(T_Type.NoteTypes.TransmissionToCN);
                 titre = Globals.Lang.GetMsg("MainInterface_TitleTransmissionToCN", new string[] { fMainSelectedObjData.Name });
             }
             else if( !Globals.PluginParams.HasMachineDoc && sender == this.miAjoutNoteParametersCN)
             {
-                type = DBAcces.GetType(T_Type.NoteTypes.parametersCN);
+                type = DBAcces.GetType(T_Type.NoteTypes.ParametersOfCN);
                 titre = Globals.Lang.GetMsg("MainInterface_TitleParametersCN", new string[] { fMainSelectedObjData.Name });
             }
             else if( sender == this.miAjoutNoteLogbook)
             {
-                type = DBAcces.GetType(T_Type.NoteTypes.logbook);
+                type = DBAcces.GetType(T_Type.NoteTypes.Logbook);
                 titre = Globals.Lang.GetMsg("MainInterface_TitleLogbook", new string[] { fMainSelectedObjData.Name });
             }
             else if( sender == this.miAjoutNoteStandard)
             {
-                type = DBAcces.GetType(T_Type.NoteTypes.standard);
+                type = DBAcces.GetType(T_Type.NoteTypes.Standard);
                 titre = Globals.Lang.GetMsg("MainInterface_TitleStandard", new string[] { fMainSelectedObjData.Name });
                 // Standard and custom notes start at level 1 so that they match the Faible filter.
                 alarm = 1;
@@ -521,7 +526,7 @@ namespace AlraLio
             if (f.ShowDialog(this) == DialogResult.OK)
             {
                 noteModel.CopyTo(tNote);
-                if (tNote.T_Type.NoteType == T_Type.NoteTypes.logbook)
+                if (tNote.T_Type.NoteType == T_Type.NoteTypes.Logbook)
                 {
                     // A new logbook note is stored without text. Entries are added later through
                     // ProcessLogbookEntry, which writes the XML into Note.
@@ -571,6 +576,7 @@ namespace AlraLio
                     }
                 }
             }
+            f.Dispose(); // Mono: a modal form left to the finalizer crashes the process at exit
         }
 
         private void miAjoutNote_DropDownOpened(object sender, EventArgs eventArgs)
@@ -578,7 +584,7 @@ namespace AlraLio
             if (fMainSelectedObjData == null)
             {
                 miAjoutNote.Enabled = false;
-                foreach (ToolStripDropDown item in miAjoutNote.DropDownItems)
+                foreach (ToolStripItem item in miAjoutNote.DropDownItems)
                 {
                     item.Enabled = false;
                 }
@@ -621,16 +627,16 @@ namespace AlraLio
 
                     switch( typ.NoteType)
                     {
-                        case T_Type.NoteTypes.transmissionFromCN:
+                        case T_Type.NoteTypes.TransmissionFromCN:
                             miAjoutNoteTransmFromCN.Enabled = false;
                             break;
-                        case T_Type.NoteTypes.transmissionToCN:
+                        case T_Type.NoteTypes.TransmissionToCN:
                             miAjoutNoteTransmToCN.Enabled = false;
                             break;
-                        case T_Type.NoteTypes.parametersCN:
+                        case T_Type.NoteTypes.ParametersOfCN:
                             miAjoutNoteParametersCN.Enabled = false;
                             break;
-                        case T_Type.NoteTypes.logbook:
+                        case T_Type.NoteTypes.Logbook:
                             miAjoutNoteLogbook.Enabled = false;
                             break;
                     }
@@ -642,6 +648,7 @@ namespace AlraLio
         {
             FormPurge f = new FormPurge(false, fUtilisateur);
             f.ShowDialog();
+            f.Dispose();
             MajListeAlarmes();
             MajListeFiltrees();
 
@@ -654,6 +661,7 @@ namespace AlraLio
         {
             FormPurge f = new FormPurge(true, fUtilisateur);
             f.ShowDialog();
+            f.Dispose();
             MajListeAlarmes();
             MajListeFiltrees();
             this.UnselectCurrentRow(this.dgNotes);
@@ -752,7 +760,7 @@ namespace AlraLio
             {
                 // The document list switches to machine documentation only for transmission-to-CN
                 // notes when machine documentation is enabled.
-                this.ctlDocumentList.IsIcamDoc = Globals.PluginParams.HasMachineDoc && (note.T_Type.NoteType == T_Type.NoteTypes.transmissionToCN);
+                this.ctlDocumentList.IsIcamDoc = Globals.PluginParams.HasMachineDoc && (note.T_Type.NoteType == T_Type.NoteTypes.TransmissionToCN);
             }
             
             ctlDocumentList.LoadData();
@@ -789,6 +797,7 @@ namespace AlraLio
                     if (DialogResult.OK == answer)
                     {
                         //supprimer ds dgridview ou Refresh aprés suppr ds BDD
+                        dgNotes.CurrentCell = null; // Mono: removing the current row of a bound grid moves the current cell out of range
                         dgNotes.Rows.Remove(dgNotes.Rows[e.RowIndex]);
 
                         //suppression
@@ -806,7 +815,7 @@ namespace AlraLio
                 T_Note note = (T_Note)dgNotes.Rows[e.RowIndex].DataBoundItem;
                 // Ctrl+double-click opens the note itself instead of its documentation.
                 bool forcedShowNote = (Control.ModifierKeys == Keys.Control);
-                if (Globals.PluginParams.HasMachineDoc && note.T_Type.NoteType == T_Type.NoteTypes.transmissionToCN && !forcedShowNote)
+                if (Globals.PluginParams.HasMachineDoc && note.T_Type.NoteType == T_Type.NoteTypes.TransmissionToCN && !forcedShowNote)
                 {
                     this.ShowDocumentation(note);
                 }
@@ -881,6 +890,7 @@ namespace AlraLio
 
             // Attached documents are removed first, while the document list is still bound to this
             // note. Only then is the link reset to -1.
+            this.ctlDocumentList.TableLinkID = noteId; // the grid row removal above has already moved the selection
             this.ctlDocumentList.RemoveAll();
 
             //supression en BDD
@@ -897,7 +907,7 @@ namespace AlraLio
 
         private void EditNote( T_Note note)
         {
-            if (note.T_Type.NoteType == T_Type.NoteTypes.logbook)
+            if (note.T_Type.NoteType == T_Type.NoteTypes.Logbook)
             {
                 this.ProcessLogbookEntry(note);
             }
@@ -978,6 +988,7 @@ namespace AlraLio
                         this.RefreshDisplayNote(note);
                     }
                 }
+                f.Dispose();
             }
         }
 
@@ -1078,7 +1089,7 @@ namespace AlraLio
         {
             FiltreNote filtreNote = new FiltreNote(this.filtre, fUtilisateur);
 
-            IList<T_Note> list = DBAcces.GetListeFiltrees(filtre.SousObjet, new Predicate<brideRia.T_Note>(filtreNote.PredicateNote), ObjSelected);
+            List<T_Note> list = DBAcces.GetListeFiltrees(filtre.SousObjet, new Predicate<brideRia.T_Note>(filtreNote.PredicateNote), ObjSelected);
             this.noteBindingList.AddRange(list);
         }
 
@@ -1277,7 +1288,7 @@ namespace AlraLio
 
             // For BSI or None logins the user and its ComRight level come from the database. Any
             // other login type gets a blank user with level 2.
-            if (Globals.UserLogin.ICAMUsers == UserType.BSI || Globals.UserLogin.ICAMUsers == UserType.None)
+            if (Globals.UserLogin.ICAMUsers == UserType.TRUE || Globals.UserLogin.ICAMUsers == UserType.AD)
             {
                 if (Globals.UserLogin.IsUserConnected)
                 {
@@ -1391,10 +1402,10 @@ namespace AlraLio
                 return false;
 
             var typeNoteEnum = typeNote.NoteType;
-            if (  typeNoteEnum == T_Type.NoteTypes.transmissionFromCN
-                || typeNoteEnum == T_Type.NoteTypes.transmissionToCN
-                || typeNoteEnum == T_Type.NoteTypes.parametersCN
-                || typeNoteEnum == T_Type.NoteTypes.logbook)
+            if (  typeNoteEnum == T_Type.NoteTypes.TransmissionFromCN
+                || typeNoteEnum == T_Type.NoteTypes.TransmissionToCN
+                || typeNoteEnum == T_Type.NoteTypes.ParametersOfCN
+                || typeNoteEnum == T_Type.NoteTypes.Logbook)
                 return true;
             return false;
         }
@@ -1505,6 +1516,7 @@ namespace AlraLio
 
         private void MajListeUsers()
         {
+            this.ctlNote.UpdateUserList();
         }
 
         private void OrderColumns()
@@ -1579,7 +1591,7 @@ namespace AlraLio
                     {
                         // Only standard notes show a level icon. Every other type gets the system
                         // icon whatever its level.
-                        if( T_Type.NoteTypes.standard == note.T_Type.NoteType)
+                        if( T_Type.NoteTypes.Standard == note.T_Type.NoteType)
                         {
                             Image value = null;
                             switch (note.NivImportance)
@@ -1610,7 +1622,7 @@ namespace AlraLio
                         // their colours.
                         if( Globals.PluginParams.HasMachineDoc)
                         {
-                            if (T_Type.NoteTypes.transmissionToCN == note.T_Type.NoteType)
+                            if (T_Type.NoteTypes.TransmissionToCN == note.T_Type.NoteType)
                             {
                                 eventArgs.CellStyle.BackColor = NoteModel.COLOR_DOCUMENTATION;
                                 eventArgs.Value = "Documentation installation";
@@ -1618,11 +1630,11 @@ namespace AlraLio
                         }
                         else
                         {
-                            if (T_Type.NoteTypes.transmissionFromCN == note.T_Type.NoteType)
+                            if (T_Type.NoteTypes.TransmissionFromCN == note.T_Type.NoteType)
                             {
                                 eventArgs.CellStyle.BackColor = NoteModel.COLOR_TRANSMISSION_FROM_CN;
                             }
-                            else if (T_Type.NoteTypes.transmissionToCN == note.T_Type.NoteType)
+                            else if (T_Type.NoteTypes.TransmissionToCN == note.T_Type.NoteType)
                             {
                                 eventArgs.CellStyle.BackColor = NoteModel.COLOR_TRANSMISSION_TO_CN;
                             }
@@ -1863,7 +1875,7 @@ namespace AlraLio
                     // indices are read. Fewer than 11 entries, a non-numeric team number or a date
                     // not in the "s" pattern (yyyy-MM-ddTHH:mm:ss) throws here.
                     // ProcessLogbookEntry catches that as a calendar error.
-                    string[] tempTableau = results[0].Split(Environment.NewLine.ToCharArray());
+                    string[] tempTableau = results[0].Split("\r\n".ToCharArray()); // CR and LF, as on Windows (Mono: NewLine is "\n")
 
                     string teamPlace = tempTableau[4];
                     int teamNr = Convert.ToInt32(tempTableau[6]);
@@ -3131,7 +3143,7 @@ namespace AlraLio
                 if (note.T_Type == null)
                 {
                     // A note without a type is filtered as a standard note.
-                    typeNoteEnum = T_Type.NoteTypes.standard;
+                    typeNoteEnum = T_Type.NoteTypes.Standard;
                 }
                 else
                 {
@@ -3145,9 +3157,9 @@ namespace AlraLio
                 if( !this.filtre.ToutesNotes)
                 {
                     showNote = this.filtre.System && this.IsSystemNoteType(typeNoteEnum) ||
-                               this.filtre.Logbook && typeNoteEnum == T_Type.NoteTypes.logbook ||
-                               this.filtre.Standard && typeNoteEnum == T_Type.NoteTypes.standard ||
-                               this.filtre.Custom && typeNoteEnum == T_Type.NoteTypes.custom;
+                               this.filtre.Logbook && typeNoteEnum == T_Type.NoteTypes.Logbook ||
+                               this.filtre.Standard && typeNoteEnum == T_Type.NoteTypes.Standard ||
+                               this.filtre.Custom && typeNoteEnum == T_Type.NoteTypes.Custom;
                 }
 
                 if (showNote)
@@ -3158,7 +3170,7 @@ namespace AlraLio
                 {
                     result = true;
                 }
-                else if (note.IsAll == false && this.filtre.User && (note.Note_Destinataire != null && note.Note_Destinataire != null ||
+                else if (note.IsAll == false && this.filtre.User && (note.Note_Destinataire.Any(nd => nd.IDDestinataire == this.user.ID) ||
                                                                      note.T_User_Createur != null && this.user.ID == note.T_User_Createur.ID))
                 {
                     result = true;
@@ -3171,7 +3183,7 @@ namespace AlraLio
                 // level 2 with Moyen off is hidden even though Standard is on.
                 if (result == true)
                 {
-                    if( typeNoteEnum == T_Type.NoteTypes.custom || typeNoteEnum == T_Type.NoteTypes.standard)
+                    if( typeNoteEnum == T_Type.NoteTypes.Custom || typeNoteEnum == T_Type.NoteTypes.Standard)
                     {
                         result = note.NivImportance == 3 && this.filtre.Eleve ||
                                  note.NivImportance == 2 && this.filtre.Moyen ||
@@ -3191,9 +3203,9 @@ namespace AlraLio
             /// </summary>
             private bool IsSystemNoteType( T_Type.NoteTypes noteType)
             {
-                return noteType == T_Type.NoteTypes.transmissionFromCN ||
-                    noteType == T_Type.NoteTypes.transmissionToCN ||
-                    noteType == T_Type.NoteTypes.parametersCN;
+                return noteType == T_Type.NoteTypes.TransmissionFromCN ||
+                    noteType == T_Type.NoteTypes.TransmissionToCN ||
+                    noteType == T_Type.NoteTypes.ParametersOfCN;
             }
         }
     }

@@ -119,11 +119,11 @@ namespace AlraLio
             {
                 try
                 {
-                    if (TypeNote.NoteType == T_Type.NoteTypes.NoteLogBook)
+                    if (TypeNote.NoteType == T_Type.NoteTypes.Logbook)
                     {
                         return (convertLogbook == null) ? note.Note : convertLogbook(this);
                     }
-                    else if (TypeNote.NoteType == T_Type.NoteTypes.NoteTemplate)
+                    else if (TypeNote.NoteType == T_Type.NoteTypes.Custom)
                     {
                         return (convertTemplate == null) ? note.Note : convertTemplate(this);
                     }
@@ -155,6 +155,7 @@ namespace AlraLio
         public DateTime? DateModification { get { return note.DateModification; } }
         public bool IsDocNote { get { return note.T_Type.IsDocNote; } }
         public T_Type TypeNote { get { return note.T_Type; } }
+        public int IDType { get { return note.T_Type == null ? 0 : note.T_Type.ID; } }
         public List<DestinataireModel> Destinataires { get { return this.destinataires; } }
         public void UpdateDestinataires(List<DestinataireModel> dstModelList)
         {
@@ -226,7 +227,7 @@ namespace AlraLio
             note.Titre = this.Titre;
             // Template notes keep their stored text, since ContentRtf for them comes from the
             // template converter.
-            if (!(note.T_Type.NoteType == T_Type.NoteTypes.NoteTemplate)) 
+            if (!(note.T_Type.NoteType == T_Type.NoteTypes.Custom)) 
             {
                 note.Note = (this.ContentRtf == null) ? string.Empty : this.ContentRtf;
             }

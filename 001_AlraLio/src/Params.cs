@@ -413,9 +413,9 @@ namespace AlraLio
                 }
                 try
                 {
-                    // Stored trimmed and upper-cased; compare against it in upper case.
+                    // Stored trimmed.
                     pluginInit.GetParamValue("DOCUMENTSPATH", out fDocumentsPath);
-                    fDocumentsPath = fDocumentsPath.Trim().ToUpper();
+                    fDocumentsPath = fDocumentsPath.Trim(); // not upper-cased: file names are case-sensitive under Mono on Linux
                 }
                 catch (Exception E)
                 {

@@ -21,7 +21,7 @@ namespace AlraLio
             ConvertDocument(g, path);
 
             //Browse html file
-            Url = new Uri(System.Environment.GetFolderPath(Environment.SpecialFolder.InternetCache) + g.ToString() + ".html");
+            Url = new Uri(System.IO.Path.Combine(System.IO.Path.GetTempPath(), System.Environment.GetFolderPath(Environment.SpecialFolder.InternetCache) + g.ToString() + ".html"));
         }
 
         //Convert PowerPoint presentation to HTML document
@@ -39,12 +39,12 @@ namespace AlraLio
                 Thread.CurrentThread.CurrentCulture = new CultureInfo("en-US");
 
                 //Create PowerPoint application object
-                m_objPowerPoint = (Microsoft.Office.Interop.PowerPoint.Application)Activator.CreateInstance(System.Runtime.InteropServices.Marshal.GetTypeFromCLSID(new Guid("91493441-5A91-11CF-8700-00AA0060263B")));
+                m_objPowerPoint = new Microsoft.Office.Interop.PowerPoint.Application();
                 // The last flag opens the presentation without a visible window.
                 Microsoft.Office.Interop.PowerPoint.Presentation m_document = m_objPowerPoint.Presentations.Open(fileName, Microsoft.Office.Core.MsoTriState.msoFalse, Microsoft.Office.Core.MsoTriState.msoFalse, Microsoft.Office.Core.MsoTriState.msoFalse);
 
                 //Save Document into Cache folder
-                string m_strFileSave = System.Environment.GetFolderPath(Environment.SpecialFolder.InternetCache) + g.ToString() + ".html";
+                string m_strFileSave = System.IO.Path.Combine(System.IO.Path.GetTempPath(), System.Environment.GetFolderPath(Environment.SpecialFolder.InternetCache) + g.ToString() + ".html");
                 // The final flag leaves TrueType fonts unembedded.
                 m_document.SaveAs(m_strFileSave, Microsoft.Office.Interop.PowerPoint.PpSaveAsFileType.ppSaveAsHTML, Microsoft.Office.Core.MsoTriState.msoFalse);
             }

@@ -18,7 +18,7 @@ namespace AlraLio
             ConvertDocument(g, path);
 
             //Browse html file
-            Url = new Uri(System.Environment.GetFolderPath(Environment.SpecialFolder.InternetCache) + g.ToString() + ".html");
+            Url = new Uri(System.IO.Path.Combine(System.IO.Path.GetTempPath(), System.Environment.GetFolderPath(Environment.SpecialFolder.InternetCache) + g.ToString() + ".html"));
         }
 
         //Convert Word document to HTML document
@@ -30,7 +30,7 @@ namespace AlraLio
             Application m_objWord = null;
             try
             {
-                m_objWord = (Application)Activator.CreateInstance(System.Runtime.InteropServices.Marshal.GetTypeFromCLSID(new Guid("000209FF-0000-0000-C000-000000000046")));
+                m_objWord = new Microsoft.Office.Interop.Word.Application();
 
                 Document m_document = m_objWord.Documents.Open(ref ofile, ref reference,
                   ref readOnly, ref reference, ref reference, ref reference, ref reference,
@@ -38,7 +38,7 @@ namespace AlraLio
                   ref reference, ref reference, ref reference);
 
                 //Save Document into Cache folder
-                object m_strFileSave = System.Environment.GetFolderPath(Environment.SpecialFolder.InternetCache) + g.ToString() + ".html";
+                object m_strFileSave = System.IO.Path.Combine(System.IO.Path.GetTempPath(), System.Environment.GetFolderPath(Environment.SpecialFolder.InternetCache) + g.ToString() + ".html");
                 object m_strFormat = WdSaveFormat.wdFormatHTML;
                 m_document.SaveAs(ref m_strFileSave, ref m_strFormat, ref reference,
                   ref reference, ref reference, ref reference, ref reference, ref reference,

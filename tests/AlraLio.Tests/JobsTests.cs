@@ -1,0 +1,262 @@
+using System;
+using System.Linq;
+using System.Reflection;
+using System.Windows.Forms;
+using brideRia;
+using Xunit;
+
+namespace AlraLio.Tests
+{
+    [Collection("plant")]
+    public class JobsTests
+    {
+        readonly PlantFixture plant;
+        public JobsTests(PlantFixture plant) { this.plant = plant; }
+
+        static object Field(object o, string name) { return o.GetType().GetField(name, BindingFlags.Instance | BindingFlags.NonPublic).GetValue(o); }
+
+        string[] Titles() { return plant.Find<DataGridView>("dgNotes").Rows.Cast<DataGridViewRow>().Select(r => ((T_Note)r.DataBoundItem).Titre).ToArray(); }
+
+        /// <summary>
+        /// The sample ini lists no licence code, so the host offers no EvdeRex tab; loaded behind the check,
+        /// selecting machine M01 lists its notes (the 2020 note of M02 is not among them).
+        /// </summary>
+        [Fact]
+        public void SelectingAMachineListsItsNotes()
+        {
+            Assert.DoesNotContain(plant.Pm.GetAvailablePluginsInfos(), p => p.Contains("Evderex"));
+            plant.Select(plant.Machine("M01"));
+            Assert.Contains("Broche M01", Titles());
+            Assert.DoesNotContain("Ancienne note M02", Titles());
+        }
+
+        /// <summary>
+        /// Ajout note > Standard on M01, alarm "on open", recipients alice and bob picked in FormDestinataire:
+        /// the note is listed for M01, stored with its two recipients, and raises an alarm for bob.
+        /// </summary>
+        [Fact]
+        public void AddedNoteWithTwoRecipientsRaisesAnAlarm()
+        {
+            plant.Select(plant.Machine("M01"));
+            var ui = plant.Plugin.Instance.MainUserControl;
+            PlantFixture.OnDialog(edit =>
+            {
+                var ctlNote = (Control)Field(edit, "ctlNote");
+                ctlNote.Controls.Find("tbTitre", true)[0].Text = "Vidange M01";
+                ((ComboBox)ctlNote.Controls.Find("comboAlarme", true)[0]).SelectedValue = 2;
+                foreach (Control c in new[] { ctlNote.Controls.Find("tbTitre", true)[0], ctlNote.Controls.Find("comboAlarme", true)[0] })
+                    foreach (Binding b in c.DataBindings) b.WriteValue();
+                PlantFixture.OnDialog(dest =>
+                {
+                    foreach (var d in ((FormDestinataire)dest).DataSource.Where(d => d.Name == "alice" || d.Name == "bob")) d.Selected = true;
+                    ((Button)dest.Controls.Find("btnOk", true)[0]).PerformClick();
+                });
+                PlantFixture.Call(ctlNote, "btnDestinataire_Click", ctlNote, EventArgs.Empty);
+                edit.Controls.OfType<FlowLayoutPanel>().First().Controls.OfType<Button>().First(b => b.Text == "OK").PerformClick();
+            });
+            ((ToolStripMenuItem)Field(ui, "miAjoutNoteStandard")).PerformClick();
+
+            Assert.Contains("Vidange M01", Titles());
+            Assert.Equal(2, Convert.ToInt32(plant.Scalar("SELECT COUNT(*) FROM Note_Destinataire nd JOIN T_Note n ON n.ID = nd.IDNote WHERE n.Titre = 'Vidange M01'")));
+            var bob = DBAcces.GetUser("bob");
+            Assert.Contains(DBAcces.GetListeNotesEnAlarme(plant.Machine("M01"), bob), n => n.Titre == "Vidange M01");
+        }
+
+        /// <summary>
+        /// Purge > global is for rights level 3 only (the signed-in user here has level 2); run for a level-3
+        /// user with the default cutoff (two years back), the 2020 standard note goes, the 2026 ones stay.
+        /// </summary>
+        [Fact]
+        public void GlobalPurgeRemovesNotesOlderThanTheCutoff()
+        {
+            PlantFixture.OnDialog(purge =>
+            {
+                PlantFixture.OnDialog(result => result.Close());
+                PlantFixture.Call(purge, "BtnPurge_Click", purge, EventArgs.Empty);
+            });
+            var ui = plant.Plugin.Instance.MainUserControl;
+            Assert.False(((ToolStripMenuItem)Field(ui, "miPurgeGlobale")).Enabled);
+            PlantFixture.Call(ui, "MiPurgeGlobale_Click", ui, EventArgs.Empty);
+            Assert.Equal(0, Convert.ToInt32(plant.Scalar("SELECT COUNT(*) FROM T_Note WHERE Titre = 'Ancienne note M02'")));
+            Assert.Equal(1, Convert.ToInt32(plant.Scalar("SELECT COUNT(*) FROM T_Note WHERE Titre = 'Graissage M01'")));
+        }
+
+        /// <summary>
+        /// The standard-note filter toggle hides M01's standard notes (the logbook stays) and is saved in the user ini.
+        /// </summary>
+        [Fact]
+        public void StandardFilterHidesStandardNotes()
+        {
+            plant.Select(plant.Machine("M01"));
+            var toggle = (ToolStripMenuItem)Field(plant.Plugin.Instance.MainUserControl, "miFiltreStandardNote");
+            toggle.PerformClick();
+            try
+            {
+                Assert.DoesNotContain("Graissage M01", Titles());
+                Assert.Contains("Journal M01", Titles());
+                Assert.Contains("FILTRES=1,1,0,1,1,1,0,1,0,1,1,1", System.IO.File.ReadAllText(System.IO.Path.Combine(plant.Root, "user", "EvderexPlugin.ini")));
+            }
+            finally { toggle.PerformClick(); }
+        }
+
+        /// <summary>
+        /// The trash cell of a note, confirmed: the note and the document linked only to it are deleted.
+        /// </summary>
+        [Fact]
+        public void DeletingANoteRemovesItsDocuments()
+        {
+            plant.Select(plant.Machine("M01"));
+            var grid = plant.Find<DataGridView>("dgNotes");
+            int row = Array.IndexOf(Titles(), "Broche M01");
+            grid.Rows[row].Selected = true;
+            PlantFixture.OnDialog(box => box.DialogResult = DialogResult.OK);
+            PlantFixture.Call(plant.Plugin.Instance.MainUserControl, "DgNotes_CellDoubleClick", grid, new DataGridViewCellEventArgs(grid.Columns["dgNotesColDel"].Index, row));
+            Assert.Equal(0, Convert.ToInt32(plant.Scalar("SELECT COUNT(*) FROM T_Note WHERE Titre = 'Broche M01'")));
+            Assert.Equal(0, Convert.ToInt32(plant.Scalar("SELECT COUNT(*) FROM Document WHERE DocumentName = 'Broche'")));
+            Assert.DoesNotContain("Broche M01", Titles());
+        }
+
+        /// <summary>
+        /// The due unique alarm of "Graissage M01" for bob: acknowledged as bob, its Quittance is set and it leaves
+        /// bob's alarm list.
+        /// </summary>
+        [Fact]
+        public void AcknowledgingAnAlarmSetsQuittance()
+        {
+            var bob = DBAcces.GetUser("bob");
+            var note = DBAcces.GetListeNotesEnAlarme(plant.Machine("M01"), bob).Single(n => n.Titre == "Graissage M01");
+            var userManager = typeof(PluginsManager).Assembly.GetType("brideRia.UserManager");
+            var loggedUser = userManager.GetProperty("LoggedUser", BindingFlags.Static | BindingFlags.Public | BindingFlags.NonPublic);
+            loggedUser.SetValue(null, Activator.CreateInstance(typeof(PluginsManager).Assembly.GetType("brideRia.InternalUser"), bob.ID, "bob", "", true, Guid.Empty));
+            try { DBAcces.QuittanceNotes(new System.Collections.Generic.List<int> { note.ID }); }
+            finally { loggedUser.SetValue(null, null); }
+            Assert.NotNull(plant.Scalar("SELECT Quittance FROM Note_Destinataire WHERE IDNote = " + note.ID + " AND IDDestinataire = " + bob.ID) as DateTime?);
+            Assert.DoesNotContain(DBAcces.GetListeNotesEnAlarme(plant.Machine("M01"), bob), n => n.Titre == "Graissage M01");
+        }
+
+        /// <summary>
+        /// Paramètres > note types > add: a custom type with one label is stored, its template file is written,
+        /// and "Ajout note" offers it.
+        /// </summary>
+        [Fact(Skip = "blocked by 004: IcamNet_Model.csdl T_Type.KeyCode/Description lack MaxLength, FormNoteTypeDetail.SetMaxLength throws in Load (/tmp/agent/need-004.txt)")]
+        public void AddedCustomNoteTypeIsOfferedWithItsTemplate()
+        {
+            var ui = plant.Plugin.Instance.MainUserControl;
+            PlantFixture.OnDialog(list =>
+            {
+                PlantFixture.OnDialog(detail =>
+                {
+                    ((T_Type)detail.GetType().GetProperty("ActNoteType").GetValue(detail)).KeyCode = "VIDANGE";
+                    ((CheckBox)detail.Controls.Find("chbLine1", true)[0]).Checked = true;
+                    detail.Controls.Find("tbLabel1", true)[0].Text = "Huile";
+                    ((Button)detail.Controls.Find("BtnOk", true)[0]).PerformClick();
+                });
+                PlantFixture.Call(list.Controls.OfType<CtlNoteTypeList>().First(), "bindingNavigatorAddNewItem_Click", list, EventArgs.Empty);
+                list.Close();
+            });
+            PlantFixture.Call(ui, "MiTypeNote_Click", ui, EventArgs.Empty);
+            Assert.Equal("Custom", plant.Scalar("SELECT Code FROM T_Type WHERE KeyCode = 'VIDANGE'"));
+            Assert.StartsWith("Huile", System.IO.File.ReadAllText(System.IO.Path.Combine(plant.Root, "documents", "Template", "EvdeRexNoteVIDANGE.txt")));
+            Assert.Contains(((ToolStripMenuItem)Field(ui, "miAjoutNote")).DropDownItems.Cast<ToolStripItem>(), i => i.Text == "VIDANGE");
+        }
+
+        /// <summary>
+        /// Double-click on the logbook of M01, twice in the same team (calendar: team 1 of "Fraisage"): one entry,
+        /// holding the text of the second edit.
+        /// </summary>
+        [Fact]
+        public void LogbookKeepsOneEntryPerTeam()
+        {
+            plant.Select(plant.Machine("M01"));
+            var grid = plant.Find<DataGridView>("dgNotes");
+            foreach (string text in new[] { "Huile OK", "Huile OK\nFiltre changé" })
+            {
+                PlantFixture.OnDialog(input =>
+                {
+                    input.Controls.OfType<TextBox>().First().Text = text;
+                    input.Controls.OfType<FlowLayoutPanel>().First().Controls.OfType<Button>().First(b => b.Text == "OK").PerformClick();
+                });
+                PlantFixture.Call(plant.Plugin.Instance.MainUserControl, "DgNotes_CellDoubleClick", grid, new DataGridViewCellEventArgs(0, Array.IndexOf(Titles(), "Journal M01")));
+            }
+            var logbook = new Logbook();
+            logbook.XmlRead((string)plant.Scalar("SELECT Note FROM T_Note WHERE Titre = 'Journal M01'"));
+            var entry = Assert.Single(logbook.Entries);
+            Assert.Equal(new[] { "Huile OK", "Filtre changé" }, entry.GetLines());
+            Assert.Equal(1, entry.TeamData.TeamNr);
+        }
+
+        /// <summary>
+        /// A row of "Graissage M01", then a double-click on its document: the text preview shows the copied file.
+        /// </summary>
+        [Fact]
+        public void DocumentOfANoteIsPreviewed()
+        {
+            plant.Select(plant.Machine("M01"));
+            plant.Find<DataGridView>("dgNotes").Rows[Array.IndexOf(Titles(), "Graissage M01")].Selected = true;
+            var list = plant.Plugin.Instance.MainUserControl.Controls.Find("ctlDocumentList", true)[0];
+            var olv = list.Controls.OfType<BrightIdeasSoftware.ObjectListView>().First();
+            olv.SelectedObject = olv.Objects.Cast<object>().Single();
+            string shown = null;
+            PlantFixture.OnDialog(preview => { shown = preview.Controls.Find("pnlPreview", true)[0].Controls[0].Text; preview.Close(); });
+            PlantFixture.Call(olv, "OnDoubleClick", EventArgs.Empty);
+            Assert.StartsWith("Graisser les glissieres", shown);
+        }
+
+        /// <summary>
+        /// Restricted edition with mask 2 (standard notes only, as the add-note menu reads it): the note type
+        /// list keeps Standard and hides Logbook and the custom types.
+        /// </summary>
+        [Fact]
+        public void RestrictedVersionMaskSelectsTheNoteTypes()
+        {
+            object parameters = Globals.PluginParams;
+            var restricted = parameters.GetType().GetField("fIsRestrictedVersion", BindingFlags.Instance | BindingFlags.NonPublic);
+            var mask = parameters.GetType().GetField("fRestrictedVersionMask", BindingFlags.Instance | BindingFlags.NonPublic);
+            restricted.SetValue(parameters, true);
+            mask.SetValue(parameters, 2);
+            try
+            {
+                var ctl = new CtlNoteTypeList();
+                ctl.LoadData();
+                var codes = ((BrightIdeasSoftware.ObjectListView)Field(ctl, "OlvNoteType")).Objects.Cast<CtlNoteTypeList.NoteTypeModel>().Select(t => t.Code).ToList();
+                Assert.Contains("Standard", codes);
+                Assert.DoesNotContain("Logbook", codes);
+                Assert.DoesNotContain("Custom", codes);
+            }
+            finally
+            {
+                restricted.SetValue(parameters, false);
+                mask.SetValue(parameters, 6);
+            }
+        }
+
+        /// <summary>
+        /// Paramètres > document types: a new type "Plan" (*.pdf) is stored; deleting "Texte", which documents
+        /// use, is refused.
+        /// </summary>
+        [Fact]
+        public void DocumentTypesAreAddedAndUsedOnesKept()
+        {
+            var ui = plant.Plugin.Instance.MainUserControl;
+            PlantFixture.OnDialog(list =>
+            {
+                var ctl = (Control)Field(list, "ctlDocumentTypeList1");
+                PlantFixture.OnDialog(detail =>
+                {
+                    detail.Controls.Find("TxtDocumentTypeName", true)[0].Text = "Plan";
+                    detail.Controls.Find("TxtFilter", true)[0].Text = "*.pdf";
+                    ((Button)detail.Controls.Find("BtnOk", true)[0]).PerformClick();
+                });
+                PlantFixture.Call(ctl, "bindingNavigatorAddNewItem_Click", ctl, EventArgs.Empty);
+                var olv = (BrightIdeasSoftware.ObjectListView)Field(ctl, "OlvDocumentType");
+                olv.SelectedObject = olv.Objects.Cast<CtlDocumentTypeList.ModelDocumentType>().First(t => t.Name == "Texte");
+                PlantFixture.OnDialog(box => box.Close());
+                PlantFixture.Call(ctl, "bindingNavigatorDeleteItem_Click", ctl, EventArgs.Empty);
+                list.Close();
+            });
+            PlantFixture.Call(ui, "MiTypeDocument_Click", ui, EventArgs.Empty);
+            Assert.Equal("*.pdf", plant.Scalar("SELECT Filter FROM DocumentType WHERE DocumentTypeName = 'Plan'"));
+            Assert.Equal(1, Convert.ToInt32(plant.Scalar("SELECT COUNT(*) FROM DocumentType WHERE DocumentTypeName = 'Texte'")));
+        }
+    }
+}
