@@ -339,8 +339,8 @@ namespace DncnetPlugin
                                 commandToSend.Add(dncPort);
 
                                 // Utilisateur a l'origine de l'action
-                                string userName = Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.ADMINISTRATOR)
-                                    || Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.SUPERVISOR)
+                                string userName = Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.TRUE)
+                                    || Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.AD)
                                     ? Globals.UserLogin.LoggedUserName : "-";
                                 commandToSend.Add(userName);
 
@@ -350,7 +350,7 @@ namespace DncnetPlugin
                                 // success now depends on the command being sent. The files have
                                 // already been moved, so a false result here does not undo the
                                 // move.
-                                success = Globals.SrvComm.SendCommand(syreTix.DbName.iCAM, "%CLIENTCOMMAND",
+                                success = Globals.SrvComm.SendCommand(syreTix.DbName.IcamNet, "%CLIENTCOMMAND",
                                     string.Format(dncScriptToCall + "%\t" + "{0}", string.Join("%\t", commandToSend)),
                                     out errMsg);
                                 if (!success)

@@ -100,7 +100,7 @@ namespace DncnetPlugin
             fInfoStrings = new string[4];
             fInfoStrings[0] = fBaseExt.TrimStart('.');
 
-            if (Globals.Lang.Lang.Equals(syreTix.LangDef.FR))
+            if (Globals.Lang.Lang.Equals(syreTix.LangDef.Francais))
                 fInfoStrings[1] = (this.fileInfo.Length / 1000f).ToString("#,0.00 ko");
             else
                 fInfoStrings[1] = (this.fileInfo.Length / 1000f).ToString("#,0.00 kB");

@@ -259,7 +259,7 @@ namespace DncnetPlugin
         {
             if (!dblFile.IsZipCompressed && !dblFile.PotFile.IsZipCompressed)
             {
-                int iLevel = Globals.Mdp.GetRightLevel(brideRia.Enumerations.RightType.DNCNET, dblFile.DncPot.Serveur.Id, dblFile.DncPot.Name);
+                int iLevel = Globals.Mdp.GetRightLevel(brideRia.Enumerations.RightType.Dnc, dblFile.DncPot.Serveur.Id, dblFile.DncPot.Name);
 
                 if (iLevel >= 0)
                 {
@@ -280,8 +280,8 @@ namespace DncnetPlugin
                 }
                 else
                 {
-                    string strUser = ((Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.REAL)) ||
-                                      Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.DEMO)) ?
+                    string strUser = ((Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.TRUE)) ||
+                                      Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.AD)) ?
                                       String.Format("({0})", Globals.UserLogin.LoggedUserName) : String.Empty;
 
                     MessageBox.Show(Globals.Lang.GetMsg("msg_30", strUser), Globals.Lang.GetMsg("warning"), MessageBoxButtons.OK, MessageBoxIcon.Warning);
@@ -367,7 +367,7 @@ namespace DncnetPlugin
 
         private void KeepNew_Click(object sender, EventArgs eventArgs)
         {
-            int iLevel = Globals.Mdp.GetRightLevel(brideRia.Enumerations.RightType.DNCNET, dblFile.DncPot.Serveur.Id, dblFile.DncPot.Name, true);
+            int iLevel = Globals.Mdp.GetRightLevel(brideRia.Enumerations.RightType.Dnc, dblFile.DncPot.Serveur.Id, dblFile.DncPot.Name, true);
 
             if (iLevel >= 2)
             {
@@ -394,8 +394,8 @@ namespace DncnetPlugin
 
                     if (dblFile.KeepNew(contentFilter, indexYesNo, out strErr))
                     {
-                        string strUser = ((Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.REAL)) ||
-                                          Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.DEMO)) ?
+                        string strUser = ((Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.TRUE)) ||
+                                          Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.AD)) ?
                                           Globals.UserLogin.LoggedUserName : String.Empty;
 
                         owner.MsgLog(strUser, dblFile.DncPot.Name, 2, dblFile.FileNameWithoutExt, Globals.Lang.GetMsg("msg_11"));
@@ -410,8 +410,8 @@ namespace DncnetPlugin
             }
             else
             {
-                string strUser = ((Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.REAL)) ||
-                                  Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.DEMO)) ?
+                string strUser = ((Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.TRUE)) ||
+                                  Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.AD)) ?
                                   String.Format("({0})", Globals.UserLogin.LoggedUserName) : String.Empty;
 
                 MessageBox.Show(Globals.Lang.GetMsg("msg_30", strUser), Globals.Lang.GetMsg("warning"), MessageBoxButtons.OK, MessageBoxIcon.Warning);
@@ -420,7 +420,7 @@ namespace DncnetPlugin
 
         private void Correction3DErr_Click(object sender, EventArgs e)
         {
-            int iLevel = Globals.Mdp.GetRightLevel(brideRia.Enumerations.RightType.DNCNET, dblFile.DncPot.Serveur.Id, dblFile.DncPot.Name, true);
+            int iLevel = Globals.Mdp.GetRightLevel(brideRia.Enumerations.RightType.Dnc, dblFile.DncPot.Serveur.Id, dblFile.DncPot.Name, true);
             int minRightLevelCorrection3D = Globals.PluginParams.RightLevelForCorrection3D;
 
             if (iLevel >= minRightLevelCorrection3D)
@@ -430,7 +430,7 @@ namespace DncnetPlugin
                     string strErr;
                     if (dblFile.DeleteNew(out strErr))
                     {
-                        string strUser = ((Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.REAL)) || Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.DEMO)) ? Globals.UserLogin.LoggedUserName : String.Empty;
+                        string strUser = ((Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.TRUE)) || Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.AD)) ? Globals.UserLogin.LoggedUserName : String.Empty;
                         owner.MsgLog(strUser, dblFile.DncPot.Name, 3, dblFile.FileNameWithoutExt, Globals.Lang.GetMsg("msg_12"));
                         Close();
                     }
@@ -442,14 +442,14 @@ namespace DncnetPlugin
             }
             else
             {
-                string strUser = ((Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.REAL)) || Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.DEMO)) ? String.Format("({0})", Globals.UserLogin.LoggedUserName) : String.Empty;
+                string strUser = ((Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.TRUE)) || Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.AD)) ? String.Format("({0})", Globals.UserLogin.LoggedUserName) : String.Empty;
                 MessageBox.Show(Globals.Lang.GetMsg("msg_30", strUser), Globals.Lang.GetMsg("warning"), MessageBoxButtons.OK, MessageBoxIcon.Warning);
             }
         }
 
         private void Correction3D_Click(object sender, EventArgs e)
         {
-            int iLevel = Globals.Mdp.GetRightLevel(brideRia.Enumerations.RightType.DNCNET, dblFile.DncPot.Serveur.Id, dblFile.DncPot.Name, true);
+            int iLevel = Globals.Mdp.GetRightLevel(brideRia.Enumerations.RightType.Dnc, dblFile.DncPot.Serveur.Id, dblFile.DncPot.Name, true);
             int minRightLevelCorrection3D = Globals.PluginParams.RightLevelForCorrection3D;
 
             if (iLevel >= minRightLevelCorrection3D)
@@ -476,7 +476,7 @@ namespace DncnetPlugin
                     string strErr;
                     if (dblFile.KeepNew(contentFilter, indexYesNo, out strErr))
                     {
-                        string strUser = ((Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.REAL)) || Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.DEMO)) ? Globals.UserLogin.LoggedUserName : String.Empty;
+                        string strUser = ((Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.TRUE)) || Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.AD)) ? Globals.UserLogin.LoggedUserName : String.Empty;
                         owner.MsgLog(strUser, dblFile.DncPot.Name, 2, dblFile.FileNameWithoutExt, Globals.Lang.GetMsg("msg_119"));
                         
                         Close();
@@ -489,14 +489,14 @@ namespace DncnetPlugin
             }
             else
             {
-                string strUser = ((Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.REAL)) || Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.DEMO)) ? String.Format("({0})", Globals.UserLogin.LoggedUserName) : String.Empty;
+                string strUser = ((Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.TRUE)) || Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.AD)) ? String.Format("({0})", Globals.UserLogin.LoggedUserName) : String.Empty;
                 MessageBox.Show(Globals.Lang.GetMsg("msg_30", strUser), Globals.Lang.GetMsg("warning"), MessageBoxButtons.OK, MessageBoxIcon.Warning);
             }
         }
 
         private void btnKeepOld_Click(object sender, EventArgs e)
         {
-            int iLevel = Globals.Mdp.GetRightLevel(brideRia.Enumerations.RightType.DNCNET, dblFile.DncPot.Serveur.Id, dblFile.DncPot.Name, true);
+            int iLevel = Globals.Mdp.GetRightLevel(brideRia.Enumerations.RightType.Dnc, dblFile.DncPot.Serveur.Id, dblFile.DncPot.Name, true);
 
             if (iLevel >= 2)
             {
@@ -506,8 +506,8 @@ namespace DncnetPlugin
 
                     if (dblFile.KeepOld(out strErr))
                     {
-                        string strUser = ((Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.REAL)) ||
-                                          Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.DEMO)) ?
+                        string strUser = ((Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.TRUE)) ||
+                                          Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.AD)) ?
                                           Globals.UserLogin.LoggedUserName : String.Empty;
 
                         owner.MsgLog(strUser, dblFile.DncPot.Name, 3, dblFile.FileNameWithoutExt, Globals.Lang.GetMsg("msg_12"));
@@ -522,8 +522,8 @@ namespace DncnetPlugin
             }
             else
             {
-                string strUser = ((Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.REAL)) ||
-                                  Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.DEMO)) ?
+                string strUser = ((Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.TRUE)) ||
+                                  Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.AD)) ?
                                   String.Format("({0})", Globals.UserLogin.LoggedUserName) : String.Empty;
 
                 MessageBox.Show(Globals.Lang.GetMsg("msg_30", strUser), Globals.Lang.GetMsg("warning"), MessageBoxButtons.OK, MessageBoxIcon.Warning);
@@ -532,7 +532,7 @@ namespace DncnetPlugin
 
         private void DeleteNew_Click(object sender, EventArgs e)
         {
-            int iLevel = Globals.Mdp.GetRightLevel(brideRia.Enumerations.RightType.DNCNET, dblFile.DncPot.Serveur.Id, dblFile.DncPot.Name, true);
+            int iLevel = Globals.Mdp.GetRightLevel(brideRia.Enumerations.RightType.Dnc, dblFile.DncPot.Serveur.Id, dblFile.DncPot.Name, true);
 
             if (iLevel >= 1)
             {
@@ -541,7 +541,7 @@ namespace DncnetPlugin
                     string strErr;
                     if (dblFile.DeleteNew(out strErr))
                     {
-                        string strUser = ((Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.REAL)) || Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.DEMO)) ? Globals.UserLogin.LoggedUserName : String.Empty;
+                        string strUser = ((Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.TRUE)) || Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.AD)) ? Globals.UserLogin.LoggedUserName : String.Empty;
                         owner.MsgLog(strUser, dblFile.DncPot.Name, 3, dblFile.FileNameWithoutExt, Globals.Lang.GetMsg("msg_12"));
                         Close();
                     }
@@ -553,7 +553,7 @@ namespace DncnetPlugin
             }
             else
             {
-                string strUser = ((Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.REAL)) || Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.DEMO)) ? String.Format("({0})", Globals.UserLogin.LoggedUserName) : String.Empty;
+                string strUser = ((Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.TRUE)) || Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.AD)) ? String.Format("({0})", Globals.UserLogin.LoggedUserName) : String.Empty;
                 MessageBox.Show(Globals.Lang.GetMsg("msg_30", strUser), Globals.Lang.GetMsg("warning"), MessageBoxButtons.OK, MessageBoxIcon.Warning);
             }
         }
@@ -563,7 +563,7 @@ namespace DncnetPlugin
             if (!dblFile.IsZipCompressed && !dblFile.PotFile.IsZipCompressed)
             {
                 string strErr;
-                int iLevel = Globals.Mdp.GetRightLevel(brideRia.Enumerations.RightType.DNCNET, dblFile.DncPot.Serveur.Id, dblFile.DncPot.Name, true);
+                int iLevel = Globals.Mdp.GetRightLevel(brideRia.Enumerations.RightType.Dnc, dblFile.DncPot.Serveur.Id, dblFile.DncPot.Name, true);
                 int minLevel = (Globals.PluginParams.EditorIsDncnetEdit ? 0 : 1);
 
                 if (iLevel >= minLevel)
@@ -581,7 +581,7 @@ namespace DncnetPlugin
                 }
                 else
                 {
-                    string strUser = ((Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.REAL)) || Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.DEMO)) ? Globals.UserLogin.LoggedUserName : "<>";
+                    string strUser = ((Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.TRUE)) || Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.AD)) ? Globals.UserLogin.LoggedUserName : "<>";
                     MessageBox.Show(Globals.Lang.GetMsg("msg_30", strUser), Globals.Lang.GetMsg("warning"), MessageBoxButtons.OK, MessageBoxIcon.Warning);
                 }
 

@@ -110,7 +110,7 @@ namespace DncnetPlugin
             // or more.
             foreach (KeyValuePair<string, DncPotCommun> pair in serveur.PotsCommuns.ToList<KeyValuePair<string, DncPotCommun>>())
             {
-                if (Globals.UserLogin.ICAMUsers.Equals(UserType.ICAM) || (pair.Value.DncRightLevel >= 0))
+                if (Globals.UserLogin.ICAMUsers.Equals(UserType.FALSE) || (pair.Value.DncRightLevel >= 0))
                 {
                     // The label is the first DncParams entry if there is one, otherwise the Name.
                     string str2 = (pair.Value.DncParams.Count<string>() > 0) ? pair.Value.DncParams[0] : pair.Value.Name;
@@ -121,7 +121,7 @@ namespace DncnetPlugin
             {
                 foreach (MainMachine machine in atelier.MachineList.ToList<MainMachine>())
                 {
-                    if (Globals.UserLogin.ICAMUsers.Equals(UserType.ICAM) || (machine.DncRightLevel >= 0))
+                    if (Globals.UserLogin.ICAMUsers.Equals(UserType.FALSE) || (machine.DncRightLevel >= 0))
                     {
                         string str3 = (machine.DncParams.Count<string>() > 0) ? machine.DncParams[0] : machine.Name;
                         this.objectList.Add(str3, machine);

@@ -52,20 +52,20 @@ namespace DncnetPlugin
                     };
                     // The command is "MKDIR%\t" followed by the paths joined with "%\t". The name
                     // pattern excludes braces, so string.Format cannot throw here.
-                    flag = Globals.SrvComm.SendCommand(syreTix.DbName.MainDB, "%CLIENTCOMMAND", string.Format("MKDIR%\t" + string.Join("%\t", list), new object[0]), out str);
+                    flag = Globals.SrvComm.SendCommand(syreTix.DbName.IcamNet, "%CLIENTCOMMAND", string.Format("MKDIR%\t" + string.Join("%\t", list), new object[0]), out str);
                     if (flag)
                     {
                         list.Clear();
                         list.Add(this.PotPath + @"\" + this.txtDirName.Text + @"\DOC");
                         // Each subfolder is requested only if the previous request succeeded. A
                         // later failure leaves the folders already made in place.
-                        flag = Globals.SrvComm.SendCommand(syreTix.DbName.MainDB, "%CLIENTCOMMAND", string.Format("MKDIR%\t" + string.Join("%\t", list), new object[0]), out str);
+                        flag = Globals.SrvComm.SendCommand(syreTix.DbName.IcamNet, "%CLIENTCOMMAND", string.Format("MKDIR%\t" + string.Join("%\t", list), new object[0]), out str);
                     }
                     if (flag)
                     {
                         list.Clear();
                         list.Add(this.PotPath + @"\" + this.txtDirName.Text + @"\IMG");
-                        flag = Globals.SrvComm.SendCommand(syreTix.DbName.MainDB, "%CLIENTCOMMAND", string.Format("MKDIR%\t" + string.Join("%\t", list), new object[0]), out str);
+                        flag = Globals.SrvComm.SendCommand(syreTix.DbName.IcamNet, "%CLIENTCOMMAND", string.Format("MKDIR%\t" + string.Join("%\t", list), new object[0]), out str);
                     }
                     if (!flag)
                     {

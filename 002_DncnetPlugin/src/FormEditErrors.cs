@@ -68,7 +68,7 @@ namespace DncnetPlugin
         /// </summary>
         private void btnDelete_Click(object sender, EventArgs e)
         {
-            if (Globals.Mdp.GetRightLevel(RightType.DNC, this.serverId, string.Empty, true) >= 1)
+            if (Globals.Mdp.GetRightLevel(RightType.Dnc, this.serverId, string.Empty, true) >= 1)
             {
                 string str;
                 // The index is taken before deletion. LoadData clamps it, so deleting the last
@@ -89,7 +89,7 @@ namespace DncnetPlugin
                         }
                         // A user name is logged only for Person or Administrator logins; otherwise
                         // an empty name is logged.
-                        string loggedUserName = (Globals.UserLogin.ICAMUsers == UserType.Person || Globals.UserLogin.ICAMUsers == UserType.Administrator) ? Globals.UserLogin.LoggedUserName : string.Empty;
+                        string loggedUserName = (Globals.UserLogin.ICAMUsers == UserType.TRUE || Globals.UserLogin.ICAMUsers == UserType.AD) ? Globals.UserLogin.LoggedUserName : string.Empty;
                         this.owner.MsgLog(loggedUserName, "S", 0x10, new string[] { file2.FileNameWithoutExt, Globals.Lang.GetMsg("msg_13", new string[0]) });
                     }
                     this.LoadData(currentIndex);
@@ -97,7 +97,7 @@ namespace DncnetPlugin
             }
             else
             {
-                string str3 = (Globals.UserLogin.ICAMUsers == UserType.Person || Globals.UserLogin.ICAMUsers == UserType.Administrator) ? string.Format("({0})", Globals.UserLogin.LoggedUserName) : string.Empty;
+                string str3 = (Globals.UserLogin.ICAMUsers == UserType.TRUE || Globals.UserLogin.ICAMUsers == UserType.AD) ? string.Format("({0})", Globals.UserLogin.LoggedUserName) : string.Empty;
                 MessageBox.Show(Globals.Lang.GetMsg("msg_30", new string[]{str3}), Globals.Lang.GetMsg("warning", new string[0]), MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
             }
         }
@@ -185,7 +185,7 @@ namespace DncnetPlugin
         private void Edit()
         {
             string str;
-            if (Globals.Mdp.GetRightLevel(RightType.DNC, this.serverId, string.Empty, true) >= 1)
+            if (Globals.Mdp.GetRightLevel(RightType.Dnc, this.serverId, string.Empty, true) >= 1)
             {
                 if ((this.currentErrFile != null) && !this.currentErrFile.Edit(out str))
                 {
@@ -195,7 +195,7 @@ namespace DncnetPlugin
             }
             else
             {
-                string str2 = (Globals.UserLogin.ICAMUsers == UserType.Person || Globals.UserLogin.ICAMUsers == UserType.Administrator) ? string.Format("({0})", Globals.UserLogin.LoggedUserName) : string.Empty;
+                string str2 = (Globals.UserLogin.ICAMUsers == UserType.TRUE || Globals.UserLogin.ICAMUsers == UserType.AD) ? string.Format("({0})", Globals.UserLogin.LoggedUserName) : string.Empty;
                 MessageBox.Show(Globals.Lang.GetMsg("msg_30", new string[]{str2}), Globals.Lang.GetMsg("warning", new string[0]), MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
             }
         }

@@ -1,6 +1,5 @@
 using DncnetPlugin.Properties;
 using brideRia.Enumerations;
-using iCAMnetPluginTools.Logger;
 using System;
 using System.Collections.Generic;
 using System.ComponentModel;
@@ -90,7 +89,7 @@ namespace DncnetPlugin
             {
                 currentIndex = dgvFiles.CurrentRow.Index;
             }
-            string localFilePath = serveur.InputDir + "\\" + currentTrashFile.FileNameWithoutDate + currentTrashFile.Ext;
+            string localFilePath = serveur.InputDir + "\\" + currentTrashFile.FileNameWithoutDate + Path.GetExtension(currentTrashFile.FilePath); // Ext est en majuscules : sous Linux le nom doit rester celui d'origine
             if (!serveur.CopyFile(currentTrashFile.FilePath, localFilePath, out errorMessage))
             {
                 MessageBox.Show(Globals.Lang.GetMsg("msg_27", currentTrashFile.FileName, errorMessage),
@@ -145,7 +144,7 @@ namespace DncnetPlugin
         {
             string errorMessage = string.Empty;
             // Deletion needs a right level of 3 or more on this pot's program files.
-            if (Globals.Mdp.GetRightLevel(RightType.NcFile, dncPot.Serveur.Id, dncPot.Name, true) >= 3)
+            if (Globals.Mdp.GetRightLevel(RightType.Dnc, dncPot.Serveur.Id, dncPot.Name, true) >= 3)
             {
                 List<TrashFile> selectedFiles = GetSelectedFiles();
                 string sSelectedFiles = string.Join(Environment.NewLine, selectedFiles.Select(f => f.FileName));
@@ -199,7 +198,7 @@ namespace DncnetPlugin
             else
             {
                 // The user name is added to the message only for Admin and SuperUser.
-                string additionnalInfo = Globals.UserLogin.ICAMUsers.Equals(UserType.Admin) || Globals.UserLogin.ICAMUsers.Equals(UserType.SuperUser)
+                string additionnalInfo = Globals.UserLogin.ICAMUsers.Equals(UserType.TRUE) || Globals.UserLogin.ICAMUsers.Equals(UserType.AD)
                     ? $"({Globals.UserLogin.LoggedUserName})" : string.Empty;
                 MessageBox.Show(Globals.Lang.GetMsg("msg_30", additionnalInfo), Globals.Lang.GetMsg("warning"),
                     MessageBoxButtons.OK, MessageBoxIcon.Warning);
@@ -399,7 +398,7 @@ namespace DncnetPlugin
 
         private void MsgLog(string filenameWithoutExt, string message)
         {
-            string userName = Globals.UserLogin.ICAMUsers.Equals(UserType.Admin) || Globals.UserLogin.ICAMUsers.Equals(UserType.SuperUser)
+            string userName = Globals.UserLogin.ICAMUsers.Equals(UserType.TRUE) || Globals.UserLogin.ICAMUsers.Equals(UserType.AD)
                     ? $"{Globals.UserLogin.LoggedUserName}" : string.Empty;
             msgLogger.MsgLog(userName, dncPot.Name, 0, filenameWithoutExt, message);
         }

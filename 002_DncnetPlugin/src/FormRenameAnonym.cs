@@ -81,13 +81,13 @@ namespace DncnetPlugin
         {
             string errMsg;
 
-            if (Globals.Mdp.GetRightLevel(RightType.DNC, anoFile.DncPot.Serveur.Id, anoFile.DncPot.Name, false) >= 1)
+            if (Globals.Mdp.GetRightLevel(RightType.Dnc, anoFile.DncPot.Serveur.Id, anoFile.DncPot.Name, false) >= 1)
             {
                 anoFile.Edit(anoFile.FilePath, anoFile.FileName, out errMsg);
                 Close();
             }
             else
-                MessageBox.Show(Globals.Lang.GetMsg("msg_30", new string[] { ((Globals.UserLogin.ICAMUsers.Equals(UserType.ICAM9)) || (Globals.UserLogin.ICAMUsers.Equals(UserType.ICAM12))) ? string.Format("({0})", Globals.UserLogin.LoggedUserName) : string.Empty }),
+                MessageBox.Show(Globals.Lang.GetMsg("msg_30", new string[] { ((Globals.UserLogin.ICAMUsers.Equals(UserType.TRUE)) || (Globals.UserLogin.ICAMUsers.Equals(UserType.AD))) ? string.Format("({0})", Globals.UserLogin.LoggedUserName) : string.Empty }),
                                                     Globals.Lang.GetMsg("warning", new string[0]), MessageBoxButtons.OK, MessageBoxIcon.Warning);
         }
 
@@ -95,7 +95,7 @@ namespace DncnetPlugin
         {
             string errMsg = string.Empty;
 
-            if (Globals.Mdp.GetRightLevel(RightType.DNC, anoFile.DncPot.Serveur.Id, anoFile.DncPot.Name, false) >= 1)
+            if (Globals.Mdp.GetRightLevel(RightType.Dnc, anoFile.DncPot.Serveur.Id, anoFile.DncPot.Name, false) >= 1)
             {
                 if (MessageBox.Show(Globals.Lang.GetMsg("msg_0", new string[] { anoFile.FileName }), Globals.Lang.GetMsg("question", new string[0]), MessageBoxButtons.YesNo, MessageBoxIcon.Warning) == DialogResult.Yes)
                 {
@@ -109,14 +109,14 @@ namespace DncnetPlugin
                     {
                         // The user name goes into the log only for the ICAM9 and ICAM12 login
                         // types. Otherwise an empty name is logged.
-                        owner.MsgLog(((Globals.UserLogin.ICAMUsers.Equals(UserType.ICAM9)) || (Globals.UserLogin.ICAMUsers.Equals(UserType.ICAM12))) ? Globals.UserLogin.LoggedUserName : string.Empty, anoFile.DncPot.Name, 16, new string[] { anoFile.FileNameWithoutExt, Globals.Lang.GetMsg("msg_13", new string[0]) });
+                        owner.MsgLog(((Globals.UserLogin.ICAMUsers.Equals(UserType.TRUE)) || (Globals.UserLogin.ICAMUsers.Equals(UserType.AD))) ? Globals.UserLogin.LoggedUserName : string.Empty, anoFile.DncPot.Name, 16, new string[] { anoFile.FileNameWithoutExt, Globals.Lang.GetMsg("msg_13", new string[0]) });
                         owner.RefreshAnonymes();
                         Close();
                     }
                 }
             }
             else
-                MessageBox.Show(Globals.Lang.GetMsg("msg_30", new string[] { ((Globals.UserLogin.ICAMUsers.Equals(UserType.ICAM9)) || (Globals.UserLogin.ICAMUsers.Equals(UserType.ICAM12))) ? string.Format("({0})", Globals.UserLogin.LoggedUserName) : string.Empty }),
+                MessageBox.Show(Globals.Lang.GetMsg("msg_30", new string[] { ((Globals.UserLogin.ICAMUsers.Equals(UserType.TRUE)) || (Globals.UserLogin.ICAMUsers.Equals(UserType.AD))) ? string.Format("({0})", Globals.UserLogin.LoggedUserName) : string.Empty }),
                                 Globals.Lang.GetMsg("warning", new string[0]), MessageBoxButtons.OK, MessageBoxIcon.Warning);
 
             // If the form is shown modally, setting this closes it on every path, including after
@@ -128,7 +128,7 @@ namespace DncnetPlugin
         {
             string errMsg;
 
-            if (Globals.Mdp.GetRightLevel(RightType.DNC, anoFile.DncPot.Serveur.Id, anoFile.DncPot.Name, false) >= 1)
+            if (Globals.Mdp.GetRightLevel(RightType.Dnc, anoFile.DncPot.Serveur.Id, anoFile.DncPot.Name, false) >= 1)
             {
                 // Every part shown for the pot's separator count must be filled in. With two or
                 // more separators, all three boxes are required.
@@ -155,7 +155,7 @@ namespace DncnetPlugin
                 Close();
             }
             else
-                MessageBox.Show(Globals.Lang.GetMsg("msg_30", new string[] { ((Globals.UserLogin.ICAMUsers.Equals(UserType.ICAM9)) || (Globals.UserLogin.ICAMUsers.Equals(UserType.ICAM12))) ? string.Format("({0})", Globals.UserLogin.LoggedUserName) : string.Empty }),
+                MessageBox.Show(Globals.Lang.GetMsg("msg_30", new string[] { ((Globals.UserLogin.ICAMUsers.Equals(UserType.TRUE)) || (Globals.UserLogin.ICAMUsers.Equals(UserType.AD))) ? string.Format("({0})", Globals.UserLogin.LoggedUserName) : string.Empty }),
                                 Globals.Lang.GetMsg("warning", new string[0]), MessageBoxButtons.OK, MessageBoxIcon.Warning);
         }
 
@@ -164,7 +164,7 @@ namespace DncnetPlugin
             string errMsg;
             string newFileName;
 
-            if (Globals.Mdp.GetRightLevel(RightType.DNC, anoFile.DncPot.Serveur.Id, anoFile.DncPot.Name, false) >= 1)
+            if (Globals.Mdp.GetRightLevel(RightType.Dnc, anoFile.DncPot.Serveur.Id, anoFile.DncPot.Name, false) >= 1)
             {
                 if ((anoFile.DncPot.AddIdentSeparators.Count == 0 && string.IsNullOrEmpty(tbFileName.Text)) ||
                     (anoFile.DncPot.AddIdentSeparators.Count == 1 && (string.IsNullOrEmpty(tbFileName1_2.Text) || string.IsNullOrEmpty(tbFileName2_2.Text))) ||
@@ -190,7 +190,7 @@ namespace DncnetPlugin
                 Close();
             }
             else
-                MessageBox.Show(Globals.Lang.GetMsg("msg_30", new string[] { ((Globals.UserLogin.ICAMUsers.Equals(UserType.ICAM9)) || (Globals.UserLogin.ICAMUsers.Equals(UserType.ICAM12))) ? string.Format("({0})", Globals.UserLogin.LoggedUserName) : string.Empty }),
+                MessageBox.Show(Globals.Lang.GetMsg("msg_30", new string[] { ((Globals.UserLogin.ICAMUsers.Equals(UserType.TRUE)) || (Globals.UserLogin.ICAMUsers.Equals(UserType.AD))) ? string.Format("({0})", Globals.UserLogin.LoggedUserName) : string.Empty }),
                                 Globals.Lang.GetMsg("warning", new string[0]), MessageBoxButtons.OK, MessageBoxIcon.Warning);
         }
 
@@ -213,7 +213,7 @@ namespace DncnetPlugin
                 // Moving the file to another pot needs right level 2 on that pot, while every
                 // other action needs only level 1 on the file's current pot. On refusal the field
                 // goes back to the original name and any pot that was looked up is disposed.
-                if (dncPot == null || Globals.Mdp.GetRightLevel(RightType.DNC, dncPot.Serveur.Id, dncPot.Name, true) < 2)
+                if (dncPot == null || Globals.Mdp.GetRightLevel(RightType.Dnc, dncPot.Serveur.Id, dncPot.Name, true) < 2)
                 {
                     MessageBox.Show(Globals.Lang.GetMsg("msg_57", new string[] { tbPotName.Text }), Globals.Lang.GetMsg("warning", new string[0]), MessageBoxButtons.OK, MessageBoxIcon.Warning);
                     tbPotName.Text = potName;

@@ -321,7 +321,7 @@ namespace DncnetPlugin
              // After the await this finally runs on the UI thread, so controls are updated
              // directly. inSearchMode is cleared last, so Pots, ClearPots, UpdateTitle and
              // SetEnableSearch stay ignored until the results have been handed out.
-             progress.Report(msg);
+             ((IProgress<string>)progress).Report(msg);
              OnFilesFound();
              inSearchMode = false;
          }

@@ -69,6 +69,7 @@ namespace DncnetPlugin
 			{
 				return;
 			}
+			this.formWait.CloseWhenShown = true;
 			if (formWait.InvokeRequired)
 			{
 				formWait.Invoke(new MethodInvoker(() => { this.Close(); }));

@@ -26,7 +26,7 @@ namespace DncnetPlugin
             // The argument must be a boxed long; an int or other type throws an
             // InvalidCastException here.
             long fSize = (long)arg;
-            var fSizeFormat = language.Lang == LangDef.FRA ? "#,0.00 ko" : "#,0.00 kB";
+            var fSizeFormat = language.Lang == LangDef.Francais ? "#,0.00 ko" : "#,0.00 kB";
 
             // For example, 1536 bytes gives 1.536, which prints as "1.54 kB" (two decimals, with
             // group separators).

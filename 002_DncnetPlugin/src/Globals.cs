@@ -447,10 +447,10 @@ namespace DncnetPlugin {
                 // space so it can be joined to the next argument.
                 string lang = "/eng ";
                 switch (Globals.Lang.Lang) {
-                    case LangDef.LANG_FR: lang = "/fra "; break;
-                    case LangDef.LANG_EN: lang = "/eng "; break;
-                    case LangDef.LANG_GE: lang = "/ger "; break;
-                    case LangDef.LANG_IT: lang = "/ita "; break;
+                    case LangDef.Francais: lang = "/fra "; break;
+                    case LangDef.English: lang = "/eng "; break;
+                    case LangDef.Deutsch: lang = "/ger "; break;
+                    case LangDef.Italiano: lang = "/ita "; break;
                 }
                 // Compare File
                 if (Utils.ShellAndWait(compExePath,
@@ -513,11 +513,11 @@ namespace DncnetPlugin {
             bool hasRight = false;
             // The rights query shows its own GUI unless withoutGUI is set. The user is allowed
             // when the level is at least the required one.
-            hasRight = Mdp.GetRightLevel(brideRia.Enumerations.RightType.DNC, serverId, potName, !withoutGUI) >= level;
+            hasRight = Mdp.GetRightLevel(brideRia.Enumerations.RightType.Dnc, serverId, potName, !withoutGUI) >= level;
             if (withMsgBoxOnRefused && !hasRight) {
                 MessageBox.Show(owner,
-                    Lang.GetMsg("msg_30", new string[1] {(UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.windows)
-                        || UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.icamnet)
+                    Lang.GetMsg("msg_30", new string[1] {(UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.AD)
+                        || UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.TRUE)
                             ? string.Format("({0})", UserLogin.LoggedUserName) : string.Empty) }),
                     Lang.GetMsg("warning"),
                     MessageBoxButtons.OK, MessageBoxIcon.Warning);
@@ -530,7 +530,7 @@ namespace DncnetPlugin {
             List<string> ListCommandArgs = new List<string>();
             ListCommandArgs.Add(path);
             // The server command is the verb followed by the arguments, each separated by "%\t".
-            return SrvComm.SendCommand(DbName.DncManagement,
+            return SrvComm.SendCommand(DbName.None,
                 "%CLIENTCOMMAND",
                 "MKDIR%\t" + string.Join("%\t", ListCommandArgs), out errMsg);
         }
@@ -544,7 +544,7 @@ namespace DncnetPlugin {
             }
             ListCommandArgs.Add("/Q");
             ListCommandArgs.Add(path);
-            return SrvComm.SendCommand(DbName.DncManagement,
+            return SrvComm.SendCommand(DbName.None,
                 "%CLIENTCOMMAND",
                 "RMDIR%\t" + string.Join("%\t", ListCommandArgs), out errMsg);
         }
@@ -554,16 +554,16 @@ namespace DncnetPlugin {
             List<string> ListCommandArgs = new List<string>();
             ListCommandArgs.Add(path);
             ListCommandArgs.Add(newName);
-            return SrvComm.SendCommand(DbName.DncManagement,
+            return SrvComm.SendCommand(DbName.None,
                 "%CLIENTCOMMAND",
                 "RENAME%\t" + string.Join("%\t", ListCommandArgs), out errMsg);
         }
 
         internal static string GetCurrentUsername() {
             // Are the user authenticated ?
-            return (UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.windows)
+            return (UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.AD)
                 ||
-                    UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.icamnet))
+                    UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.TRUE))
                 ? UserLogin.LoggedUserName :
                 string.IsNullOrEmpty(Mdp.Login) ? Environment.UserName : Mdp.Login;
         }

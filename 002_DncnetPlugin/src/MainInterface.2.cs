@@ -19,7 +19,7 @@ namespace DncnetPlugin
     {
         #region Actions on Dnc messages
 
-        private void currentServer_UdpDncMessageReceived(brideRia.Serveur serveur, string objUsrName, string msg, int icoIndex)
+        private void currentServer_UdpDncMessageReceived(Serveur serveur, string objUsrName, string msg, int icoIndex)
         {
             // Any exception is swallowed so that a malformed message cannot break the receiving
             // loop.
@@ -56,8 +56,8 @@ namespace DncnetPlugin
                 // The event arrives off the UI thread, so the log and the refresh are both
                 // marshalled through Invoke. They run in order: the message is written before the
                 // lists are refreshed.
-                this.Invoke(new syreTix.WriteDncMessageHandler(this.msgManager.WriteDncMessage), serveur, user, nodeName, msg, icoIndex, specialCase);
-                this.Invoke(new syreTix.WriteDncMessageHandler(this.RefreshInfoDncMessage), serveur, user, nodeName, msg, icoIndex, specialCase);
+                this.Invoke(new WriteDncMessageHandler(this.msgManager.WriteDncMessage), serveur, user, nodeName, msg, icoIndex, specialCase);
+                this.Invoke(new WriteDncMessageHandler(this.RefreshInfoDncMessage), serveur, user, nodeName, msg, icoIndex, specialCase);
                 // A server start or an "EXIT(m)" message makes the panel query the server again.
                 if (msg.StartsWith("START DncNetServer", StringComparison.CurrentCultureIgnoreCase) || msg.Contains("EXIT(m)"))
                     this.Invoke(new AskServeurHandler(this.AskServer), serveur);
@@ -70,7 +70,7 @@ namespace DncnetPlugin
         /// Only code "T" is handled. The first '%' slot of objName is the node name, and the first
         /// character of the second slot selects which list is refreshed after a code 46 transfer.
         /// </summary>
-        private void RefreshInfoTransfertMessage(brideRia.Serveur serveur, string objName, string fileName, string code, int value, syreTix.IcamTreeView standardTreeView)
+        private void RefreshInfoTransfertMessage(Serveur serveur, string objName, string fileName, string code, int value, syreTix.IcamTreeView standardTreeView)
         {
             if (Globals.PluginParams.Debug)
             {
@@ -298,7 +298,7 @@ namespace DncnetPlugin
         /// Maps the icon code of a DNC message to the lists to refresh. Codes that are not listed
         /// refresh nothing. Runs on the UI thread through Invoke.
         /// </summary>
-        private void RefreshInfoDncMessage(brideRia.Serveur serveur, string user, string nodeName, string msg, int code, char specialCase)
+        private void RefreshInfoDncMessage(Serveur serveur, string user, string nodeName, string msg, int code, char specialCase)
         {
             if (DoRefreshInContext(nodeName))
             {
@@ -866,13 +866,13 @@ namespace DncnetPlugin
                     this.dgvIso.AutoGenerateColumns = false;
                     // The DataSource is first set to a type before the real view is assigned, so
                     // the grid resets its binding before the rebind.
-                    this.dgvIso.DataSource = typeof(DataView);
+                    this.dgvIso.DataSource = null; // Mono ne lie pas un type (NotSupportedException)
                     this.dgvIso.DataSource = this.currentPot.IsoFilesTable.DefaultView;
                 }
                 else if (listIsoFiles is IDictionary<String, PotFile>)
                 {
                     this.dgvIso.AutoGenerateColumns = false;
-                    this.dgvIso.DataSource = typeof(DataView);
+                    this.dgvIso.DataSource = null;
                     if (isFormSearchInPot)
                     {
                         bool isSubPoolSearchActif = false;

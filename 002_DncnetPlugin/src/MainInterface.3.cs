@@ -508,7 +508,7 @@ namespace DncnetPlugin
                 dncName = currentPot.IsArchiveDir ? currentPot.RootName : currentPot.Name;
             }
 
-            rightEditResult = Globals.Mdp.GetRightLevel(RightType.Edit, currentPotFile.DncPot.Serveur.Id, dncName, true);
+            rightEditResult = Globals.Mdp.GetRightLevel(RightType.Dnc, currentPotFile.DncPot.Serveur.Id, dncName, true);
             // Editing proceeds only when the user's right level reaches the required level;
             // otherwise the message shows both levels.
             if (rightEditResult >= editLevel)
@@ -655,7 +655,7 @@ namespace DncnetPlugin
                                 string resMsg;
                                 if (file.Delete(out resMsg))
                                 {
-                                    string user = (Globals.UserLogin.ICAMUsers.Equals(UserType.Administrator) || Globals.UserLogin.ICAMUsers.Equals(UserType.DncAdministrator)) ? Globals.UserLogin.LoggedUserName : string.Empty;
+                                    string user = (Globals.UserLogin.ICAMUsers.Equals(UserType.TRUE) || Globals.UserLogin.ICAMUsers.Equals(UserType.AD)) ? Globals.UserLogin.LoggedUserName : string.Empty;
                          
                                     MsgLog(user, currentPot.Name, 4, file.FileNameWithoutExt, Globals.Lang.GetMsg("msg_13")); // Fichier supprimé
                                     try

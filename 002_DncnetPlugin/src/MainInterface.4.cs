@@ -1,5 +1,4 @@
 using syreTix;
-using syreTix.OAS;
 using System;
 using System.Collections.Generic;
 using System.Data;
@@ -335,7 +334,7 @@ namespace DncnetPlugin
         private void ExportFile()
         {
             // Administrators bypass the per-machine right check.
-            if (Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.Administrator) || Globals.HasDncLevelRight(this, currentServer.Id, hierarchicalPathToPot, 1, true, false))
+            if (Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.FALSE) || Globals.HasDncLevelRight(this, currentServer.Id, hierarchicalPathToPot, 1, true, false))
             {
                 try
                 {
@@ -451,10 +450,10 @@ namespace DncnetPlugin
                                                             {
                                                                 switch (Globals.Lang.Lang)
                                                                 {
-                                                                    case LangDef.FR:
+                                                                    case LangDef.Francais:
                                                                         MessageBox.Show("Erreur: le fichier à exporter doit contenir au moins 3 programmes");
                                                                         return;
-                                                                    case LangDef.DE:
+                                                                    case LangDef.Deutsch:
                                                                         MessageBox.Show("Fehler: Datei muss mindistens 3 Programme enthalten");
                                                                         return;
                                                                     default:
@@ -665,7 +664,7 @@ namespace DncnetPlugin
 
         private void ImportFile()
         {
-            if (Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.Administrator) || Globals.HasDncLevelRight(this, currentServer.Id, hierarchicalPathToPot, 1, true, false))
+            if (Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.FALSE) || Globals.HasDncLevelRight(this, currentServer.Id, hierarchicalPathToPot, 1, true, false))
             {
                 try
                 {

@@ -102,7 +102,7 @@ namespace DncnetPlugin
                 {
                     // The user name is logged only for WEB or PDA users. The inner exception's
                     // message is preferred when there is one.
-                    this.MsgLog(Globals.UserLogin.ICAMUsers.Equals(UserType.WEB) || Globals.UserLogin.ICAMUsers.Equals(UserType.PDA) ? Globals.UserLogin.LoggedUserName : string.Empty, this.currentPot.Name, 0, ex.InnerException == null ? ex.Message : ex.InnerException.Message);
+                    this.MsgLog(Globals.UserLogin.ICAMUsers.Equals(UserType.TRUE) || Globals.UserLogin.ICAMUsers.Equals(UserType.AD) ? Globals.UserLogin.LoggedUserName : string.Empty, this.currentPot.Name, 0, ex.InnerException == null ? ex.Message : ex.InnerException.Message);
                 }
             }
         }

@@ -202,19 +202,19 @@ namespace DncnetPlugin
             switch (e.Column)
             {
                 case 0: // Colonne FileName
-                    lvwColumnSorter.TypeOfSort = SortType.String;
+                    lvwColumnSorter.TypeOfSort = SortType.Text;
                     break;
                 case 1: // Colonne FileSize
-                    lvwColumnSorter.TypeOfSort = SortType.String;
+                    lvwColumnSorter.TypeOfSort = SortType.Text;
                     break;
                 case 2: // Colonne madification date
                     lvwColumnSorter.TypeOfSort = SortType.Date;
                     break;
                 case 3: // Colonne type
-                    lvwColumnSorter.TypeOfSort = SortType.Integer;
+                    lvwColumnSorter.TypeOfSort = SortType.Size;
                     break;
                 case 4: // Colonne father id
-                    lvwColumnSorter.TypeOfSort = SortType.String;
+                    lvwColumnSorter.TypeOfSort = SortType.Text;
                     break;
             }
 
@@ -806,7 +806,7 @@ namespace DncnetPlugin
             try
             {
                 // Droit
-                if (Globals.Mdp.GetRightLevel(RightType.TYPE_MACHINELIST, currentServer.Id, string.Empty, true) >= 3)
+                if (Globals.Mdp.GetRightLevel(RightType.Ica, currentServer.Id, string.Empty, true) >= 3)
                 {
                     // Exe
                     if ((currentServer != null) && File.Exists(currentServer.BinDir + "\\EditPar.exe"))
@@ -822,8 +822,8 @@ namespace DncnetPlugin
                 }
                 else
                 {
-                    string fUserLogin = (Globals.UserLogin.ICAMUsers == UserType.ICAM_USERSHIP ||
-                                         Globals.UserLogin.ICAMUsers == UserType.ICAM_ADONIS_USERSHIP)
+                    string fUserLogin = (Globals.UserLogin.ICAMUsers == UserType.TRUE ||
+                                         Globals.UserLogin.ICAMUsers == UserType.AD)
                         ? $"({Globals.UserLogin.LoggedUserName})"
                         : string.Empty;
                     MessageBox.Show(this, Globals.Lang.GetMsg("msg_30", fUserLogin), Globals.Lang.GetMsg("warning"),

@@ -644,7 +644,7 @@ namespace DncnetPlugin
                     {
                         // The user name is added to the message only for non-SSO and dongle
                         // logins.
-                        var msgUser = brideRia.Enumerations.UserType.NotSso.Equals(Globals.UserLogin.ICAMUsers) || brideRia.Enumerations.UserType.Dongle.Equals(Globals.UserLogin.ICAMUsers) ? string.Format("({0})", Globals.UserLogin.LoggedUserName) : string.Empty;
+                        var msgUser = brideRia.Enumerations.UserType.TRUE.Equals(Globals.UserLogin.ICAMUsers) || brideRia.Enumerations.UserType.AD.Equals(Globals.UserLogin.ICAMUsers) ? string.Format("({0})", Globals.UserLogin.LoggedUserName) : string.Empty;
                         MessageBox.Show(this, Globals.Lang.GetMsg("msg_30", new string[] { msgUser }), Globals.Lang.GetMsg("warning"), MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
                     }
                 }
@@ -670,8 +670,8 @@ namespace DncnetPlugin
         public void setLabelLogin(int rightLevel)
         {
             // The rights label is updated only for non-SSO and dongle logins.
-            if (Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.NotSso) ||
-                Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.Dongle))
+            if (Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.TRUE) ||
+                Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.AD))
             {
                 lLogin.Text = "Login : " + @"DNCNet" + @" " + (rightLevel).ToString();
                 toolLogin.SetToolTip(lLogin, Globals.UserLogin.GetRightDescriptionForFeature("DncRight", rightLevel));

@@ -571,7 +571,7 @@ namespace DncnetPlugin {
       MainInterface.ModeAddDoc modeAddDoc = GetModeAddDoc();
       // Dropping is allowed only in the copy modes, never on an archive directory, and only with
       // level-1 rights on the pot.
-      if (modeAddDoc == MainInterface.ModeAddDoc.COPY || modeAddDoc == MainInterface.ModeAddDoc.ONLY_COPY) {
+      if (modeAddDoc == MainInterface.ModeAddDoc.COPY_AND_LINK || modeAddDoc == MainInterface.ModeAddDoc.ONLY_COPY) {
         // On peut déposer un fichier dans un sous-répertoire.
         if (!currentPot.IsArchiveDir) {
           int nNiv = 1;
@@ -592,7 +592,7 @@ namespace DncnetPlugin {
       foreach (string fnc in filePaths) {
         string path;
         string msgNotOverwrite;
-        if (ddDocImg.DocImgType == DocImgTypes.Document) {
+        if (ddDocImg.DocImgType == DragDropDocImg.DragDropDocImgType.DOC) {
           if (docExtensionList.Contains(Path.GetExtension(fnc), StringComparer.OrdinalIgnoreCase)) {
             path = Path.Combine(currentPotFile.DncPot.DncDocPath, docImgPrefix + Path.GetFileName(fnc));
             msgNotOverwrite = Globals.Lang.GetMsg("msg_128", Path.GetFileName(fnc));

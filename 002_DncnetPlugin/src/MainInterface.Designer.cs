@@ -1187,6 +1187,7 @@ namespace DncnetPlugin
             this.btnCloseEdit.TabIndex = 4;
             this.btnCloseEdit.Text = "Fermer";
             this.btnCloseEdit.UseVisualStyleBackColor = true;
+            this.btnCloseEdit.Click += new System.EventHandler(this.btnCloseEdit_Click);
             this.btnCloseEdit.Visible = false;
             // 
             // rtbNote
@@ -1215,6 +1216,7 @@ namespace DncnetPlugin
             this.tpImg.TabIndex = 1;
             this.tpImg.Text = "Images";
             this.tpImg.UseVisualStyleBackColor = true;
+            this.tpImg.Enter += new System.EventHandler(this.tpImg_Enter);
             // 
             // splitImg
             // 

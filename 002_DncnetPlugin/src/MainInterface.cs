@@ -212,6 +212,7 @@ namespace DncnetPlugin
         private Panel panel3;
         private Label lCurrentObj;
         private ImageList imgLstMessages;
+        internal ImageList MessageImages => imgLstMessages;
         private ToolStripMenuItem mnuIsoRecover;
         private ToolStripMenuItem mnuIsoUnlock;
         private ToolStripSeparator mnuIsoSeparator2;
@@ -393,10 +394,7 @@ namespace DncnetPlugin
             dragDropImg = new DragDropDocImg(DragDropDocImg.DragDropDocImgType.IMG);
             dragDropImg.Attach(this.tpImg);
             dragDropImg.DragDropFiles += DragDropFiles;
-            // The image drag-drop handler never gets a DragDropRight subscription. Instead, the
-            // document handler's DragDropRight is subscribed twice, so DragDropRight runs twice
-            // for each document drop.
-            dragDropDoc.DragDropRight += DragDropRight;
+            dragDropImg.DragDropRight += DragDropRight;
 
             // The background worker copies files into the DNC input, and progress and completion
             // are reported through the handlers below.

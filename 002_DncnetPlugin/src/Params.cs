@@ -5,7 +5,6 @@ using System.Drawing;
 using System.IO;
 using System.Reflection;
 using System.Windows.Forms;
-using DncnetLib;
 using syreTix;
 using Microsoft.Win32;
 
@@ -763,13 +762,13 @@ namespace DncnetPlugin
                     // This appends to any message left by the user file read rather than replacing
                     // it.
                     fErrorMsg = fErrorMsg + "File " + generalConfigPath + "\\" + fPluginName + ".ini doesn't exists !\r\n";
-                    fErrorCode = syreTix.ErrCode.Fatal;
+                    fErrorCode = ErrCode.Fatal;
                 }
             }
             catch (Exception ex)
             {
                 fErrorMsg = fErrorMsg + ex.Message + "\r\n";
-                fErrorCode = syreTix.ErrCode.Fatal;
+                fErrorCode = ErrCode.Fatal;
             }
 
             // Defaults are assigned after the open attempt, so they are in place whether or not
@@ -825,7 +824,7 @@ namespace DncnetPlugin
             fRequestReasonToLockFile = true;
 
             //If fatal, no need to read other params
-            if (fErrorCode != syreTix.ErrCode.Fatal)
+            if (fErrorCode != ErrCode.Fatal)
             {
                 try
                 {
@@ -851,7 +850,7 @@ namespace DncnetPlugin
                 catch (Exception ex)
                 {
                     fErrorMsg = fErrorMsg + ex.Message + "\r\n";
-                    fErrorCode = syreTix.ErrCode.Minor;
+                    fErrorCode = ErrCode.Minor;
                 }
 
                 // Everything from here on is outside the try block. Each key is optional and keeps
@@ -1082,7 +1081,7 @@ namespace DncnetPlugin
             catch (Exception ex)
             {
                 fErrorMsg = fErrorMsg + ex.Message + "\r\n";
-                fErrorCode = syreTix.ErrCode.Fatal;
+                fErrorCode = ErrCode.Fatal;
             }
         }
         #endregion

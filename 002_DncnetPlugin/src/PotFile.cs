@@ -330,7 +330,7 @@ namespace DncnetPlugin
 						string text3 = readOnly ? " -ROmode true " : string.Empty;
 						// A return code below 1 counts as a cancelled or failed launch, and the
 						// temporary copy is removed so the file no longer reads as in use.
-						if (syreTix.Utils.Shell(Globals.PluginParams.EditExePath, "\"" + fTempVerrouFilePath + "\" -renumtemplate " + fDncPot.Name + " -synchro " + text + " -splitini " + text2 + text3 + " -DncNetCall true -dncInputDir " + fDncPot.Serveur.InputDir + " -dncInputExt ") < 1)
+						if (syreTix.Utils.Shell(Globals.PluginParams.EditExePath, "\"" + fTempVerrouFilePath + "\" -renumtemplate " + fDncPot.Name + " -synchro \"" + text + "\" -splitini \"" + text2 + "\"" + text3 + " -DncNetCall true -dncInputDir \"" + fDncPot.Serveur.InputDir + "\" -dncInputExt ") < 1)
 						{
 							File.Delete(fTempVerrouFilePath);
 							return false;
@@ -415,7 +415,7 @@ namespace DncnetPlugin
 							text2 = "";
 						}
 						string text3 = readOnly ? " -ROmode true " : string.Empty;
-						if (syreTix.Utils.Shell(Globals.PluginParams.EditExePath, "\"" + fTempVerrouFilePath + "\" -renumtemplate " + fDncPot.Name + " -synchro " + text + " -splitini " + text2 + text3 + " -DncNetCall true -dncInputDir " + fDncPot.Serveur.InputDir + " -dncInputExt ") < 1)
+						if (syreTix.Utils.Shell(Globals.PluginParams.EditExePath, "\"" + fTempVerrouFilePath + "\" -renumtemplate " + fDncPot.Name + " -synchro \"" + text + "\" -splitini \"" + text2 + "\"" + text3 + " -DncNetCall true -dncInputDir \"" + fDncPot.Serveur.InputDir + "\" -dncInputExt ") < 1)
 						{
 							File.Delete(fTempVerrouFilePath);
 							return false;
@@ -579,7 +579,7 @@ namespace DncnetPlugin
 							text2 = "";
 						}
 						string text3 = readOnly ? " -ROmode true " : string.Empty;
-						if (syreTix.Utils.Shell(Globals.PluginParams.EditExePath, "\"" + fFilePath + "\" -renumtemplate " + fDncPot.Name + " -synchro " + text + " -splitini " + text2 + text3) < 1)
+						if (syreTix.Utils.Shell(Globals.PluginParams.EditExePath, "\"" + fFilePath + "\" -renumtemplate " + fDncPot.Name + " -synchro \"" + text + "\" -splitini \"" + text2 + "\"" + text3) < 1)
 						{
 							return false;
 						}

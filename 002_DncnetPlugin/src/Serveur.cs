@@ -292,8 +292,8 @@ namespace DncnetPlugin
         {
             var msg = string.Join(" ", messages);
             string icamUser = string.Empty;
-            if (Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.Admin) ||
-                Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.Power))
+            if (Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.TRUE) ||
+                Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.AD))
             {
                 icamUser = Globals.UserLogin.LoggedUserName;
             }
@@ -337,7 +337,7 @@ namespace DncnetPlugin
                         break;
                     case 2:     // MariaDB
                     case 3:     // MongoDb
-                        retval = Globals.SrvComm.SendCommand(syreTix.DbName.FILE_CMD, "%DNCDELETE",
+                        retval = Globals.SrvComm.SendCommand(syreTix.DbName.None, "%DNCDELETE",
                             filePath, out errMsg);
                         break;
                 }
@@ -368,7 +368,7 @@ namespace DncnetPlugin
                         break;
                     case 2:     // MariaDB
                     case 3:     // MongoDb
-                        retval = Globals.SrvComm.SendCommand(syreTix.DbName.FILE_CMD, "%DNCMOVE",
+                        retval = Globals.SrvComm.SendCommand(syreTix.DbName.None, "%DNCMOVE",
                             sourceFilePath + "%\t" + targetFilePath, out errMsg);
                         break;
                 }
@@ -401,7 +401,7 @@ namespace DncnetPlugin
                         break;
                     case 2:     // MariaDB
                     case 3:     // MongoDb
-                        retval = Globals.SrvComm.SendCommand(syreTix.DbName.FILE_CMD, "%DNCMOVE",
+                        retval = Globals.SrvComm.SendCommand(syreTix.DbName.None, "%DNCMOVE",
                             filePath + "%\t" + GetTrashPath(filePath, actDate), out errMsg);
                         break;
                 }
@@ -433,7 +433,7 @@ namespace DncnetPlugin
                         break;
                     case 2:     // MariaDB
                     case 3:     // MongoDb
-                        retval = Globals.SrvComm.SendCommand(syreTix.DbName.FILE_CMD, "%DNCCOPY",
+                        retval = Globals.SrvComm.SendCommand(syreTix.DbName.None, "%DNCCOPY",
                             sourceFilePath + "%\t" + targetFilePath, out errMsg);
                         break;
                 }

@@ -1,0 +1,244 @@
+using System.IO;
+using System.Linq;
+using System.Windows.Forms;
+using Xunit;
+using static DncnetPlugin.Tests.PlantFixture;
+
+namespace DncnetPlugin.Tests
+{
+    /// <summary>
+    /// The jobs of the file grid, run through the plugin's menus as a user does, against the sample
+    /// plant and the plant server stand-in.
+    /// </summary>
+    public class JobsTests : IClassFixture<PlantFixture>
+    {
+        readonly PlantFixture f;
+        readonly DataGridView grid;
+
+        public JobsTests(PlantFixture fixture)
+        {
+            f = fixture;
+            grid = f.Find<DataGridView>("dgvIso");
+            f.Pm.ObjectSelected(new TreeNode("M1") { Tag = f.Server.Machines.Values.First(m => m.Name == "M1") });
+        }
+
+        string[] Listed()
+        {
+            return grid.Rows.Cast<DataGridViewRow>().Select(r => (string)r.Cells["cIso"].Value).OrderBy(s => s).ToArray();
+        }
+
+        void Select(string program)
+        {
+            grid.CurrentCell = grid.Rows.Cast<DataGridViewRow>().First(r => (string)r.Cells["cIso"].Value == program).Cells["cIso"];
+            Application.DoEvents();
+        }
+
+        void Click(string menuItem)
+        {
+            var ui = f.Plugin.Instance.MainUserControl;
+            ((ToolStripItem)ui.GetType().GetField(menuItem, System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).GetValue(ui)).PerformClick();
+        }
+
+        /// <summary>Raises a control event as the Designer wires it.</summary>
+        void Handler(string name, object sender, System.EventArgs e)
+        {
+            var ui = f.Plugin.Instance.MainUserControl;
+            ui.GetType().GetMethod(name, System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).Invoke(ui, new[] { sender, e });
+        }
+
+        [Fact]
+        public void SelectingAMachineListsItsPrograms()
+        {
+            Assert.Contains("M1-PART1", Listed());
+            Assert.DoesNotContain("M1-PART1.not", Listed());
+        }
+
+        [Fact]
+        public void LockWritesTheReasonAndUnlockRemovesTheLockFile()
+        {
+            string lockFile = f.Path2("M1", "M1-PART2.edt");
+            Select("M1-PART2");
+            Answering(() => Click("mnuIsoLock"), Type("réglage machine"));
+            Assert.True(File.Exists(lockFile));
+            Reason reason;
+            Assert.True(Reason.TryToParse(File.ReadAllLines(lockFile)[0], out reason));
+            Assert.Equal("réglage machine", reason.Ground);
+
+            Select("M1-PART2");
+            Answering(() => Click("mnuIsoUnlock"));
+            Assert.False(File.Exists(lockFile));
+        }
+
+        [Fact]
+        public void CopyIsFiledIntoThePotWithItsNewIdentLine()
+        {
+            Select("M1-PART1");
+            Answering(() => Click("mnuIsoCopy"), Type("PART9"));
+            string copy = f.Path2("M1", "M1-PART9.dnc");
+            Assert.True(WaitFor(() => File.Exists(copy)), "the server stand-in files the copy from Dncnet_I");
+            Assert.Contains("(M1-PART9)", File.ReadAllText(copy));
+        }
+    
+        [Fact]
+        public void DeleteMovesToTheTrashAndRecoverFilesItBack()
+        {
+            string program = f.Path2("M1", "M1-PART3.dnc");
+            Select("M1-PART3");
+            Answering(() => Click("mnuIsoDelete"), Reply(DialogResult.Yes));
+            Assert.True(WaitFor(() => !File.Exists(program)));
+            Assert.Single(Directory.GetFiles(f.Path2("DncNet_Trash"), "M1-PART3_*.dnc"));
+
+            Answering(() => Click("mnuIsoRecover"), dialog =>
+            {
+                var files = (DataGridView)dialog.Controls.Find("dgvFiles", true)[0];
+                files.CurrentCell = files.Rows.Cast<DataGridViewRow>().First(r => ((TrashFile)r.Cells["TrashFile"].Value).FileNameWithoutDate == "M1-PART3").Cells[0];
+                ((Button)dialog.Controls.Find("btnRecover", true)[0]).PerformClick();
+                dialog.Close();
+            });
+            Assert.True(WaitFor(() => File.Exists(program)), "recovered into Dncnet_I and filed back by the server stand-in");
+        }
+
+        /// <summary>
+        /// Open hands a temporary copy to the editor (EDITEXEPATH, here a script that writes its
+        /// arguments) with the keys DncnetEdit reads; the copy marks the program in use.
+        /// </summary>
+        [Fact]
+        public void OpenStartsTheEditorWithTheKeysDncnetEditReads()
+        {
+            string args = Path.Combine(f.Root, "editor-args.txt");
+            string editor = Path.Combine(f.Root, "editor.sh");
+            File.WriteAllText(editor, "#!/bin/sh\nfor a in \"$@\"; do echo \"$a\"; done > '" + args + "'\n");
+            System.Diagnostics.Process.Start("chmod", "+x " + editor).WaitForExit();
+            var parameters = typeof(MainClass).Assembly.GetType("DncnetPlugin.Globals").GetProperty("PluginParams", System.Reflection.BindingFlags.Static | System.Reflection.BindingFlags.NonPublic).GetValue(null);
+            parameters.GetType().GetProperty("EditExePath").SetValue(parameters, editor);
+
+            Select("M1-PART4");
+            Answering(() => Click("mnuIsoOpen"));
+            Assert.True(WaitFor(() => File.Exists(args) && File.ReadAllText(args).Length > 0));
+            // One argument a line, as DncnetEdit receives them: an empty value stays an argument.
+            string[] argv = File.ReadAllLines(args);
+            Assert.Equal(f.Plant + "\\Dncnet_Temp\\M1-PART4.edt", argv[0]);
+            Assert.Equal(new[] { "-renumtemplate", "M1", "-synchro", "", "-splitini", f.Plant + "\\M1\\EdtSplit.ini", "-DncNetCall", "true", "-dncInputDir", f.Plant + "\\Dncnet_I", "-dncInputExt" }, argv.Skip(1));
+        }
+    
+        [Fact]
+        public void FilterKeepsTheProgramsWhoseNameHoldsTheText()
+        {
+            var filter = f.Find<TextBox>("tbIsoFiltre");
+            filter.Text = "art1";
+            Handler("tbIsoFiltre_KeyDown", filter, new KeyEventArgs(Keys.Return));
+            Assert.Equal(new[] { "M1-PART1" }, Listed());
+            filter.Text = string.Empty;
+            Handler("tbIsoFiltre_KeyDown", filter, new KeyEventArgs(Keys.Return));
+        }
+
+        /// <summary>
+        /// Inline note edit (NoteMode 0): Edit marks the note in use (.ndt), closing the edit saves
+        /// the text through the server and drops the marker.
+        /// </summary>
+        [Fact]
+        public void NoteEditIsSavedIntoThePotAndReleased()
+        {
+            string note = f.Path2("M1", "M1-PART2.not");
+            Select("M1-PART2");
+            var tabs = f.Find<TabControl>("tabCFiles");
+            tabs.SelectedTab = tabs.TabPages["tpNote"];
+            f.Find<Button>("btnEdit").PerformClick();
+            Assert.True(File.Exists(note + ".ndt"));
+            f.Find<RichTextBox>("rtbNote").Text = "Bridage sur cales 40";
+            f.Find<Button>("btnCloseEdit").PerformClick();
+            Assert.True(WaitFor(() => File.Exists(note) && !File.Exists(note + ".ndt")));
+            Assert.Equal("Bridage sur cales 40", File.ReadAllText(note));
+        }
+    
+        /// <summary>The historic view counts the loads of each program from its LOG file.</summary>
+        [Fact]
+        public void HistoricViewShowsTheLoadsFromTheLogFile()
+        {
+            f.Find<RadioButton>("rInfoHistoric").Checked = true;
+            try
+            {
+                var row = grid.Rows.Cast<DataGridViewRow>().First(r => (string)r.Cells["cIso"].Value == "M1-PART1");
+                Assert.Equal(2, row.Cells["cNbreChargement"].Value);
+                Assert.Equal("DUPONT", row.Cells["cUserDernierImport"].Value);
+            }
+            finally
+            {
+                f.Find<RadioButton>("rInfoData").Checked = true;
+            }
+        }
+    
+        [Fact]
+        public void AddUrlFilesAnInternetShortcutAmongTheProgramDocuments()
+        {
+            Select("M1-PART1");
+            Answering(() => Click("urlToolStripMenuItem"), dialog =>
+            {
+                var boxes = dialog.Controls.OfType<TextBox>().ToArray();
+                boxes[0].Text = "fournisseur";
+                boxes[1].Text = "http://127.0.0.1/outils";
+                ((Button)dialog.AcceptButton).PerformClick();
+            });
+            string url = f.Path2("M1", "DOC", "M1-PART1_fournisseur.url");
+            Assert.True(WaitFor(() => File.Exists(url)));
+            Assert.Contains("URL=http://127.0.0.1/outils", File.ReadAllText(url));
+            Assert.Contains(f.Find<ListView>("lvDoc").Items.Cast<ListViewItem>(), i => i.Text == "fournisseur.url");
+        }
+    
+        /// <summary>New folder: the server makes the archive folder with its DOC and IMG folders.</summary>
+        [Fact]
+        public void NewFolderIsMadeByTheServerWithItsDocAndImgFolders()
+        {
+            Answering(() => Click("mnuNewDir"), dialog =>
+            {
+                dialog.Controls.Find("txtDirName", true).OfType<TextBox>().First().Text = "ARCH2025";
+                dialog.Controls.Find("btnOk", true).OfType<Button>().First().PerformClick();
+            });
+            Assert.True(Directory.Exists(f.Path2("M1", "ARCH2025", "DOC")));
+            Assert.True(Directory.Exists(f.Path2("M1", "ARCH2025", "IMG")));
+        }
+    
+        /// <summary>Search in pot lists, in place of the pot, the programs holding the text.</summary>
+        [Fact]
+        public void SearchInPotListsTheProgramsHoldingTheText()
+        {
+            Click("mnuSearch");
+            Form search = Application.OpenForms.OfType<FormSearchInPot>().Single();
+            try
+            {
+                search.Controls.Find("tbTxtToSearch", true).OfType<TextBox>().First().Text = "M8";
+                search.Controls.Find("btnSearch", true).OfType<Button>().First().PerformClick();
+                Assert.True(WaitFor(() => grid.Rows.Count == 1));
+                Assert.Equal("M1-PART2", grid.Rows[0].Cells["cIso"].Value);
+            }
+            finally
+            {
+                search.Close();
+                Application.DoEvents();
+            }
+            Assert.True(WaitFor(() => grid.Rows.Count > 1), "closing the search lists the pot again");
+        }
+    
+        /// <summary>F5 from the host rereads the pot: a program filed meanwhile is listed.</summary>
+        [Fact]
+        public void RefreshFromTheHostListsANewProgram()
+        {
+            File.WriteAllText(f.Path2("M1", "M1-PART5.dnc"), "%\r\n(M1-PART5)\r\n%\r\n");
+            f.Pm.MainEventOccurs(syreTix.VIcamNetPlugin.REFRESH_F5);
+            Assert.Contains("M1-PART5", Listed());
+        }
+    
+        /// <summary>Duplicate takes the note, images and documents along under the new name.</summary>
+        [Fact]
+        public void DuplicateCopiesTheProgramWithItsNoteImagesAndDocuments()
+        {
+            Select("M1-PART1");
+            Answering(() => Click("mnuIsoDuplicate"), Type("PART7"), Reply(DialogResult.Yes));
+            Assert.True(WaitFor(() => File.Exists(f.Path2("M1", "M1-PART7.dnc"))));
+            Assert.Contains("(M1-PART7)", File.ReadAllText(f.Path2("M1", "M1-PART7.dnc")));
+            Assert.True(File.Exists(f.Path2("M1", "M1-PART7.not")));
+            Assert.True(File.Exists(f.Path2("M1", "IMG", "M1-PART7_photo.png")));
+            Assert.True(File.Exists(f.Path2("M1", "DOC", "M1-PART7_gamme.pdf")));
+        }
+    }
+}
