@@ -41,6 +41,7 @@ CREATE TABLE [dbo].[DocumentType] (
     [DocumentTypeID] int IDENTITY(1,1) NOT NULL,
     [DocumentTypeName] nvarchar(255) NOT NULL,
     [Filter] nvarchar(max) NULL,
+    [Picture] varbinary(max) NULL,
     CONSTRAINT [PK_DocumentType] PRIMARY KEY ([DocumentTypeID])
 )
 GO
@@ -282,6 +283,7 @@ CREATE TABLE [dbo].[TreeNodeType] (
     [TreeNodeTypeName] nvarchar(255) NULL,
     [Description] nvarchar(max) NULL,
     [Comment] nvarchar(max) NULL,
+    [Picture] varbinary(max) NULL,
     CONSTRAINT [PK_TreeNodeType] PRIMARY KEY ([TreeNodeTypeID])
 )
 GO
@@ -433,6 +435,7 @@ CREATE TABLE [dbo].[EquipmentType] (
     [NameD] nvarchar(255) NULL,
     [NameE] nvarchar(255) NULL,
     [Description] nvarchar(max) NULL,
+    [Picture] varbinary(max) NULL,
     CONSTRAINT [PK_EquipmentType] PRIMARY KEY ([EquipmentTypeID])
 )
 GO
@@ -503,6 +506,7 @@ GO
 -- Work orders with their task totals, assignee and equipment (EF4 entity WO_Summary, 007 CtlWorkOrderList).
 CREATE VIEW [dbo].[WO_Summary] AS
 SELECT w.[WorkOrderID], w.[WorkOrderName], w.[WorkOrderState], w.[Description], w.[Priority], w.[MaintenanceType], w.[Criticality],
+       w.[AssignationDate], w.[ExecutionDate], w.[CloseDate],
        (SELECT SUM(t.[Duration]) FROM [dbo].[WorkTask] t WHERE t.[WorkOrderID] = w.[WorkOrderID]) AS [DurationSum],
        (SELECT SUM(t.[TimeUsed]) FROM [dbo].[WorkTask] t WHERE t.[WorkOrderID] = w.[WorkOrderID]) AS [TimeUsedSum],
        w.[UserID], u.[UserFirstName] + ' ' + u.[UserLastName] AS [UserName], w.[EquipmentID], e.[EquipmentName]

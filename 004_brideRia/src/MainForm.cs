@@ -330,6 +330,7 @@ namespace brideRia
                     this.lDescrMachine.DragDrop += new DragEventHandler(Form_DragDrop);
                     this.tvContextMenu.ModifItemDone += new TreeViewContextMenu.ModifItemDoneHandler(tvContextMenu_ModifItemDone);
                     this.tvContextMenu.AddItemDone += new TreeViewContextMenu.AddItemDoneHandler(tvContextMenu_AddItemDone);
+                    this.tvContextMenu.DelItemDone += new TreeViewContextMenu.DelItemDoneHandler(tvContextMenu_DelItemDone);
                 }
                 catch (Exception err)
                 {
@@ -1640,7 +1641,8 @@ namespace brideRia
                 {
                     Globals.DbConnector.DbEntities.Detach(item);
                 }
-                foreach (T_Serveur srv in ent.T_Serveur.OrderBy(entity => entity.Position))
+                // (Here the collection reads a detached server again, as a new object: it is skipped by ID.)
+                foreach (T_Serveur srv in ent.T_Serveur.Where(entity => !entityToDetach.Cast<T_Serveur>().Any(item => item.ID == entity.ID)).OrderBy(entity => entity.Position))
                 {
                     if (Globals.AppParams.Debug)
                     {

@@ -13,6 +13,7 @@ namespace brideRia
         private const int INCREMENTAL_STEP = 5;
         static Thread splashThread;
         static SplashScreen splashScreen;
+        static readonly ManualResetEvent splashDrawn = new ManualResetEvent(false);
         private Label lCopyright;
         private PanelDoubleBuffered pnlProgressbar;
         private System.Windows.Forms.Timer timerTick;
@@ -35,6 +36,9 @@ namespace brideRia
                 // thread.
                 splashThread.SetApartmentState(ApartmentState.STA);
                 splashThread.Start();
+                // libgdiplus draws text with pango, which two threads may not use at once: the
+                // main thread goes on once the splash has drawn its text.
+                splashDrawn.WaitOne(10000);
             }
         }
 
@@ -64,6 +68,7 @@ namespace brideRia
             {
                 splashScreen = new SplashScreen();
             }
+            splashScreen.Shown += (sender, e) => { splashScreen.Refresh(); splashDrawn.Set(); };
             Application.Run(splashScreen);
         }
 

@@ -53,7 +53,7 @@ namespace brideRia
         /// </summary>
         public void Show(object aSender, Point pt, MainServeur currentServer)
         {
-            if (currentServer == null ||(currentServer != null && Utils.HasWritePermissionOnDir(currentServer.AteliersDir)))
+            if (currentServer == null ||(currentServer != null && Globals.HasWritePermissionOnDir(currentServer.AteliersDir)))
             {
                 // These values are cached before Init because the menu builders test clientName.
                 // With no server they become empty strings, so no client-specific entry is added.
@@ -100,6 +100,11 @@ namespace brideRia
                     CreateMenuGroupePerso();
                     return;
                 }
+                if (currentTreeNode.Tag is DncGroupe || currentTreeNode.Tag is DncPotCommun)
+                {
+                    CreateMenuDncGroupeOrPotCommun();
+                    return;
+                }
             }
         }
 
@@ -112,6 +117,11 @@ namespace brideRia
                 ToolStripItem item = Items.Add(Globals.Lang.GetMsg("lib_8"));
                 item.Click += Click_ShowManufacturingOrder;
                 item.Image = imgList.Images["of.ico"];
+            }
+            if (currentTreeNode.TreeView.Name == "tvStandard")
+            {
+                Items.Add(Globals.Lang.GetMsg("lib_5"), imgList.Images["edit.ico"], Click_ModifyAtelier);
+                Items.Add(Globals.Lang.GetMsg("lib_4"), imgList.Images["del.ico"], Click_DeleteAtelier);
             }
         }
 
@@ -191,8 +201,13 @@ namespace brideRia
                 item.Image = imgList.Images["of.ico"];
             } 
 
+            if (currentTreeNode.TreeView.Name == "tvPerso")
+            {
+                Items.Add(Globals.Lang.GetMsg("lib_4"), imgList.Images["del.ico"], Click_DeleteMachinePerso);
+            }
             if (currentTreeNode.TreeView.Name == "tvStandard")
             {
+                Items.Add(Globals.Lang.GetMsg("lib_4"), imgList.Images["del.ico"], Click_DeleteMachine);
                 MainMachine machineParams = currentTreeNode.Tag as MainMachine;
                 if (machineParams == null)
                 {
@@ -257,6 +272,13 @@ namespace brideRia
                 item.Click += Click_ShowManufacturingOrder;
                 item.Image = imgList.Images["of.ico"];
             } 
+            if (currentTreeNode.TreeView.Name == "tvStandard")
+            {
+                Items.Add(Globals.Lang.GetMsg("lib_2"), imgList.Images["add.ico"], Click_AddAtelier);
+                Items.Add(Globals.Lang.GetMsg("lib_5"), imgList.Images["edit.ico"], Click_ModifyServeur);
+                Items.Add(Globals.Lang.GetMsg("lib_4"), imgList.Images["del.ico"], Click_DeleteServeur);
+                Items.Add(Globals.Lang.GetMsg("lib_7"), imgList.Images["drag.ico"], Click_ReorderServeur);
+            }
         }
 
         /// <summary>

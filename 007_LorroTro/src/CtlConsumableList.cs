@@ -7,6 +7,7 @@ using System.Drawing;
 using System.Text;
 using System.Linq;
 using System.Windows.Forms;
+using syreTix;
 
 namespace LorroTro
 {

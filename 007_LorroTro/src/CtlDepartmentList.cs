@@ -7,6 +7,7 @@ using System.Windows.Forms;
 using brideRia;
 
 using BrightIdeasSoftware;
+using syreTix;
 
 
 namespace LorroTro

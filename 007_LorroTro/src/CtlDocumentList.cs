@@ -772,7 +772,7 @@ namespace LorroTro
             this.OlvDocument.FullRowSelect = true;
             this.OlvDocument.Location = new System.Drawing.Point(0, 0);
             this.OlvDocument.Name = "OlvDocument";
-            this.OlvDocument.SelectColumnsOnRightClickBehaviour = BrightIdeasSoftware.ObjectListView.ColumnSelectBehaviour.ModalDialog;
+            this.OlvDocument.SelectColumnsOnRightClickBehaviour = BrightIdeasSoftware.ObjectListView.ColumnSelectBehaviour.ModelDialog;
             this.OlvDocument.ShowCommandMenuOnRightClick = true;
             this.OlvDocument.ShowGroups = false;
             this.OlvDocument.ShowImagesOnSubItems = true;

@@ -3,6 +3,7 @@ using System.ComponentModel;
 using System.Linq;
 using System.Windows.Forms;
 using brideRia;
+using syreTix;
 
 namespace LorroTro
 {

@@ -8,6 +8,7 @@ namespace LorroTro
     using System.Linq;
     using System.Windows.Forms;
     using brideRia;
+    using syreTix;
 
     /// <summary>
     /// User control for equipment group category tree.

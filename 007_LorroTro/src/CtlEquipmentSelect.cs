@@ -106,10 +106,10 @@ namespace LorroTro
             {
                 // Each image is keyed by its TreeNodeTypeID as a string, so ID 3 gives key "3".
                 // Types with a null Picture get no entry.
-                List<TreeNodeType> nodesList = Globals.MmsConnector.MmsEntities.TreeNodeType.Select(item => item).ToList<TreeNodeType>();
+                List<brideRia.TreeNodeType> nodesList = Globals.MmsConnector.MmsEntities.TreeNodeType.Select(item => item).ToList<brideRia.TreeNodeType>();
                 ImlPicture.Images.Clear();
                 System.Drawing.ImageConverter aConverter = new System.Drawing.ImageConverter();
-                foreach (TreeNodeType aNode in nodesList)
+                foreach (brideRia.TreeNodeType aNode in nodesList)
                 {
                     if (aNode.Picture != null)
                     {

@@ -7,6 +7,7 @@ using System.Windows.Forms;
 using BrightIdeasSoftware;
 using brideRia;
 using LorroTro.Enumerations;
+using syreTix;
 
 namespace LorroTro
 {
@@ -298,11 +299,11 @@ namespace LorroTro
         {
             try
             {
-                List<TreeNodeType> treeNodeTypes = Globals.MmsConnector.MmsEntities.TreeNodeType.Select(item => item).ToList();
+                List<brideRia.TreeNodeType> treeNodeTypes = Globals.MmsConnector.MmsEntities.TreeNodeType.Select(item => item).ToList();
                 ImlPicture.Images.Clear();
                 ImageConverter ic = new ImageConverter();
 
-                foreach (TreeNodeType treeNodeType in treeNodeTypes)
+                foreach (brideRia.TreeNodeType treeNodeType in treeNodeTypes)
                 {
                     if (treeNodeType.Picture != null)
                     {

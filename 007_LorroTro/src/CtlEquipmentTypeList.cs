@@ -7,6 +7,7 @@ namespace LorroTro
     using System.Linq;
     using System.Windows.Forms;
     using brideRia;
+    using syreTix;
 
     public class CtlEquipmentTypeList : UserControl
     {

@@ -7,6 +7,7 @@ namespace LorroTro
     using System.Linq;
     using System.Windows.Forms;
     using BrightIdeasSoftware;
+    using syreTix;
 
     public class CtlLockerList : UserControl
     {

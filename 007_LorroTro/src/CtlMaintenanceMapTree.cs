@@ -8,6 +8,7 @@ using System.ComponentModel;
 using brideRia;
 using BrightIdeasSoftware;
 using System.Data.SqlTypes;
+using syreTix;
 
 namespace LorroTro
 {
@@ -634,7 +635,7 @@ namespace LorroTro
             {
                 // The right level is read each time the menu opens. A level of 3 or more is needed
                 // to generate.
-                bool rightToModifyMaintenanceMap = Globals.Mdp.GetRightLevel(brideRia.Enumerations.RightType.MaintenanceMapRight, 0, string.Empty, false) >= 3;
+                bool rightToModifyMaintenanceMap = Globals.Mdp.GetRightLevel(brideRia.Enumerations.RightType.Mms, 0, string.Empty, false) >= 3;
                 MnuItemAdd.Enabled = true;
                 MnuItemDelete.Enabled = true;
                 MnuItemModify.Enabled = true;

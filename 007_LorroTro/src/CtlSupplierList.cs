@@ -7,6 +7,7 @@ using System.Linq;
 using System.Windows.Forms;
 using brideRia;
 using LorroTro.Enumerations;
+using syreTix;
 
 namespace LorroTro
 {
@@ -169,7 +170,7 @@ namespace LorroTro
 				int selItemId = ((ModelSupplier)OlvSupplier.SelectedObject).SupplierID;
 				// List rows are ModelSupplier projections, so the entity is looked up again by ID
 				// before editing. The result may be null.
-				Supplier selItem = Globals.MmsConnector.MmsEntities.Supplier.Where(item => item.SupplierID == selItemId).FirstOrDefault();
+				brideRia.Supplier selItem = Globals.MmsConnector.MmsEntities.Supplier.Where(item => item.SupplierID == selItemId).FirstOrDefault();
 
 				FormSupplierDetail frm = new FormSupplierDetail();
 				frm.ActSupplier = selItem;
@@ -185,7 +186,7 @@ namespace LorroTro
 			if (OlvSupplier.SelectedObject != null)
 			{
 				int selItemId = ((ModelSupplier)OlvSupplier.SelectedObject).SupplierID;
-				Supplier selItem = Globals.MmsConnector.MmsEntities.Supplier.Where(item => item.SupplierID == selItemId).FirstOrDefault();
+				brideRia.Supplier selItem = Globals.MmsConnector.MmsEntities.Supplier.Where(item => item.SupplierID == selItemId).FirstOrDefault();
 
 				try
 				{

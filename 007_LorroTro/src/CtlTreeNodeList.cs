@@ -8,6 +8,7 @@ namespace LorroTro
     using System.Linq;
     using System.Windows.Forms;
     using LorroTro.Enumerations;
+    using syreTix;
 
     /// <summary>
     /// Lists the nodes of one tree type as an expandable tree with an icon for each node type.
@@ -143,7 +144,7 @@ namespace LorroTro
                 {
                     int intTreeNodeItemID = (TlvTreeNode.SelectedObject as HierarchicalTreeNode).ID;
 
-                    TreeNodeItem _ActTreeNodeItem = Globals.MmsConnector.MmsEntities.TreeNodeItem
+                    brideRia.TreeNodeItem _ActTreeNodeItem = Globals.MmsConnector.MmsEntities.TreeNodeItem
                             .Include("TreeNodeType")
                             .Where(item => item.TreeNodeItemID == intTreeNodeItemID).FirstOrDefault();
 
@@ -157,7 +158,7 @@ namespace LorroTro
                 // The type looked up is the one defined for the new node's level within the chosen
                 // tree type. For example, with a level-2 node selected, the type with TreeLevel 3
                 // is used.
-                TreeNodeType _ParentTreeNodeType = Globals.MmsConnector.MmsEntities.TreeNodeType
+                brideRia.TreeNodeType _ParentTreeNodeType = Globals.MmsConnector.MmsEntities.TreeNodeType
                     .Where(item => item.TreeType == intTreeType && item.TreeLevel == intLevel)
                     .FirstOrDefault();
 
@@ -196,7 +197,7 @@ namespace LorroTro
             {
                 int intTreeNodeItemID = (TlvTreeNode.SelectedObject as HierarchicalTreeNode).ID;
 
-                TreeNodeItem _ActTreeNodeItem = Globals.MmsConnector.MmsEntities.TreeNodeItem
+                brideRia.TreeNodeItem _ActTreeNodeItem = Globals.MmsConnector.MmsEntities.TreeNodeItem
                         .Where(item => item.TreeNodeItemID == intTreeNodeItemID).FirstOrDefault();
 
                 try
@@ -255,7 +256,7 @@ namespace LorroTro
             {
                 int intTreeNodeItemID = (TlvTreeNode.SelectedObject as HierarchicalTreeNode).ID;
 
-                TreeNodeItem _ActTreeNodeItem = Globals.MmsConnector.MmsEntities.TreeNodeItem
+                brideRia.TreeNodeItem _ActTreeNodeItem = Globals.MmsConnector.MmsEntities.TreeNodeItem
                         .Include("TreeNodeType")
                         .Where(item => item.TreeNodeItemID == intTreeNodeItemID).FirstOrDefault();
 
@@ -305,7 +306,7 @@ namespace LorroTro
         {
             try
             {
-                List<TreeNodeType> TreeNodeTypeEntities = Globals.MmsConnector.MmsEntities.TreeNodeType.Select(item => item).ToList();
+                List<brideRia.TreeNodeType> TreeNodeTypeEntities = Globals.MmsConnector.MmsEntities.TreeNodeType.Select(item => item).ToList();
                 // The list is cleared first so that reloading does not add a second image under
                 // the same key.
                 ImlPicture.Images.Clear();
@@ -315,7 +316,7 @@ namespace LorroTro
 
                 // One picture that fails to convert ends the loop. Types after it get no image,
                 // and the error is shown once.
-                foreach (TreeNodeType _TreeNodeTypeEntity in TreeNodeTypeEntities)
+                foreach (brideRia.TreeNodeType _TreeNodeTypeEntity in TreeNodeTypeEntities)
                 {
                     if (_TreeNodeTypeEntity.Picture != null)
                     {

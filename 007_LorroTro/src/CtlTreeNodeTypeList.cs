@@ -6,7 +6,6 @@ using System.Linq;
 using System.Windows.Forms;
 using BrightIdeasSoftware;
 using syreTix;
-using syreTix.Models;
 using LorroTro.Enumerations;
 
 namespace LorroTro

@@ -2,6 +2,7 @@ using System;
 using System.Collections.Generic;
 using System.Linq;
 using System.Windows.Forms;
+using syreTix;
 
 namespace LorroTro
 {
@@ -133,6 +134,25 @@ namespace LorroTro
         /// <param name="e">Event object</param>
         private void MnuUserPassword_Click(object sender, EventArgs e)
         {
+            try
+            {
+                if (this.OlvUser.SelectedObject != null)
+                {
+                    int actUserID = ((ModelUser)OlvUser.SelectedObject).UserID;
+                    brideRia.User actUser = Globals.MmsConnector.MmsEntities.User.Where(item => item.UserID == actUserID).FirstOrDefault();
+                    InputBoxFrm inputBox = new InputBoxFrm();
+                    if (DialogResult.OK.Equals(inputBox.Show(this, Globals.Lang.GetMsg("CtlUserListNewPassword"), this.MnuUserPassword.Text, string.Empty, Globals.Lang.GetMsg("BtnOk"), Globals.Lang.GetMsg("BtnCancel"))))
+                    {
+                        // Stored as FormUserDetail stores it: the unsalted MD5 of the text.
+                        actUser.Password = CryptageMD5.Cryptage(inputBox.RetVal);
+                        Globals.DbManager.ModifyObject(actUser);
+                    }
+                }
+            }
+            catch (Exception ex)
+            {
+                ExceptionDialog.Show(this, ex);
+            }
         }
 
         /// <summary>

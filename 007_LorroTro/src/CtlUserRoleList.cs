@@ -3,6 +3,7 @@ using System.Collections.Generic;
 using System.Linq;
 using System.Windows.Forms;
 using brideRia;
+using syreTix;
 
 namespace LorroTro
 {

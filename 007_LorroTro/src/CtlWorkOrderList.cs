@@ -1,7 +1,6 @@
 using BrightIdeasSoftware;
 using brideRia;
 using LorroTro.Enumerations;
-using LorroTro.Linq_Classes;
 using LorroTro.Properties;
 using System;
 using System.Collections.Generic;
@@ -12,6 +11,7 @@ using System.Drawing;
 using System.Linq;
 using System.Text.RegularExpressions;
 using System.Windows.Forms;
+using syreTix;
 
 namespace LorroTro
 {

@@ -21,8 +21,8 @@ namespace LorroTro
             // file.
             Guid g = Guid.NewGuid();
             ConvertDocument(g, path);
-            this.Url = new System.Uri(System.Environment.GetFolderPath(System.Environment.SpecialFolder.InternetCache) +
-            g.ToString() + ".html");
+            this.Url = new System.Uri(System.IO.Path.Combine(System.IO.Path.GetTempPath(), System.Environment.GetFolderPath(System.Environment.SpecialFolder.InternetCache) +
+            g.ToString() + ".html"));
         }
 
         void ConvertDocument(Guid g, String fileName)
@@ -44,8 +44,8 @@ namespace LorroTro
                     missing, oFalse, missing, missing, missing, missing, missing,
                     missing, missing, missing, missing, missing, missing, missing);
                 // Save the document to HTML
-                object targetPath = System.Environment.GetFolderPath(System.Environment.SpecialFolder.InternetCache)
-                    + g.ToString() + ".html";
+                object targetPath = System.IO.Path.Combine(System.IO.Path.GetTempPath(), System.Environment.GetFolderPath(System.Environment.SpecialFolder.InternetCache)
+                    + g.ToString() + ".html");
                 object saveFormat = XlFileFormat.xlHtml;
                 // This writes the file that Preview loads next; if Open or SaveAs throws, Excel is
                 // still quit and the exception reaches the caller.

@@ -4,7 +4,7 @@ using System.Collections.Generic;
 using System.ComponentModel;
 using System.Linq;
 using System.Windows.Forms;
-using static brideRia.Enumerations;
+using brideRia.Enumerations;
 namespace LorroTro
 {
     public partial class FormConsumableAddToStockComplexDetail : Form
@@ -235,7 +235,7 @@ namespace LorroTro
             string actUserName;
             // Only administrators and supervisors are recorded by name; every other user is stored
             // as "-".
-            if (Globals.UserLogin.ICAMUsers.Equals(UserType.ADMINISTRATOR) || Globals.UserLogin.ICAMUsers.Equals(UserType.SUPERVISOR))
+            if (Globals.UserLogin.ICAMUsers.Equals(UserType.TRUE) || Globals.UserLogin.ICAMUsers.Equals(UserType.AD))
             {
                 actUserName = Globals.UserLogin.LoggedUserName;
             }
@@ -244,7 +244,7 @@ namespace LorroTro
                 actUserName = "-";
             }
             string msg;
-            Globals.EntityManagerInterface.Consumable_HistorySave(ActConsumable.ConsumableID, actUserName, (int)Enumerations.HistoryOperationType.ADD, quantityToAdd, quantityFinal, location, out msg);
+            Globals.EntityManagerInterface.Consumable_HistorySave(ActConsumable.ConsumableID, actUserName, (int)Enumerations.ConsumableMovementType.stockAdding, quantityToAdd, quantityFinal, location, out msg);
         }
 
         /// <summary>

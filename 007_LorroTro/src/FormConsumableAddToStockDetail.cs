@@ -257,7 +257,7 @@ namespace LorroTro
             string origin;
 
             // Only these two user types are recorded by name. Every other user is logged as "-".
-            if (Globals.UserLogin.ICAMUsers.Equals(UserType.DradeNorTrigram) || Globals.UserLogin.ICAMUsers.Equals(UserType.iCAMnetUser))
+            if (Globals.UserLogin.ICAMUsers.Equals(UserType.TRUE) || Globals.UserLogin.ICAMUsers.Equals(UserType.AD))
             {
                 origin = Globals.UserLogin.LoggedUserName;
             }

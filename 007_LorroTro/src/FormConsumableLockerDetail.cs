@@ -315,7 +315,7 @@ namespace LorroTro
             String userName;
             // Only FrontOffice and BackOffice users are recorded by name. Every other user type is
             // stored as "-".
-            if (Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.FrontOffice) || Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.BackOffice))
+            if (Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.TRUE) || Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.AD))
             {
                 userName = Globals.UserLogin.LoggedUserName;
             }
@@ -336,7 +336,7 @@ namespace LorroTro
         private void saveInHistoryMovement(string location,string newLocation, int movementType, int quantity)
         {
             String userName;
-            if (Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.FrontOffice) || Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.BackOffice))
+            if (Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.TRUE) || Globals.UserLogin.ICAMUsers.Equals(brideRia.Enumerations.UserType.AD))
             {
                 userName = Globals.UserLogin.LoggedUserName;
             }

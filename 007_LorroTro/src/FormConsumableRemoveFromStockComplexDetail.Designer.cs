@@ -251,7 +251,7 @@ namespace LorroTro
             this.OlvConsumableLockerList.isNewConsumable = false;
             this.OlvConsumableLockerList.Location = new System.Drawing.Point(7, 20);
             this.OlvConsumableLockerList.Name = "OlvConsumableLockerList";
-            this.OlvConsumableLockerList.ParentConsumableID = ((uint)(0u));
+            this.OlvConsumableLockerList.ParentConsumableID = 0;
             this.OlvConsumableLockerList.Size = new System.Drawing.Size(457, 92);
             this.OlvConsumableLockerList.TabIndex = 0;
             // 

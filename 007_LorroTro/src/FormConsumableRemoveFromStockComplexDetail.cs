@@ -151,7 +151,7 @@ namespace LorroTro
             string user;
             // Only admin and user accounts are logged by name; any other login type is recorded as
             // "-".
-            if (Globals.UserLogin.ICAMUsers.Equals(UserType.admin) || Globals.UserLogin.ICAMUsers.Equals(UserType.user))
+            if (Globals.UserLogin.ICAMUsers.Equals(UserType.TRUE) || Globals.UserLogin.ICAMUsers.Equals(UserType.AD))
             {
                 user = Globals.UserLogin.LoggedUserName;
             }

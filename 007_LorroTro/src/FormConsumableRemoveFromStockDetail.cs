@@ -95,7 +95,7 @@ namespace LorroTro
             String actor;
             // Only administrators and regular users are named in the history; any other login type
             // is recorded as "-".
-            if (Globals.UserLogin.ICAMUsers.Equals(UserType.ADMINISTRATOR) || Globals.UserLogin.ICAMUsers.Equals(UserType.USER))
+            if (Globals.UserLogin.ICAMUsers.Equals(UserType.TRUE) || Globals.UserLogin.ICAMUsers.Equals(UserType.AD))
             {
                 actor = Globals.UserLogin.LoggedUserName;
             }
@@ -106,7 +106,7 @@ namespace LorroTro
             
             // The removed quantity is stored as negative, so removing 2 records -2 next to the
             // final stock.
-            Globals.EntityManagerInterface.Consumable_HistorySave(ActConsumable.ConsumableID, actor, (int)ConsumableHistoryAction.LOCKER_ACCESS, quantityToRemove*-1, quantityFinal, location, out messages);
+            Globals.EntityManagerInterface.Consumable_HistorySave(ActConsumable.ConsumableID, actor, (int)LorroTro.Enumerations.ConsumableMovementType.consumpsion, quantityToRemove*-1, quantityFinal, location, out messages);
         }
 
         /// <summary>

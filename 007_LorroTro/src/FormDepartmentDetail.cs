@@ -4,7 +4,6 @@ namespace LorroTro
     using System.Data.Common;
     using System.Data.Entity;
     using System.Linq;
-    using System.Runtime.Serialization.Formatters.Soap;
     using System.Windows.Forms;
     using LorroTro.Enumerations;
     using syreTix;

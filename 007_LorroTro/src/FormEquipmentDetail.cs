@@ -29,17 +29,17 @@ namespace LorroTro
         /// <summary>
         /// Objet du noeud lié à l'emplacement géographique de l'équipement.
         /// </summary>
-        TreeNodeItem actTreeNodeLocation;
+        brideRia.TreeNodeItem actTreeNodeLocation;
 
         /// <summary>
         /// Objet du noeud lié à l'organisation de l'équipement.
         /// </summary>
-        TreeNodeItem actTreeNodeOrganisation;
+        brideRia.TreeNodeItem actTreeNodeOrganisation;
 
         /// <summary>
         /// Objet du noeud lié à la technique de l'équipement.
         /// </summary>
-        TreeNodeItem actTreeNodeTechnique;
+        brideRia.TreeNodeItem actTreeNodeTechnique;
 
         /// <summary>
         /// Equipement supérieur à l'équipement actuel.
@@ -499,7 +499,7 @@ namespace LorroTro
             {
                 try
                 {
-                    Supplier supplier = Globals.MmsConnector.MmsEntities.Supplier.Where(supp => supp.SupplierName == CmbSupplier.Text).FirstOrDefault();
+                    brideRia.Supplier supplier = Globals.MmsConnector.MmsEntities.Supplier.Where(supp => supp.SupplierName == CmbSupplier.Text).FirstOrDefault();
 
                     if (supplier != null)
                     {
@@ -710,7 +710,7 @@ namespace LorroTro
                 // current link and text unchanged.
                 if (oFormSelectTreeNode.HierarchicalTreeID > 0)
                 {
-                    TreeNodeItem treeNode = Globals.MmsConnector.MmsEntities.TreeNodeItem.Where(tn => tn.TreeNodeItemID == oFormSelectTreeNode.HierarchicalTreeID).FirstOrDefault();
+                    brideRia.TreeNodeItem treeNode = Globals.MmsConnector.MmsEntities.TreeNodeItem.Where(tn => tn.TreeNodeItemID == oFormSelectTreeNode.HierarchicalTreeID).FirstOrDefault();
 
                     switch (treeType)
                     {

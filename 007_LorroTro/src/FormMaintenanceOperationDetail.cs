@@ -4,6 +4,7 @@ using System.Data.Odbc;
 using System.Linq;
 using System.Windows.Forms;
 using brideRia;
+using syreTix;
 
 namespace LorroTro
 {

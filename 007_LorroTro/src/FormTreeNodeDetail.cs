@@ -33,8 +33,8 @@ namespace LorroTro
         private TextBox TxtFullTreeName;
         public int ParentTreeNodeItemID { get; set; }
         public string ParentFullTreeName { get; set; }
-        public TreeNodeType ActTreeNodeType { get; set; }
-        public TreeNodeItem ActTreeNodeItem { get; set; }
+        public brideRia.TreeNodeType ActTreeNodeType { get; set; }
+        public brideRia.TreeNodeItem ActTreeNodeItem { get; set; }
 
         public FormTreeNodeDetail()
         {
@@ -97,7 +97,7 @@ namespace LorroTro
 
         private void ObjectAdd()
         {
-            TreeNodeItem objTreeNodeItem = new TreeNodeItem();
+            brideRia.TreeNodeItem objTreeNodeItem = new brideRia.TreeNodeItem();
             objTreeNodeItem.TreeType = this.ActTreeNodeType.TreeType;
             objTreeNodeItem.TreeLevel = this.ActTreeNodeType.TreeLevel;
             objTreeNodeItem.TreeNodeItemName = this.TxtTreeNodeName.Text;
@@ -107,7 +107,7 @@ namespace LorroTro
             // ParentTreeNodeItemID.
             if (this.ActTreeNodeType.TreeLevel > 0)
             {
-                TreeNodeItem objParentTreeNodeItem = Globals.MmsConnector.MmsEntities.TreeNodeItem
+                brideRia.TreeNodeItem objParentTreeNodeItem = Globals.MmsConnector.MmsEntities.TreeNodeItem
                                                      .Include("TreeNodeType")
                                                      .Where(item => item.TreeNodeItemID == this.ParentTreeNodeItemID)
                                                      .FirstOrDefault();
@@ -132,7 +132,7 @@ namespace LorroTro
         {
             // The node is reloaded from the context by ID, so the change is made to the tracked
             // entity rather than to the instance passed in.
-            TreeNodeItem objTreeNodeItem = Globals.MmsConnector.MmsEntities.TreeNodeItem
+            brideRia.TreeNodeItem objTreeNodeItem = Globals.MmsConnector.MmsEntities.TreeNodeItem
                                                    .Include("TreeNodeType")
                                                    .Where(item => item.TreeNodeItemID == this.ActTreeNodeItem.TreeNodeItemID)
                                                    .FirstOrDefault();

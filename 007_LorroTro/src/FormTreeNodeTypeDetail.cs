@@ -98,7 +98,7 @@ namespace LorroTro
             else
             {
 
-                TreeNodeType iTreeNodeType = new TreeNodeType();
+                brideRia.TreeNodeType iTreeNodeType = new brideRia.TreeNodeType();
                 iTreeNodeType.TreeType = ((StringIntKvp)CboTreeNodeType.SelectedItem).Pair.Value;
                 iTreeNodeType.TreeLevel = int.Parse(TxtTreeLevel.Text);
                 iTreeNodeType.TreeNodeTypeName = TxtTreeNodeName.Text;

@@ -7,6 +7,7 @@ using System.Windows.Forms;
 using System.Security.Cryptography;
 using System.Text.RegularExpressions;
 
+using LorroTro.Enumerations;
 using brideRia;
 using syreTix;
 
@@ -262,13 +263,13 @@ namespace LorroTro
                                     .Where(phone => phone.TableLinkID == ActUser.UserID && phone.TableName == "User")
                                     .ToList())
             {
-                if (phone.PhoneType == (int)Phone.PhoneTypeValue.Mobile)
+                if (phone.PhoneType == (int)PhoneTypeValue.Mobile)
                 {
                     actPhone = phone;
                     TxtPhone.Text = phone.Number;
                 }
 
-                if (phone.PhoneType == (int)Phone.PhoneTypeValue.Fax)
+                if (phone.PhoneType == (int)PhoneTypeValue.Fax)
                 {
                     actFax = phone;
                     TxtFax.Text = phone.Number;
@@ -347,7 +348,7 @@ namespace LorroTro
                 {
                     // Add
                     Phone phoneUser = new Phone();
-                    phoneUser.PhoneType = (int)Phone.PhoneTypeValue.Mobile;
+                    phoneUser.PhoneType = (int)PhoneTypeValue.Mobile;
                     phoneUser.SmsAbility = true;
                     phoneUser.TableLinkID = id;
                     phoneUser.TableName = "User";
@@ -377,7 +378,7 @@ namespace LorroTro
                 {
                     // Add
                     Phone phoneUser = new Phone();
-                    phoneUser.PhoneType = (int)Phone.PhoneTypeValue.Fax;
+                    phoneUser.PhoneType = (int)PhoneTypeValue.Fax;
                     phoneUser.SmsAbility = false;
                     phoneUser.TableLinkID = id;
                     phoneUser.TableName = "User";

@@ -9,7 +9,6 @@ namespace LorroTro
     using System.Drawing;
     using System.Drawing.Drawing2D;
     using System.Linq;
-    using System.Runtime.Serialization.Formatters.Soap;
     using System.Windows.Forms;
     using AxWMPLib;
     using IWshRuntimeLibrary;

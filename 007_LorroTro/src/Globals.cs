@@ -7,7 +7,6 @@ using System.Linq;
 using System.Collections;
 using System.Data.Objects.DataClasses;
 using System.Xml.Serialization;
-using System.Runtime.Serialization.Formatters.Soap;
 using System.Data.SqlClient;
 
 using syreTix;
@@ -119,12 +118,13 @@ namespace LorroTro
                 dbParams = null;
             }
             EntityManagerInterface = new EntityManagerInterface();
-            MmsConnector = new DradeNorConnector();
 
             // Relies on PluginParams having been created above.
             LogSystem = new LogSystem(PluginParams.StartupPath + @"\" + PluginParams.PluginName + ".log");
             Lang = new Language(PluginParams.LangFilePath, icamNetParams.Lang);
             LangCode = icamNetParams.Lang;
+            // Built once the log and language are set: its catch writes to both.
+            MmsConnector = new DradeNorConnector();
             DbManager = new DBManager();
             DocumentsPath = PluginParams.DocumentsPath;
             StoreModeTypeComplex = PluginParams.StoreModeTypeComplex;
@@ -149,7 +149,7 @@ namespace LorroTro
         /// <param name="node">The tree node item to get the full path.</param>
         /// <param name="separator">The separator of names.</param>
         /// <returns>The full name of a tree node item, by using iteratively its parent names, separated by the given separator.</returns>
-        internal static string GetItemTreeName(TreeNodeItem node, string separator = "/")
+        internal static string GetItemTreeName(brideRia.TreeNodeItem node, string separator = "/")
         {
             // Each step adds the parent's name in front of the path and then reloads that parent
             // from the database, continuing until no parent is found.
@@ -157,7 +157,7 @@ namespace LorroTro
                 return string.Empty;
 
             string path = node.TreeNodeItemName;
-            TreeNodeItem parentNode = node.TreeNodeItem2;
+            brideRia.TreeNodeItem parentNode = node.TreeNodeItem2;
             while (parentNode != null)
             {
                 path = string.Format("{0}{1}{2}", parentNode.TreeNodeItemName, separator, path);

@@ -28,7 +28,7 @@ namespace LorroTro
 
                     Globals.Init(fIcamNetParams);
                     // Non-fatal parameter errors are reported but still let the plugin load.
-                    if(Globals.PluginParams.ErrorCode != ErrCode.Success)
+                    if(Globals.PluginParams.ErrorCode != ErrCode.None)
                     {
                         MessageBox.Show(Globals.PluginParams.ErrorMsg, "Error on " + Name, 
 							MessageBoxButtons.OK, MessageBoxIcon.Exclamation);

@@ -1,7 +1,6 @@
 namespace LorroTro
 {
     using brideRia;
-    using iCAMNet.Classes;
     using brideRia.Enumerations;
     using LorroTro.Enumerations;
     using System;
@@ -637,7 +636,7 @@ namespace LorroTro
             }
 
             // Reloading on a user change is wired only for User and SuperUser logins.
-            if (Globals.UserLogin.ICAMUsers.Equals(UserType.User) || Globals.UserLogin.ICAMUsers.Equals(UserType.SuperUser))
+            if (Globals.UserLogin.ICAMUsers.Equals(UserType.TRUE) || Globals.UserLogin.ICAMUsers.Equals(UserType.AD))
             {
                 Globals.UserLogin.LoggedUserChanged += new UserLogin.LoggedUserChangedHandler(this.UserLogin_LoggedUserChanged);
             }

@@ -20,8 +20,8 @@ namespace LorroTro
             // A unique name per conversion keeps the generated HTML files from colliding.
             Guid g = Guid.NewGuid();
             ConvertDocument(g, path);
-            this.Url = new System.Uri(System.Environment.GetFolderPath(System.Environment.SpecialFolder.InternetCache) +
-            g.ToString() + ".html");
+            this.Url = new System.Uri(System.IO.Path.Combine(System.IO.Path.GetTempPath(), System.Environment.GetFolderPath(System.Environment.SpecialFolder.InternetCache) +
+            g.ToString() + ".html"));
         }
 
         void ConvertDocument(Guid g, String fileName)
@@ -46,8 +46,8 @@ namespace LorroTro
                         Microsoft.Office.Core.MsoTriState.msoFalse);//WithWindow
                 
                 // Save the document to HTML
-                string targetPath = System.Environment.GetFolderPath(System.Environment.SpecialFolder.InternetCache) +
-             g.ToString() + ".html";
+                string targetPath = System.IO.Path.Combine(System.IO.Path.GetTempPath(), System.Environment.GetFolderPath(System.Environment.SpecialFolder.InternetCache) +
+             g.ToString() + ".html");
                 // Produces the file that Preview navigates to afterwards; a failure here still
                 // quits PowerPoint before the exception propagates.
                 powerPointPreso.SaveAs(

@@ -17,8 +17,8 @@ namespace LorroTro
             // A unique GUID-based name keeps each conversion in its own file.
             Guid g = Guid.NewGuid();
             ConvertDocument(g, path);
-            this.Url = new System.Uri(System.Environment.GetFolderPath(System.Environment.SpecialFolder.InternetCache) +
-            g.ToString() + ".html");
+            this.Url = new System.Uri(System.IO.Path.Combine(System.IO.Path.GetTempPath(), System.Environment.GetFolderPath(System.Environment.SpecialFolder.InternetCache) +
+            g.ToString() + ".html"));
         }
 
         /// <summary>
@@ -45,8 +45,8 @@ namespace LorroTro
                     ref missing, ref missing, ref missing, ref missing, ref missing);
 
                 // Save the document to HTML
-                object targetPath = System.Environment.GetFolderPath(System.Environment.SpecialFolder.InternetCache)
-                    + g.ToString() + ".html";
+                object targetPath = System.IO.Path.Combine(System.IO.Path.GetTempPath(), System.Environment.GetFolderPath(System.Environment.SpecialFolder.InternetCache)
+                    + g.ToString() + ".html");
                 object saveFormat = WdSaveFormat.wdFormatHTML;
                 // Writes the HTML that Preview loads; Word is quit in the finally block even if
                 // this throws.

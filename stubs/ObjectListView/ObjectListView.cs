@@ -434,7 +434,7 @@ namespace BrightIdeasSoftware
         public OLVColumn GetColumn(string name)
         {
             foreach (OLVColumn column in this.AllColumns)
-                if (column.Text == name || column.Name == name) return column;
+                if (column.Text == name || column.Name == name || column.AspectName == name) return column;
             return null;
         }
 

@@ -22,6 +22,7 @@ namespace brideRia.Tests
             string startup = Path.GetDirectoryName(typeof(Params).Assembly.Location);
             File.WriteAllText(Path.Combine(startup, "config.ini"), "GENERALCONFIGPATH=" + dir + "\n");
 
+            PlantFixture.ReleaseInits();
             Params appParams = new Params(Path.Combine(dir, "user"));
 
             Assert.Equal(ErrCode.Fatal, appParams.ErrorCode);

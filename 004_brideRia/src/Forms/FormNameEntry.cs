@@ -25,6 +25,8 @@ namespace brideRia
             Name = formName;
             Text = formName;
             int top = 12;
+            // final size first: the anchored buttons keep their distance to the bottom right corner
+            ClientSize = new Size(392, top + (body != null ? 308 : 0) + 28 * labelNames.Length + 38);
             if (body != null)
             {
                 body.SetBounds(12, top, 368, 300);
@@ -49,7 +51,6 @@ namespace brideRia
             MaximizeBox = MinimizeBox = false;
             ShowInTaskbar = false;
             StartPosition = FormStartPosition.CenterParent;
-            ClientSize = new Size(392, top + 38);
             Globals.SetContainerLanguage(this);
             FormClosing += (sender, e) =>
             {

@@ -1,0 +1,270 @@
+using System;
+using System.Linq;
+using System.Windows.Forms;
+using BrightIdeasSoftware;
+using Xunit;
+
+namespace LorroTro.Tests
+{
+    public class JobsTests : IClassFixture<PlantFixture>
+    {
+        readonly PlantFixture f;
+        public JobsTests(PlantFixture fixture) { f = fixture; }
+
+        static System.Collections.Generic.IEnumerable<T> All<T>(Control c) { return c.Controls.Cast<Control>().SelectMany(x => All<T>(x).Concat(x is T ? new[] { (T)(object)x } : new T[0])); }
+
+        int Int(string sql, params object[] values) { return Convert.ToInt32(f.Scalar(sql, values)); }
+
+        [Fact]
+        public void WorkOrderTabShowsTheSampleWorkOrders()
+        {
+            f.Tab("TbpWorkOrders");
+            var list = f.Find<TreeListView>("TlvWorkOrder");
+            Assert.True(PlantFixture.WaitFor(() => list.Items.Count > 0));
+            Assert.Contains(list.Objects.Cast<HierarchicalWorkOrder>(), w => w.Name == "Spindle noise");
+        }
+
+        /// <summary>Work orders: a breakdown added on M2 is Open (1); assigned to Jean Martin it becomes Assigned (2).</summary>
+        [Fact]
+        public void BreakdownAddedThenAssignedMovesToAssigned()
+        {
+            f.Tab("TbpWorkOrders");
+            var ctl = f.Find<CtlWorkOrderList>("CtlWorkOrderList1");
+            PlantFixture.OnDialog(form =>
+            {
+                form.Controls.Find("FormWorkOrderDetailName", true)[0].Text = "Coolant leak";
+                var equipment = (ComboBox)form.Controls.Find("FormWorkOrderDetailEquipment", true)[0];
+                equipment.SelectedIndex = equipment.Items.Cast<object>().ToList().FindIndex(i => i.ToString() == "M2");
+                form.AcceptButton.PerformClick();
+            });
+            PlantFixture.Call(ctl, "BtnAddBreakdown_Click", null, EventArgs.Empty);
+            Assert.Equal(1, Int("SELECT WorkOrderState FROM WorkOrder WHERE WorkOrderName = 'Coolant leak' AND MaintenanceType = 3"));
+
+            var list = f.Find<TreeListView>("TlvWorkOrder");
+            Assert.True(PlantFixture.WaitFor(() => list.Objects.Cast<HierarchicalWorkOrder>().Any(w => w.Name == "Coolant leak")));
+            list.SelectedObject = list.Objects.Cast<HierarchicalWorkOrder>().First(w => w.Name == "Coolant leak");
+            PlantFixture.OnDialog(form =>
+            {
+                var users = All<ListBox>(form).First();
+                users.SelectedIndex = 0;
+                form.AcceptButton.PerformClick();
+            });
+            PlantFixture.Call(ctl, "MnuWorkOrderAssign_Click", null, EventArgs.Empty);
+            Assert.Equal(2, Int("SELECT WorkOrderState FROM WorkOrder WHERE WorkOrderName = 'Coolant leak'"));
+            Assert.Equal(1, Int("SELECT UserID FROM WorkOrder WHERE WorkOrderName = 'Coolant leak'"));
+        }
+
+        /// <summary>Consumables (simple store mode): 3 units added then 2 removed leave 1 in the default locker, with both movements in the history.</summary>
+        [Fact]
+        public void StockAddedThenRemovedUpdatesLockerAndHistory()
+        {
+            f.Global("StoreModeTypeComplex", false);
+            try
+            {
+                f.Tab("TbpConsumables");
+                var ctl = f.Find<CtlConsumableList>("CtlConsumableList1");
+                var list = f.Find<ObjectListView>("OlvConsumable");
+                Assert.True(PlantFixture.WaitFor(() => list.Items.Count > 0));
+                list.SelectedObject = list.Objects.Cast<object>().First(o => (int)o.GetType().GetProperty("ConsumableID").GetValue(o) == 2);
+                PlantFixture.Call(ctl, "CmsConsumable_Opening", null, new System.ComponentModel.CancelEventArgs());
+                PlantFixture.OnDialogOk("TxtQuantityToAdd", "3");
+                PlantFixture.Call(ctl, "MnuConsumableAddToStock_Click", null, EventArgs.Empty);
+                const string inDefault = "SELECT Quantity FROM Locker_Consumable lc JOIN Locker l ON l.LockerID = lc.LockerID WHERE l.LockerName = 'DefaultLocker' AND lc.ConsumableID = 2";
+                Assert.Equal(3, Int(inDefault));
+
+                list.SelectedObject = list.Objects.Cast<object>().First(o => (int)o.GetType().GetProperty("ConsumableID").GetValue(o) == 2);
+                PlantFixture.OnDialogOk("TxtQuantityToRemove", "2");
+                PlantFixture.Call(ctl, "MnuConsumableRemoveToStock_Click", null, EventArgs.Empty);
+                Assert.Equal(1, Int(inDefault));
+                Assert.Equal(3, Int("SELECT MovementUnit FROM Consumable_History WHERE ConsumableID = 2 AND MovementType = 1"));
+                Assert.Equal(-2, Int("SELECT MovementUnit FROM Consumable_History WHERE ConsumableID = 2 AND MovementType = 2"));
+            }
+            finally { f.Global("StoreModeTypeComplex", true); }
+        }
+    
+        /// <summary>Maintenance maps: generating the weekly map over 4 weeks makes 4 preventive work orders on M1 with a task per
+        /// operation; the preview's OK keeps them, its Cancel would remove them.</summary>
+        [Fact]
+        public void GeneratingAMapMakesTheWorkOrdersOfThePeriod()
+        {
+            f.Tab("TbpMaintenanceMaps");
+            var ctl = f.Find<CtlMaintenanceMapTree>("CtlMaintenanceProcedureTree1");
+            var tree = f.Find<TreeListView>("TlvMaintenanceMap");
+            Assert.True(PlantFixture.WaitFor(() => tree.Items.Count > 0));
+            tree.SelectedObject = tree.Roots.Cast<HierarchicalMaintenanceMapTree>().First(m => m.Name == "Milling preventive");
+            PlantFixture.OnDialog(form =>
+            {
+                var dates = (FormDatesSelect)form;
+                dates.BeginDate = new DateTime(2027, 1, 4, 7, 0, 0);
+                dates.EndDate = new DateTime(2027, 2, 1);
+                form.AcceptButton.PerformClick();
+            });
+            PlantFixture.Call(ctl, "GenerateMaintenanceMap");
+            const string generated = "SELECT COUNT(*) FROM WorkOrder WHERE MaintenanceProcedureID = 1 AND MaintenanceType = 1 AND ExecutionDate >= '2027-01-01'";
+            Assert.Equal(4, Int(generated));
+            Assert.Equal(8, Int("SELECT COUNT(*) FROM WorkTask t JOIN WorkOrder w ON w.WorkOrderID = t.WorkOrderID WHERE w.MaintenanceProcedureID = 1"));
+            var preview = Application.OpenForms.OfType<FormCalendarPreview>().Single();
+            Assert.Equal(4, All<ListView>(preview).First().Items.Count);
+            preview.AcceptButton.PerformClick();
+            Assert.Equal(4, Int(generated));
+            Assert.Equal(1, Int("SELECT COUNT(*) FROM MaintenanceMapGeneration"));
+        }
+    
+        /// <summary>Suppliers: one added in its detail form is stored and listed.</summary>
+        [Fact]
+        public void SupplierAddedIsStoredAndListed()
+        {
+            f.Tab("TbpSuppliers");
+            PlantFixture.OnDialogOk("FormSupplierDetailName", "Bearings SA", "FormSupplierDetailEmail", "info@bearings.example");
+            PlantFixture.Call(f.Find<CtlSupplierList>("CtlSupplierList1"), "MnuSupplierAdd_Click", null, EventArgs.Empty);
+            Assert.Equal("info@bearings.example", f.Scalar("SELECT Email FROM Supplier WHERE SupplierName = 'Bearings SA'"));
+            Assert.True(PlantFixture.WaitFor(() => f.Find<ObjectListView>("OlvSupplier").Items.Count == 3));
+        }
+
+        /// <summary>Stores (EF6): a store added in its detail form with a location is stored on that tree node.</summary>
+        [Fact]
+        public void StoreAddedIsStoredWithItsLocation()
+        {
+            f.Tab("TbpStores");
+            PlantFixture.OnDialog(form =>
+            {
+                form.Controls.Find("FormStoreDetailStoreName", true)[0].Text = "Spare parts";
+                var location = (ComboBox)form.Controls.Find("FormStoreDetailLocation", true)[0];
+                location.SelectedIndex = location.Items.Cast<object>().ToList().FindIndex(i => i.ToString() == "Hall A");
+                form.AcceptButton.PerformClick();
+            });
+            PlantFixture.Call(f.Find<CtlStoreList>("ctlStoreList1"), "MnuStoreAdd_Click", null, EventArgs.Empty);
+            Assert.Equal(2, Int("SELECT TreeLocationID FROM Store WHERE StoreName = 'Spare parts'"));
+        }
+    
+        /// <summary>A breakdown with one task, selected in the work order list; returns its ID.</summary>
+        int NewWorkOrder(string name)
+        {
+            int id = Int("INSERT INTO WorkOrder (WorkOrderName, WorkOrderState, MaintenanceType, Priority, Criticality, GenerationTag, EquipmentID) VALUES (@p0, 1, 3, 1, 0, @p1, 2); SELECT SCOPE_IDENTITY()", name, DateTime.Now);
+            f.Scalar("INSERT INTO WorkTask (WorkTaskName, WorkTaskState, Position, ExecutionDate, Duration, NeedExtern, TimeUsed, MaintenanceOperationID, WorkOrderID) VALUES ('Check', 1, 1, @p0, 5, 0, 0, 1, @p1)", DateTime.Now, id);
+            f.Tab("TbpWorkOrders");
+            var list = f.Find<TreeListView>("TlvWorkOrder");
+            Assert.True(PlantFixture.WaitFor(() => list.Objects.Cast<HierarchicalWorkOrder>().Any(w => w.ID == id)));
+            list.SelectedObject = list.Objects.Cast<HierarchicalWorkOrder>().First(w => w.ID == id);
+            return id;
+        }
+
+        /// <summary>Work orders: a rejected breakdown gets state 6 and a close date, and leaves the default list (states up to 4).</summary>
+        [Fact]
+        public void RejectedBreakdownIsClosedAndLeavesTheList()
+        {
+            var id = NewWorkOrder("Door sensor");
+            PlantFixture.OnDialog(box => box.DialogResult = DialogResult.Yes);
+            PlantFixture.Call(f.Find<CtlWorkOrderList>("CtlWorkOrderList1"), "MnuWorkOrderReject_Click", null, EventArgs.Empty);
+            Assert.Equal(6, Int("SELECT WorkOrderState FROM WorkOrder WHERE WorkOrderID = @p0", id));
+            Assert.NotNull(f.Scalar("SELECT CloseDate FROM WorkOrder WHERE WorkOrderID = @p0", id) as DateTime?);
+            Assert.DoesNotContain(f.Find<TreeListView>("TlvWorkOrder").Objects.Cast<HierarchicalWorkOrder>(), w => w.ID == id);
+        }
+
+        /// <summary>Work orders: deleting one first names its tasks as constraints, then removes the tasks with the order.</summary>
+        [Fact]
+        public void DeletedWorkOrderGoesWithItsTasks()
+        {
+            var id = NewWorkOrder("Wrong entry");
+            PlantFixture.OnDialog(warning =>
+            {
+                PlantFixture.OnDialog(question => question.DialogResult = DialogResult.Yes);
+                warning.DialogResult = DialogResult.OK;
+            });
+            PlantFixture.Call(f.Find<CtlWorkOrderList>("CtlWorkOrderList1"), "BtnDeleteBreakdown_Click", null, EventArgs.Empty);
+            Assert.Equal(0, Int("SELECT COUNT(*) FROM WorkTask WHERE WorkOrderID = @p0", id));
+            Assert.Equal(0, Int("SELECT COUNT(*) FROM WorkOrder WHERE WorkOrderID = @p0", id));
+        }
+    
+        /// <summary>Users: one added with a password and a mobile number is stored with the MD5 of the password and a mobile Phone row;
+        /// a number that is not a phone number keeps the dialog open and stores nothing.</summary>
+        [Fact]
+        public void UserAddedWithPasswordAndMobile()
+        {
+            f.Tab("TbpUsers");
+            var ctl = f.Find<CtlUserList>("CtlUserList1");
+            PlantFixture.OnDialog(form =>
+            {
+                string[] fields = { "TxtUserShortName", "ARO", "TxtUserFirstName", "Anne", "TxtUserLastName", "Roux", "TxtPassword", "secret", "TxtPhone", "06 11 22 33 44" };
+                for (int i = 0; i < fields.Length; i += 2)
+                    form.Controls.Find(fields[i], true)[0].Text = fields[i + 1];
+                ((Button)form.Controls.Find("BtnOk", true)[0]).PerformClick();
+            });
+            PlantFixture.Call(ctl, "MnuUserAdd_Click", null, EventArgs.Empty);
+            int id = Int("SELECT UserID FROM [User] WHERE UserLastName = 'Roux'");
+            Assert.Equal("5ebe2294ecd0e0f08eab7690d2a6ee69", f.Scalar("SELECT Password FROM [User] WHERE UserID = @p0", id));
+            Assert.Equal("06 11 22 33 44", f.Scalar("SELECT Number FROM Phone WHERE TableName = 'User' AND PhoneType = 1 AND TableLinkID = @p0", id));
+
+            bool stayedOpen = false;
+            PlantFixture.OnDialog(form =>
+            {
+                form.Controls.Find("TxtUserShortName", true)[0].Text = "ABL";
+                form.Controls.Find("TxtUserLastName", true)[0].Text = "Blanc";
+                form.Controls.Find("TxtPhone", true)[0].Text = "not a number";
+                ((Button)form.Controls.Find("BtnOk", true)[0]).PerformClick();
+                stayedOpen = form.Visible;
+                form.DialogResult = DialogResult.Cancel;
+            });
+            PlantFixture.Call(ctl, "MnuUserAdd_Click", null, EventArgs.Empty);
+            Assert.True(stayedOpen);
+            Assert.Equal(0, Int("SELECT COUNT(*) FROM [User] WHERE UserLastName = 'Blanc'"));
+        }
+    
+        /// <summary>Work orders, calendar view: a double-click on the tab strip swaps the list for the calendar, which shows the
+        /// work orders of the week by execution date.</summary>
+        [Fact]
+        public void CalendarViewShowsTheWeeksWorkOrders()
+        {
+            f.Tab("TbpWorkOrders");
+            var ui = f.Plugin.Instance.MainUserControl;
+            var calendar = f.Find<CtlWorkOrderCalendar>("CtlWorkOrderCalendar1");
+            PlantFixture.Call(ui, "TbcMainInterface_MouseDoubleClick", null, new MouseEventArgs(MouseButtons.Left, 2, 10, 10, 0));
+            try
+            {
+                Assert.True(((SplitContainer)calendar.Parent.Parent).Panel1Collapsed);
+                calendar.LoadDataAt(new DateTime(2026, 12, 17));
+                var rows = All<ListView>(calendar).First().Items.Cast<ListViewItem>();
+                Assert.Contains(rows, r => r.SubItems[1].Text == "Spindle noise" && r.SubItems[2].Text == "M1");
+                calendar.LoadDataAt(new DateTime(2026, 12, 22));
+                Assert.DoesNotContain(All<ListView>(calendar).First().Items.Cast<ListViewItem>(), r => r.SubItems[1].Text == "Spindle noise");
+            }
+            finally { PlantFixture.Call(ui, "TbcMainInterface_MouseDoubleClick", null, new MouseEventArgs(MouseButtons.Left, 2, 10, 10, 0)); }
+        }
+
+        /// <summary>Document types (a parameter tab): one added in its detail form is stored with its file filter.</summary>
+        [Fact]
+        public void DocumentTypeAddedIsStored()
+        {
+            f.Tab("TbpDocumentTypes");
+            PlantFixture.OnDialogOk("TxtDocumentTypeName", "Drawing", "TxtFilter", "*.dxf");
+            PlantFixture.Call(f.Find<CtlDocumentTypeList>("CtlDocumentTypeList1"), "MnuDocumentTypeAdd_Click", null, EventArgs.Empty);
+            Assert.Equal("*.dxf", f.Scalar("SELECT Filter FROM DocumentType WHERE DocumentTypeName = 'Drawing'"));
+        }
+    
+        /// <summary>Equipment: linking a machine equipment to the plant machine selected in the host's tree sets its IcamnetID;
+        /// a plant machine already linked to another equipment is refused.</summary>
+        [Fact]
+        public void EquipmentLinkedToTheSelectedPlantMachine()
+        {
+            int id = Int("INSERT INTO Equipment (EquipmentName, EquipmentState, Criticality, EquipmentGroupID, EquipmentTypeID) VALUES ('Lathe', 0, 0, 1, 1); SELECT SCOPE_IDENTITY()");
+            f.Tab("TbpEquipments");
+            var ctl = f.Find<CtlEquipmentList>("CtlEquipmentList1");
+            var list = f.Find<ObjectListView>("OlvEquipment");
+            Func<object> lathe = () => list.Objects.Cast<object>().First(o => (int)o.GetType().GetProperty("EquipmentID").GetValue(o) == id);
+            Assert.True(PlantFixture.WaitFor(() => list.Objects.Cast<object>().Any(o => (int)o.GetType().GetProperty("EquipmentID").GetValue(o) == id)));
+
+            f.Pm.ObjectSelected(new TreeNode { Tag = f.Server.MachineList.First(m => m.Name == "M1") });
+            list.SelectedObject = lathe();
+            PlantFixture.OnDialog(warning => warning.DialogResult = DialogResult.OK);
+            PlantFixture.Call(ctl, "MnuEquipmentLink_Click", null, EventArgs.Empty);
+            Assert.IsType<DBNull>(f.Scalar("SELECT IcamnetID FROM Equipment WHERE EquipmentID = @p0", id));
+
+            var m3 = new brideRia.MainMachine(f.Entreprise, f.Server, 1, new brideRia.T_Machine { ID = 3, Name = "M3" });
+            f.Pm.ObjectSelected(new TreeNode { Tag = m3 });
+            list.SelectedObject = lathe();
+            PlantFixture.OnDialog(question => question.DialogResult = DialogResult.Yes);
+            PlantFixture.Call(ctl, "MnuEquipmentLink_Click", null, EventArgs.Empty);
+            Assert.Equal(3, Int("SELECT IcamnetID FROM Equipment WHERE EquipmentID = @p0", id));
+        }
+    }
+}

@@ -1,0 +1,246 @@
+using System;
+using System.IO;
+using System.Linq;
+using System.Net;
+using System.Net.Sockets;
+using System.Windows.Forms;
+using Xunit;
+
+namespace brideRia.Tests
+{
+    [Collection("plant")]
+    public class PlantTests
+    {
+        readonly PlantFixture plant;
+
+        public PlantTests(PlantFixture plant)
+        {
+            this.plant = plant;
+        }
+
+        TreeNode Node(string tree, string name)
+        {
+            return plant.Find<TreeView>(tree).Nodes.Find(name, true).FirstOrDefault();
+        }
+
+        /// <summary>
+        /// The main window builds its trees from the rows and Server1's dncnet.ini: a server whose
+        /// BinDir is missing is left out, dncnet.ini groups and common pots get their trees.
+        /// </summary>
+        [Fact]
+        public void TreesShowThePlantFromTheRows()
+        {
+            TreeNode m01 = Node("tvStandard", "M01");
+            Assert.Equal("Fraiseuse 5 axes", m01.Text);
+            Assert.Equal(new[] { "Usine", "Server1", "Fraisage" }, new[] { m01.Parent.Parent.Parent.Text, m01.Parent.Parent.Text, m01.Parent.Text });
+            Assert.Null(Node("tvStandard", "Absent"));
+            Assert.NotNull(Node("tvGroupes", "M01"));
+            Assert.NotNull(plant.Find<TreeView>("tvPotsCommuns").Nodes.Find("POT1", true).FirstOrDefault() ?? FindText(plant.Find<TreeView>("tvPotsCommuns").Nodes, "POT1"));
+            Assert.Equal("Mes machines", Node("tvPerso", "M02").Parent.Text);
+        }
+
+        void Invoke(string handler, object sender, EventArgs e)
+        {
+            typeof(MainForm).GetMethod(handler, System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).Invoke(plant.Main, new[] { sender, e });
+        }
+
+        static TreeNode FindText(TreeNodeCollection nodes, string text)
+        {
+            foreach (TreeNode n in nodes)
+            {
+                if (n.Text.Contains(text)) return n;
+                TreeNode f = FindText(n.Nodes, text);
+                if (f != null) return f;
+            }
+            return null;
+        }
+
+        /// <summary>
+        /// Manage standard view: the layout read from dncnet.ini, once confirmed, stores T01 in workshop Tournage.
+        /// </summary>
+        [Fact]
+        public void StandardViewFromDncnetIniStoresTheMachines()
+        {
+            using (var form = new FormManageStandardView(plant.Find<TreeView>("tvStandard").Nodes[0], plant.Main.Entreprise) { Reorder = true, MustReadSavedConfiguration = true })
+            {
+                PlantFixture.OnDialog(f =>
+                {
+                    ((Button)f.Controls.Find("BtnDncnet", true)[0]).PerformClick();
+                    PlantFixture.OnDialog(yes => { yes.DialogResult = DialogResult.Yes; PlantFixture.OnDialog(done => done.DialogResult = DialogResult.OK, form); }, form);
+                    ((Button)f.Controls.Find("BtnOk", true)[0]).PerformClick();
+                });
+                Assert.Equal(DialogResult.OK, form.ShowDialog());
+            }
+            Assert.Equal("Tournage", plant.Scalar("SELECT a.Name FROM T_Machine m JOIN T_Atelier a ON a.ID = m.IDAtelier WHERE m.Name = 'T01'"));
+        }
+
+        /// <summary>
+        /// The server's tree menu (shown when AteliersDir is writable) offers its jobs.
+        /// </summary>
+        [Fact]
+        public void ServerMenuOffersItsJobs()
+        {
+            var menu = plant.Field<TreeViewContextMenu>("tvContextMenu");
+            menu.Show(Node("tvStandard", "Server1"), System.Drawing.Point.Empty, plant.Main.Entreprise.ServeurList.First(s => s.Name == "Server1"));
+            Assert.Equal(new[] { "lib_2", "lib_5", "lib_4", "lib_7" }.Select(k => Globals.Lang.GetMsg(k)), menu.Items.Cast<ToolStripItem>().Select(i => i.Text));
+            menu.Close();
+        }
+
+        /// <summary>
+        /// A workshop added from the server's node through the plant server shows in the tree once
+        /// "show all groups" is on (it holds no machine yet).
+        /// </summary>
+        [Fact]
+        public void WorkshopAddedFromTheServerNodeShows()
+        {
+            var form = new FormNewAtelierGroupe();
+            PlantFixture.OnDialog(f => { f.Controls["tblNom"].Text = "Tournage"; ((Button)f.Controls["btnOk"]).PerformClick(); });
+            Assert.Equal(DialogResult.OK, form.ShowDialog(Node("tvStandard", "Server1")));
+
+            Assert.Equal(1, Convert.ToInt32(plant.Scalar("SELECT COUNT(*) FROM T_Atelier WHERE Name = 'Tournage' AND IDServeur = 1")));
+            var showAll = plant.Field<ToolStripMenuItem>("mAfficherTousLesGroupes");
+            showAll.PerformClick();
+            Assert.True(PlantFixture.WaitFor(() => Node("tvStandard", "Tournage") != null));
+            showAll.PerformClick();
+        }
+
+        /// <summary>
+        /// A machine added to a personal group from its node is stored on the machine's row.
+        /// </summary>
+        [Fact]
+        public void MachineAddedToAPersonalGroup()
+        {
+            var form = new FormNewMachine();
+            PlantFixture.OnDialog(f =>
+            {
+                var list = (ComboBox)f.Controls["cboMachine"];
+                list.SelectedItem = list.Items.Cast<MainMachine>().First(m => m.Name == "M01");
+                ((Button)f.Controls["btnOk"]).PerformClick();
+            });
+            Assert.Equal(DialogResult.OK, form.ShowDialog(Node("tvPerso", "M02").Parent));
+            Assert.Equal(1, Convert.ToInt32(plant.Scalar("SELECT IDGroupePerso FROM T_Machine WHERE Name = 'M01'")));
+        }
+
+        /// <summary>
+        /// A file dropped on the DNCNet label with a NET1 machine selected lands in its NET folder.
+        /// </summary>
+        [Fact]
+        public void FileDroppedForANet1Machine()
+        {
+            string file = Path.Combine(plant.Root, "O4000.dnc");
+            File.WriteAllText(file, "O4000\nM30\n");
+            TreeNode m01 = Node("tvStandard", "M01");
+            m01.EnsureVisible();
+            Invoke("tv_MouseDown", m01.TreeView, new MouseEventArgs(MouseButtons.Left, 1, m01.Bounds.X + 2, m01.Bounds.Y + 2, 0));
+            Invoke("Form_DragDrop", null, new DragEventArgs(new DataObject(DataFormats.FileDrop, new[] { file }), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy));
+            Assert.True(File.Exists(Path.Combine(plant.Plant, "NET", "M01", "O4000.dnc")));
+        }
+
+        /// <summary>
+        /// The manufacturing orders screen of a workshop reads each machine's 4715 file.
+        /// </summary>
+        [Fact]
+        public void ManufacturingOrdersReadThe4715File()
+        {
+            File.WriteAllText(Path.Combine(plant.Plant, "M01", "M01-4715.dnc"), "(OF1234)\n(PIECE-7)\n(0010)\n(O1000)\n");
+            using (var form = new FormShowManufacturingOrder(Node("tvStandard", "M01").Parent))
+            {
+                form.Show();
+                var orders = ((BrightIdeasSoftware.ObjectListView)form.Controls.Find("OlvManufacturingOrder", true)[0]).Objects.Cast<FormShowManufacturingOrder.ModelManufacturingOrder>().ToList();
+                Assert.Equal("OF1234/PIECE-7/M01", string.Join("|", orders.Select(o => o.ManufacturingOrder + "/" + o.Article + "/" + o.Machine)));
+            }
+        }
+
+        /// <summary>
+        /// The log files screen searches the DNC logs of the server by date and text.
+        /// </summary>
+        [Fact]
+        public void LogFilesFindALineByDate()
+        {
+            string logDir = Path.Combine(plant.Plant, "Dncnet_Log");
+            File.WriteAllText(Path.Combine(logDir, DateTime.Now.ToString("yyyyMM") + " DNC.log"),
+                DateTime.Now.AddDays(-40).ToString("yyyy-MM-dd HH:mm:ss") + "\tM01 envoi O1000\n" + DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss") + "\tM01 envoi O2000\n");
+            var server = plant.Main.Entreprise.ServeurList.First(s => s.Name == "Server1");
+            using (var form = new FormLogFiles(server))
+            {
+                form.Show();
+                ((DateTimePicker)form.Controls.Find("dtpFrom", true)[0]).Value = DateTime.Now.AddDays(-1);
+                ((RadioButton)form.Controls.Find("rbDnc", true)[0]).Checked = true;
+                form.Controls.Find("tbSearch", true)[0].Text = "m01";
+                ((Button)form.Controls.Find("btnSearch", true)[0]).PerformClick();
+                string found = form.Controls.Find("tbFile", true)[0].Text;
+                Assert.Contains("O2000", found);
+                Assert.DoesNotContain("O1000", found);
+            }
+        }
+
+        /// <summary>
+        /// DncNet HW Ping sends ICMP to the machine's address (dncnet.ini [1], here this machine).
+        /// </summary>
+        [Fact]
+        public void DncPingAnswers()
+        {
+            PlantFixture.OnDialog(f => f.Close());
+            Assert.True(HwCommunicationTools.PingHwCommand(plant.Main, plant.Main.Entreprise.MachineList.First(m => m.Name == "M01"), false, false));
+        }
+
+        /// <summary>
+        /// DncNet HW Reset connects to port 8888 of the machine's address (dncnet.ini [1]).
+        /// </summary>
+        [Fact]
+        public void DncResetReachesTheDevice()
+        {
+            var device = new TcpListener(IPAddress.Loopback, 8888);
+            device.Start();
+            try
+            {
+                var accepted = device.AcceptTcpClientAsync();
+                PlantFixture.OnDialog(f => f.Close());
+                HwCommunicationTools.ResetHwCommand(plant.Main, plant.Main.Entreprise.MachineList.First(m => m.Name == "M01"), false);
+                Assert.True(accepted.Wait(5000));
+            }
+            finally
+            {
+                device.Stop();
+            }
+        }
+
+        /// <summary>
+        /// A user created with a password, put in a new group given the Ica right 2, holds that right.
+        /// </summary>
+        [Fact]
+        public void UserGetsTheRightOfItsGroup()
+        {
+            Assert.True(UserManager.AddUser("op1", "secret", Guid.NewGuid(), true));
+            Assert.True(UserManager.AddUserGroup("Régleurs", ""));
+            InternalUser user = UserManager.GetUser("op1");
+            UserGroup group = UserManager.GetGroup("Régleurs");
+            Assert.True(UserManager.AddUserToGroup(user, group, out bool added) && added);
+            Assert.True(UserManager.VerifyPassword(user, "secret"));
+            Assert.True(UserManager.GetFeatureIDs());
+            Assert.True(UserManager.ChangeGroupRight(group.ID, UserManager.GetUserGroupFeature("IcaRight"), 2, ""));
+            Globals.UserLogin.ICAMUsers = Enumerations.UserType.TRUE;
+            try
+            {
+                Assert.Equal(2, UserManager.UserRightForFeature(user, "IcaRight", out string byGroup, ""));
+                Assert.Equal("Régleurs", byGroup);
+            }
+            finally
+            {
+                Globals.UserLogin.ICAMUsers = Enumerations.UserType.FALSE;
+            }
+        }
+
+        /// <summary>
+        /// The language switch relabels the window and keeps the choice in the user's ini.
+        /// </summary>
+        [Fact]
+        public void LanguageSwitchRelabels()
+        {
+            plant.Field<ToolStripMenuItem>("mnuEn").PerformClick();
+            Assert.Equal("Add a server", Globals.Lang.GetMsg("lib_0"));
+            Assert.Contains("LANGUAGE=E", File.ReadAllText(Path.Combine(Globals.AppParams.UserDataPath, "brideRia.ini")));
+            plant.Field<ToolStripMenuItem>("mnuFr").PerformClick();
+        }
+    }
+}
