@@ -49,35 +49,6 @@ namespace brideRia
         }
 
         /// <summary>
-        /// Mono has no Windows ACLs (Directory.GetAccessControl throws, so the Utils checks always
-        /// say no): there the user's access is told by the ReadOnly attribute Mono sets from it,
-        /// and, for reading, by opening the folder's IdentLine file as Utils does.
-        /// </summary>
-        internal static readonly bool IsMono = Type.GetType("Mono.Runtime") != null;
-
-        internal static bool HasWritePermissionOnDir(string path)
-        {
-            if (!IsMono)
-                return Utils.HasWritePermissionOnDir(path);
-            return System.IO.Directory.Exists(path) && (System.IO.File.GetAttributes(path) & System.IO.FileAttributes.ReadOnly) == 0;
-        }
-
-        internal static bool HasReadPermissionOnDir(string path, string extdnc)
-        {
-            if (!IsMono)
-                return Utils.HasReadPermissionOnDir(path, extdnc);
-            try
-            {
-                System.IO.File.OpenRead(path + @"\IdentLine" + extdnc).Dispose();
-                return true;
-            }
-            catch
-            {
-                return false;
-            }
-        }
-
-        /// <summary>
         /// Created lazily on first access, so it exists even before Init has run; not guarded
         /// against concurrent first access.
         /// </summary>

@@ -206,7 +206,7 @@ namespace brideRia
                 {
                     // Read rights are checked on the machine's folder under the server data
                     // directory, for example DataDir + "\M01".
-                    hasReadPermissionOnDir = Globals.HasReadPermissionOnDir(Serveur.DataDir + "\\" + Name, Serveur.ExtDnc);
+                    hasReadPermissionOnDir = Utils.HasReadPermissionOnDir(Serveur.DataDir + "\\" + Name, Serveur.ExtDnc);
                     alreadyTested = true;
                 }
             }

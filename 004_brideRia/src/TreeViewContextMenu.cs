@@ -53,7 +53,7 @@ namespace brideRia
         /// </summary>
         public void Show(object aSender, Point pt, MainServeur currentServer)
         {
-            if (currentServer == null ||(currentServer != null && Globals.HasWritePermissionOnDir(currentServer.AteliersDir)))
+            if (currentServer == null ||(currentServer != null && Utils.HasWritePermissionOnDir(currentServer.AteliersDir)))
             {
                 // These values are cached before Init because the menu builders test clientName.
                 // With no server they become empty strings, so no client-specific entry is added.

@@ -777,6 +777,8 @@ namespace syreTix
         }
         #endregion
         #region HasReadPermissionOnDir
+        private static readonly bool IsMono = Type.GetType("Mono.Runtime") != null;
+
         /// <summary>
         /// Check si l'utilisateur a le droit de lire le répertoire.
         /// </summary>
@@ -784,6 +786,12 @@ namespace syreTix
         /// <returns></returns>
         public static bool HasReadPermissionOnDir(string path, string extdnc)
         {
+            // Mono has no Windows ACLs (GetAccessControl throws): opening the IdentLine file tells.
+            if (IsMono)
+            {
+                try { File.OpenRead(path + @"\IdentLine" + extdnc).Dispose(); return true; }
+                catch { return false; }
+            }
             var writeAllow = false;
             var writeDeny = false;
             try
@@ -830,6 +838,9 @@ namespace syreTix
         /// <returns></returns>
         public static bool HasWritePermissionOnDir(string path)
         {
+            // Mono has no Windows ACLs: it sets the ReadOnly attribute from the user's write access.
+            if (IsMono)
+                return Directory.Exists(path) && (File.GetAttributes(path) & FileAttributes.ReadOnly) == 0;
             var writeAllow = false;
             var writeDeny = false;
             try
