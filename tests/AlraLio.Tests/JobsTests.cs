@@ -138,7 +138,7 @@ namespace AlraLio.Tests
         /// Paramètres > note types > add: a custom type with one label is stored, its template file is written,
         /// and "Ajout note" offers it.
         /// </summary>
-        [Fact(Skip = "blocked by 004: IcamNet_Model.csdl T_Type.KeyCode/Description lack MaxLength, FormNoteTypeDetail.SetMaxLength throws in Load (/tmp/agent/need-004.txt)")]
+        [Fact]
         public void AddedCustomNoteTypeIsOfferedWithItsTemplate()
         {
             var ui = plant.Plugin.Instance.MainUserControl;
@@ -149,6 +149,7 @@ namespace AlraLio.Tests
                     ((T_Type)detail.GetType().GetProperty("ActNoteType").GetValue(detail)).KeyCode = "VIDANGE";
                     ((CheckBox)detail.Controls.Find("chbLine1", true)[0]).Checked = true;
                     detail.Controls.Find("tbLabel1", true)[0].Text = "Huile";
+                    detail.Controls.Find("tbLabelNote", true)[0].Text = "Remarque";
                     ((Button)detail.Controls.Find("BtnOk", true)[0]).PerformClick();
                 });
                 PlantFixture.Call(list.Controls.OfType<CtlNoteTypeList>().First(), "bindingNavigatorAddNewItem_Click", list, EventArgs.Empty);
