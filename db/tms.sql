@@ -1,5 +1,5 @@
 -- TMS (008 TmsnetPlugin): the kit tools table of TMSNET_DBEntities (EF6, TmsnetPlugin.TMSLiveTool) and sample rows
--- the machines would write: tool failures of the sample machines M1/M2 (TMSSettings_History: ToolFailure 1-999
+-- the machines would write: tool failures of the sample machines M01/M02 (TMSSettings_History: ToolFailure 1-999
 -- open, 0 or >= 1000 treated), current tool settings (TMSSettings), kit tools, and the duplicate counters
 -- (MACHINE_STATUS 'DOUBLON') read by the plugin's duplicate counter.
 CREATE TABLE [dbo].[TMSLiveTool] (
@@ -28,21 +28,21 @@ CREATE TABLE [dbo].[TMSLiveTool] (
 )
 GO
 INSERT INTO [dbo].[TMSSettings_History] ([MachineName], [ToolNr], [KitName], [ToolFailure], [RequestUser], [RequestDate], [DataTool01], [DataTool15])
-VALUES (N'M1', N'005', N'K-0001', 1, N'op1', GETDATE(), N'Atelier1', N'PL-100')
+VALUES (N'M01', N'005', N'K-0001', 1, N'op1', GETDATE(), N'Atelier1', N'PL-100')
 INSERT INTO [dbo].[TMSSettings_History] ([MachineName], [ToolNr], [KitName], [ToolFailure], [RequestUser], [RequestDate], [DataTool01], [DataTool15])
-VALUES (N'M1', N'012', N'K-0002', 2, N'op1', GETDATE(), N'Atelier1', N'PL-100')
+VALUES (N'M01', N'012', N'K-0002', 2, N'op1', GETDATE(), N'Atelier1', N'PL-100')
 INSERT INTO [dbo].[TMSSettings_History] ([MachineName], [ToolNr], [KitName], [ToolFailure], [RequestUser], [RequestDate], [DataTool01], [DataTool15])
-VALUES (N'M2', N'005', N'K-0001', 3, N'op2', GETDATE(), N'Atelier1', N'PL-200')
+VALUES (N'M02', N'005', N'K-0001', 3, N'op2', GETDATE(), N'Atelier1', N'PL-200')
 INSERT INTO [dbo].[TMSSettings_History] ([MachineName], [ToolNr], [KitName], [ToolFailure], [RequestUser], [RequestDate], [ProcessingUser], [ProcessingDate],
     [DataTool01], [DataTool03], [DataTool10], [DataTool11], [DataTool12], [DataTool13], [DataTool14])
-VALUES (N'M2', N'007', N'K-0001', 1001, N'op2', '2026-01-05 08:00:00', N'chef', '2026-01-05 09:30:00', N'Atelier1', N'VQZ-C', N'7', N'120', N'0.03', N'R0.2', N'TAS3')
+VALUES (N'M02', N'007', N'K-0001', 1001, N'op2', '2026-01-05 08:00:00', N'chef', '2026-01-05 09:30:00', N'Atelier1', N'VQZ-C', N'7', N'120', N'0.03', N'R0.2', N'TAS3')
 INSERT INTO [dbo].[TMSSettings_History] ([MachineName], [ToolNr], [KitName], [ToolFailure], [RequestUser], [RequestDate], [DataTool01], [DataTool15])
-VALUES (N'M2', N'012', N'K-0003', 1, N'op2', GETDATE(), N'Atelier1', N'PL-100')
+VALUES (N'M02', N'012', N'K-0003', 1, N'op2', GETDATE(), N'Atelier1', N'PL-100')
 GO
 INSERT INTO [dbo].[TMSSettings] ([MachineName], [ToolNr], [LastValuesUpdateDate], [Value01], [Value02], [KitNameDetected], [ToolLifeCounter], [CycleCounter])
-VALUES (N'M1', N'005', GETDATE(), N'150.5', N'0.02', N'K-0001', 320, 41)
+VALUES (N'M01', N'005', GETDATE(), N'150.5', N'0.02', N'K-0001', 320, 41)
 INSERT INTO [dbo].[TMSSettings] ([MachineName], [ToolNr], [LastValuesUpdateDate], [Value01], [Value02], [KitNameDetected], [ToolLifeCounter], [CycleCounter])
-VALUES (N'M2', N'012', GETDATE(), N'98', N'0.01', N'K-0002', 75, 12)
+VALUES (N'M02', N'012', GETDATE(), N'98', N'0.01', N'K-0002', 75, 12)
 GO
 INSERT INTO [dbo].[TMSLiveTool] ([DataTool01], [DataTool02], [DataTool03], [DataTool04], [DataTool05], [DataTool06], [DataTool07], [DataTool10], [DataTool19])
 VALUES (N'PL-100', N'0003', N'005', N'12', N'150.5', N'0.02', N'TAS1', N'VQZ-A', N'R0.8')
@@ -52,6 +52,6 @@ INSERT INTO [dbo].[TMSLiveTool] ([DataTool01], [DataTool02], [DataTool03], [Data
 VALUES (N'PL-100', N'0001', N'005', N'12', N'150.5', N'0.02', N'TAS1', N'VQZ-A', N'R0.8')
 GO
 INSERT INTO [dbo].[MACHINE_STATUS_VARIABLE] ([Variable]) VALUES ('DOUBLON')
-INSERT INTO [dbo].[MACHINE_STATUS] ([MachineName], [Variable], [Value]) VALUES ('M1', 'DOUBLON', '2')
-INSERT INTO [dbo].[MACHINE_STATUS] ([MachineName], [Variable], [Value]) VALUES ('M2', 'DOUBLON', '1')
+INSERT INTO [dbo].[MACHINE_STATUS] ([MachineName], [Variable], [Value]) VALUES ('M01', 'DOUBLON', '2')
+INSERT INTO [dbo].[MACHINE_STATUS] ([MachineName], [Variable], [Value]) VALUES ('M02', 'DOUBLON', '1')
 GO

@@ -1057,6 +1057,7 @@ namespace brideRia
         {
             bool retVal = false;
             int retVal_none = userGroupFeature.Feature.Equals(FEATURE_DNC) || userGroupFeature.Feature.Equals(FEATURE_MDE) ? -1 : 0;
+            ResetLoadedLists();
 
             if (droit <= retVal_none)
             {

@@ -398,7 +398,8 @@ namespace brideRia
                 sw.Write(strReport);
                 sw.Close();
                 // The report is opened with the shell's default handler for .html files.
-                Process.Start(new ProcessStartInfo(strFileUserReport) { UseShellExecute = true });
+                // Mono's shell open runs no opener for a document: there the desktop's one (xdg-open) is called.
+                Process.Start(Environment.OSVersion.Platform == PlatformID.Unix ? new ProcessStartInfo("xdg-open", "\"" + strFileUserReport + "\"") : new ProcessStartInfo(strFileUserReport) { UseShellExecute = true });
             }
         }
 
@@ -425,7 +426,8 @@ namespace brideRia
                 sw.Write(strReport);
                 sw.Close();
                 // The CSV file is opened with whatever the shell associates with .csv.
-                Process.Start(new ProcessStartInfo(strFileUserGroupReport) { UseShellExecute = true });
+                // Mono's shell open runs no opener for a document: there the desktop's one (xdg-open) is called.
+                Process.Start(Environment.OSVersion.Platform == PlatformID.Unix ? new ProcessStartInfo("xdg-open", "\"" + strFileUserGroupReport + "\"") : new ProcessStartInfo(strFileUserGroupReport) { UseShellExecute = true });
             }
         }
 

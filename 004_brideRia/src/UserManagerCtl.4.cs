@@ -685,6 +685,9 @@ namespace brideRia
 			tabPageToShowInEditMode.SuspendLayout();
 			// All pages are removed and then re-added in a fixed order, so indexes 0, 1 and 2
 			// always mean users, groups and features in view mode.
+			// Focus leaves the pages first: under Mono, removing the page that holds it moves it to
+			// the emptied tab control, which then fails on its selected page.
+			this.tabControlUserGroupFeature.Focus();
 			while(this.tabControlUserGroupFeature.TabCount > 0)
             {
 				this.tabControlUserGroupFeature.TabPages.Remove(this.tabControlUserGroupFeature.TabPages[0]);

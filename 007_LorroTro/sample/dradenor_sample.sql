@@ -1,4 +1,4 @@
--- Sample data of the Dradenor plugin (007): the maintenance of the sample plant's machines M1 and M2.
+-- Sample data of the Dradenor plugin (007): the maintenance of the sample plant's machines M01 and M02.
 -- Run on the icamnet database once db/*.sql built it (the tests of 007 load it into their database).
 INSERT INTO [dbo].[TreeNodeType] ([TreeType], [TreeLevel], [TreeNodeTypeName], [Description]) VALUES (1, 0, 'Site', 'Plant site')
 INSERT INTO [dbo].[TreeNodeType] ([TreeType], [TreeLevel], [TreeNodeTypeName], [Description]) VALUES (1, 1, 'Hall', 'Workshop hall')
@@ -16,9 +16,9 @@ INSERT INTO [dbo].[EquipmentType] ([EquipmentTypeName], [NameF], [NameD], [NameE
 INSERT INTO [dbo].[EquipmentType] ([EquipmentTypeName], [NameF], [NameD], [NameE], [Description]) VALUES ('Pump', 'Pompe', 'Pumpe', 'Pump', 'Hydraulic pump')
 INSERT INTO [dbo].[Supplier] ([SupplierName], [SupplierShortName], [IsMachineSupplier], [Email], [HomePage]) VALUES ('Machines SA', 'MSA', 1, 'sales@machines.example', 'machines.example')
 INSERT INTO [dbo].[Supplier] ([SupplierName], [SupplierShortName], [IsMachineSupplier], [Email], [HomePage]) VALUES ('Lubricants Ltd', 'LUB', 0, 'orders@lubricants.example', 'lubricants.example')
-INSERT INTO [dbo].[Equipment] ([EquipmentName], [EquipmentState], [Description], [Mark], [Model], [Criticality], [IcamnetID], [DepartmentID], [EquipmentGroupID], [EquipmentTypeID], [SupplierID], [TreeLocationID], [TreeOrganisationID], [TreeTechniqueID]) VALUES ('M1', 0, '5-axis milling machine', 'Machines SA', 'MX5', 2, 1, 1, 1, 1, 1, 2, 3, 4)
-INSERT INTO [dbo].[Equipment] ([EquipmentName], [EquipmentState], [Description], [Mark], [Model], [Criticality], [IcamnetID], [DepartmentID], [EquipmentGroupID], [EquipmentTypeID], [SupplierID], [TreeLocationID]) VALUES ('M2', 0, '3-axis milling machine', 'Machines SA', 'MX3', 1, 2, 1, 1, 1, 1, 2)
-INSERT INTO [dbo].[Equipment] ([EquipmentName], [EquipmentState], [Description], [Criticality], [ParentEquipmentID], [EquipmentGroupID], [EquipmentTypeID]) VALUES ('M1 coolant pump', 0, 'Coolant pump of M1', 1, 1, 1, 2)
+INSERT INTO [dbo].[Equipment] ([EquipmentName], [EquipmentState], [Description], [Mark], [Model], [Criticality], [IcamnetID], [DepartmentID], [EquipmentGroupID], [EquipmentTypeID], [SupplierID], [TreeLocationID], [TreeOrganisationID], [TreeTechniqueID]) VALUES ('M01', 0, '5-axis milling machine', 'Machines SA', 'MX5', 2, 1, 1, 1, 1, 1, 2, 3, 4)
+INSERT INTO [dbo].[Equipment] ([EquipmentName], [EquipmentState], [Description], [Mark], [Model], [Criticality], [IcamnetID], [DepartmentID], [EquipmentGroupID], [EquipmentTypeID], [SupplierID], [TreeLocationID]) VALUES ('M02', 0, '3-axis milling machine', 'Machines SA', 'MX3', 1, 2, 1, 1, 1, 1, 2)
+INSERT INTO [dbo].[Equipment] ([EquipmentName], [EquipmentState], [Description], [Criticality], [ParentEquipmentID], [EquipmentGroupID], [EquipmentTypeID]) VALUES ('M01 coolant pump', 0, 'Coolant pump of M01', 1, 1, 1, 2)
 INSERT INTO [dbo].[MaintenanceMap] ([MaintenanceMapName], [Description], [Year], [MaintenanceType]) VALUES ('Milling preventive', 'Preventive maintenance of the milling machines', 2026, 1)
 INSERT INTO [dbo].[MaintenanceProcedure] ([MaintenanceProcedureName], [Description], [Priority], [Criticality], [Interval], [IntervalUnit], [PreferedDay], [MaintenanceMapID]) VALUES ('Weekly check', 'Weekly lubrication check', 2, 1, 1, 2, 1, 1)
 INSERT INTO [dbo].[MaintenanceOperation] ([MaintenanceOperationName], [Description], [Duration], [NeedExtern]) VALUES ('Check oil level', 'Spindle oil level', 10, 0)

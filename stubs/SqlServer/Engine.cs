@@ -162,8 +162,11 @@ namespace SqlServerStandIn
                     Views();
                     try
                     {
+                        // db/*.sql into every database, then db/<database name>/*.sql (sample rows) into that one only
                         if (Directory.Exists(SchemaDir))
-                            foreach (var f in Directory.GetFiles(SchemaDir, "*.sql").OrderBy(x => x, StringComparer.Ordinal))
+                            foreach (var f in Directory.GetFiles(SchemaDir, "*.sql").OrderBy(x => x, StringComparer.Ordinal)
+                                .Concat(Directory.GetDirectories(SchemaDir).Where(d => Path.GetFileName(d).Equals(DbName, StringComparison.OrdinalIgnoreCase))
+                                    .SelectMany(d => Directory.GetFiles(d, "*.sql").OrderBy(x => x, StringComparer.Ordinal))))
                                 foreach (var batch in System.Text.RegularExpressions.Regex.Split(File.ReadAllText(f), @"^\s*GO\s*$", System.Text.RegularExpressions.RegexOptions.Multiline | System.Text.RegularExpressions.RegexOptions.IgnoreCase))
                                     if (batch.Trim().Length > 0) Batch(batch, new Dictionary<string, Var>(StringComparer.OrdinalIgnoreCase), new NullSink(), false);
                     }
@@ -230,7 +233,7 @@ namespace SqlServerStandIn
         // ---- entry points
         public void Batch(string sql, Dictionary<string, Var> vars, ISink sink, bool inProc)
         {
-            var t = Lexer.Tokenize(sql);
+            var t = Joins.Nest(Lexer.Tokenize(sql));
             var c = new Ctx { T = t, Src = sql, Vars = vars, Sink = sink, InProc = inProc };
             try { foreach (var st in new Parser(t).ParseAll()) Run(st, c); }
             catch (ReturnSignal) { }

@@ -94,6 +94,97 @@ namespace SqlServerStandIn
         public static bool W(Tok t, string w) { return t.K == TK.Word && string.Equals(t.S, w, StringComparison.OrdinalIgnoreCase); }
     }
 
+    /// <summary>T-SQL nested joins, "A JOIN B JOIN C ON b_c ON a_b" (each ON closes the nearest open JOIN), which
+    /// SQLite does not parse: rewritten to parenthesised join groups, "A JOIN (B JOIN C ON b_c) ON a_b".</summary>
+    public static class Joins
+    {
+        static readonly HashSet<string> ends = new HashSet<string>(StringComparer.OrdinalIgnoreCase)
+        { "WHERE", "GROUP", "ORDER", "HAVING", "UNION", "EXCEPT", "INTERSECT", "OPTION", "FOR", "SELECT", "INSERT", "UPDATE", "DELETE", "SET",
+          "IF", "ELSE", "BEGIN", "END", "DECLARE", "EXEC", "EXECUTE", "RETURN", "WHILE", "PRINT", "RAISERROR", "COMMIT", "ROLLBACK", "CREATE", "DROP", "ALTER", "TRUNCATE" };
+
+        public static List<Tok> Nest(List<Tok> t)
+        {
+            if (!t.Any(k => Lexer.W(k, "ON"))) return t;
+            var o = new List<Tok>();
+            Emit(t, 0, t.Count, o);
+            return o;
+        }
+
+        static void Emit(List<Tok> t, int s, int e, List<Tok> o)
+        {
+            for (int i = s; i < e; i++)
+            {
+                if (t[i].IsOp("(")) { int m = Lexer.Match(t, i, e); o.Add(t[i]); Emit(t, i + 1, m, o); if (m < e) o.Add(t[m]); i = m; continue; }
+                o.Add(t[i]);
+                if (!Lexer.W(t[i], "FROM")) continue;
+                int f = i + 1;
+                for (; f < e; f++)
+                {
+                    if (t[f].IsOp("(")) f = Lexer.Match(t, f, e);
+                    else if (t[f].IsOp(";") || t[f].K == TK.Word && ends.Contains(t[f].S)) break;
+                }
+                f = Math.Min(f, e); // an unclosed "(" runs to the end
+                From(t, i + 1, f, o);
+                i = f - 1;
+            }
+        }
+
+        /// <summary>Length of the join operator at i ([INNER|LEFT|RIGHT|FULL [OUTER]|CROSS] JOIN), 0 when none.</summary>
+        static int JoinOp(List<Tok> t, int i, int e)
+        {
+            int j = i;
+            while (j < e && j - i < 3 && t[j].K == TK.Word && (Lexer.W(t[j], "INNER") || Lexer.W(t[j], "LEFT") || Lexer.W(t[j], "RIGHT") || Lexer.W(t[j], "FULL") || Lexer.W(t[j], "OUTER") || Lexer.W(t[j], "CROSS"))) j++;
+            return j < e && Lexer.W(t[j], "JOIN") ? j - i + 1 : 0;
+        }
+
+        static void From(List<Tok> t, int s, int e, List<Tok> o)
+        {
+            // items at depth 0: join operators, ON conditions and table sources
+            var items = new List<int[]>(); int open = 0, most = 0;
+            for (int i = s; i < e;)
+            {
+                int n = JoinOp(t, i, e), j = i + Math.Max(n, 1);
+                if (n == 0)
+                    for (; j < e; j++)
+                    {
+                        if (t[j].IsOp("(")) { j = Lexer.Match(t, j, e); continue; }
+                        if (JoinOp(t, j, e) > 0 || Lexer.W(t[j], "ON") || Lexer.W(t[j], "APPLY") || t[j].IsOp(",")) break;
+                    }
+                j = Math.Min(j, e);
+                if (Lexer.W(t[i], "APPLY") || t[i].IsOp(",")) { most = 0; break; }
+                bool cross = n > 0 && Lexer.W(t[i], "CROSS");
+                if (n > 0 && !cross) most = Math.Max(most, ++open);
+                if (Lexer.W(t[i], "ON")) open--;
+                items.Add(new[] { i, j, n > 0 ? (cross ? 2 : 1) : Lexer.W(t[i], "ON") ? 3 : 0 });
+                i = j;
+            }
+            if (most < 2 || open != 0) { Emit(t, s, e, o); return; }
+            var operands = new Stack<List<Tok>>(); var ops = new Stack<int[]>(); var nested = new HashSet<List<Tok>>();
+            foreach (var it in items)
+            {
+                var x = new List<Tok>();
+                if (it[2] == 0) { Emit(t, it[0], it[1], x); operands.Push(x); if (ops.Count > 0 && ops.Peek()[2] == 2) Reduce(t, operands, ops, nested, null); }
+                else if (it[2] == 3) { Emit(t, it[0], it[1], x); Reduce(t, operands, ops, nested, x); }
+                else ops.Push(it);
+            }
+            o.AddRange(operands.Pop());
+        }
+
+        static void Reduce(List<Tok> t, Stack<List<Tok>> operands, Stack<int[]> ops, HashSet<List<Tok>> nested, List<Tok> on)
+        {
+            List<Tok> right = operands.Pop(), left = operands.Pop(), r = new List<Tok>(left);
+            int[] op = ops.Pop();
+            r.AddRange(t.GetRange(op[0], op[1] - op[0]));
+            bool wrap = nested.Contains(right);
+            if (wrap) r.Add(new Tok { K = TK.Op, S = "(", Pos = right[0].Pos, End = right[0].Pos });
+            r.AddRange(right);
+            if (wrap) r.Add(new Tok { K = TK.Op, S = ")", Pos = right[right.Count - 1].End, End = right[right.Count - 1].End });
+            if (on != null) r.AddRange(on);
+            nested.Add(r);
+            operands.Push(r);
+        }
+    }
+
     /// <summary>A column or variable type of SQL Server: kind i int, I bigint, s smallint, t tinyint, b bit, f float,
     /// r real, d decimal, D datetime, n nvarchar (Len -1 = max), x varbinary, g uniqueidentifier.</summary>
     public struct SqlType

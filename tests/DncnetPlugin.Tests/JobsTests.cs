@@ -3,6 +3,7 @@ using System.Linq;
 using System.Windows.Forms;
 using Xunit;
 using static DncnetPlugin.Tests.PlantFixture;
+using static Tests.Common.PlantFixtureBase;
 
 namespace DncnetPlugin.Tests
 {
@@ -19,7 +20,7 @@ namespace DncnetPlugin.Tests
         {
             f = fixture;
             grid = f.Find<DataGridView>("dgvIso");
-            f.Pm.ObjectSelected(new TreeNode("M1") { Tag = f.Server.Machines.Values.First(m => m.Name == "M1") });
+            f.Pm.ObjectSelected(new TreeNode("M01") { Tag = f.Server.Machines.Values.First(m => m.Name == "M01") });
         }
 
         string[] Listed()
@@ -49,22 +50,22 @@ namespace DncnetPlugin.Tests
         [Fact]
         public void SelectingAMachineListsItsPrograms()
         {
-            Assert.Contains("M1-PART1", Listed());
-            Assert.DoesNotContain("M1-PART1.not", Listed());
+            Assert.Contains("M01-PART1", Listed());
+            Assert.DoesNotContain("M01-PART1.not", Listed());
         }
 
         [Fact]
         public void LockWritesTheReasonAndUnlockRemovesTheLockFile()
         {
-            string lockFile = f.Path2("M1", "M1-PART2.edt");
-            Select("M1-PART2");
+            string lockFile = f.Path2("M01", "M01-PART2.edt");
+            Select("M01-PART2");
             Answering(() => Click("mnuIsoLock"), Type("réglage machine"));
             Assert.True(File.Exists(lockFile));
             Reason reason;
             Assert.True(Reason.TryToParse(File.ReadAllLines(lockFile)[0], out reason));
             Assert.Equal("réglage machine", reason.Ground);
 
-            Select("M1-PART2");
+            Select("M01-PART2");
             Answering(() => Click("mnuIsoUnlock"));
             Assert.False(File.Exists(lockFile));
         }
@@ -72,26 +73,26 @@ namespace DncnetPlugin.Tests
         [Fact]
         public void CopyIsFiledIntoThePotWithItsNewIdentLine()
         {
-            Select("M1-PART1");
+            Select("M01-PART1");
             Answering(() => Click("mnuIsoCopy"), Type("PART9"));
-            string copy = f.Path2("M1", "M1-PART9.dnc");
+            string copy = f.Path2("M01", "M01-PART9.dnc");
             Assert.True(WaitFor(() => File.Exists(copy)), "the server stand-in files the copy from Dncnet_I");
-            Assert.Contains("(M1-PART9)", File.ReadAllText(copy));
+            Assert.Contains("(M01-PART9)", File.ReadAllText(copy));
         }
     
         [Fact]
         public void DeleteMovesToTheTrashAndRecoverFilesItBack()
         {
-            string program = f.Path2("M1", "M1-PART3.dnc");
-            Select("M1-PART3");
+            string program = f.Path2("M01", "M01-PART3.dnc");
+            Select("M01-PART3");
             Answering(() => Click("mnuIsoDelete"), Reply(DialogResult.Yes));
             Assert.True(WaitFor(() => !File.Exists(program)));
-            Assert.Single(Directory.GetFiles(f.Path2("DncNet_Trash"), "M1-PART3_*.dnc"));
+            Assert.Single(Directory.GetFiles(f.Path2("DncNet_Trash"), "M01-PART3_*.dnc"));
 
             Answering(() => Click("mnuIsoRecover"), dialog =>
             {
                 var files = (DataGridView)dialog.Controls.Find("dgvFiles", true)[0];
-                files.CurrentCell = files.Rows.Cast<DataGridViewRow>().First(r => ((TrashFile)r.Cells["TrashFile"].Value).FileNameWithoutDate == "M1-PART3").Cells[0];
+                files.CurrentCell = files.Rows.Cast<DataGridViewRow>().First(r => ((TrashFile)r.Cells["TrashFile"].Value).FileNameWithoutDate == "M01-PART3").Cells[0];
                 ((Button)dialog.Controls.Find("btnRecover", true)[0]).PerformClick();
                 dialog.Close();
             });
@@ -112,13 +113,13 @@ namespace DncnetPlugin.Tests
             var parameters = typeof(MainClass).Assembly.GetType("DncnetPlugin.Globals").GetProperty("PluginParams", System.Reflection.BindingFlags.Static | System.Reflection.BindingFlags.NonPublic).GetValue(null);
             parameters.GetType().GetProperty("EditExePath").SetValue(parameters, editor);
 
-            Select("M1-PART4");
+            Select("M01-PART4");
             Answering(() => Click("mnuIsoOpen"));
             Assert.True(WaitFor(() => File.Exists(args) && File.ReadAllText(args).Length > 0));
             // One argument a line, as DncnetEdit receives them: an empty value stays an argument.
             string[] argv = File.ReadAllLines(args);
-            Assert.Equal(f.Plant + "\\Dncnet_Temp\\M1-PART4.edt", argv[0]);
-            Assert.Equal(new[] { "-renumtemplate", "M1", "-synchro", "", "-splitini", f.Plant + "\\M1\\EdtSplit.ini", "-DncNetCall", "true", "-dncInputDir", f.Plant + "\\Dncnet_I", "-dncInputExt" }, argv.Skip(1));
+            Assert.Equal(f.Plant + "\\Dncnet_Temp\\M01-PART4.edt", argv[0]);
+            Assert.Equal(new[] { "-renumtemplate", "M01", "-synchro", "", "-splitini", f.Plant + "\\M01\\EdtSplit.ini", "-DncNetCall", "true", "-dncInputDir", f.Plant + "\\Dncnet_I", "-dncInputExt" }, argv.Skip(1));
         }
     
         [Fact]
@@ -127,7 +128,7 @@ namespace DncnetPlugin.Tests
             var filter = f.Find<TextBox>("tbIsoFiltre");
             filter.Text = "art1";
             Handler("tbIsoFiltre_KeyDown", filter, new KeyEventArgs(Keys.Return));
-            Assert.Equal(new[] { "M1-PART1" }, Listed());
+            Assert.Equal(new[] { "M01-PART1" }, Listed());
             filter.Text = string.Empty;
             Handler("tbIsoFiltre_KeyDown", filter, new KeyEventArgs(Keys.Return));
         }
@@ -139,8 +140,8 @@ namespace DncnetPlugin.Tests
         [Fact]
         public void NoteEditIsSavedIntoThePotAndReleased()
         {
-            string note = f.Path2("M1", "M1-PART2.not");
-            Select("M1-PART2");
+            string note = f.Path2("M01", "M01-PART2.not");
+            Select("M01-PART2");
             var tabs = f.Find<TabControl>("tabCFiles");
             tabs.SelectedTab = tabs.TabPages["tpNote"];
             f.Find<Button>("btnEdit").PerformClick();
@@ -158,7 +159,7 @@ namespace DncnetPlugin.Tests
             f.Find<RadioButton>("rInfoHistoric").Checked = true;
             try
             {
-                var row = grid.Rows.Cast<DataGridViewRow>().First(r => (string)r.Cells["cIso"].Value == "M1-PART1");
+                var row = grid.Rows.Cast<DataGridViewRow>().First(r => (string)r.Cells["cIso"].Value == "M01-PART1");
                 Assert.Equal(2, row.Cells["cNbreChargement"].Value);
                 Assert.Equal("DUPONT", row.Cells["cUserDernierImport"].Value);
             }
@@ -171,7 +172,7 @@ namespace DncnetPlugin.Tests
         [Fact]
         public void AddUrlFilesAnInternetShortcutAmongTheProgramDocuments()
         {
-            Select("M1-PART1");
+            Select("M01-PART1");
             Answering(() => Click("urlToolStripMenuItem"), dialog =>
             {
                 var boxes = dialog.Controls.OfType<TextBox>().ToArray();
@@ -179,7 +180,7 @@ namespace DncnetPlugin.Tests
                 boxes[1].Text = "http://127.0.0.1/outils";
                 ((Button)dialog.AcceptButton).PerformClick();
             });
-            string url = f.Path2("M1", "DOC", "M1-PART1_fournisseur.url");
+            string url = f.Path2("M01", "DOC", "M01-PART1_fournisseur.url");
             Assert.True(WaitFor(() => File.Exists(url)));
             Assert.Contains("URL=http://127.0.0.1/outils", File.ReadAllText(url));
             Assert.Contains(f.Find<ListView>("lvDoc").Items.Cast<ListViewItem>(), i => i.Text == "fournisseur.url");
@@ -194,8 +195,8 @@ namespace DncnetPlugin.Tests
                 dialog.Controls.Find("txtDirName", true).OfType<TextBox>().First().Text = "ARCH2025";
                 dialog.Controls.Find("btnOk", true).OfType<Button>().First().PerformClick();
             });
-            Assert.True(Directory.Exists(f.Path2("M1", "ARCH2025", "DOC")));
-            Assert.True(Directory.Exists(f.Path2("M1", "ARCH2025", "IMG")));
+            Assert.True(Directory.Exists(f.Path2("M01", "ARCH2025", "DOC")));
+            Assert.True(Directory.Exists(f.Path2("M01", "ARCH2025", "IMG")));
         }
     
         /// <summary>Search in pot lists, in place of the pot, the programs holding the text.</summary>
@@ -209,7 +210,7 @@ namespace DncnetPlugin.Tests
                 search.Controls.Find("tbTxtToSearch", true).OfType<TextBox>().First().Text = "M8";
                 search.Controls.Find("btnSearch", true).OfType<Button>().First().PerformClick();
                 Assert.True(WaitFor(() => grid.Rows.Count == 1));
-                Assert.Equal("M1-PART2", grid.Rows[0].Cells["cIso"].Value);
+                Assert.Equal("M01-PART2", grid.Rows[0].Cells["cIso"].Value);
             }
             finally
             {
@@ -223,22 +224,22 @@ namespace DncnetPlugin.Tests
         [Fact]
         public void RefreshFromTheHostListsANewProgram()
         {
-            File.WriteAllText(f.Path2("M1", "M1-PART5.dnc"), "%\r\n(M1-PART5)\r\n%\r\n");
+            File.WriteAllText(f.Path2("M01", "M01-PART5.dnc"), "%\r\n(M01-PART5)\r\n%\r\n");
             f.Pm.MainEventOccurs(syreTix.VIcamNetPlugin.REFRESH_F5);
-            Assert.Contains("M1-PART5", Listed());
+            Assert.Contains("M01-PART5", Listed());
         }
     
         /// <summary>Duplicate takes the note, images and documents along under the new name.</summary>
         [Fact]
         public void DuplicateCopiesTheProgramWithItsNoteImagesAndDocuments()
         {
-            Select("M1-PART1");
+            Select("M01-PART1");
             Answering(() => Click("mnuIsoDuplicate"), Type("PART7"), Reply(DialogResult.Yes));
-            Assert.True(WaitFor(() => File.Exists(f.Path2("M1", "M1-PART7.dnc"))));
-            Assert.Contains("(M1-PART7)", File.ReadAllText(f.Path2("M1", "M1-PART7.dnc")));
-            Assert.True(File.Exists(f.Path2("M1", "M1-PART7.not")));
-            Assert.True(File.Exists(f.Path2("M1", "IMG", "M1-PART7_photo.png")));
-            Assert.True(File.Exists(f.Path2("M1", "DOC", "M1-PART7_gamme.pdf")));
+            Assert.True(WaitFor(() => File.Exists(f.Path2("M01", "M01-PART7.dnc"))));
+            Assert.Contains("(M01-PART7)", File.ReadAllText(f.Path2("M01", "M01-PART7.dnc")));
+            Assert.True(File.Exists(f.Path2("M01", "M01-PART7.not")));
+            Assert.True(File.Exists(f.Path2("M01", "IMG", "M01-PART7_photo.png")));
+            Assert.True(File.Exists(f.Path2("M01", "DOC", "M01-PART7_gamme.pdf")));
         }
     }
 }

@@ -24,7 +24,7 @@ namespace LorroTro.Tests
             Assert.Contains(list.Objects.Cast<HierarchicalWorkOrder>(), w => w.Name == "Spindle noise");
         }
 
-        /// <summary>Work orders: a breakdown added on M2 is Open (1); assigned to Jean Martin it becomes Assigned (2).</summary>
+        /// <summary>Work orders: a breakdown added on M02 is Open (1); assigned to Jean Martin it becomes Assigned (2).</summary>
         [Fact]
         public void BreakdownAddedThenAssignedMovesToAssigned()
         {
@@ -34,7 +34,7 @@ namespace LorroTro.Tests
             {
                 form.Controls.Find("FormWorkOrderDetailName", true)[0].Text = "Coolant leak";
                 var equipment = (ComboBox)form.Controls.Find("FormWorkOrderDetailEquipment", true)[0];
-                equipment.SelectedIndex = equipment.Items.Cast<object>().ToList().FindIndex(i => i.ToString() == "M2");
+                equipment.SelectedIndex = equipment.Items.Cast<object>().ToList().FindIndex(i => i.ToString() == "M02");
                 form.AcceptButton.PerformClick();
             });
             PlantFixture.Call(ctl, "BtnAddBreakdown_Click", null, EventArgs.Empty);
@@ -82,7 +82,7 @@ namespace LorroTro.Tests
             finally { f.Global("StoreModeTypeComplex", true); }
         }
     
-        /// <summary>Maintenance maps: generating the weekly map over 4 weeks makes 4 preventive work orders on M1 with a task per
+        /// <summary>Maintenance maps: generating the weekly map over 4 weeks makes 4 preventive work orders on M01 with a task per
         /// operation; the preview's OK keeps them, its Cancel would remove them.</summary>
         [Fact]
         public void GeneratingAMapMakesTheWorkOrdersOfThePeriod()
@@ -224,7 +224,7 @@ namespace LorroTro.Tests
                 Assert.True(((SplitContainer)calendar.Parent.Parent).Panel1Collapsed);
                 calendar.LoadDataAt(new DateTime(2026, 12, 17));
                 var rows = All<ListView>(calendar).First().Items.Cast<ListViewItem>();
-                Assert.Contains(rows, r => r.SubItems[1].Text == "Spindle noise" && r.SubItems[2].Text == "M1");
+                Assert.Contains(rows, r => r.SubItems[1].Text == "Spindle noise" && r.SubItems[2].Text == "M01");
                 calendar.LoadDataAt(new DateTime(2026, 12, 22));
                 Assert.DoesNotContain(All<ListView>(calendar).First().Items.Cast<ListViewItem>(), r => r.SubItems[1].Text == "Spindle noise");
             }
@@ -253,7 +253,7 @@ namespace LorroTro.Tests
             Func<object> lathe = () => list.Objects.Cast<object>().First(o => (int)o.GetType().GetProperty("EquipmentID").GetValue(o) == id);
             Assert.True(PlantFixture.WaitFor(() => list.Objects.Cast<object>().Any(o => (int)o.GetType().GetProperty("EquipmentID").GetValue(o) == id)));
 
-            f.Pm.ObjectSelected(new TreeNode { Tag = f.Server.MachineList.First(m => m.Name == "M1") });
+            f.Pm.ObjectSelected(new TreeNode { Tag = f.Server.MachineList.First(m => m.Name == "M01") });
             list.SelectedObject = lathe();
             PlantFixture.OnDialog(warning => warning.DialogResult = DialogResult.OK);
             PlantFixture.Call(ctl, "MnuEquipmentLink_Click", null, EventArgs.Empty);

@@ -27,12 +27,12 @@ namespace TmsnetPlugin.Tests
         public void SelectingAMachineListsItsFailuresAndF5RefreshesThem()
         {
             Assert.DoesNotContain(plant.Pm.GetAvailablePluginsInfos(), p => p.Contains("Tmsnet")); // no licence code in the sample
-            plant.Select(plant.Machine("M1"));
-            Assert.All(Rows(), r => Assert.Equal("M1", r.MachineName));
+            plant.Select(plant.Machine("M01"));
+            Assert.All(Rows(), r => Assert.Equal("M01", r.MachineName));
             Assert.Contains(Rows(), r => r.ToolNr == "012" && r.ToolFailure == 2);
             Assert.Equal(System.Drawing.Color.FromArgb(255, 230, 160).ToArgb(), plant.RowColor("ctlMainToolList", Rows().First(r => r.ToolFailure == 2)).ToArgb());
 
-            plant.Scalar("INSERT INTO TMSSettings_History (MachineName, ToolNr, ToolFailure, RequestDate) VALUES (@p0, @p1, @p2, GETDATE())", "M1", "031", 2);
+            plant.Scalar("INSERT INTO TMSSettings_History (MachineName, ToolNr, ToolFailure, RequestDate) VALUES (@p0, @p1, @p2, GETDATE())", "M01", "031", 2);
             plant.Pm.MainEventOccurs(syreTix.VIcamNetPlugin.REFRESH_F5);
             Assert.Contains(Rows(), r => r.ToolNr == "031");
         }
@@ -44,7 +44,7 @@ namespace TmsnetPlugin.Tests
         [Fact]
         public void TreatingAFailureWithItsKitSavesItThroughTheServer()
         {
-            plant.Select(plant.Machine("M1"));
+            plant.Select(plant.Machine("M01"));
             var tms = Rows().Single(r => r.ToolNr == "005" && r.ToolFailure == 1);
             string[] shown = null;
             PlantFixture.OnDialog(f =>
@@ -67,7 +67,7 @@ namespace TmsnetPlugin.Tests
         [Fact]
         public void CsvKitReadsTheLiveToolTableAndCancelLeavesTheFailureOpen()
         {
-            plant.Select(plant.Machine("M2"));
+            plant.Select(plant.Machine("M02"));
             var tms = Rows().Single(r => r.KitName == "K-0003");
             string[] shown = null;
             PlantFixture.OnDialog(f =>
@@ -86,7 +86,7 @@ namespace TmsnetPlugin.Tests
         [Fact]
         public void PdfKitIsPreviewedInTheTreatmentForm()
         {
-            plant.Select(plant.Machine("M1"));
+            plant.Select(plant.Machine("M01"));
             var tms = Rows().Single(r => r.KitName == "K-0002");
             Control preview = null;
             PlantFixture.OnDialog(f =>
@@ -116,8 +116,8 @@ namespace TmsnetPlugin.Tests
         [Fact]
         public void DuplicateCounterSumsAndResets()
         {
-            plant.Scalar("UPDATE MACHINE_STATUS SET Value = @p0 WHERE MachineName = 'M1' AND Variable = 'DOUBLON'", "2");
-            plant.Select(plant.Machine("M1"));
+            plant.Scalar("UPDATE MACHINE_STATUS SET Value = @p0 WHERE MachineName = 'M01' AND Variable = 'DOUBLON'", "2");
+            plant.Select(plant.Machine("M01"));
             var infos = plant.MenuItem("toolStripInfos");
             Assert.True(infos.Visible);
             Assert.Contains("3", infos.Text);
@@ -131,10 +131,10 @@ namespace TmsnetPlugin.Tests
         [Fact]
         public void ViewModulesSwitchAndLayoutIsSaved()
         {
-            plant.Select(plant.Machine("M1"));
+            plant.Select(plant.Machine("M01"));
             plant.MenuItem("TMSDefault").PerformClick();
             var settings = plant.Objects("ctlToolList").Cast<TMSSettings>().ToArray();
-            Assert.Equal(new[] { "M1" }, settings.Select(s => s.MachineName).Distinct());
+            Assert.Equal(new[] { "M01" }, settings.Select(s => s.MachineName).Distinct());
             Assert.True(((ToolStripMenuItem)plant.MenuItem("TMSDefault")).Checked);
             Assert.False(((ToolStripMenuItem)plant.MenuItem("TMSRenvevik")).Checked);
 
@@ -152,7 +152,7 @@ namespace TmsnetPlugin.Tests
             plant.Select(plant.Server);
             PlantFixture.OnDialog(f =>
             {
-                f.Controls.Find("tbPotCommun", true)[0].Text = "COMMUN";
+                f.Controls.Find("tbPotCommun", true)[0].Text = "POT1";
                 f.Controls.Find("tbKitName", true)[0].Text = "0001";
                 PlantFixture.OnDialog(box => box.DialogResult = DialogResult.OK);
                 f.DialogResult = DialogResult.OK;
@@ -160,8 +160,8 @@ namespace TmsnetPlugin.Tests
             var manageKit = plant.MenuItem("toolStripManageKit");
             manageKit.Enabled = true; // right 3 (UserLogin_LoggedUserChanged)
             manageKit.PerformClick();
-            Assert.False(File.Exists(Path.Combine(plant.Plant, "COMMUN", "COMMUN-KIT-0001.dnc")));
-            Assert.Single(Directory.GetFiles(Path.Combine(plant.Plant, "DncNet_Trash"), "COMMUN-0001_*.dnc"));
+            Assert.False(File.Exists(Path.Combine(plant.Plant, "POT1", "POT1-KIT-0001.dnc")));
+            Assert.Single(Directory.GetFiles(Path.Combine(plant.Plant, "DncNet_Trash"), "POT1-0001_*.dnc"));
             Assert.Equal(0, plant.Scalar("SELECT COUNT(*) FROM TMSLiveTool WHERE DataTool02 = @p0", "0001"));
         }
 
