@@ -114,8 +114,8 @@ namespace GarbeNex
                 int fieldStep = 0;
                 // Both fonts are read from fixed Windows paths; the call fails on a machine
                 // without Arial at those locations.
-                BaseFont arialBaseFont = BaseFont.CreateFont(@"c:\windows\fonts\arial.ttf", BaseFont.CP1252, false);
-                BaseFont arialBoldFont = BaseFont.CreateFont(@"c:\windows\fonts\arialbd.ttf", BaseFont.CP1252, false);
+                BaseFont arialBaseFont = BaseFont.CreateFont(File.Exists(@"c:\windows\fonts\arial.ttf") ? @"c:\windows\fonts\arial.ttf" : "/usr/share/fonts/truetype/dejavu/DejaVuSans.ttf", BaseFont.CP1252, false);
+                BaseFont arialBoldFont = BaseFont.CreateFont(File.Exists(@"c:\windows\fonts\arialbd.ttf") ? @"c:\windows\fonts\arialbd.ttf" : "/usr/share/fonts/truetype/dejavu/DejaVuSans-Bold.ttf", BaseFont.CP1252, false);
 
                 foreach (int[] inches in fieldsPositionArray)
                 {

@@ -360,7 +360,7 @@ namespace SqlServerStandIn
                     int m = Lexer.Match(t, i + 1, e);
                     string text = Function(k.S, t, i + 2, m, out bool isStr, out SqlType? castType);
                     if (text == null && isStr) text = k.S + "(" + Tr(t, i + 2, m) + ")";
-                    if (castType.HasValue) itemCast = castType;
+                    if (castType.HasValue) itemCast = o.Count > 0 && (o[o.Count - 1] == "+" || o[o.Count - 1] == "||") ? null : castType;
                     if (text != null)
                     {
                         if (o.Count > 0 && o[o.Count - 1] == "+" && isStr) o[o.Count - 1] = "||";
@@ -378,7 +378,7 @@ namespace SqlServerStandIn
                 if (k.IsOp("+"))
                 {
                     bool nextStr = i + 1 < e && (t[i + 1].K == TK.Str || t[i + 1].K == TK.Var && IsStringVar(t[i + 1].S));
-                    o.Add(lastStr || nextStr ? "||" : "+"); lastStr = false; continue;
+                    o.Add(lastStr || nextStr ? "||" : "+"); lastStr = false; itemCast = null; continue; // a sum or concatenation is not typed by one CAST in it
                 }
                 switch (k.K)
                 {
