@@ -339,6 +339,9 @@ namespace brideRia
                 }
                 finally
                 {
+                    // The splash closes before the login refreshes the trees: under Mono a tree that
+                    // expands while the splash thread pumps its own loop can wait for ever.
+                    SplashScreen.CloseScreen();
                     if ((Globals.UserLogin.ICAMUsers.Equals(UserType.TRUE) && (entrepriseOK)) || (Globals.UserLogin.ICAMUsers.Equals(UserType.AD) && (entrepriseOK)))
                     {
                         LogNtOrDefaultUser(true);
@@ -353,7 +356,6 @@ namespace brideRia
 
                     // Set in finally so that Form_DragDrop finds the list even when loading threw.
                     ToBeLockedFileExtensionList = GetFileExtentionsToBeLocked();
-                    SplashScreen.CloseScreen();
                 }
             }
         }
@@ -952,7 +954,8 @@ namespace brideRia
                 else
                 {
                     Globals.AppParams.TreeViewTabIndex = tabCTrees.SelectedIndex;
-                    currentTreeView = GetTabPageTreeView(e.TabPage);
+                    // In TEM mode tvTEM is no longer in tpTEM (see the form's design): it stays current.
+                    currentTreeView = GetTabPageTreeView(e.TabPage) ?? currentTreeView;
                     if (actSelectedPlugin.EndsWith("DNCNet") && !Globals.AppParams.LastDncnetTabIndex.Equals(e.TabPageIndex))
                     {
                         Globals.AppParams.LastDncnetTabIndex = e.TabPageIndex;

@@ -28,6 +28,12 @@ namespace brideRia
         {
             if (splashThread == null)
             {
+                // Mono's WinForms synchronization context posts to the thread that made it first: it
+                // is made here, on the caller's thread, so that it does not end with the splash thread.
+                if (SynchronizationContext.Current == null)
+                {
+                    SynchronizationContext.SetSynchronizationContext(new WindowsFormsSynchronizationContext());
+                }
                 splashThread = new Thread(DoShowSplash);
                 // A background thread does not keep the process alive if the splash is never
                 // closed.

@@ -424,6 +424,12 @@ namespace syreTix
 
             try
             {
+                // Mono's shell opens no document, URL or mail on Unix: the desktop's opener gets them, with '/'.
+                if (Environment.OSVersion.Platform == PlatformID.Unix && args == "" && !app.EndsWith(".exe", StringComparison.OrdinalIgnoreCase))
+                {
+                    args = "\"" + app.Replace('\\', '/') + "\"";
+                    app = "xdg-open";
+                }
                 proc.StartInfo.FileName = app;
                 if (args != "")
                 {

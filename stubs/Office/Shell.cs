@@ -13,7 +13,8 @@ namespace Microsoft.Office.StandIn
         {
             try
             {
-                Process.Start(new ProcessStartInfo(path) { UseShellExecute = true });
+                // Mono's shell opens no document on Unix: the desktop's opener (xdg-open) gets it, with '/'.
+                Process.Start(Environment.OSVersion.Platform == PlatformID.Unix ? new ProcessStartInfo("xdg-open", "\"" + path.Replace('\\', '/') + "\"") : new ProcessStartInfo(path) { UseShellExecute = true });
             }
             catch (Win32Exception e)
             {

@@ -52,6 +52,8 @@ namespace Tests.Common
             ConfigIni = Path.Combine(Root, "config.ini");
             File.WriteAllText(ConfigIni, "GENERALCONFIGPATH=" + Config + "\n");
             File.Copy(ConfigIni, Path.Combine(Path.GetDirectoryName(typeof(PluginsManager).Assembly.Location), "config.ini"), true);
+            // brideRia's Program.Main shows its splash first; the main window closes it once its plugins are loaded.
+            SplashScreen.ShowSplash();
         }
 
         /// <summary>Sets keys of an ini of the configuration (a path relative to config/), as an administrator would.</summary>
@@ -117,6 +119,7 @@ namespace Tests.Common
             Plugin = new AvailablePlugin("MainClass", assembly + ".MainClass", Path.Combine(Bin, "Plugins", dll));
             Plugin.Load(Pm);
             Assert.True(Plugin.Loaded);
+            SplashScreen.CloseScreen();
             if (!show) return;
             Host.Controls.Add(Plugin.Instance.MainUserControl);
             Plugin.Instance.MainUserControl.Dock = DockStyle.Fill;
