@@ -842,68 +842,68 @@ namespace TmsnetPlugin {
             // 
             // olvColMdeLogDayDateMin
             // 
-            this.olvColMdeLogDayDateMin.AspectName = "MdeLogDayDateMin";
+            this.olvColMdeLogDayDateMin.AspectName = "RequestDate";
             this.olvColMdeLogDayDateMin.AspectToStringFormat = "{0:d}";
             this.olvColMdeLogDayDateMin.Text = "MdeLogDayDateMin";
             this.olvColMdeLogDayDateMin.Width = 90;
             // 
             // olvColMachines
             // 
-            this.olvColMachines.AspectName = "Machines";
+            this.olvColMachines.AspectName = "MachineName";
             this.olvColMachines.Text = "Machines";
             this.olvColMachines.Width = 120;
             // 
             // olvColArticlePart1
             // 
-            this.olvColArticlePart1.AspectName = "ArticlePart1";
+            this.olvColArticlePart1.AspectName = "ArticlePart01";
             this.olvColArticlePart1.Text = "ArticlePart1";
             this.olvColArticlePart1.Width = 100;
             // 
             // olvColArticlePart2
             // 
-            this.olvColArticlePart2.AspectName = "ArticlePart2";
+            this.olvColArticlePart2.AspectName = "ArticlePart02";
             this.olvColArticlePart2.Text = "ArticlePart2";
             this.olvColArticlePart2.Width = 100;
             // 
             // olvColArticlePart3
             // 
-            this.olvColArticlePart3.AspectName = "ArticlePart3";
+            this.olvColArticlePart3.AspectName = "ArticlePart03";
             this.olvColArticlePart3.Text = "ArticlePart3";
             this.olvColArticlePart3.Width = 100;
             // 
             // olvColArticlePart4
             // 
-            this.olvColArticlePart4.AspectName = "ArticlePart4";
+            this.olvColArticlePart4.AspectName = "ArticlePart04";
             this.olvColArticlePart4.Text = "ArticlePart4";
             this.olvColArticlePart4.Width = 100;
             // 
             // olvColArticlePart5
             // 
-            this.olvColArticlePart5.AspectName = "ArticlePart5";
+            this.olvColArticlePart5.AspectName = "ArticlePart05";
             this.olvColArticlePart5.Text = "ArticlePart5";
             this.olvColArticlePart5.Width = 100;
             // 
             // olvColArticlePart6
             // 
-            this.olvColArticlePart6.AspectName = "ArticlePart6";
+            this.olvColArticlePart6.AspectName = "ArticlePart06";
             this.olvColArticlePart6.Text = "ArticlePart6";
             this.olvColArticlePart6.Width = 100;
             // 
             // olvColArticlePart7
             // 
-            this.olvColArticlePart7.AspectName = "ArticlePart7";
+            this.olvColArticlePart7.AspectName = "ArticlePart07";
             this.olvColArticlePart7.Text = "ArticlePart7";
             this.olvColArticlePart7.Width = 100;
             // 
             // olvColArticlePart8
             // 
-            this.olvColArticlePart8.AspectName = "ArticlePart8";
+            this.olvColArticlePart8.AspectName = "ArticlePart08";
             this.olvColArticlePart8.Text = "ArticlePart8";
             this.olvColArticlePart8.Width = 100;
             // 
             // olvColArticlePart9
             // 
-            this.olvColArticlePart9.AspectName = "ArticlePart9";
+            this.olvColArticlePart9.AspectName = "ArticlePart09";
             this.olvColArticlePart9.Text = "ArticlePart9";
             this.olvColArticlePart9.Width = 100;
             // 
@@ -915,41 +915,41 @@ namespace TmsnetPlugin {
             // 
             // olvColTCMMin
             // 
-            this.olvColTCMMin.AspectName = "TCMMin";
+            this.olvColTCMMin.AspectName = "ToolNr";
             this.olvColTCMMin.HeaderTextAlign = HorizontalAlignment.Center;
             this.olvColTCMMin.Tag = "";
-            this.olvColTCMMin.Text = "TCMMin";
+            this.olvColTCMMin.Text = "ToolNr";
             this.olvColTCMMin.TextAlign = HorizontalAlignment.Center;
             this.olvColTCMMin.Width = 80;
             // 
             // olvColTCMAvg
             // 
-            this.olvColTCMAvg.AspectName = "TCMAvg";
+            this.olvColTCMAvg.AspectName = "KitName";
             this.olvColTCMAvg.HeaderTextAlign = HorizontalAlignment.Center;
-            this.olvColTCMAvg.Text = "TCMAvg";
+            this.olvColTCMAvg.Text = "KitName";
             this.olvColTCMAvg.TextAlign = HorizontalAlignment.Center;
             this.olvColTCMAvg.Width = 80;
             // 
             // olvColTCMMax
             // 
-            this.olvColTCMMax.AspectName = "TCMMax";
+            this.olvColTCMMax.AspectName = "ToolFailure";
             this.olvColTCMMax.HeaderTextAlign = HorizontalAlignment.Center;
-            this.olvColTCMMax.Text = "TCMMax";
+            this.olvColTCMMax.Text = "ToolFailure";
             this.olvColTCMMax.TextAlign = HorizontalAlignment.Center;
             this.olvColTCMMax.Width = 80;
             // 
             // olvColTCG
             // 
-            this.olvColTCG.AspectName = "TCG";
+            this.olvColTCG.AspectName = "RequestUser";
             this.olvColTCG.HeaderTextAlign = HorizontalAlignment.Center;
-            this.olvColTCG.Text = "TCG";
+            this.olvColTCG.Text = "RequestUser";
             this.olvColTCG.TextAlign = HorizontalAlignment.Center;
             this.olvColTCG.Width = 80;
             // 
             // olvColNbrPieces
             // 
-            this.olvColNbrPieces.AspectName = "NbrPieces";
-            this.olvColNbrPieces.Text = "NbrPieces";
+            this.olvColNbrPieces.AspectName = "ProcessingUser";
+            this.olvColNbrPieces.Text = "ProcessingUser";
             this.olvColNbrPieces.TextAlign = HorizontalAlignment.Center;
             // 
             // textBox4

@@ -186,6 +186,7 @@ namespace TmsnetPlugin.Tests
             ((Button)form.Controls.Find("btnExcelReport", true)[0]).PerformClick();
             form.Close();
             Assert.Equal(list.Items.Count + 1, File.ReadAllLines(csv).Length);
+            Assert.Contains(File.ReadAllLines(csv), l => l.EndsWith(";M02;;007;K-0001;1001;op2;chef"));
         }
     }
 }
