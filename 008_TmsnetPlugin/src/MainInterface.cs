@@ -360,17 +360,19 @@ namespace TmsnetPlugin
             foreach (ParamViewModule paramViewModule in paramViewModuleList)
             {
                 var menu = this.tupleMenuKeys.GetByKey1(paramViewModule);
+                // The state set is kept: under Mono a menu of a form disabled by a modal dialog (the host's login) reads back as disabled.
+                bool menuEnabled = false;
 
                 if (enableViewModules.Contains(paramViewModule.moduleName))
                 {
-                    menu.Enabled = (Globals.UserLogin.GetRightForFeature("TmsRight") >= paramViewModule.minimalRight);
+                    menu.Enabled = menuEnabled = (Globals.UserLogin.GetRightForFeature("TmsRight") >= paramViewModule.minimalRight);
                 }
                 else
                 {
                     menu.Enabled = false;
                 }
 
-                if (!renewCurrentList && menu.Enabled)
+                if (!renewCurrentList && menuEnabled)
                 {
                     renewCurrentList = selectedViewModuleFinder.TrySelectViewModule(paramViewModule);
                 }
@@ -378,7 +380,7 @@ namespace TmsnetPlugin
                 // renewCurrentList becomes true as soon as any menu is enabled, even when the
                 // helper picked nothing. The HasValue test below then decides whether a view is
                 // actually set.
-                if (!renewCurrentList && menu.Enabled)
+                if (!renewCurrentList && menuEnabled)
                 {
                     renewCurrentList = true;
                 }

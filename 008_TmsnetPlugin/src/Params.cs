@@ -262,8 +262,7 @@ namespace TmsnetPlugin
 
                 if (pluginInit.TryGetParamValue("EXENAMECO", out valueStr))
                 {
-                    // Stored upper-cased, so later comparisons see "TMSCLIENTCO.EXE"-style names.
-                    fExeNameCO = valueStr.ToUpper();
+                    fExeNameCO = valueStr;
                 }
 
                 //Lecture de la valeur "REFRESHINTERVAL" dans le fichier TmsnetPlugin.ini

@@ -56,7 +56,7 @@ namespace TmsnetPlugin.Tests
 
             Assert.Equal(new[] { "12", "150.5", "0.02", "R0.8", "TAS1", "VQZ-A" }, shown);
             Assert.Equal(1001, plant.Scalar("SELECT ToolFailure FROM TMSSettings_History WHERE TMSSettingsHistoryID = @p0", tms.TMSSettingsHistoryID));
-            Assert.Equal("icamUser|12", plant.Scalar("SELECT ProcessingUser + '|' + DataTool10 FROM TMSSettings_History WHERE TMSSettingsHistoryID = @p0 AND ProcessingDate IS NOT NULL", tms.TMSSettingsHistoryID));
+            Assert.Equal("default|12", plant.Scalar("SELECT ProcessingUser + '|' + DataTool10 FROM TMSSettings_History WHERE TMSSettingsHistoryID = @p0 AND ProcessingDate IS NOT NULL", tms.TMSSettingsHistoryID));
             Assert.Contains(Rows(), r => r.TMSSettingsHistoryID == tms.TMSSettingsHistoryID && r.ToolFailure == 1001);
         }
 
@@ -187,6 +187,30 @@ namespace TmsnetPlugin.Tests
             form.Close();
             Assert.Equal(list.Items.Count + 1, File.ReadAllLines(csv).Length);
             Assert.Contains(File.ReadAllLines(csv), l => l.EndsWith(";M02;;007;K-0001;1001;op2;chef"));
+        }
+
+        /// <summary>User > Login (ICAMUSERS=TRUE, TmsRight 3) in the host's modal dialog lists the selected machine's failures.</summary>
+        [Fact]
+        public void LoginListsTheFailures()
+        {
+            plant.Select(plant.Machine("M01"));
+            plant.SignIn();
+            Assert.Contains(Rows(), r => r.MachineName == "M01" && r.ToolNr == "012");
+        }
+
+        /// <summary>CO (ISCO=TRUE) starts &lt;AppDir&gt;\&lt;EXENAMECO&gt; as written, with the first server's data folder, address and port.</summary>
+        [Fact]
+        public void CoStartsTheCoProgramWithItsArguments()
+        {
+            string exe = Path.Combine(plant.Plant, "Dncnet_App", "TMSClientCO.exe"), args = exe + ".args";
+            Directory.CreateDirectory(Path.GetDirectoryName(exe));
+            new Microsoft.CSharp.CSharpCodeProvider().CompileAssemblyFromSource(new System.CodeDom.Compiler.CompilerParameters { GenerateExecutable = true, OutputAssembly = exe },
+                "class P { static void Main(string[] a) { System.IO.File.WriteAllText(@\"" + args + "\", string.Join(\"|\", a)); } }");
+            var co = plant.Find<Button>("btnCO");
+            co.Visible = true; // ISCO=TRUE (MainInterface_Load)
+            co.PerformClick();
+            Assert.True(PlantFixture.WaitFor(() => File.Exists(args)));
+            Assert.Equal(string.Join("|", "CO", plant.Server.DataDir, plant.Server.IpAdr, plant.Server.Port, "6"), File.ReadAllText(args));
         }
     }
 }

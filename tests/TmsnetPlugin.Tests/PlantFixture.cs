@@ -23,12 +23,30 @@ namespace TmsnetPlugin.Tests
             StartIcam();
 
             InitGlobals(User);
+            // ICAMUSERS=TRUE as MainForm takes it; the seed user's group holds TmsRight 3 and the user signs in.
+            Scalar("INSERT INTO T_UserGroupFeature (Feature, DependMachine) VALUES ('TmsRight', 0)");
+            Scalar("INSERT INTO T_UserGroupFeatureRight (IDUserGroup, IDUserGroupFeature, Droit, ConcernedMachines) SELECT g.ID, f.ID, 3, '' FROM T_UserGroup g, T_UserGroupFeature f WHERE g.Name = 'DefaultGroup' AND f.Feature = 'TmsRight'");
+            UserManager.GetField("ICAMUsers").SetValue(null, brideRia.Enumerations.UserType.TRUE);
+            SignIn();
             var entreprise = SamplePlant();
 
             LoadPlugin("TmsnetPlugin", "TmsnetPlugin.dll", entreprise, "F");
             Pm.MainEventOccurs(syreTix.VIcamNetPlugin.LOADED);
             Pm.PluginSelected(Plugin);
             Select(Machine("M01"));
+        }
+
+        static readonly System.Type UserManager = typeof(PluginsManager).Assembly.GetType("brideRia.UserManager");
+
+        /// <summary>User > Login as the seed user "default" in the host's sign-in dialog.</summary>
+        public void SignIn()
+        {
+            OnDialog(f =>
+            {
+                f.Controls["tblUser"].Text = f.Controls["tblPassword"].Text = "default";
+                ((Button)f.Controls["btnOk"]).PerformClick();
+            });
+            UserManager.GetMethod("Login", System.Type.EmptyTypes).Invoke(null, null);
         }
 
         /// <summary>The TMS tab shown, then the object selected in the tree.</summary>
