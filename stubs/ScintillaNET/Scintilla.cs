@@ -1,9 +1,11 @@
 // Stand-in for ScintillaNET 3.x (the Scintilla editor control; not served, and its native editor is Windows-only):
 // the members DncnetEdit calls, on a WinForms RichTextBox. Positions are character indexes of Text (a CR LF counts
-// two, as in Mono's RichTextBox); styles colour ranges of the text.
+// two, as in Mono's RichTextBox); styles colour ranges of the text. Undo and redo are Scintilla's own (Mono's RichTextBox
+// undo mixes up edits): every text change is one action, adjacent typing or backspacing joins the action before it.
 using System;
 using System.Collections.Generic;
 using System.Drawing;
+using System.Reflection;
 using System.Windows.Forms;
 
 namespace ScintillaNET
@@ -18,7 +20,11 @@ namespace ScintillaNET
         const int SCI_TEXTHEIGHT = 2279;
         List<int> lineStarts;
         int stylingPos;
-        bool styling;
+        bool styling, undoing;
+        string lastText = "";
+        readonly List<Edit> undoStack = new List<Edit>(), redoStack = new List<Edit>();
+
+        class Edit { public int Pos; public string Removed, Inserted; }
 
         public Scintilla()
         {
@@ -66,7 +72,11 @@ namespace ScintillaNET
                 if (lines > 0) { Select(TextLength, 0); ScrollToCaret(); }
                 Select(Lines[target].Position, 0);
                 ScrollToCaret();
+                // Mono's Select scrolls back to the caret: the scroll bar is put back where the target line left it.
+                var vscroll = (ScrollBar)typeof(TextBoxBase).GetField("vscroll", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(this);
+                int top = vscroll.Value;
                 Select(selStart, selLength);
+                vscroll.Value = top;
             }
             finally { styling = false; }
             OnUpdateUI();
@@ -132,9 +142,64 @@ namespace ScintillaNET
             else base.Copy();
         }
 
+        public new bool CanUndo => undoStack.Count > 0;
+        public new bool CanRedo => redoStack.Count > 0;
+
+        public new void Undo() => UndoRedo(undoStack, redoStack);
+        public new void Redo() => UndoRedo(redoStack, undoStack);
+
+        public void EmptyUndoBuffer() { undoStack.Clear(); redoStack.Clear(); }
+
+        // Takes back the last action of from (or does it again) and keeps it in to.
+        void UndoRedo(List<Edit> from, List<Edit> to)
+        {
+            if (from.Count == 0 || ReadOnly) return;
+            var edit = from[from.Count - 1];
+            from.RemoveAt(from.Count - 1);
+            undoing = true;
+            try
+            {
+                Select(edit.Pos, edit.Inserted.Length);
+                SelectedText = edit.Removed;
+                Select(edit.Pos + edit.Removed.Length, 0);
+            }
+            finally { undoing = false; }
+            lastText = Text;
+            to.Add(new Edit { Pos = edit.Pos, Removed = edit.Inserted, Inserted = edit.Removed });
+        }
+
+        // Records the change since lastText as an action (the first and last characters that differ).
+        void RecordEdit()
+        {
+            string text = Text, old = lastText;
+            lastText = text;
+            int p = 0, s = 0;
+            while (p < old.Length && p < text.Length && old[p] == text[p]) p++;
+            while (s < old.Length - p && s < text.Length - p && old[old.Length - 1 - s] == text[text.Length - 1 - s]) s++;
+            var edit = new Edit { Pos = p, Removed = old.Substring(p, old.Length - p - s), Inserted = text.Substring(p, text.Length - p - s) };
+            if (edit.Removed.Length == 0 && edit.Inserted.Length == 0) return;
+            redoStack.Clear();
+            var last = undoStack.Count > 0 ? undoStack[undoStack.Count - 1] : null;
+            if (last != null && last.Removed.Length == 0 && edit.Removed.Length == 0 && p == last.Pos + last.Inserted.Length)
+                last.Inserted += edit.Inserted;
+            else if (last != null && last.Inserted.Length == 0 && edit.Inserted.Length == 0 && p + edit.Removed.Length == last.Pos)
+            { last.Removed = edit.Removed + last.Removed; last.Pos = p; }
+            else undoStack.Add(edit);
+        }
+
+        protected override bool ProcessCmdKey(ref Message msg, Keys keyData)
+        {
+            if (base.ProcessCmdKey(ref msg, keyData)) return true;
+            if (keyData == (Keys.Control | Keys.Z)) Undo();
+            else if (keyData == (Keys.Control | Keys.Y)) Redo();
+            else return false;
+            return true;
+        }
+
         protected override void OnTextChanged(EventArgs e)
         {
             lineStarts = null;
+            if (!styling && !undoing) RecordEdit();
             base.OnTextChanged(e);
             if (!styling) OnUpdateUI();
         }
