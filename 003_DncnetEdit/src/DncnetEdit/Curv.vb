@@ -129,11 +129,11 @@ Public Class TMultiProg
                     If index + 1 < FileLines.Length And String.IsNullOrEmpty(SecParams.EndStartWith) Then
                         GetSecParamsFromNextLine = Not GetSectionParamsFromLine(FileLines(index + 1)) Is Nothing
                     End If
-                    ' VB gives And a higher precedence than Or, so this reads as (end marker set
-                    ' And line starts with it) Or the next line starts another section. A section
+                    ' VB gives AndAlso a higher precedence than Or, so this reads as (end marker set
+                    ' AndAlso line starts with it) Or the next line starts another section. A section
                     ' without an end marker therefore ends on the line just before the next
                     ' section start, and that line becomes its end line.
-                    If Not String.IsNullOrEmpty(CurSection.SectionParams.EndStartWith) And Line.StartsWith(CurSection.SectionParams.EndStartWith) Or GetSecParamsFromNextLine Then
+                    If Not String.IsNullOrEmpty(CurSection.SectionParams.EndStartWith) AndAlso Line.StartsWith(CurSection.SectionParams.EndStartWith) Or GetSecParamsFromNextLine Then
                         If CurSection.SectionParams.ShowEndLine Then
                             CurSection.LinesToShow.Add(Line)
                         Else

@@ -75,17 +75,17 @@ Partial Friend Class DocumentSynchroControl
         Dim theResult As String
         ' In switch mode the order is head, first canal, canal 3 as the lines between, second
         ' canal, foot. switchCanal2IsBeforeCanal1 picks which canal comes first. Each non-empty
-        ' part is joined with CRLF only if something comes before it.
+        ' part is joined with CRLF only if something comes before it that does not end with one.
         If mySynchroSwitchParams IsNot Nothing Then
             ' These fields are refreshed from the boxes on every call, so edits made in the boxes
-            ' are what gets joined.
+            ' are what gets joined. Canal 3 drops its empty lines like the canals (alignment pads it).
             switchLinesBeforeCanals = textControlHead.Text
-            switchLinesBetweenCanals = textControlCanal3.Text
+            switchLinesBetweenCanals = getStringWithoutEmptyLines(textControlCanal3.Text)
             switchLinesAfterCanals = textControlFoot.Text
             theResult = switchLinesBeforeCanals
             If switchCanal2IsBeforeCanal1 Then
                 If textControlCanal2.Text <> "" Then
-                    If theResult <> "" Then
+                    If theResult <> "" And Not theResult.EndsWith(vbCrLf) Then
                         theResult += vbCrLf
                     End If
                     ' Empty lines are dropped and every kept line ends with CRLF. For example,
@@ -94,35 +94,35 @@ Partial Friend Class DocumentSynchroControl
                 End If
             Else
                 If textControlCanal1.Text <> "" Then
-                    If theResult <> "" Then
+                    If theResult <> "" And Not theResult.EndsWith(vbCrLf) Then
                         theResult += vbCrLf
                     End If
                     theResult += getStringWithoutEmptyLines(textControlCanal1.Text)
                 End If
             End If
             If switchLinesBetweenCanals <> "" Then
-                If theResult <> "" Then
+                If theResult <> "" And Not theResult.EndsWith(vbCrLf) Then
                     theResult += vbCrLf
                 End If
                 theResult += switchLinesBetweenCanals
             End If
             If switchCanal2IsBeforeCanal1 Then
                 If textControlCanal1.Text <> "" Then
-                    If theResult <> "" Then
+                    If theResult <> "" And Not theResult.EndsWith(vbCrLf) Then
                         theResult += vbCrLf
                     End If
                     theResult += getStringWithoutEmptyLines(textControlCanal1.Text)
                 End If
             Else
                 If textControlCanal2.Text <> "" Then
-                    If theResult <> "" Then
+                    If theResult <> "" And Not theResult.EndsWith(vbCrLf) Then
                         theResult += vbCrLf
                     End If
                     theResult += getStringWithoutEmptyLines(textControlCanal2.Text)
                 End If
             End If
             If switchLinesAfterCanals <> "" Then
-                If theResult <> "" Then
+                If theResult <> "" And Not theResult.EndsWith(vbCrLf) Then
                     theResult += vbCrLf
                 End If
                 theResult += switchLinesAfterCanals

@@ -51,11 +51,12 @@ Module ModuleGeneral
 
     ''' <summary>
     ''' Returns the process Id. Returns -1 if Start raises, and 0 when Start returns Nothing because
-    ''' no new process was started.
+    ''' no new process was started. Mono's shell opens no document on Unix: there the desktop's
+    ''' opener (xdg-open) gets the path, with "/".
     ''' </summary>
     Public Function startFileInDefaultAppication(ByVal fileName As String) As Long
         On Error GoTo L1
-        Dim aProcess As Process = Process.Start(fileName)
+        Dim aProcess As Process = If(Environment.OSVersion.Platform = PlatformID.Unix, Process.Start("xdg-open", """" & fileName.Replace("\", "/") & """"), Process.Start(fileName))
         If aProcess IsNot Nothing Then
             Return aProcess.Id
         End If

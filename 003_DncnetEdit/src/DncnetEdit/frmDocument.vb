@@ -384,25 +384,25 @@ Friend Class frmDocument
         Return FilePath
     End Function
     ''' <summary>
-    ''' The trailing backslash is kept. For example, "C:\prg\a.nc" gives "C:\prg\", and a path with
-    ''' no backslash gives "".
+    ''' The trailing backslash (or slash) is kept. For example, "C:\prg\a.nc" gives "C:\prg\", and a
+    ''' path with neither gives "".
     ''' </summary>
     Public Function getDirectory(ByVal aPath As String) As String
         Try
             Dim SlashPosition As Integer
-            SlashPosition = InStrRev(aPath, "\", -1, CompareMethod.Binary)
+            SlashPosition = Math.Max(InStrRev(aPath, "\", -1, CompareMethod.Binary), InStrRev(aPath, "/", -1, CompareMethod.Binary))
             getDirectory = Mid(aPath, 1, SlashPosition)
         Catch ex As Exception
             getDirectory = ""
         End Try
     End Function
     ''' <summary>
-    ''' For example, "C:\prg\a.nc" gives "a.nc". A path with no backslash is returned whole.
+    ''' For example, "C:\prg\a.nc" or "/prg/a.nc" gives "a.nc". A path with neither is returned whole.
     ''' </summary>
     Public Function getFileName(ByVal aPath As String) As String
         Try
             Dim SlashPosition As Integer
-            SlashPosition = InStrRev(aPath, "\", -1, CompareMethod.Binary)
+            SlashPosition = Math.Max(InStrRev(aPath, "\", -1, CompareMethod.Binary), InStrRev(aPath, "/", -1, CompareMethod.Binary))
             getFileName = Mid(aPath, SlashPosition + 1, Len(aPath) - SlashPosition)
         Catch ex As Exception
             getFileName = ""
@@ -631,7 +631,7 @@ MyErrorHandler:
         Dim szSynchroParam As String
         synchroFileParams = Nothing
         szSynchroParam = getCmdLineParam("synchro")
-        If szSynchroParam IsNot Nothing Then
+        If szSynchroParam <> "" Then
             Try
                 synchroFileParams = New SynchroFileParams(szSynchroParam)
             Catch ex As Exception
@@ -700,6 +700,8 @@ MyErrorHandler:
                 setHasChanged(True)
                 colorEntireTextIfNecessary(myTextControl, False)
             End If
+            ' Disposed, or its panes, out of the form, are still painted after the document closed.
+            docSynchro.Dispose()
             docSynchro = Nothing
             ' Called with Nothing arguments only to refresh the cursor position and the cut/copy
             ' state shown by the main form.

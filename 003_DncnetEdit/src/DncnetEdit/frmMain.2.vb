@@ -293,6 +293,18 @@ Partial Friend Class frmMain
         Return False
     End Function
 
+    ' Under X11 no WM_DROPFILES arrives: files dropped through WinForms' drag and drop on the MDI
+    ' area (joined in New) are opened the same way.
+    Private Sub MdiClient_DragEnter(ByVal sender As Object, ByVal e As DragEventArgs)
+        If e.Data.GetDataPresent(DataFormats.FileDrop) Then e.Effect = DragDropEffects.Copy
+    End Sub
+
+    Private Sub MdiClient_DragDrop(ByVal sender As Object, ByVal e As DragEventArgs)
+        For Each file As String In CType(e.Data.GetData(DataFormats.FileDrop), String())
+            HandleDroppedFile(file)
+        Next
+    End Sub
+
     Public Sub HandleDroppedFile(ByVal file As String)
         'don't want to open empty files.
         If Len(file) > 0 Then
@@ -508,7 +520,7 @@ Partial Friend Class frmMain
         Dim mainUserNotesTxt As String = getLanguageDependentDirectory() & getAppSelectedLanguage() & "\help\" & Application.ProductName & "UserNotes.txt"
 
         If IO.File.Exists(mainUserNotesTxt) Then
-            startFileInDefaultAppication(mainUserNotesTxt)
+            If startFileInDefaultAppication(mainUserNotesTxt) = -1L Then MsgBox(mainUserNotesTxt & vbCrLf & loadLanguageResString("msgCouldNotOpenInDefaultApp"))
         Else
             MsgBox(mainUserNotesTxt & " NOT FOUND!")
         End If

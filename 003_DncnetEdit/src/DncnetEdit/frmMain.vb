@@ -181,6 +181,14 @@ Partial Friend Class frmMain
         ' shell posts WM_DROPFILES to it. The message filter added above is what lets the form see
         ' that message before it is dispatched.
         DragAcceptFiles(Me.Handle, True)
+        ' Under X11 no shell posts WM_DROPFILES: the MDI area takes WinForms' drag and drop too.
+        For Each c As Control In Me.Controls
+            If TypeOf c Is MdiClient Then
+                c.AllowDrop = True
+                AddHandler c.DragEnter, AddressOf MdiClient_DragEnter
+                AddHandler c.DragDrop, AddressOf MdiClient_DragDrop
+            End If
+        Next
     End Sub
 
 

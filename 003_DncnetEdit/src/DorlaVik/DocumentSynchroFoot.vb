@@ -17,6 +17,9 @@ Partial Public Class DocumentSynchroFoot
 	Friend myDocumentSynchroControl As DocumentSynchroControl
 	
 	Private settingText As Boolean
+	
+	' The foot text given to setText: getText keeps its lines that are no parameter.
+	Private footText As String
 
 	Private unitIndex As Integer
 	''' <summary>
@@ -224,6 +227,7 @@ Partial Public Class DocumentSynchroFoot
 		Dim theUnitMult As Integer
 		
 		settingText = True
+		footText = theText
 		For Each aControl In Me.Controls
 			' Labels fail the cast and are skipped, so only text boxes are cleared.
 			CType(aControl, System.Windows.Forms.TextBox).Text = ""
@@ -303,6 +307,25 @@ Partial Public Class DocumentSynchroFoot
 				getText = getText & vbCrLf & currParam.param & myValue
 			End If
 		Next currParam
+		
+		' The other lines of the foot ("(FOOT)", "%", ...) stay; the parameter lines take the place
+		' of the first one, or follow the first line when the foot had none.
+		Dim footLines As New List(Of String)
+		Dim paramsAt As Integer = -1
+		For Each line As String In Split(footText, vbCrLf)
+			Dim isParam As Boolean = False
+			For Each currParam As SynchroFootParam In theDocumentSynchroControl.theSynchroFileParams.FootParamCollection
+				If line.ToLower.StartsWith(currParam.param.ToLower) Then isParam = True
+			Next currParam
+			If Not isParam Then
+				footLines.Add(line)
+			ElseIf paramsAt < 0 Then
+				paramsAt = footLines.Count
+			End If
+		Next line
+		If paramsAt < 0 Then paramsAt = Math.Min(1, footLines.Count)
+		footLines.Insert(paramsAt, getText)
+		getText = String.Join(vbCrLf, footLines)
 	End Function
 	
 	Private Sub setParameterValue(ByVal aFieldNumber As Integer, ByVal aText As String)

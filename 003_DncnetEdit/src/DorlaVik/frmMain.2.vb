@@ -575,7 +575,7 @@ Partial Friend Class frmMain
 
             If lineNr <> -1 Then
                 If Not (getActiveDocument.getFocusedTextControl.gotoLine(lineNr)) Then
-                    MsgBox(mMain.loadLanguageResString("msgLineNotReachable") + " " & lineNr)
+                    MsgBox(mMain.loadLanguageResString("msgLineNotReachable") + " " & lineNr + 1)
                 End If
             End If
 

@@ -443,13 +443,13 @@ Public Class RichTextBoxDnc
     End Sub
 
     ''' <summary>
-    ''' Puts the caret at the end of zero-based line lineNr. Returns False for a line that does not
+    ''' Puts the caret at the start of zero-based line lineNr. Returns False for a line that does not
     ''' exist.
     ''' </summary>
     Public Function gotoLine(ByVal lineNr As Integer) As Boolean
         Dim carIndex As Integer
         Try
-            carIndex = MyBase.Lines(lineNr).EndPosition
+            carIndex = MyBase.Lines(lineNr).Position
             Me.selectText(carIndex, carIndex)
             Return True
         Catch ex As Exception
