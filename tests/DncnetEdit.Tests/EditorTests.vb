@@ -1,4 +1,5 @@
 Imports System.Drawing
+Imports System.Collections.Generic
 
 ' Jobs of the NC editor through its own classes; the data files are the ones shipped beside
 ' DncnetEdit.exe (copied beside this test assembly).
@@ -159,6 +160,203 @@ Public Class EditorTests
         Application.DoEvents()
         Assert.False(File.Exists(f))
         Assert.Equal("G1 X1" & vbCrLf, File.ReadAllText(Path.Combine(input, "O100.dnc")))
+        main.Dispose()
+    End Sub
+
+    ' Runs act while a timer hands each modal dialog the editor opens (ShowDialog, MsgBox) to answer.
+    Private Shared Sub withDialogs(answer As Action(Of Form), act As Action)
+        Dim t As New Timer With {.Interval = 200}
+        AddHandler t.Tick, Sub()
+                               For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray
+                                   If f.Modal Then answer(f)
+                               Next
+                           End Sub
+        t.Start()
+        Try
+            act()
+        Finally
+            t.Dispose()
+        End Try
+    End Sub
+
+    ' The titles of the modal dialogs that act opens; each is closed.
+    Private Shared Function dialogsDuring(act As Action) As List(Of String)
+        Dim seen As New List(Of String)
+        withDialogs(Sub(d)
+                        seen.Add(d.Text)
+                        d.Close()
+                    End Sub, act)
+        Return seen
+    End Function
+
+    ' Raises a control's event as WinForms does for the user's action (Mono's ToolStripItem.PerformClick
+    ' raises no ItemClicked, and no drop comes from outside under Xvfb).
+    Private Shared Sub raise(c As Control, onEvent As String, e As EventArgs)
+        c.GetType().GetMethod(onEvent, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {e})
+    End Sub
+
+    ' A program of two canals with n lines each, synchronised by M200 every 10 lines; ends with a newline.
+    Private Shared Function synchroProgram(dir As String, n As Integer) As String
+        Dim lines As New List(Of String) From {"%", "O1 (S)"}
+        For c As Integer = 1 To 2
+            lines.Add("$" & c)
+            For i As Integer = 1 To n
+                lines.Add(If(i Mod 10 = 0, "M200", "G1 X" & (c * 1000 + i)))
+            Next
+            lines.Add("M30")
+        Next
+        lines.AddRange({"(FOOT)", "L1=0001000000", "R=0000000003", "%"})
+        Dim f As String = Path.Combine(dir, "s.nc")
+        File.WriteAllText(f, String.Join(vbCrLf, lines) & vbCrLf)
+        Return f
+    End Function
+
+    Private Shared Function synchroParams(dir As String, ParamArray extra() As String) As String
+        Dim f As String = Path.Combine(dir, "synchro.txt")
+        File.WriteAllLines(f, {"$1", "$2", "$3", "(FOOT)", "M200", "123"}.Concat(extra).Concat({"FootParams:", "-", "L1=;1;True;L1;L1;L1;L1", "R=;1;False;R;R;R;R"}))
+        Return f
+    End Function
+
+    ' The editor on a synchro program of n lines a canal (f), with the synchro parameters plus extra.
+    Private Shared Function openSynchro(n As Integer, ByRef f As String, ParamArray extra() As String) As frmMain
+        Dim dir As String = tempDir()
+        f = synchroProgram(dir, n)
+        Return openEditor(f, "-synchro", synchroParams(dir, extra), "-DncNetCall", "true")
+    End Function
+
+    <Fact>
+    Public Sub UndoTakesBackTheInsertAndRedoPutsItBack()
+        Dim f As String = sampleCopy(tempDir())
+        Dim main As frmMain = openEditor(f, "-DncNetCall", "true")
+        Dim box = main.getActiveDocument().textControl
+        Dim text As String = box.Text
+        box.Select(0, 0)
+        box.SelectedText = "XYZ "
+        main.mnuEditUndo.PerformClick()
+        Assert.Equal(text, box.Text)
+        main.mnuEditRedo.PerformClick()
+        Assert.Equal("XYZ " & text, box.Text)
+        main.mnuFileSave.PerformClick()
+        Assert.Equal("XYZ " & text, File.ReadAllText(f))
+        main.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub GotoLineLandsOnTheLineAsked()
+        Dim main As frmMain = openEditor(sampleCopy(tempDir()), "-DncNetCall", "true")
+        withDialogs(Sub(d)
+                        d.Controls("TextBoxLineNr").Text = "3"
+                        CType(d.Controls("cmdOK"), Button).PerformClick()
+                    End Sub, Sub() main.mnuToolsGotoLine.PerformClick())
+        Assert.Equal(2, main.getActiveDocument().textControl.CurrentLine)
+        main.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub ClosingAFileOpenedWithSlashesDeletesItsBackups()
+        Dim f As String = sampleCopy(tempDir())
+        File.WriteAllText(f & "~1~", "old")
+        Dim main As frmMain = openEditor(f)
+        main.mnuFileClose.PerformClick()
+        Application.DoEvents()
+        Assert.False(File.Exists(f & "~1~"))
+        main.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub SplitViewOfAFileEndingWithANewlineShowsItsSections()
+        Dim f As String = sampleCopy(tempDir())
+        Dim main As frmMain = openEditor(f, "-splitini", Path.Combine(dataDir, "EdtSplit.ini"), "-DncNetCall", "true")
+        Assert.Empty(dialogsDuring(Sub() raise(main.tbToolBar, "OnItemClicked", New ToolStripItemClickedEventArgs(main.tbToolBar.Items("tbBtnSplit")))))
+        Assert.True(main.getActiveDocument().IsSplittedDocument)
+        main.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub SynchroPanesScrollTogether()
+        Dim main As frmMain = openSynchro(80, Nothing)
+        main.mnuToolsSynchro2.PerformClick()
+        Application.DoEvents()
+        Dim view = main.getActiveDocument().getDocSynchro()
+        view.textControlCanal1.Focus()
+        view.textControlCanal1.Select(view.textControlCanal1.Lines(60).Position, 0)
+        Application.DoEvents()
+        Assert.NotEqual(0, view.textControlCanal1.FirstVisibleLine)
+        Assert.Equal(view.textControlCanal1.FirstVisibleLine, view.textControlCanal2.FirstVisibleLine)
+        main.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub FootParametersKeepTheOtherFootLines()
+        Dim f As String = Nothing
+        Dim main As frmMain = openSynchro(5, f)
+        main.mnuToolsSynchro2.PerformClick()
+        Dim view = main.getActiveDocument().getDocSynchro()
+        view.btnFootParam.PerformClick()
+        Dim foot = view.Controls.OfType(Of DocumentSynchroFoot).Single
+        foot.Controls(1).Text = "2"
+        foot.Controls(3).Text = "5"
+        view.btnFootParam.PerformClick()
+        Assert.Equal({"(FOOT)", "L1=0002000000", "R=0000000005", "%", ""}, Split(view.textControlFoot.Text, vbCrLf))
+        main.mnuFileSave.PerformClick()
+        Assert.EndsWith("M30" & vbCrLf & "(FOOT)" & vbCrLf & "L1=0002000000" & vbCrLf & "R=0000000005" & vbCrLf & "%" & vbCrLf, File.ReadAllText(f))
+        main.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub SwitchingProgramComesBackWholeFromTheThreeCanalView()
+        Dim f As String = Nothing
+        Dim main As frmMain = openSynchro(30, f, "<SWITCHING>", "CODE=M9000", "CANAL1BEGIN=$1", "CANAL1END=M30", "CANAL2BEGIN=$2", "CANAL2END=M30", "</SWITCHING>")
+        Dim text As String = File.ReadAllText(f)
+        main.mnuToolsSynchro3.PerformClick()
+        main.mnuToolsSynchroNo.PerformClick()
+        Assert.Equal(text, main.getActiveDocument().textControl.Text)
+        main.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub PluginCommandLineWithoutSynchroFileAsksNothing()
+        Dim main As frmMain = Nothing
+        ' PotFile.cs passes -synchro "" when the pot has no SynchroParam.txt.
+        Assert.Empty(dialogsDuring(Sub() main = openEditor(sampleCopy(tempDir()), "-synchro", "", "-splitini", "", "-DncNetCall", "true")))
+        Assert.False(main.getActiveDocument().isSynchroFileParamsSet())
+        main.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub DroppedFilesOpen()
+        Dim f As String = sampleCopy(tempDir())
+        Dim main As frmMain = openEditor()
+        Dim area As MdiClient = main.Controls.OfType(Of MdiClient).Single
+        Dim data As New DataObject(DataFormats.FileDrop, New String() {f})
+        raise(area, "OnDragDrop", New DragEventArgs(data, 0, 10, 10, DragDropEffects.Copy, DragDropEffects.Copy))
+        Assert.Equal(f, main.getActiveDocument().getPath())
+        main.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub DefaultApplicationAndHelpGoToXdgOpenWithSlashes()
+        Dim dir As String = tempDir()
+        Dim record As String = Path.Combine(dir, "xdg-open.log")
+        File.WriteAllText(Path.Combine(dir, "xdg-open"), "#!/bin/sh" & vbLf & "echo ""$@"" >> '" & record & "'" & vbLf)
+        Shell("chmod +x " & Path.Combine(dir, "xdg-open"), AppWinStyle.Hide, True)
+        Environment.SetEnvironmentVariable("PATH", dir & ":" & Environment.GetEnvironmentVariable("PATH"))
+        Dim f As String = sampleCopy(dir)
+        Dim main As frmMain = openEditor(f.Replace("/", "\"), "-language", "English", "-DncNetCall", "true")
+        Dim recorded = Function(n As Integer) As String()
+                           For i As Integer = 1 To 50
+                               If File.Exists(record) AndAlso File.ReadAllLines(record).Length = n Then Exit For
+                               Threading.Thread.Sleep(100)
+                           Next
+                           Return File.ReadAllLines(record)
+                       End Function
+        Assert.Empty(dialogsDuring(Sub()
+                                       main.mnuViewFileEnDefaultApp.PerformClick()
+                                       recorded(1)
+                                       main.mnuHelpContents.PerformClick()
+                                   End Sub))
+        ' Help files are looked for beside the program (here the test runner).
+        Assert.Equal({f, Path.Combine(Application.StartupPath, "languages", "English", "help", "help_" & Application.ProductName & ".html")}, recorded(2))
         main.Dispose()
     End Sub
 End Class
