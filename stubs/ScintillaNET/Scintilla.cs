@@ -142,13 +142,8 @@ namespace ScintillaNET
             else base.Copy();
         }
 
-        public new bool CanUndo => undoStack.Count > 0;
-        public new bool CanRedo => redoStack.Count > 0;
-
         public new void Undo() => UndoRedo(undoStack, redoStack);
         public new void Redo() => UndoRedo(redoStack, undoStack);
-
-        public void EmptyUndoBuffer() { undoStack.Clear(); redoStack.Clear(); }
 
         // Takes back the last action of from (or does it again) and keeps it in to.
         void UndoRedo(List<Edit> from, List<Edit> to)
@@ -185,15 +180,6 @@ namespace ScintillaNET
             else if (last != null && last.Inserted.Length == 0 && edit.Inserted.Length == 0 && p + edit.Removed.Length == last.Pos)
             { last.Removed = edit.Removed + last.Removed; last.Pos = p; }
             else undoStack.Add(edit);
-        }
-
-        protected override bool ProcessCmdKey(ref Message msg, Keys keyData)
-        {
-            if (base.ProcessCmdKey(ref msg, keyData)) return true;
-            if (keyData == (Keys.Control | Keys.Z)) Undo();
-            else if (keyData == (Keys.Control | Keys.Y)) Redo();
-            else return false;
-            return true;
         }
 
         protected override void OnTextChanged(EventArgs e)
