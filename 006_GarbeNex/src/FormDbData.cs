@@ -230,8 +230,8 @@ namespace GarbeNex {
 
 		private void mnuLogHistory_Click(object sender, EventArgs e) {
 			using (FormLogHistory frm = new FormLogHistory()) {
-				// Expects NR to hold a long and THEDATE a DateTime. Other types throw on the cast.
-				frm.Nr = (long)dgvLogs.SelectedRows[0].Cells["NR"].Value;
+				// NR is an int column (MDE_LOG_<year>); THEDATE must hold a DateTime.
+				frm.Nr = Convert.ToInt64(dgvLogs.SelectedRows[0].Cells["NR"].Value);
 				frm.Year = ((DateTime)dgvLogs.SelectedRows[0].Cells["THEDATE"].Value).Year;
 				frm.ShowDialog();
 			}

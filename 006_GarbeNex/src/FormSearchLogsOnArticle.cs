@@ -225,7 +225,7 @@ namespace GarbeNex
                     model.TCMAvg = Convert.ToDouble(dataRow["TCMAvg"]);
                     model.TCMMax = Convert.ToDouble(dataRow["TCMMax"]);
                     model.TCG = (string)dataRow["TCG"];
-                    model.NbrPieces = (long)dataRow["NbrPieces"] == 0? 0 : (long)dataRow["NbrPieces"];
+                    model.NbrPieces = Convert.ToInt64(dataRow["NbrPieces"]);
                     ormList.Add(model);
                 }
             }

@@ -48,22 +48,22 @@ namespace GarbeNex
 					dateBeginTime = server.SrvParams.GetDateBeginTime(headerLabel.Date);
 				}
 				DateTime dayStopDate = server.SrvParams.GetDayStopDate(dayBeginTime);
-				// Field<long> and Field<DateTime> fail on a null, so these columns must be filled
+				// Field<int> and Field<DateTime> fail on a null, so these columns must be filled
 				// in every row.
 				var list = (from dataRow in Globals.DbManager.GetDataMde(headerLabel.Machine, dateBeginTime, dayStopDate).Tables[0].AsEnumerable()
 				select new
 				{
 					colDate = string.Format("{0:dd.MM.yyyy}", dataRow.Field<DateTime>("THEDATE")),
 					colTime = string.Format("{0:HH:mm:ss}", dataRow.Field<DateTime>("THEDATE")),
-					colOperationCode = dataRow.Field<long>("OPERATION_CODE"),
-					colOperation = server.SrvParams.GetCodeMde((int)dataRow.Field<long>("OPERATION_CODE")),
+					colOperationCode = dataRow.Field<int>("OPERATION_CODE"),
+					colOperation = server.SrvParams.GetCodeMde(dataRow.Field<int>("OPERATION_CODE")),
 					colArticle = dataRow.Field<string>("ARTICLE"),
-					colNumberOfGoodPieces = dataRow.Field<long>("NUMBER_OF_GOOD_PIECES"),
-					colNumberOfBadPieces = dataRow.Field<long>("NUMBER_OF_BAD_PIECES"),
-					colTimeOfCycleSeconds = dataRow.Field<long>("TIME_OF_CYCLE_SECONDS"),
-					colCauseOfBadPieces = dataRow.Field<long>("CAUSE_OF_BAD_PIECES"),
-					colWorkerNumber = dataRow.Field<long>("WORKER_NR"),
-					colEquipeNumber = dataRow.Field<long>("EQUIPE_NR"),
+					colNumberOfGoodPieces = dataRow.Field<int>("NUMBER_OF_GOOD_PIECES"),
+					colNumberOfBadPieces = dataRow.Field<int>("NUMBER_OF_BAD_PIECES"),
+					colTimeOfCycleSeconds = dataRow.Field<double>("TIME_OF_CYCLE_SECONDS"),
+					colCauseOfBadPieces = dataRow.Field<int>("CAUSE_OF_BAD_PIECES"),
+					colWorkerNumber = dataRow.Field<int>("WORKER_NR"),
+					colEquipeNumber = dataRow.Field<int>("EQUIPE_NR"),
 					colEquipeDescription = dataRow.Field<string>("EQUIPE_DEF"),
 					colReservreID = dataRow.Field<string>("RESERVE_1"),
 					colDncProgramName = dataRow.Field<string>("RESERVE_2"),
