@@ -76,11 +76,11 @@ namespace GarbeNex
                     string dllHistoricalPath;
                     if (isPersonalTemplate)
                     {
-                        dllHistoricalPath = string.Format(@"{0}\{1}_{2}", new FileInfo(servertDataDir + "\\DncNet_Temp\\").DirectoryName, Path.GetFileName(trsConfigurationFilePath), fileTimestampPart);
+                        dllHistoricalPath = string.Format(@"{0}\{1}_{2}", new FileInfo(servertDataDir + "\\Dncnet_Temp\\").DirectoryName, Path.GetFileName(trsConfigurationFilePath), fileTimestampPart);
                     }
                     else
                     {
-                        dllHistoricalPath = string.Format(@"{0}\{1}_{2}.ini", new FileInfo(servertDataDir + "\\DncNet_Temp\\").DirectoryName, Path.GetFileNameWithoutExtension(trsConfigurationFilePath), fileTimestampPart);
+                        dllHistoricalPath = string.Format(@"{0}\{1}_{2}.ini", new FileInfo(servertDataDir + "\\Dncnet_Temp\\").DirectoryName, Path.GetFileNameWithoutExtension(trsConfigurationFilePath), fileTimestampPart);
                     }
 
                     // File.Copy throws if a backup with the same timestamp exists, which aborts
@@ -93,7 +93,7 @@ namespace GarbeNex
                 var trsFileName = Path.GetFileName(trsConfigurationFilePath);
                 // The new content is written to a local temporary file, transferred over the
                 // target, and then the temporary file is deleted.
-                var localTrsFilePath = servertDataDir + "\\DncNet_Temp\\" + trsFileName;
+                var localTrsFilePath = servertDataDir + "\\Dncnet_Temp\\" + trsFileName;
                 var trsConfigurationFile = new StreamWriter(localTrsFilePath);
                 trsConfigurationFile.Write(fileContent);
                 trsConfigurationFile.Close();
