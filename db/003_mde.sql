@@ -1,20 +1,20 @@
 -- Schema of the MDE part (006 GarbeNex raw SQL, 008 MACHINE_STATUS): machine logs, team calendars, machine status,
 -- the log-export tables (LOGEXPORTDBPREFIX empty) and the demo-log procedure. MDE_LOG_<year>, MDE_LOG_HISTORY,
--- MDE_CALENDAR_PUBLIC_HOLIDAYS and the LogHistoryFor* procedures are created by the plugin itself. MDE_LOG numbers
--- are bigint: 006 reads them with Field<long> (FormTEMDbData.cs:58-66) and casts NR to long (FormDbData.cs:234).
+-- MDE_CALENDAR_PUBLIC_HOLIDAYS and the LogHistoryFor* procedures are created by the plugin itself. MDE_LOG has the
+-- columns of MDE_LOG_<year> as the plant server makes it (int numbers, float cycle time).
 GO
 CREATE TABLE [dbo].[MDE_LOG] (
-    [NR] bigint IDENTITY(1,1) NOT NULL,
+    [NR] int IDENTITY(1,1) NOT NULL,
     [THEDATE] datetime NOT NULL,
     [MACHINE_NAME] varchar(15) NOT NULL,
-    [OPERATION_CODE] bigint NOT NULL,
+    [OPERATION_CODE] int NOT NULL,
     [ARTICLE] varchar(80) NOT NULL DEFAULT (''),
-    [NUMBER_OF_GOOD_PIECES] bigint NOT NULL DEFAULT ((0)),
-    [NUMBER_OF_BAD_PIECES] bigint NOT NULL DEFAULT ((0)),
-    [TIME_OF_CYCLE_SECONDS] bigint NOT NULL DEFAULT ((0)),
-    [CAUSE_OF_BAD_PIECES] bigint NOT NULL DEFAULT ((0)),
-    [WORKER_NR] bigint NOT NULL DEFAULT ((0)),
-    [EQUIPE_NR] bigint NOT NULL DEFAULT ((-1)),
+    [NUMBER_OF_GOOD_PIECES] int NOT NULL DEFAULT ((0)),
+    [NUMBER_OF_BAD_PIECES] int NOT NULL DEFAULT ((0)),
+    [TIME_OF_CYCLE_SECONDS] float NOT NULL DEFAULT ((0)),
+    [CAUSE_OF_BAD_PIECES] int NOT NULL DEFAULT ((0)),
+    [WORKER_NR] int NOT NULL DEFAULT ((0)),
+    [EQUIPE_NR] int NOT NULL DEFAULT ((-1)),
     [EQUIPE_DEF] varchar(120) NOT NULL DEFAULT ('-'),
     [RESERVE_1] varchar(80) NOT NULL DEFAULT ('-'),
     [RESERVE_2] varchar(80) NOT NULL DEFAULT ('-'),
@@ -98,17 +98,37 @@ CREATE TABLE [dbo].[ARTICLEDAYEXPORT] (
     CONSTRAINT [PK_ARTICLEDAYEXPORT] PRIMARY KEY ([ID])
 )
 GO
--- 006 demo data: copies the logs of [@from, @to) so that they start at @at.
+-- 006 demo data: copies the logs of [@from, @to) so that they end at @at, in MDE_LOG and, with bdenet.ini DBTABLESYEAR=yes,
+-- from each MDE_LOG_<year> into the MDE_LOG_<year> of the row's new date.
 CREATE PROCEDURE [dbo].[SP_CopyDemoLogs]
     @from datetime, @to datetime, @at datetime
 AS
 BEGIN
+    DECLARE @s int = DATEDIFF(second, @to, @at)
     INSERT INTO [dbo].[MDE_LOG] ([THEDATE], [MACHINE_NAME], [OPERATION_CODE], [ARTICLE], [NUMBER_OF_GOOD_PIECES], [NUMBER_OF_BAD_PIECES],
                                  [TIME_OF_CYCLE_SECONDS], [CAUSE_OF_BAD_PIECES], [WORKER_NR], [EQUIPE_NR], [EQUIPE_DEF], [RESERVE_1], [RESERVE_2], [RESERVE_3])
-    SELECT DATEADD(second, DATEDIFF(second, @from, @at), [THEDATE]), [MACHINE_NAME], [OPERATION_CODE], [ARTICLE], [NUMBER_OF_GOOD_PIECES],
+    SELECT DATEADD(second, @s, [THEDATE]), [MACHINE_NAME], [OPERATION_CODE], [ARTICLE], [NUMBER_OF_GOOD_PIECES],
            [NUMBER_OF_BAD_PIECES], [TIME_OF_CYCLE_SECONDS], [CAUSE_OF_BAD_PIECES], [WORKER_NR], [EQUIPE_NR], [EQUIPE_DEF], [RESERVE_1], [RESERVE_2], [RESERVE_3]
     FROM [dbo].[MDE_LOG]
     WHERE [THEDATE] >= @from AND [THEDATE] < @to
     ORDER BY [THEDATE], [NR]
+    DECLARE @y int = YEAR(@from)
+    DECLARE @t int
+    WHILE @y <= YEAR(@to)
+    BEGIN
+        SET @t = YEAR(DATEADD(second, @s, @from))
+        WHILE @t <= YEAR(@at)
+        BEGIN
+            IF EXISTS (SELECT * FROM sysobjects WHERE name = 'MDE_LOG_' + CAST(@y AS varchar(4))) AND EXISTS (SELECT * FROM sysobjects WHERE name = 'MDE_LOG_' + CAST(@t AS varchar(4)))
+                EXEC('INSERT INTO [dbo].[MDE_LOG_' + CAST(@t AS varchar(4)) + '] ([THEDATE], [MACHINE_NAME], [OPERATION_CODE], [ARTICLE], [NUMBER_OF_GOOD_PIECES], '
+                    + '[NUMBER_OF_BAD_PIECES], [TIME_OF_CYCLE_SECONDS], [CAUSE_OF_BAD_PIECES], [WORKER_NR], [EQUIPE_NR], [EQUIPE_DEF], [RESERVE_1], [RESERVE_2], [RESERVE_3]) '
+                    + 'SELECT DATEADD(second, ' + CAST(@s AS varchar(12)) + ', [THEDATE]), [MACHINE_NAME], [OPERATION_CODE], [ARTICLE], [NUMBER_OF_GOOD_PIECES], [NUMBER_OF_BAD_PIECES], '
+                    + '[TIME_OF_CYCLE_SECONDS], [CAUSE_OF_BAD_PIECES], [WORKER_NR], [EQUIPE_NR], [EQUIPE_DEF], [RESERVE_1], [RESERVE_2], [RESERVE_3] FROM [dbo].[MDE_LOG_' + CAST(@y AS varchar(4))
+                    + '] WHERE [THEDATE] >= ''' + CONVERT(varchar(23), @from, 121) + ''' AND [THEDATE] < ''' + CONVERT(varchar(23), @to, 121)
+                    + ''' AND YEAR(DATEADD(second, ' + CAST(@s AS varchar(12)) + ', [THEDATE])) = ' + CAST(@t AS varchar(4)) + ' ORDER BY [THEDATE], [NR]')
+            SET @t = @t + 1
+        END
+        SET @y = @y + 1
+    END
 END
 GO
