@@ -113,10 +113,12 @@ namespace GarbeNex
 
         /// <summary>
         /// Marked connected optimistically; a socket error from this send sets it back to false.
+        /// The UDP login to the DNC server (as the DNC plugin does) brings the live state messages.
         /// </summary>
         public void AskServer()
         {
             fConnected = true;
+            fMainServeur.CheckDncnetServer();
             clientTcp.SendString("alive?", true);
         }
 
