@@ -228,6 +228,7 @@ namespace IcamServerStandIn
             }
         }
 
+        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.Synchronized)] // one Status.log rewrite at a time
         void MdeCommand(string m)
         {
             int on = m.IndexOf("-ON-");
