@@ -3,6 +3,7 @@ using System.IO;
 using System.Linq;
 using System.Windows.Forms;
 using brideRia;
+using Tests.Common;
 using Xunit;
 
 namespace GarbeNex.Tests
@@ -139,6 +140,7 @@ namespace GarbeNex.Tests
             Machine m01 = new Machine(host.Entreprise.MachineList.First(m => m.Name == "M01"));
             m01.Server = (Server)host.Server;
             m01.GetStatusLog();
+            ((Server)host.Server).AddMachine(m01);
             bool executable; string state, cause;
             Globals.temButton_Click(null, (Server)host.Server, m01, true, 5, 0, new TEMButton(5, 0, System.Drawing.Color.Red), out executable, out state, out cause);
             // The plant server writes the row on its own time: a few seconds at the most.
@@ -147,6 +149,145 @@ namespace GarbeNex.Tests
             for (int i = 0; i < 50 && rows == 0; i++, System.Threading.Thread.Sleep(100))
                 try { rows = host.Mde.SqlSelect(select).Tables[0].Rows.Count; } catch { }
             Assert.Equal(1, rows);
+            // The plant server tells the logged-in clients the new state: the button now reads as active.
+            Assert.True(PlantFixtureBase.WaitFor(() => m01.State == 5));
+        }
+
+        /// <summary>
+        /// Recorded data of a day (FormDbData, its title translated): the history menu of an edited row
+        /// (int NR of MDE_LOG_&lt;year&gt;) opens FormLogHistory with the change.
+        /// </summary>
+        [Fact]
+        public void RecordedDataShowsTheHistoryOfAnEditedRow()
+        {
+            DateTime day = new DateTime(2026, 3, 9);
+            host.Log(new object[] { day.AddHours(7), "M01", 3, 0, 0 });
+            int nr = Convert.ToInt32(host.Mde.SqlSelect("SELECT MAX([NR]) FROM [MDE_LOG_2026]").Tables[0].Rows[0][0]);
+            Assert.True(Globals.DbManager.ModifLog(true, 2026, nr, 3, 101, 1));
+            string title = null; int lines = 0;
+            PlantFixtureBase.OnDialog(f =>
+            {
+                title = f.Text;
+                DataGridView grid = (DataGridView)f.Controls.Find("dgvLogs", true).Single();
+                grid.Rows.Cast<DataGridViewRow>().Single(r => Convert.ToInt32(r.Cells["NR"].Value) == nr).Selected = true;
+                PlantFixtureBase.OnDialog(h => { lines = ((DataGridView)h.Controls.Find("dgvLogHistory", true).Single()).Rows.Count; h.Close(); }, f);
+                grid.ContextMenuStrip.Items["mnuLogHistory"].PerformClick();
+                f.Close();
+            });
+            new FormDbData().ShowDialog(new HeaderLabel(new Machine(host.Entreprise.MachineList.First(m => m.Name == "M01")), day, DrawType.Machine), (Server)host.Server, DrawType.Machine);
+            Assert.StartsWith("Donn", title);
+            Assert.True(lines >= 2);
+        }
+
+        /// <summary>
+        /// Recorded data of a TEM machine (FormTEMDbData): the int columns and the float cycle time of
+        /// MDE_LOG_&lt;year&gt; in the grid, under translated headers.
+        /// </summary>
+        [Fact]
+        public void TemRecordedDataListsTheDay()
+        {
+            DateTime day = new DateTime(2026, 3, 10);
+            host.Log(new object[] { day.AddHours(7), "M01", 4, 1, 12 });
+            string[] row = null, headers = null;
+            PlantFixtureBase.OnDialog(f =>
+            {
+                DataGridView grid = (DataGridView)f.Controls.Find("dgvLogs", true).Single();
+                row = grid.Rows[0].Cells.Cast<DataGridViewCell>().Select(c => Convert.ToString(c.Value)).ToArray();
+                headers = grid.Columns.Cast<DataGridViewColumn>().Select(c => c.HeaderText).ToArray();
+                f.Close();
+            });
+            new FormTEMDbData().ShowDialog(new HeaderLabel(new Machine(host.Entreprise.MachineList.First(m => m.Name == "M01")), day, DrawType.Machine), (Server)host.Server, DrawType.Machine);
+            Assert.Equal(new[] { "4", "A1", "12", "0", "1", "1" }, new[] { row[2], row[4], row[5], row[7], row[8], row[10] });
+            Assert.DoesNotContain(headers, h => h.StartsWith("@"));
+        }
+
+        /// <summary>
+        /// Search production by article: a row per day and machine with the sum of its good pieces
+        /// (SUM of an int column), and the graph and CSV buttons then enabled.
+        /// </summary>
+        [Fact]
+        public void SearchByArticleSumsThePieces()
+        {
+            DateTime day = new DateTime(2026, 3, 11);
+            host.Log(new object[] { day.AddHours(7), "T01", 1, 0, 0 }, new object[] { day.AddHours(8), "T01", 4, 0, 30 }, new object[] { day.AddHours(9), "T01", 3, 0, 12 });
+            using (FormSearchLogsOnArticle form = new FormSearchLogsOnArticle((Server)host.Server))
+            {
+                form.Show();
+                ((DateTimePicker)form.Controls.Find("dtpDateBegin", true).Single()).Value = day;
+                ((DateTimePicker)form.Controls.Find("dtpDateEnd", true).Single()).Value = day.AddDays(1);
+                form.Controls.Find("tblbArticlePart1", true).Single().Text = "A1";
+                ((CheckBox)form.Controls.Find("checkBoxTCMmin", true).Single()).Checked = false;
+                ((Button)form.Controls.Find("btnSearch", true).Single()).PerformClick();
+                var list = (BrightIdeasSoftware.ObjectListView)form.Controls.Find("olvProductionDate", true).Single();
+                object day1 = list.Objects.Cast<object>().Single();
+                Assert.Equal(42L, day1.GetType().GetProperty("NbrPieces").GetValue(day1));
+                Assert.True(form.Controls.Find("btnShowGraph", true).Single().Enabled);
+            }
+        }
+
+        /// <summary>
+        /// TRS configuration OK: the former TRSConfiguration.ini is kept as MDENET_INI\TRSConfiguration_&lt;time&gt;.ini and
+        /// the new one is written through the server's Dncnet_Temp folder.
+        /// </summary>
+        [Fact]
+        public void TrsConfigurationIsSavedWithABackup()
+        {
+            string ini = Path.Combine(host.BinDir, "MDENET_INI", "TRSConfiguration.ini");
+            File.WriteAllText(ini, "SHOWWEEKSTRS=True");
+            Server server = (Server)host.Server;
+            using (FormTrsConfiguration form = new FormTrsConfiguration { ActTrsConfiguration = new TrsConfiguration(server, new int[20, 2]), ServerName = server.Name, ServerBinDir = server.SrvParams.BinDir, ServerDataDir = server.SrvParams.DataDir })
+            {
+                string warning = null;
+                PlantFixtureBase.OnDialog(f => { if (f.Text == "Warning") { warning = f.Text; f.Close(); } });
+                form.Show();
+                ((Button)form.Controls.Find("BtnOk", true).Single()).PerformClick();
+                Assert.Null(warning);
+            }
+            Assert.Contains("OBJECTIVE=0", File.ReadAllLines(ini));
+            Assert.Single(Directory.GetFiles(Path.GetDirectoryName(ini), "TRSConfiguration_*.ini"));
+        }
+
+        /// <summary>
+        /// Demo data (DEMO=TRUE, double-click on the server state, two confirmations): the logs of the
+        /// three weeks from the reference Monday are copied into MDE_LOG_&lt;year&gt; so that they end now.
+        /// </summary>
+        [Fact]
+        public void DemoDataCopiesTheReferenceWeeksUpToNow()
+        {
+            DateTime monday = new DateTime(2025, 6, 2);
+            host.Log(new object[] { monday.AddHours(30), "M02", 1, 0, 0 }, new object[] { monday.AddHours(31), "M02", 3, 0, 5 });
+            typeof(Params).GetField("fDemo", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).SetValue(Globals.PluginParams, true);
+            Globals.PluginParams.ReferenceDateDbDemo = monday;
+            string done = null;
+            PlantFixtureBase.OnDialog(a => { PlantFixtureBase.OnDialog(b => { PlantFixtureBase.OnDialog(c => { done = c.Text; c.Close(); }); b.DialogResult = DialogResult.Yes; }); a.DialogResult = DialogResult.Yes; });
+            Control view = (Control)host.Plugin.Instance.MainUserControl;
+            Click(view, "pbServerState");
+            typeof(Control).GetMethod("OnDoubleClick", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).Invoke(view.Controls.Find("lServerState", true).Single(), new object[] { EventArgs.Empty });
+            Assert.Equal("Génération des données", done);
+            var copies = host.Mde.SqlSelect("SELECT [THEDATE] FROM [MDE_LOG_" + DateTime.Now.Year + "] WHERE [MACHINE_NAME] = 'M02'").Tables[0].Rows.Cast<System.Data.DataRow>().Select(r => (DateTime)r[0]).ToList();
+            Assert.Equal(2, copies.Count);
+            Assert.Equal(TimeSpan.FromHours(1), copies.Max() - copies.Min());
+            Assert.InRange(copies.Max(), DateTime.Now.AddDays(-28), DateTime.Now);
+        }
+
+        /// <summary>
+        /// Piece counters (FormNbPceAvProd OK): S11 and S12 sent one after the other both reach
+        /// &lt;machine&gt;-Status.log (lines 14 and 15).
+        /// </summary>
+        [Fact]
+        public void PieceCountersBothReachTheStatusLog()
+        {
+            Server server = (Server)host.Server;
+            using (FormNbPceAvProd form = new FormNbPceAvProd { MachineName = "T01", ServerIpAddress = server.SrvParams.IpAdress, ServerPort = server.SrvParams.Port + 60 })
+            {
+                form.Show();
+                form.Controls.Find("tbNbPceApNlleSerie", true).Single().Text = "17";
+                form.Controls.Find("tbNbPceAvProd", true).Single().Text = "29";
+                ((Button)form.Controls.Find("btnOk", true).Single()).PerformClick();
+            }
+            string path = Path.Combine(host.BinDir, "T01", "T01-Status.log");
+            Assert.True(PlantFixtureBase.WaitFor(() => File.ReadAllLines(path)[14] == "29"));
+            Assert.Equal("17", File.ReadAllLines(path)[13]);
         }
 
         /// <summary>A click on a button of the control, as the user makes it.</summary>
