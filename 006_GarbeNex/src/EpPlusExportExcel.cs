@@ -79,8 +79,7 @@ namespace GarbeNex
                     byte[] tete = p.GetAsByteArray();
                     string path1 = $"{saveDirectoryPath}\\{filePath}.xlsx";
                     File.WriteAllBytes(path1, tete);
-                    ProcessStartInfo psi = new ProcessStartInfo(path1);
-                    Process.Start(psi);
+                    syreTix.Utils.Shell(path1, string.Empty);
                 }
             }
             catch (Exception ex)
