@@ -61,6 +61,9 @@ namespace GarbeNex {
 				}
 				DateTime dateEnd = server.SrvParams.GetDayStopDate(dateRef);
 				DataSet dSet = Globals.DbManager.GetDataMde(headerLabel.Machine, dateStart, dateEnd);
+				// Mono binds a grid again when its window is made, headers back to the column names:
+				// the window is made before the binding, so that the settings below stay.
+				IntPtr gridHandle = dgvLogs.Handle;
 				dgvLogs.DataSource = dSet.Tables[0];
 				//On traduit les headers en fonction des codes du langage courant
 				foreach (DataGridViewColumn col in dgvLogs.Columns) {

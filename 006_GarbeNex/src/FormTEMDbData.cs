@@ -69,6 +69,9 @@ namespace GarbeNex
 					colDncProgramName = dataRow.Field<string>("RESERVE_2"),
 					colDncProgramFile = dataRow.Field<string>("RESERVE_3")
 				}).ToList();
+				// Mono binds a grid again when its window is made, headers back to the column names:
+				// the window is made before the binding, so that the headers set below stay.
+				IntPtr gridHandle = this.dgvLogs.Handle;
 				this.dgvLogs.DataSource = list;
 				foreach (DataGridViewColumn dataGridViewColumn in this.dgvLogs.Columns)
 				{
