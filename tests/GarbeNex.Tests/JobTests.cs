@@ -198,7 +198,7 @@ namespace GarbeNex.Tests
             });
             new FormTEMDbData().ShowDialog(new HeaderLabel(new Machine(host.Entreprise.MachineList.First(m => m.Name == "M01")), day, DrawType.Machine), (Server)host.Server, DrawType.Machine);
             Assert.Equal(new[] { "4", "A1", "12", "0", "1", "1" }, new[] { row[2], row[4], row[5], row[7], row[8], row[10] });
-            Assert.DoesNotContain(headers, h => h.StartsWith("@"));
+            Assert.Equal(new[] { "Date", "Code d'état", "Temps de cycle [s]" }, new[] { headers[0], headers[2], headers[7] });
         }
 
         /// <summary>
