@@ -61,6 +61,9 @@ namespace GarbeNex {
 				}
 				DateTime dateEnd = server.SrvParams.GetDayStopDate(dateRef);
 				DataSet dSet = Globals.DbManager.GetDataMde(headerLabel.Machine, dateStart, dateEnd);
+				// Mono binds a grid again when its window is made, headers back to the column names:
+				// the window is made before the binding, so that the settings below stay.
+				IntPtr gridHandle = dgvLogs.Handle;
 				dgvLogs.DataSource = dSet.Tables[0];
 				//On traduit les headers en fonction des codes du langage courant
 				foreach (DataGridViewColumn col in dgvLogs.Columns) {
@@ -230,8 +233,8 @@ namespace GarbeNex {
 
 		private void mnuLogHistory_Click(object sender, EventArgs e) {
 			using (FormLogHistory frm = new FormLogHistory()) {
-				// Expects NR to hold a long and THEDATE a DateTime. Other types throw on the cast.
-				frm.Nr = (long)dgvLogs.SelectedRows[0].Cells["NR"].Value;
+				// NR is an int column (MDE_LOG_<year>); THEDATE must hold a DateTime.
+				frm.Nr = Convert.ToInt64(dgvLogs.SelectedRows[0].Cells["NR"].Value);
 				frm.Year = ((DateTime)dgvLogs.SelectedRows[0].Cells["THEDATE"].Value).Year;
 				frm.ShowDialog();
 			}
