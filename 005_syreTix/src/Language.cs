@@ -43,7 +43,7 @@ namespace syreTix
 				lMsg = lMsg.Replace(NEWLINE, Environment.NewLine);
 			}
 			else
-				lMsg = "@" + aID;
+				lMsg = msgParams.Length > 0 ? "@" + aID + " " + String.Join(" ", msgParams) : "@" + aID;
 			return lMsg;
 		}
 

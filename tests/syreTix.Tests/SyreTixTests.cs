@@ -62,6 +62,8 @@ namespace syreTix.Tests
             Assert.Equal("File a.iso copied to M1", language.GetMsg("MSG_1", "a.iso", "M1"));
             Assert.Equal("Seul", language.GetMsg("onlyFrench"));
             Assert.Equal("@unknown", language.GetMsg("unknown"));
+            // a missing key keeps its parameters (a log line still carries the reason)
+            Assert.Equal("@unknown a.iso M1", language.GetMsg("unknown", "a.iso", "M1"));
             language.ResetLanguage("F");
             Assert.Equal("Fichier a.iso copié dans M1", language.GetMsg("msg_1", "a.iso", "M1"));
         }
