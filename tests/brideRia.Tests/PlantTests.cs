@@ -1,4 +1,5 @@
 using System;
+using System.Collections.Generic;
 using System.IO;
 using System.Linq;
 using System.Net;
@@ -232,7 +233,8 @@ namespace brideRia.Tests
         }
 
         /// <summary>
-        /// The language switch relabels the window and keeps the choice in the user's ini.
+        /// The language switch relabels the window (menus and tree tabs, no raw "@" key) and keeps
+        /// the choice in the user's ini.
         /// </summary>
         [Fact]
         public void LanguageSwitchRelabels()
@@ -240,7 +242,17 @@ namespace brideRia.Tests
             plant.Field<ToolStripMenuItem>("mnuEn").PerformClick();
             Assert.Equal("Add a server", Globals.Lang.GetMsg("lib_0"));
             Assert.Contains("LANGUAGE=E", File.ReadAllText(Path.Combine(Globals.AppParams.UserDataPath, "brideRia.ini")));
+            var texts = Texts(plant.Find<MenuStrip>("mainMenuStrip").Items).Concat(plant.Find<TabControl>("tabCTrees").TabPages.Cast<TabPage>().Select(t => t.Text)).ToList();
+            Assert.Subset(new HashSet<string>(texts), new HashSet<string> { "File", "Log files", "Quit", "View", "Language", "Show all groups", "Groups", "Custom" });
+            Assert.DoesNotContain(texts, t => t.StartsWith("@"));
+            plant.Field<ToolStripMenuItem>("mnuDe").PerformClick();
+            Assert.Equal("Datei", plant.Field<ToolStripMenuItem>("tsmiFichier").Text);
             plant.Field<ToolStripMenuItem>("mnuFr").PerformClick();
+        }
+
+        static IEnumerable<string> Texts(ToolStripItemCollection items)
+        {
+            return items.Cast<ToolStripItem>().SelectMany(i => new[] { i.Text }.Concat(i is ToolStripMenuItem m ? Texts(m.DropDownItems) : new string[0]));
         }
     }
 }
