@@ -410,7 +410,7 @@ namespace DncnetPlugin
         {
             foreach (string dir in Directory.GetDirectories(path))
             {
-                string newNode = dir.Split("\\".ToCharArray()).Last();
+                string newNode = dir.Split("\\/".ToCharArray()).Last();
                 if (!newNode.Equals("DOC") && !newNode.Equals("IMG") && !newNode.Equals("LOG"))
                 {
                     TreeNode tnd = actNode.Nodes.Add(newNode);
