@@ -1,6 +1,7 @@
 // Stand-in for IWshRuntimeLibrary (the Windows Script Host object model through COM, used for shortcuts; no COM
-// under Mono): WshShell.CreateShortcut gives a shortcut whose TargetPath is read from an existing .lnk file and
-// written by Save as a Shell Link (.lnk) file: header and LinkInfo with the target path in ANSI and Unicode.
+// under Mono): WshShell.CreateShortcut gives a shortcut whose TargetPath is read from an existing .lnk file (any other
+// file reads as a new shortcut) and written by Save as a Shell Link (.lnk) file: header and LinkInfo with the target
+// path in ANSI and Unicode.
 // Reading also follows a LinkInfo naming a network share (\\server\share\...).
 using System;
 using System.IO;
@@ -15,7 +16,7 @@ namespace IWshRuntimeLibrary
 
     public class WshShell : IWshShell3
     {
-        /// <summary>Like the Script Host: an existing shortcut file is read, a new one is empty until saved.</summary>
+        /// <summary>Like the Script Host: an existing shortcut file is read, a new one (or a file that is no shortcut) is empty until saved.</summary>
         public object CreateShortcut(string PathLink)
         {
             return new WshShortcut(PathLink);
@@ -103,7 +104,7 @@ namespace IWshRuntimeLibrary
         private static string ReadTarget(byte[] data)
         {
             if (data.Length < 0x4C || BitConverter.ToInt32(data, 0) != 0x4C)
-                throw new InvalidDataException("Not a shortcut file");
+                return "";     // not a shortcut (e.g. an empty new file): a new one, as the Script Host ignores a failed load
             int flags = BitConverter.ToInt32(data, 0x14);
             int pos = 0x4C;
             if ((flags & HasLinkTargetIDList) != 0)
