@@ -589,7 +589,7 @@ namespace DncnetPlugin
                         toOpen = Path.Combine(currentServer.TempDir, Path.GetFileName(filePath));
                         File.Copy(filePath, toOpen, true);
                     }
-                    Process.Start(new ProcessStartInfo(toOpen) { UseShellExecute = true });
+                    syreTix.Utils.Shell(toOpen, "");
                     return;
                 }
 
@@ -615,11 +615,10 @@ namespace DncnetPlugin
                 string source = isNew ? Path.Combine(currentServer.BinDir, "TEMPLATES", Globals.PluginParams.IsoDocTbDecoModelName + extDoc) : filePath;
                 if (File.Exists(source))
                     File.Copy(source, workPath, true);
-                using (Process process = Process.Start(new ProcessStartInfo(workPath) { UseShellExecute = true }))
-                {
-                    if (process != null)
-                        process.WaitForExit();
-                }
+                // Le programme du poste (xdg-open sous Unix) est attendu s'il tourne encore.
+                int pid = syreTix.Utils.Shell(workPath, "");
+                try { if (pid > 1) Process.GetProcessById(pid).WaitForExit(); }
+                catch (ArgumentException) { }
                 string isoPath = Path.ChangeExtension(workPath, extIso);
                 AskForSavingFiles(new FileHelper(currentServer), isNew || isCopy, pieceName, filePath, workPath, extDoc, isoPath, extIso, currentPot.Name);
                 RefreshDocListView();
@@ -663,7 +662,7 @@ namespace DncnetPlugin
         }
 
         /// <summary>
-        /// Ajoute au programme une feuille de calcul vierge, copie du modèle TEMPLATES\\NewSheet.xlsx du serveur.
+        /// Ajoute au programme une feuille vierge, copie du modèle TEMPLATES\\&lt;ISODOCTEMPLATE&gt; du serveur (même extension).
         /// </summary>
         private void ListViewDocNewSheet()
         {
@@ -672,11 +671,11 @@ namespace DncnetPlugin
             string name = InputBox.getInputBox(Globals.Lang.GetMsg("mnuDocNewSheet"), Globals.Lang.GetMsg("mnuDocNewSheet"), string.Empty, Globals.Lang.GetMsg("btnOk"), Globals.Lang.GetMsg("btnCancel"), getParentForm());
             if (string.IsNullOrWhiteSpace(name))
                 return;
-            string target = Path.Combine(currentPot.DncDocPath, currentPotFile.FileNameWithoutExt + "_" + name + ".xlsx");
+            string target = Path.Combine(currentPot.DncDocPath, currentPotFile.FileNameWithoutExt + "_" + name + Path.GetExtension(Globals.PluginParams.IsoDocTemplate));
             if (File.Exists(target))
                 return;
             string temp = Path.Combine(currentServer.TempDir, Path.GetFileName(target));
-            string template = Path.Combine(currentServer.BinDir, "TEMPLATES", "NewSheet.xlsx");
+            string template = Path.Combine(currentServer.BinDir, "TEMPLATES", Globals.PluginParams.IsoDocTemplate);
             try
             {
                 File.Copy(template, temp, true);
