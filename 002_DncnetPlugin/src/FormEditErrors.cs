@@ -255,6 +255,9 @@ namespace DncnetPlugin
             try
             {
                 this.errFilesTable.BeginLoadData();
+                // Cleared first: Mono deselects the rows of a cleared table one by one, and a row
+                // left selected then holds no ErrFile.
+                this.dgvFiles.ClearSelection();
                 this.errFilesTable.Clear();
                 this.tbText.Clear();
                 foreach (ErrFile file in this.erreurs.GetErrFiles())
