@@ -47,6 +47,16 @@ namespace DncnetPlugin.Tests
             ui.GetType().GetMethod(name, System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).Invoke(ui, new[] { sender, e });
         }
 
+        static T Field<T>(object o, string name)
+        {
+            for (var type = o.GetType(); type != null; type = type.BaseType)
+            {
+                var fi = type.GetField(name, System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic);
+                if (fi != null) return (T)fi.GetValue(o);
+            }
+            return default(T);
+        }
+
         [Fact]
         public void SelectingAMachineListsItsPrograms()
         {
@@ -240,6 +250,118 @@ namespace DncnetPlugin.Tests
             Assert.True(File.Exists(f.Path2("M01", "M01-PART7.not")));
             Assert.True(File.Exists(f.Path2("M01", "IMG", "M01-PART7_photo.png")));
             Assert.True(File.Exists(f.Path2("M01", "DOC", "M01-PART7_gamme.pdf")));
+        }
+
+        /// <summary>Folder tree: the node of an archive folder bears its own name; remove folder has the server remove it.</summary>
+        [Fact]
+        public void RemoveFolderRemovesTheArchiveFolderOfTheTreeNode()
+        {
+            Directory.CreateDirectory(f.Path2("M01", "ARCH2", "DOC"));
+            Call(f.Find<Control>("PboChangeIsoView"), "OnClick", System.EventArgs.Empty);
+            var tree = f.Find<TreeView>("trvDirTree");
+            tree.SelectedNode = tree.Nodes[0].Nodes["ARCH2"];
+            Assert.Equal("ARCH2", tree.SelectedNode?.Text);
+            Answering(() => Click("mnuRemoveDir"), Reply(DialogResult.Yes));
+            Assert.True(WaitFor(() => !Directory.Exists(f.Path2("M01", "ARCH2"))));
+        }
+
+        /// <summary>NC send to a NET1 machine writes the request file (machine line [46]) into NET\&lt;machine&gt;.</summary>
+        [Fact]
+        public void NcSendWritesTheNet1RequestFile()
+        {
+            Select("M01-PART1");
+            Answering(() => Click("mnuIsoNCSend"));
+            Assert.Equal("PART1", File.ReadAllText(f.Path2("NET", "M01", "DNCNET.REQ")).Trim());
+        }
+
+        /// <summary>Add link files a shortcut to the chosen file among the program's documents.</summary>
+        [Fact]
+        public void AddLinkFilesAShortcutToTheChosenFile()
+        {
+            string target = Path.Combine(f.Root, "plan.txt");
+            File.WriteAllText(target, "plan");
+            Select("M01-PART1");
+            Answering(() => Click("mnuDocAddLink"), dialog =>
+            {
+                var dlg = Field<FileDialog>(f.Plugin.Instance.MainUserControl, "openFileDlg");
+                Field<ComboBox>(dlg, "fileNameComboBox").Text = target;
+                Field<Button>(dlg, "openSaveButton").PerformClick();
+            });
+            string link = f.Path2("M01", "DOC", "M01-PART1_plan.txt.lnk");
+            Assert.True(WaitFor(() => File.Exists(link)));
+            Assert.Equal(target, ((IWshRuntimeLibrary.IWshShortcut)new IWshRuntimeLibrary.WshShell().CreateShortcut(link)).TargetPath);
+        }
+
+        /// <summary>New sheet copies the template ISODOCTEMPLATE of the server's TEMPLATES among the program's documents.</summary>
+        [Fact]
+        public void NewSheetCopiesTheServerTemplate()
+        {
+            Select("M01-PART1");
+            Answering(() => Click("mnuDocNewSheet"), Type("parcours"));
+            Assert.True(WaitFor(() => File.Exists(f.Path2("M01", "DOC", "M01-PART1_parcours.xlsx"))));
+        }
+
+        /// <summary>
+        /// The errors list holds the files of Dncnet_E; deleting two asks with msg_3 and the form
+        /// reloads the list.
+        /// </summary>
+        [Fact]
+        public void DeletingTwoErrorFilesAsksOnceAndEmptiesTheList()
+        {
+            foreach (string name in new[] { "M01-ERR1_251201_101500.dnc", "M01-ERR2_251201_101600.dnc" })
+                File.WriteAllText(f.Path2("Dncnet_E", name), "%\r\n");
+            f.Pm.MainEventOccurs(syreTix.VIcamNetPlugin.REFRESH_F5);
+            var errors = f.Find<ListBox>("lbError");
+            Assert.Equal(2, errors.Items.Count);
+            string question = null;
+            System.Exception error = null;
+            OnDialog(dialog =>
+            {
+                var files = (DataGridView)dialog.Controls.Find("dgvFiles", true)[0];
+                files.SelectAll();
+                OnDialog(box => { question = Field<string>(box, "msgbox_text"); box.DialogResult = DialogResult.Yes; }, dialog);
+                try { ((Button)dialog.Controls.Find("btnDelete", true)[0]).PerformClick(); }
+                catch (System.Exception ex) { error = ex; }
+                dialog.Close();
+            });
+            Call(errors, "OnDoubleClick", System.EventArgs.Empty);
+            Assert.Null(error);
+            Assert.Contains("M01-ERR2", question);
+            Assert.DoesNotContain("@msg_3", question);
+            Assert.Empty(Directory.GetFiles(f.Path2("Dncnet_E")));
+        }
+
+        /// <summary>A program filed by the plant server is reported in the message pane in the user's language.</summary>
+        [Fact]
+        public void AProgramFiledByTheServerIsReported()
+        {
+            File.WriteAllText(f.Path2("Dncnet_I", "M01-PART6.dnc"), "%\r\n(M01-PART6)\r\n%\r\n");
+            var pane = Field<ListView>(f.Find<CtlMessages>("ctlMsgSrv1"), "lvMessages");
+            System.Func<string[]> lines = () => pane.Items.Cast<ListViewItem>().Select(i => i.Text).ToArray();
+            Assert.True(WaitFor(() => lines().Any(l => l.Contains("M01-PART6"))));
+            Assert.Contains(lines(), l => l.Contains("M01-PART6") && l.Contains("reçu"));
+        }
+
+        /// <summary>Open on a document hands its temporary copy to the desktop (xdg-open), with '/'.</summary>
+        [Fact]
+        public void OpenDocumentHandsItsCopyToTheDesktop()
+        {
+            string args = Path.Combine(f.Root, "xdg-args.txt"), dir = Path.Combine(f.Root, "xdg");
+            Directory.CreateDirectory(dir);
+            File.WriteAllText(Path.Combine(dir, "xdg-open"), "#!/bin/sh\necho \"$@\" >> '" + args + "'\n");
+            System.Diagnostics.Process.Start("chmod", "+x " + Path.Combine(dir, "xdg-open")).WaitForExit();
+            string path = System.Environment.GetEnvironmentVariable("PATH");
+            System.Environment.SetEnvironmentVariable("PATH", dir + ":" + path);
+            try
+            {
+                Select("M01-PART1");
+                var docs = f.Find<ListView>("lvDoc");
+                docs.Items.Cast<ListViewItem>().First(i => i.Text == "gamme.pdf").Selected = true;
+                Answering(() => Call(docs, "OnDoubleClick", System.EventArgs.Empty));
+                Assert.True(WaitFor(() => File.Exists(args)));
+                Assert.Equal(f.Plant + "/Dncnet_Temp/M01-PART1_gamme.pdf", File.ReadAllText(args).Trim());
+            }
+            finally { System.Environment.SetEnvironmentVariable("PATH", path); }
         }
     }
 }

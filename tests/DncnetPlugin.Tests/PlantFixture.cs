@@ -21,6 +21,7 @@ namespace DncnetPlugin.Tests
         public PlantFixture() : base("dncnet")
         {
             File.WriteAllText(Path.Combine(User, "DncnetPlugin.ini"), "EDITORISDNCNETEDIT=TRUE\nEDITEXEPATH=" + Path.Combine(Bin, "DncnetEdit.exe") + "\n");
+            Directory.CreateDirectory(Path2("Dncnet_E")); // made by the build, as git keeps no empty folder
             StartIcam();
 
             InitGlobals(User);
