@@ -363,5 +363,18 @@ namespace DncnetPlugin.Tests
             }
             finally { System.Environment.SetEnvironmentVariable("PATH", path); }
         }
+
+        /// <summary>Files dropped on the documents tab are filed by the server among the program's documents; the progress window closes.</summary>
+        [Fact]
+        public void FilesDroppedOnTheDocumentsTabAreFiled()
+        {
+            string plan = Path.Combine(f.Root, "montage.pdf");
+            File.WriteAllText(plan, "%PDF");
+            Select("M01-PART1");
+            var data = new DataObject(DataFormats.FileDrop, new[] { plan });
+            Call(f.Find<TabPage>("tpDoc"), "OnDragDrop", new DragEventArgs(data, 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy));
+            Assert.True(WaitFor(() => File.Exists(f.Path2("M01", "DOC", "M01-PART1_montage.pdf"))));
+            Assert.True(WaitFor(() => Field<Form>(Field<object>(f.Plugin.Instance.MainUserControl, "prgDlgDocImg"), "form") == null));
+        }
     }
 }
