@@ -14,3 +14,10 @@ GO
 -- 006: SetResetPanierPlein writes a machine's PANIERPLEIN status only when the variable is declared.
 INSERT INTO [dbo].[MACHINE_STATUS_VARIABLE] ([Variable]) VALUES ('PANIERPLEIN')
 GO
+-- 001: the built-in note types (T_Type.NoteTypes); the plugin adds only Custom ones (Paramètres > note types).
+INSERT INTO [dbo].[T_Type] ([Code], [KeyCode], [Description]) VALUES (N'TransmissionFromCN', N'FROMCN', N'Transmission depuis la CN')
+INSERT INTO [dbo].[T_Type] ([Code], [KeyCode], [Description]) VALUES (N'TransmissionToCN', N'TOCN', N'Transmission vers la CN')
+INSERT INTO [dbo].[T_Type] ([Code], [KeyCode], [Description]) VALUES (N'ParametersOfCN', N'PARAMCN', N'Paramètres de la CN')
+INSERT INTO [dbo].[T_Type] ([Code], [KeyCode], [Description]) VALUES (N'Logbook', N'LOGBOOK', N'Journal de bord')
+INSERT INTO [dbo].[T_Type] ([Code], [KeyCode], [Description]) VALUES (N'Standard', N'STANDARD', N'Note standard')
+GO

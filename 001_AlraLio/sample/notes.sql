@@ -1,5 +1,5 @@
--- Sample rows of the EvdeRex plugin (001): plant, users, note types, notes with recipients and alarms,
--- document types and a document. Run on the IcamNet database after db/*.sql (fresh IDs from 1; user 1 is "default").
+-- Sample rows of the EvdeRex plugin (001): plant, users, a custom note type, notes with recipients and alarms,
+-- document types and a document. Run on the IcamNet database after db/*.sql (fresh IDs from 1; user 1 is "default", types 1-5 the built-in ones).
 -- @BINDIR is the BinDir of the sample server.
 INSERT INTO [dbo].[T_Entreprise] ([Name]) VALUES (N'Usine')
 INSERT INTO [dbo].[T_Serveur] ([Name], [BinDir], [Position], [IDEntreprise]) VALUES (N'Server1', @BINDIR, 1, 1)
@@ -7,11 +7,6 @@ INSERT INTO [dbo].[T_Machine] ([Name], [Position], [IDAtelier], [IDServeur], [ID
 INSERT INTO [dbo].[T_Machine] ([Name], [Position], [IDAtelier], [IDServeur], [IDGroupePerso]) VALUES (N'M02', 2, NULL, 1, NULL)
 INSERT INTO [dbo].[T_User] ([Utilisateur], [Password], [Droit], [Active]) VALUES (N'alice', N'', 2, 1)
 INSERT INTO [dbo].[T_User] ([Utilisateur], [Password], [Droit], [Active]) VALUES (N'bob', N'', 2, 1)
-INSERT INTO [dbo].[T_Type] ([Code], [KeyCode], [Description]) VALUES (N'TransmissionFromCN', N'FROMCN', N'Transmission depuis la CN')
-INSERT INTO [dbo].[T_Type] ([Code], [KeyCode], [Description]) VALUES (N'TransmissionToCN', N'TOCN', N'Transmission vers la CN')
-INSERT INTO [dbo].[T_Type] ([Code], [KeyCode], [Description]) VALUES (N'ParametersOfCN', N'PARAMCN', N'Paramètres de la CN')
-INSERT INTO [dbo].[T_Type] ([Code], [KeyCode], [Description]) VALUES (N'Logbook', N'LOGBOOK', N'Journal de bord')
-INSERT INTO [dbo].[T_Type] ([Code], [KeyCode], [Description]) VALUES (N'Standard', N'STANDARD', N'Note standard')
 INSERT INTO [dbo].[T_Type] ([Code], [KeyCode], [Description]) VALUES (N'Custom', N'CONTROLE', N'Contrôle de pièce')
 INSERT INTO [dbo].[T_Note] ([Titre], [Note], [DateCreation], [TypeAlarme], [NivImportance], [TypeEnvoi], [IsSend], [IsAll], [IDType], [IDCreateur], [IDMachine])
 VALUES (N'Broche M01', N'{\rtf1 Changement d''outil sur la broche.}', '2026-01-05 08:00:00', 0, 2, 0, 0, 1, 5, 2, 1)

@@ -194,10 +194,10 @@ namespace AlraLio
                 if (Globals.PluginParams.IsRestrictedVersion)
                     this.ccbAlarme.Visible = false;
 
-                // Only the display and new states stop refreshes after load. In any other state
-                // every change of the current item redraws the fields, the date pickers and the
-                // text.
-                if (etatEdition == Etat.aff || etatEdition == Etat.nouv)
+                // Only the new state stops refreshes after load. In any other state (the display
+                // panel shows each selected note) every change of the current item redraws the
+                // fields, the date pickers and the text.
+                if (etatEdition == Etat.nouv)
                     this.afterLoadForm = true;
 
                 Translate();
@@ -250,6 +250,8 @@ namespace AlraLio
 
             this.dateAlarme.Enabled = !ReadOnly;
             this.heureAlarme.Enabled = !ReadOnly;
+            this.comboEnvoi.Enabled = !ReadOnly;
+            this.tbDestination.ReadOnly = ReadOnly;
 
         }
 
@@ -294,6 +296,7 @@ namespace AlraLio
                 this.comboEnvoi.ValueMember = "Key";
                 this.comboEnvoi.DataSource = this.sendModeList;
                 this.comboEnvoi.DataBindings.Add("SelectedValue", bindingSource, "TypeEnvoi");
+                this.tbDestination.DataBindings.Add("Text", bindingSource, "Destination");
 
 
             }
@@ -565,6 +568,7 @@ namespace AlraLio
                 {
                     if (etatEdition == Etat.aff || etatEdition == Etat.nouv)
                     {
+                        this.ctlNoteTemplate.SetData(TemplateNote.Build(noteItem.NoteDB.Note, noteItem.TypeKeyCode, etatEdition));
                         this.ctlNoteTemplate.Visible = true;
                         this.rtfNote.Visible = false;
                     }
@@ -654,12 +658,14 @@ namespace AlraLio
             if (alarmType != null)
             {
                 int at = (int)alarmType;
-                // Only alarm type 1 shows the alarm date and time.
+                // Only alarm type 1 shows the alarm date and time, and the send mode and address
+                // (EnvoiSMS_Mail sends unique alarms when due).
                 visibility = (at == 1);
             }
 
             this.dateAlarme.Visible = visibility;
             this.heureAlarme.Visible = visibility;
+            this.comboEnvoi.Visible = this.lbEnvoi.Visible = this.tbDestination.Visible = visibility;
         }
 
         private void RefreshVisibilityForDestinataire()

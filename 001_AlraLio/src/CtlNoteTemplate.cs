@@ -29,9 +29,10 @@ namespace AlraLio
             for (int i = 0; i < labels.Count; i++)
             {
                 TextBox tb = new TextBox { Text = contents[i], Dock = DockStyle.Fill };
+                values.Add(tb);
+                if (labels[i].Length == 0) continue; // unused line of the template (padded to ten): no field shown
                 table.Controls.Add(new Label { Text = labels[i], AutoSize = true }, 0, i);
                 table.Controls.Add(tb, 1, i);
-                values.Add(tb);
             }
         }
 

@@ -2,8 +2,6 @@ using brideRia;
 using syreTix;
 using System;
 using System.Linq;
-using System.Net;
-using System.Net.Mail;
 using System.Windows.Forms;
 
 namespace AlraLio
@@ -16,11 +14,6 @@ namespace AlraLio
     {
         #region Fields
 
-        private const string MAIL_SERVEUR = "//mail.example";
-        private const int MAIL_PORT = 25;
-        private const string USER = "alarm.user@mail.example";
-        private const string PWD = "";
-        private const string FROM = "alarm.sender@mail.example";
         private const int INTERVALE_VERIF = 60000;
         private const int AL_AUCUNE = 0;
         private const int AL_UNIQUE = 1;
@@ -43,8 +36,8 @@ namespace AlraLio
             // waiting a full minute.
             VerifAlarme();
 
-            // A Windows Forms timer raises Tick on the UI thread, so a slow SMTP send blocks the
-            // interface for up to the 10 second timeout per note.
+            // A Windows Forms timer raises Tick on the UI thread, so a slow answer of the plant
+            // server blocks the interface.
             tempoVerifAlarme = new Timer();
             tempoVerifAlarme.Interval = INTERVALE_VERIF;
             tempoVerifAlarme.Tick += TempoVerifAlarme_Tick;
@@ -61,12 +54,10 @@ namespace AlraLio
         /// <param name="note">la note à envoyer</param>
         private void SendSMSMail(T_Note note)
         {
-            MailMessage mail;
-            SmtpClient smtp;
             string msg = "";
 
             // A language outside these four cases leaves msg empty, and an empty body is still
-            // mailed.
+            // mailed. Createur is empty for the notes of ICAMUSERS=FALSE (no user row).
             switch (language)
             {
                 case LangDef.English:
@@ -78,7 +69,7 @@ namespace AlraLio
                     msg += "Description :\r\n";
                     msg += note.Note + "\r\n";
                     msg += "Importance : " + note.NivImportance.ToString() + "\r\n";
-                    msg += "Createur : " + note.T_User_Createur.Utilisateur + "\r\n";
+                    msg += "Createur : " + note.Createur + "\r\n";
                     break;
                 case LangDef.Francais:
                     msg = "ALARME ALRALIO iCAMnet " + String.Format("{0:G}", DateTime.Now) + "\r\n\r\n";
@@ -87,7 +78,7 @@ namespace AlraLio
                     msg += "Description :\r\n";
                     msg += note.Note + "\r\n";
                     msg += "Importance : " + note.NivImportance.ToString() + "\r\n";
-                    msg += "Createur : " + note.T_User_Createur.Utilisateur + "\r\n";
+                    msg += "Createur : " + note.Createur + "\r\n";
                     break;
                 case LangDef.Deutsch:
                     msg = "ALARME ALRALIO iCAMnet " + String.Format("{0:G}", DateTime.Now) + "\r\n\r\n";
@@ -96,7 +87,7 @@ namespace AlraLio
                     msg += "Description :\r\n";
                     msg += note.Note + "\r\n";
                     msg += "Importance : " + note.NivImportance.ToString() + "\r\n";
-                    msg += "Createur : " + note.T_User_Createur.Utilisateur + "\r\n";
+                    msg += "Createur : " + note.Createur + "\r\n";
                     break;
                 case LangDef.Italiano:
                     msg = "ALARME ALRALIO iCAMnet " + String.Format("{0:G}", DateTime.Now) + "\r\n\r\n";
@@ -105,23 +96,17 @@ namespace AlraLio
                     msg += "Description :\r\n";
                     msg += note.Note + "\r\n";
                     msg += "Importance : " + note.NivImportance.ToString() + "\r\n";
-                    msg += "Createur : " + note.T_User_Createur.Utilisateur + "\r\n";
+                    msg += "Createur : " + note.Createur + "\r\n";
                     break;
             }
 
             try
             {
-                smtp = new SmtpClient(MAIL_SERVEUR, MAIL_PORT);
-                smtp.Timeout = 10000;
-                smtp.Credentials = new NetworkCredential(USER, PWD);
+                // The plant server sends it (SMS or mail service): destination, subject, text.
+                string command = note.Destination + "%\t" + "ALARME ALRALIO iCAMnet" + "%\t" + msg;
+                if (!(note.TypeEnvoi == EN_SMS ? bdd.SendSmsMail(command) : bdd.SendSmtp(command))) return;
 
-                // Notes flagged SMS are mailed too, so Destination must hold an e-mail address or
-                // the send fails.
-                mail = new MailMessage(FROM, note.Destination, "ALARME ALRALIO iCAMnet", msg);
-                smtp.Send(mail);
-                mail.Dispose();
-
-                // IsSend is set only after Send returns, so a failed send leaves the note unsent
+                // IsSend is set only once the server took it, so a failed send leaves the note unsent
                 // and it is retried on the next tick.
                 bdd.DbEntities.T_Note.Where(
                 notes => note.ID == notes.ID).First().IsSend = true;

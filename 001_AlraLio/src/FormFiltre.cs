@@ -56,6 +56,8 @@ namespace AlraLio {
             if (!_propagate)
                 return;
 
+            // The binding writes on validation, after this handler: the new value is written first.
+            ((Control)sender).DataBindings["Checked"].WriteValue();
             _parent.FilterChanged(_filtre);
         }
 

@@ -76,6 +76,8 @@ namespace AlraLio
         private ConverterForNote converterForLogbook;
 
         private FormFiltre frmFiltre;
+
+        private EnvoiSMS_Mail envoiSMS_Mail;
         #endregion Private Members
 
         #region Constructeur
@@ -147,6 +149,8 @@ namespace AlraLio
                     //vitesse du timer: toutes les 5 minutes
                     actuListeAlarmes.Interval = 5 * 60 * 1000;
                     actuListeAlarmes.Tick += new EventHandler(MajDgAlarmes_Timer);
+                    // Sends the due unique alarms by SMS or mail, then checks every minute.
+                    envoiSMS_Mail = new EnvoiSMS_Mail();
                 }
                 SetDisplayByRights();
                 // The restricted version has no alarm panel at all.
@@ -1038,7 +1042,11 @@ namespace AlraLio
                 _dest.Team = dstModel.Team;
                 bool saveOk = SaveNoteDestinataire(_dest);
                 if (saveOk)
+                {
                     noteDest = _dest;
+                    // Stored by the plant server: the context holds the row as it now is in the database.
+                    Globals.DbConnector.DbEntities.ObjectStateManager.GetObjectStateEntry(_dest).AcceptChanges();
+                }
             }
             return noteDest;
         }
@@ -1277,6 +1285,8 @@ namespace AlraLio
             this.userLogin = Globals.UserLogin;
             // The plugin reloads rights, filter and lists whenever the logged-in user changes.
             this.userLogin.LoggedUserChanged += new UserLogin.LoggedUserChangedHandler(this.userLogin_LoggedUserChanged);
+            // The host raises no change for the user it already holds (ICAMUSERS=FALSE: never), so it is read now.
+            this.userLogin_LoggedUserChanged();
             InitPluginDesign();
         }
 

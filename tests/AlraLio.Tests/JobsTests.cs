@@ -17,6 +17,38 @@ namespace AlraLio.Tests
 
         string[] Titles() { return plant.Find<DataGridView>("dgNotes").Rows.Cast<DataGridViewRow>().Select(r => ((T_Note)r.DataBoundItem).Titre).ToArray(); }
 
+        static T In<T>(Control c, string name) where T : Control { return (T)c.Controls.Find(name, true)[0]; }
+
+        /// <summary>Types into the fields of a note dialog (name, value; a combo takes its key) and writes them to the note.</summary>
+        static Control Fill(Form edit, params object[] nameValues)
+        {
+            var ctlNote = (Control)Field(edit, "ctlNote");
+            for (int i = 0; i < nameValues.Length; i += 2)
+            {
+                Control c = In<Control>(ctlNote, (string)nameValues[i]);
+                if (c is ComboBox) ((ComboBox)c).SelectedValue = nameValues[i + 1];
+                else if (c is DateTimePicker) ((DateTimePicker)c).Value = (DateTime)nameValues[i + 1];
+                else c.Text = (string)nameValues[i + 1];
+                foreach (Binding b in c.DataBindings) b.WriteValue();
+            }
+            return ctlNote;
+        }
+
+        static void Ok(Form edit) { edit.Controls.OfType<FlowLayoutPanel>().First().Controls.OfType<Button>().First(b => b.Text == "OK").PerformClick(); }
+
+        /// <summary>
+        /// ICAMUSERS=FALSE (the shipped mode): the host raises no login; loaded, the plugin gives its user
+        /// level 2: "Ajout note" and the filter are offered and the panels enabled.
+        /// </summary>
+        [Fact]
+        public void ShippedModeUserMayAddNotes()
+        {
+            var ui = plant.Plugin.Instance.MainUserControl;
+            Assert.True(((ToolStripMenuItem)Field(ui, "miAjoutNote")).Available);
+            Assert.True(((ToolStripMenuItem)Field(ui, "miFiltre")).Available);
+            Assert.True(((Control)Field(ui, "panListe")).Enabled);
+        }
+
         /// <summary>
         /// The sample ini lists no licence code, so the host offers no EvdeRex tab; loaded behind the check,
         /// selecting machine M01 lists its notes (the 2020 note of M02 is not among them).
@@ -41,18 +73,14 @@ namespace AlraLio.Tests
             var ui = plant.Plugin.Instance.MainUserControl;
             PlantFixture.OnDialog(edit =>
             {
-                var ctlNote = (Control)Field(edit, "ctlNote");
-                ctlNote.Controls.Find("tbTitre", true)[0].Text = "Vidange M01";
-                ((ComboBox)ctlNote.Controls.Find("comboAlarme", true)[0]).SelectedValue = 2;
-                foreach (Control c in new[] { ctlNote.Controls.Find("tbTitre", true)[0], ctlNote.Controls.Find("comboAlarme", true)[0] })
-                    foreach (Binding b in c.DataBindings) b.WriteValue();
+                var ctlNote = Fill(edit, "tbTitre", "Vidange M01", "comboAlarme", 2);
                 PlantFixture.OnDialog(dest =>
                 {
                     foreach (var d in ((FormDestinataire)dest).DataSource.Where(d => d.Name == "alice" || d.Name == "bob")) d.Selected = true;
                     ((Button)dest.Controls.Find("btnOk", true)[0]).PerformClick();
                 });
                 PlantFixture.Call(ctlNote, "btnDestinataire_Click", ctlNote, EventArgs.Empty);
-                edit.Controls.OfType<FlowLayoutPanel>().First().Controls.OfType<Button>().First(b => b.Text == "OK").PerformClick();
+                Ok(edit);
             });
             ((ToolStripMenuItem)Field(ui, "miAjoutNoteStandard")).PerformClick();
 
@@ -60,6 +88,96 @@ namespace AlraLio.Tests
             Assert.Equal(2, Convert.ToInt32(plant.Scalar("SELECT COUNT(*) FROM Note_Destinataire nd JOIN T_Note n ON n.ID = nd.IDNote WHERE n.Titre = 'Vidange M01'")));
             var bob = DBAcces.GetUser("bob");
             Assert.Contains(DBAcces.GetListeNotesEnAlarme(plant.Machine("M01"), bob), n => n.Titre == "Vidange M01");
+            // Double-click the note, recipients button: the two recipients, each once.
+            int selected = 0;
+            PlantFixture.OnDialog(edit =>
+            {
+                PlantFixture.OnDialog(dest => { selected = ((FormDestinataire)dest).DataSource.Count(d => d.Selected); dest.Close(); });
+                PlantFixture.Call(Field(edit, "ctlNote"), "btnDestinataire_Click", edit, EventArgs.Empty);
+                edit.Close();
+            });
+            PlantFixture.Call(ui, "DgNotes_CellDoubleClick", plant.Find<DataGridView>("dgNotes"), new DataGridViewCellEventArgs(0, Array.IndexOf(Titles(), "Vidange M01")));
+            Assert.Equal(2, selected);
+        }
+
+        /// <summary>
+        /// A unique alarm due yesterday, sent by mail to an address: the sender hands it to the plant server
+        /// (its outbox) on its next check and marks the note sent.
+        /// </summary>
+        [Fact]
+        public void DueUniqueAlarmIsMailedThroughThePlantServer()
+        {
+            plant.Select(plant.Machine("M01"));
+            bool offered = false;
+            PlantFixture.OnDialog(edit =>
+            {
+                var ctlNote = Fill(edit, "tbTitre", "Fuite M01", "comboAlarme", 1, "dateAlarme", DateTime.Now.AddDays(-1));
+                offered = In<ComboBox>(ctlNote, "comboEnvoi").Visible;
+                Fill(edit, "comboEnvoi", 2, "tbDestination", "chef@usine.example");
+                Ok(edit);
+            });
+            ((ToolStripMenuItem)Field(plant.Plugin.Instance.MainUserControl, "miAjoutNoteStandard")).PerformClick();
+            PlantFixture.Call(Field(plant.Plugin.Instance.MainUserControl, "envoiSMS_Mail"), "TempoVerifAlarme_Tick", null, EventArgs.Empty);
+
+            Assert.True(offered);
+            string mail = System.IO.Directory.GetFiles(System.IO.Path.Combine(plant.Config, "outbox"), "*_SMTPSEND.txt").Select(System.IO.File.ReadAllText).Single(t => t.Contains("Fuite M01"));
+            Assert.StartsWith("chef@usine.example", mail);
+            Assert.True((bool)plant.Scalar("SELECT IsSend FROM T_Note WHERE Titre = 'Fuite M01'"));
+        }
+
+        /// <summary>
+        /// A selected note shows its text, its type and the translated labels.
+        /// </summary>
+        [Fact]
+        public void SelectedNoteShowsItsTextAndType()
+        {
+            plant.Select(plant.Machine("M01"));
+            plant.Find<DataGridView>("dgNotes").Rows[Array.IndexOf(Titles(), "Graissage M01")].Selected = true;
+            var ctlNote = plant.Find<Control>("ctlNote");
+            Assert.StartsWith("Graisser les glissi", In<RichTextBox>(ctlNote, "rtfNote").Text);
+            Assert.Equal("Standard", ((TextBox)Field(Field(ctlNote, "ccbType"), "textBox")).Text);
+            Assert.Equal("Titre", In<Label>(ctlNote, "lbTitre").Text);
+        }
+
+        /// <summary>
+        /// Filtre > Afficher, "Elevé" unticked: the level-3 note "Graissage M01" leaves the list at once.
+        /// </summary>
+        [Fact]
+        public void UntickingALevelFiltersAtOnce()
+        {
+            plant.Select(plant.Machine("M01"));
+            var ui = plant.Plugin.Instance.MainUserControl;
+            ((ToolStripMenuItem)Field(ui, "miAfFiltre")).PerformClick();
+            var form = (Form)Field(ui, "frmFiltre");
+            try
+            {
+                In<CheckBox>(form, "cbEleve").Checked = false;
+                Assert.DoesNotContain("Graissage M01", Titles());
+            }
+            finally { In<CheckBox>(form, "cbEleve").Checked = true; form.Close(); }
+        }
+
+        /// <summary>
+        /// Ajout note > the custom type CONTROLE: the template panel offers its five fields and the note
+        /// stores what was typed in them.
+        /// </summary>
+        [Fact]
+        public void CustomNoteStoresItsTemplateFields()
+        {
+            plant.Select(plant.Machine("M01"));
+            var ui = plant.Plugin.Instance.MainUserControl;
+            int fields = 0;
+            PlantFixture.OnDialog(edit =>
+            {
+                var boxes = In<CtlNoteTemplate>((Control)Field(edit, "ctlNote"), "ctlNoteTemplate").Controls[0].Controls.OfType<TextBox>().ToList();
+                fields = boxes.Count;
+                boxes[2].Text = "A123";
+                Fill(edit, "tbTitre", "Controle M01");
+                Ok(edit);
+            });
+            ((ToolStripMenuItem)Field(ui, "miAjoutNote")).DropDownItems.Cast<ToolStripItem>().First(i => i.Text == "CONTROLE").PerformClick();
+            Assert.Equal(5, fields);
+            Assert.Contains("A123", (string)plant.Scalar("SELECT Note FROM T_Note WHERE Titre = 'Controle M01'"));
         }
 
         /// <summary>

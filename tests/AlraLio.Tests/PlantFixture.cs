@@ -1,6 +1,5 @@
 using System.Data.SqlClient;
 using System.IO;
-using System.Reflection;
 using System.Windows.Forms;
 using brideRia;
 using Tests.Common;
@@ -37,9 +36,6 @@ namespace AlraLio.Tests
 
             LoadPlugin("AlraLio", "EvderexPlugin.dll", entreprise, "F");
             Pm.MainEventOccurs(syreTix.VIcamNetPlugin.LOADED);
-            // The host's sign-in (ICAMUSERS=FALSE: password files) ends with UserLogin.OnLoggedUserChanged.
-            var globals = typeof(PluginsManager).Assembly.GetType("brideRia.Globals");
-            Call((globals.GetProperty("UserLogin", BindingFlags.Static | BindingFlags.NonPublic)?.GetValue(null)) ?? globals.GetField("UserLogin", BindingFlags.Static | BindingFlags.NonPublic).GetValue(null), "OnLoggedUserChanged");
             Pm.PluginSelected(Plugin);
             Select(Machine("M01"));
         }
