@@ -11,7 +11,7 @@ INSERT INTO [dbo].[T_Type] ([Code], [KeyCode], [Description]) VALUES (N'Custom',
 INSERT INTO [dbo].[T_Note] ([Titre], [Note], [DateCreation], [TypeAlarme], [NivImportance], [TypeEnvoi], [IsSend], [IsAll], [IDType], [IDCreateur], [IDMachine])
 VALUES (N'Broche M01', N'{\rtf1 Changement d''outil sur la broche.}', '2026-01-05 08:00:00', 0, 2, 0, 0, 1, 5, 2, 1)
 INSERT INTO [dbo].[T_Note] ([Titre], [Note], [DateCreation], [TypeAlarme], [NivImportance], [TypeEnvoi], [IsSend], [IsAll], [HeureAlarme], [IDType], [IDCreateur], [IDMachine])
-VALUES (N'Graissage M01', N'{\rtf1 Graisser les glissières.}', '2026-01-06 08:00:00', 1, 3, 0, 0, 0, '2026-01-06 09:00:00', 5, 2, 1)
+VALUES (N'Graissage M01', N'{\rtf1 Graisser les glissi\''e8res.}', '2026-01-06 08:00:00', 1, 3, 0, 0, 0, '2026-01-06 09:00:00', 5, 2, 1)
 INSERT INTO [dbo].[T_Note] ([Titre], [Note], [DateCreation], [TypeAlarme], [NivImportance], [TypeEnvoi], [IsSend], [IsAll], [IDType], [IDCreateur], [IDMachine])
 VALUES (N'Journal M01', N'', '2026-01-07 08:00:00', 0, 4, 0, 0, 1, 4, 2, 1)
 INSERT INTO [dbo].[T_Note] ([Titre], [Note], [DateCreation], [TypeAlarme], [NivImportance], [TypeEnvoi], [IsSend], [IsAll], [IDType], [IDCreateur], [IDMachine])

@@ -108,6 +108,7 @@ namespace AlraLio
             tb.Text = parent.Text;
             tb.Location = parent.Location;
             tb.Size = parent.Size;
+            tb.Anchor = parent.Anchor; // a hidden combo box is not moved by its parent's layout: the text box moves itself
             tb.ReadOnly = true;
 
             parent.Parent.Controls.Add(tb);

@@ -126,7 +126,7 @@ namespace AlraLio.Tests
         }
 
         /// <summary>
-        /// A selected note shows its text, its type and the translated labels.
+        /// A selected note shows its text, its type (beside the text as the panel widens) and the translated labels.
         /// </summary>
         [Fact]
         public void SelectedNoteShowsItsTextAndType()
@@ -134,8 +134,11 @@ namespace AlraLio.Tests
             plant.Select(plant.Machine("M01"));
             plant.Find<DataGridView>("dgNotes").Rows[Array.IndexOf(Titles(), "Graissage M01")].Selected = true;
             var ctlNote = plant.Find<Control>("ctlNote");
-            Assert.StartsWith("Graisser les glissi", In<RichTextBox>(ctlNote, "rtfNote").Text);
-            Assert.Equal("Standard", ((TextBox)Field(Field(ctlNote, "ccbType"), "textBox")).Text);
+            var text = In<RichTextBox>(ctlNote, "rtfNote");
+            var type = (TextBox)Field(Field(ctlNote, "ccbType"), "textBox");
+            Assert.Equal("Graisser les glissi\u00e8res.", text.Text.TrimEnd());
+            Assert.Equal("Standard", type.Text);
+            Assert.True(type.Left >= text.Right, "the type is beside the text, not under it");
             Assert.Equal("Titre", In<Label>(ctlNote, "lbTitre").Text);
         }
 
