@@ -1042,11 +1042,7 @@ namespace AlraLio
                 _dest.Team = dstModel.Team;
                 bool saveOk = SaveNoteDestinataire(_dest);
                 if (saveOk)
-                {
                     noteDest = _dest;
-                    // Stored by the plant server: the context holds the row as it now is in the database.
-                    Globals.DbConnector.DbEntities.ObjectStateManager.GetObjectStateEntry(_dest).AcceptChanges();
-                }
             }
             return noteDest;
         }
@@ -2083,6 +2079,10 @@ namespace AlraLio
             {
                 ok = true;
             }
+            // Stored by the plant server: the context then holds the row as the database does (else a
+            // recipient added stays Added beside the row read back, and one removed blocks adding it again).
+            ObjectStateEntry entry;
+            if (ok && Globals.DbConnector.DbEntities.ObjectStateManager.TryGetObjectStateEntry(noteDestinataire, out entry)) entry.AcceptChanges();
             return ok;
         }
 
