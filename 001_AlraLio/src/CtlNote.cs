@@ -563,12 +563,13 @@ namespace AlraLio
                 this.ccbAlarme.Visible = true;
 
                 // A check sheet shows the template while displaying or creating, and the plain
-                // text box in other edit states.
+                // text box in other edit states. The template holds its fields in every state, as
+                // CopyTo reads them back from it.
                 if (noteItem.TypeNote.NoteType == T_Type.NoteTypes.Custom)
                 {
+                    this.ctlNoteTemplate.SetData(TemplateNote.Build(noteItem.NoteDB.Note, noteItem.TypeKeyCode, etatEdition));
                     if (etatEdition == Etat.aff || etatEdition == Etat.nouv)
                     {
-                        this.ctlNoteTemplate.SetData(TemplateNote.Build(noteItem.NoteDB.Note, noteItem.TypeKeyCode, etatEdition));
                         this.ctlNoteTemplate.Visible = true;
                         this.rtfNote.Visible = false;
                     }
