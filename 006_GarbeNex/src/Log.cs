@@ -430,7 +430,7 @@ namespace GarbeNex
             else fArticle = (string)fLstLogProp["article"].Obj;
             fGoodPces = (int)fLstLogProp["number_of_good_pieces"].Obj;
             fBadPces = (int)fLstLogProp["number_of_bad_pieces"].Obj;
-            fCycleTime = (float)fLstLogProp["time_of_cycle_seconds"].Obj;
+            fCycleTime = (double)fLstLogProp["time_of_cycle_seconds"].Obj;
             fCauseBadPces = (int)fLstLogProp["cause_of_bad_pieces"].Obj;
             fWorker = (int)fLstLogProp["worker_nr"].Obj;
             fEquipe = (int)fLstLogProp["equipe_nr"].Obj;
