@@ -168,6 +168,11 @@ namespace brideRia
 			{
 				serveur = this.AddServer(this.fServerName, this.fBinDir);
 			}
+			else
+			{
+				// A reorder works on the server already listed under that name
+				serveur = this.fEntreprise.ServeurList.Where(srv => srv.Name == this.fServerName).FirstOrDefault();
+			}
 
 			if (((serveur != null) && (ret)))
 			{
@@ -210,8 +215,18 @@ namespace brideRia
 							cptMachine++;
 							fHierarchicalElementList.Add(new HierarchicalElement() { Name = machineNode.Name, Detail = machineNode.Detail, Parent = atelierNode.Name });
 
-							// Add machine
-							this.AddMachine(machineNode.Name, dbAtelier, dbServeur, cptMachine);
+							// Add machine, or move the one this server already holds under that name
+							T_Machine dbMachine = Globals.DbConnector.DbEntities.T_Machine.Where(ma => ma.Name == machineNode.Name && ma.T_Serveur.ID == serveur.ServeurID).FirstOrDefault();
+							if (dbMachine == null)
+							{
+								this.AddMachine(machineNode.Name, dbAtelier, dbServeur, cptMachine);
+							}
+							else
+							{
+								dbMachine.T_Atelier = dbAtelier;
+								dbMachine.Position = cptMachine;
+								Globals.DbManager.ModifyObject(dbMachine);
+							}
 						}
 					}
 				}

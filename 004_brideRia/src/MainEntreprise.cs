@@ -73,9 +73,10 @@ namespace brideRia
                 Name = aName,
                 T_Entreprise = fDbEntreprise
             };
-            // Returns null when the database insert fails, the created entity otherwise.
-            if (Globals.DbManager.AddObject(grupeperso))
-                return grupeperso;
+            // Returns null when the database insert fails, otherwise the new row reloaded with its ID.
+            int groupePersoId;
+            if (Globals.DbManager.AddObject(grupeperso, out groupePersoId))
+                return Globals.DbConnector.DbEntities.T_GroupePerso.Where(g => g.ID == groupePersoId).FirstOrDefault();
             else
                 return null;
         }
@@ -89,8 +90,10 @@ namespace brideRia
                 T_Entreprise = fDbEntreprise
             };
 
-            if (Globals.DbManager.AddObject(serv))
-                return serv;
+            // The new row is reloaded so the server gets its ID.
+            int serveurId;
+            if (Globals.DbManager.AddObject(serv, out serveurId))
+                return Globals.DbConnector.DbEntities.T_Serveur.Where(s => s.ID == serveurId).FirstOrDefault();
             else
                 return null;
         }
@@ -124,8 +127,12 @@ namespace brideRia
             bool result = Globals.DbManager.DeleteObject(aServeur);
             if (result)
             {
-                // Keeps the loaded entity's server collection in step with the database.
+                // Keeps the loaded entity's server collection and the lists (server, its workshops and
+                // machines) in step with the database.
                 fDbEntreprise.T_Serveur.Remove(aServeur);
+                fServeurList.RemoveAll(s => s.ServeurID == aServeur.ID);
+                fAtelierList.RemoveAll(a => a.Serveur == null);
+                fMachineList.RemoveAll(m => m.Serveur == null);
             }
             return result;
         }

@@ -171,7 +171,12 @@ namespace IcamServerStandIn
                 bool isRef = name.EndsWith("Reference") && (navs.ContainsKey(row.Type + "." + name.Substring(0, name.Length - 9)) || e.HasElements || e.IsEmpty);
                 if (isRef)
                 {
-                    foreach (var kv in KeyValues(e.Elements().FirstOrDefault(x => x.Name.LocalName == "EntityKey")))
+                    // An entity of the context (it carries its EntityKey) sends each reference it holds with the
+                    // reference's key: one without a key was cleared, and its foreign key becomes NULL.
+                    var refKey = KeyValues(e.Elements().FirstOrDefault(x => x.Name.LocalName == "EntityKey"));
+                    string cleared = refKey.Count == 0 && row.Key.Count > 0 ? FkColumn(row, name.Substring(0, name.Length - 9), "ID") : null;
+                    if (cleared != null) row.Values[cleared] = null;
+                    foreach (var kv in refKey)
                     {
                         string col = FkColumn(row, name.Substring(0, name.Length - 9), kv.Key);
                         if (col != null) row.Values[col] = kv.Value;
