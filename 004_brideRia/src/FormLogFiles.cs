@@ -269,7 +269,8 @@ namespace brideRia
                     // paths are passed as they are, unencoded.
                     attFiles += "&attach=" + log.FilePath;
                 }
-                System.Diagnostics.Process.Start("mailto:?subject=" + Globals.Lang.GetMsg("msg_18") + "&body=" + attFiles);
+                // Utils.Shell hands the mailto: URL to the desktop's opener on Unix.
+                syreTix.Utils.Shell("mailto:?subject=" + Globals.Lang.GetMsg("msg_18") + "&body=" + attFiles, "");
             }
             catch
             {

@@ -995,7 +995,8 @@ namespace brideRia
         private void tsmiLocalAdr_Click(object sender, EventArgs e)
         {
             FormGetAdresseIP adresseIP = new FormGetAdresseIP();
-            adresseIP.GetIPAddress(true, "");
+            // The chosen address is kept (and written to the user's ini) as at start.
+            Globals.AppParams.LocalIP = adresseIP.GetIPAddress(true, "");
         }
 
         private void tsmiLogFile_Click(object sender, EventArgs e)

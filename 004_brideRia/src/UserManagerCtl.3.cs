@@ -3,7 +3,6 @@ namespace brideRia
     using syreTix;
     using System;
     using System.Collections.Generic;
-    using System.Diagnostics;
     using System.Drawing;
     using System.IO;
     using System.Windows.Forms;
@@ -398,8 +397,8 @@ namespace brideRia
                 sw.Write(strReport);
                 sw.Close();
                 // The report is opened with the shell's default handler for .html files.
-                // Mono's shell open runs no opener for a document: there the desktop's one (xdg-open) is called.
-                Process.Start(Environment.OSVersion.Platform == PlatformID.Unix ? new ProcessStartInfo("xdg-open", "\"" + strFileUserReport + "\"") : new ProcessStartInfo(strFileUserReport) { UseShellExecute = true });
+                // Utils.Shell hands it to the desktop's opener (xdg-open, with '/') on Unix.
+                Utils.Shell(strFileUserReport, "");
             }
         }
 
@@ -426,8 +425,8 @@ namespace brideRia
                 sw.Write(strReport);
                 sw.Close();
                 // The CSV file is opened with whatever the shell associates with .csv.
-                // Mono's shell open runs no opener for a document: there the desktop's one (xdg-open) is called.
-                Process.Start(Environment.OSVersion.Platform == PlatformID.Unix ? new ProcessStartInfo("xdg-open", "\"" + strFileUserGroupReport + "\"") : new ProcessStartInfo(strFileUserGroupReport) { UseShellExecute = true });
+                // Utils.Shell hands it to the desktop's opener (xdg-open, with '/') on Unix.
+                Utils.Shell(strFileUserGroupReport, "");
             }
         }
 
