@@ -1122,7 +1122,9 @@ namespace brideRia
                 {
                     if (Globals.AppParams.ICAMUsersVar.Equals(UserType.AD))
                     {
-                        string adUserName = UserPrincipal.Current.Name;
+                        // The account takes the login, the name it is looked up by (above and at start) and
+                        // UserADForm adds; the directory gives its Guid.
+                        string adUserName = Environment.UserName;
                         Guid adGuid = UserPrincipal.Current.Guid.GetValueOrDefault();
                         if (AddUser(adUserName, UserManager.DEFAULT_USER_FIRST_PASSWORD, adGuid, true))
                         {
