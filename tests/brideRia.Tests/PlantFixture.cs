@@ -15,13 +15,21 @@ namespace brideRia.Tests
     public class PlantFixture : PlantFixtureBase
     {
         public readonly MainForm Main;
+        /// <summary>What the desktop's opener (xdg-open, first on PATH here) was given.</summary>
+        public readonly string Opened;
 
         public PlantFixture() : this("FALSE") { }
 
-        /// <summary>users: the ICAMUSERS mode of the copied brideRia.ini.</summary>
-        protected PlantFixture(string users) : base("brideria")
+        /// <summary>users: the ICAMUSERS mode of the copied brideRia.ini; beforeStart: what is set up before the main window.</summary>
+        protected PlantFixture(string users, System.Action<PlantFixture> beforeStart = null) : base("brideria")
         {
             Ini("brideRia.ini", "ICAMUSERS", users);
+            string dir = Path.Combine(Root, "opener");
+            Opened = Path.Combine(dir, "opened.txt");
+            Directory.CreateDirectory(dir);
+            File.WriteAllText(Path.Combine(dir, "xdg-open"), "#!/bin/sh\necho \"$1\" >> \"" + Opened + "\"\n");
+            System.Diagnostics.Process.Start("chmod", "+x \"" + Path.Combine(dir, "xdg-open") + "\"").WaitForExit();
+            System.Environment.SetEnvironmentVariable("PATH", dir + ":" + System.Environment.GetEnvironmentVariable("PATH"));
             StartSql();
             Execute("INSERT INTO T_Entreprise (Name) VALUES ('Usine');" +
                 "INSERT INTO T_Serveur (Name, BinDir, Position, IDEntreprise) VALUES ('Server1', @bin, 0, 1), ('Absent', @absent, 1, 1);" +
@@ -34,6 +42,7 @@ namespace brideRia.Tests
             // the host's plugin folder beside the running program (the test runner here)
             Directory.CreateDirectory(Path.Combine(Application.StartupPath, "Plugins"));
             ReleaseInits();
+            beforeStart?.Invoke(this);
             Main = new MainForm(new string[0]);
             Main.Show();
             Application.DoEvents();
@@ -73,6 +82,8 @@ namespace brideRia.Tests
         public override void Dispose()
         {
             Main.Dispose();
+            // the next fixture's main window gets a sign-in of its own, as in a new process
+            typeof(Globals).GetField("fUserLogin", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Static).SetValue(null, null);
             base.Dispose();
         }
     }

@@ -35,8 +35,158 @@ namespace brideRia.Tests
             Assert.Equal(new[] { "Usine", "Server1", "Fraisage" }, new[] { m01.Parent.Parent.Parent.Text, m01.Parent.Parent.Text, m01.Parent.Text });
             Assert.Null(Node("tvStandard", "Absent"));
             Assert.NotNull(Node("tvGroupes", "M01"));
-            Assert.NotNull(plant.Find<TreeView>("tvPotsCommuns").Nodes.Find("POT1", true).FirstOrDefault() ?? FindText(plant.Find<TreeView>("tvPotsCommuns").Nodes, "POT1"));
+            TreeNode pot = plant.Find<TreeView>("tvPotsCommuns").Nodes.Find("POT1", true).FirstOrDefault() ?? FindText(plant.Find<TreeView>("tvPotsCommuns").Nodes, "POT1");
+            Assert.Equal(new[] { "M01", "M02" }, pot.Nodes.Cast<TreeNode>().Select(n => n.Name));
             Assert.Equal("Mes machines", Node("tvPerso", "M02").Parent.Text);
+        }
+
+        /// <summary>Answers the dialogs to come in turn; each next one is awaited before the action that may open it.</summary>
+        static void Answer(params Action<Form>[] steps)
+        {
+            if (steps.Length > 0)
+                PlantFixture.OnDialog(f => { Answer(steps.Skip(1).ToArray()); steps[0](f); });
+        }
+
+        /// <summary>Fills the named text boxes of a dialog and presses OK.</summary>
+        static Action<Form> Ok(params string[] boxValues)
+        {
+            return f =>
+            {
+                for (int i = 0; i < boxValues.Length; i += 2)
+                    f.Controls[boxValues[i]].Text = boxValues[i + 1];
+                ((Button)f.Controls["btnOk"]).PerformClick();
+            };
+        }
+
+        static Action<Form> Reply(DialogResult result) { return f => f.DialogResult = result; }
+
+        /// <summary>The code's fixed admin password that tree edits ask for in ICAMUSERS=FALSE mode.</summary>
+        static readonly Action<Form> Admin = Ok("tblPwd", "ADMIN_PASSWORD_PLACEHOLDER");
+
+        /// <summary>A right-click on a node of a tree, then a click on an entry (language key) of the menu it opens.</summary>
+        void Menu(TreeNode node, string key)
+        {
+            node.EnsureVisible();
+            var click = new MouseEventArgs(MouseButtons.Right, 1, node.Bounds.X + 2, node.Bounds.Y + 2, 0);
+            foreach (string raise in new[] { "OnMouseDown", "OnMouseUp" })
+                typeof(Control).GetMethod(raise, System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).Invoke(node.TreeView, new object[] { click });
+            var menu = plant.Field<TreeViewContextMenu>("tvContextMenu");
+            menu.Items.Cast<ToolStripItem>().First(i => i.Text == Globals.Lang.GetMsg(key)).PerformClick();
+            menu.Close();
+        }
+
+        /// <summary>
+        /// The first start's path: Company > add a server, then in the same session a workshop added to it
+        /// (stored under its ID); Server > delete takes it out of the tree and the company's list.
+        /// </summary>
+        [Fact]
+        public void ServerAddedThenUsedAndDeleted()
+        {
+            string bin = Path.Combine(plant.Root, "Server2");
+            Directory.CreateDirectory(Path.Combine(bin, "Ateliers"));
+            File.WriteAllText(Path.Combine(bin, "dncnet.ini"), System.Text.RegularExpressions.Regex.Replace(File.ReadAllText(Path.Combine(plant.Plant, "dncnet.ini")), @"(?m)^PARAM=Server1,0,\d+", "PARAM=Server2,0,4900"));
+            var showAll = plant.Field<ToolStripMenuItem>("mAfficherTousLesGroupes");
+            showAll.PerformClick();
+            try
+            {
+                Answer(Admin, Ok("tblNom", "Server2", "tblBinDir", bin));
+                Menu(plant.Find<TreeView>("tvStandard").Nodes[0], "lib_0");
+                Assert.True(PlantFixture.WaitFor(() => Node("tvStandard", "Server2") != null));
+
+                Answer(Admin, Ok("tblNom", "Montage"));
+                Menu(Node("tvStandard", "Server2"), "lib_2");
+                Assert.Equal(plant.Scalar("SELECT ID FROM T_Serveur WHERE Name = 'Server2'"), plant.Scalar("SELECT IDServeur FROM T_Atelier WHERE Name = 'Montage'"));
+
+                Answer(Admin, Reply(DialogResult.OK));
+                Menu(Node("tvStandard", "Server2"), "lib_4");
+                Assert.Null(plant.Scalar("SELECT ID FROM T_Serveur WHERE Name = 'Server2'"));
+                Assert.DoesNotContain(plant.Main.Entreprise.ServeurList, s => s.Name == "Server2");
+            }
+            finally
+            {
+                showAll.PerformClick();
+            }
+        }
+
+        /// <summary>
+        /// Company (personal tree) > add a group, then in the same session: add a machine to it, remove the
+        /// machine from the group (its row leaves the group), delete the group.
+        /// </summary>
+        [Fact]
+        public void PersonalGroupAddedThenUsed()
+        {
+            Answer(Admin, Ok("tblNom", "Equipe B"));
+            Menu(plant.Find<TreeView>("tvPerso").Nodes[0], "lib_1");
+            Assert.True(PlantFixture.WaitFor(() => Node("tvPerso", "Equipe B") != null));
+            object id = plant.Scalar("SELECT ID FROM T_GroupePerso WHERE Name = 'Equipe B'");
+
+            Answer(Admin, f =>
+            {
+                var list = (ComboBox)f.Controls["cboMachine"];
+                list.SelectedItem = list.Items.Cast<MainMachine>().First(m => m.Name == "M01");
+                ((Button)f.Controls["btnOk"]).PerformClick();
+            });
+            Menu(Node("tvPerso", "Equipe B"), "lib_3");
+            Assert.Equal(id, plant.Scalar("SELECT IDGroupePerso FROM T_Machine WHERE Name = 'M01'"));
+
+            Answer(Reply(DialogResult.OK));
+            Menu(Node("tvPerso", "Equipe B").Nodes["M01"], "lib_4");
+            Assert.Equal(DBNull.Value, plant.Scalar("SELECT IDGroupePerso FROM T_Machine WHERE Name = 'M01'"));
+
+            Answer(Admin, Reply(DialogResult.OK));
+            Menu(Node("tvPerso", "Equipe B"), "lib_4");
+            Assert.Null(plant.Scalar("SELECT ID FROM T_GroupePerso WHERE Name = 'Equipe B'"));
+        }
+
+        /// <summary>
+        /// Server > reorder, new configuration from dncnet.ini, confirmed: the layout is stored (machines moved,
+        /// not added twice) and written to the server's ServerConfiguration.xml.
+        /// </summary>
+        [Fact]
+        public void ServerReorderSavesItsLayout()
+        {
+            string xml = Path.Combine(plant.Plant, "ServerConfiguration.xml");
+            File.Delete(xml);
+            Answer(Admin, Reply(DialogResult.Yes), f => ((Button)f.Controls.Find("BtnOk", true)[0]).PerformClick(), Reply(DialogResult.Yes), Reply(DialogResult.OK));
+            Menu(Node("tvStandard", "Server1"), "lib_7");
+            Assert.Contains("T01", File.ReadAllText(xml));
+            Assert.Equal("Tournage", plant.Scalar("SELECT a.Name FROM T_Machine m JOIN T_Atelier a ON a.ID = m.IDAtelier WHERE m.Name = 'T01'"));
+            Assert.Equal(1, Convert.ToInt32(plant.Scalar("SELECT COUNT(*) FROM T_Machine WHERE Name = 'M01'")));
+        }
+
+        /// <summary>Admin > Configurer > Adresse locale: the chosen address is kept in the settings and the user's ini.</summary>
+        [Fact]
+        public void LocalAddressChosenIsKept()
+        {
+            Globals.AppParams.LocalIP = "192.0.2.1";
+            string chosen = null;
+            Answer(f =>
+            {
+                var list = (ListBox)f.Controls.Find("lbAddresses", true)[0];
+                list.SelectedIndex = list.Items.Count - 1;
+                chosen = (string)list.SelectedItem;
+                ((Button)f.Controls.Find("btnOk", true)[0]).PerformClick();
+            });
+            plant.Field<ToolStripMenuItem>("tsmiLocalAdr").PerformClick();
+            Assert.Equal(chosen, Globals.AppParams.LocalIP);
+            Assert.Contains("LOCALIP=" + chosen, File.ReadAllText(Path.Combine(Globals.AppParams.UserDataPath, "brideRia.ini")));
+        }
+
+        /// <summary>Fichier > Fichiers log > send by mail: the mailto: URL with the selected log goes to the desktop's opener.</summary>
+        [Fact]
+        public void LogFileSentByMail()
+        {
+            File.WriteAllText(Path.Combine(plant.Plant, "Dncnet_Log", "mail.log"), "M01 envoi O1000\n");
+            plant.Find<TreeView>("tvStandard").SelectedNode = Node("tvStandard", "M01");
+            plant.Field<ToolStripMenuItem>("tsmiLogFiles").PerformClick();
+            using (var form = Application.OpenForms.OfType<FormLogFiles>().Last())
+            {
+                var files = (ListBox)form.Controls.Find("lbFiles", true)[0];
+                files.SelectedIndex = files.Items.Cast<object>().ToList().FindIndex(f => f.ToString().Contains("mail.log"));
+                ((MenuStrip)form.Controls.Find("mainMenu", true)[0]).Items["mnuSendMail"].PerformClick();
+            }
+            Assert.True(PlantFixture.WaitFor(() => File.Exists(plant.Opened) && File.ReadAllText(plant.Opened).Contains("mailto:?subject=")));
+            Assert.Contains("&attach=" + Path.Combine(plant.Plant, "Dncnet_Log", "mail.log"), File.ReadAllText(plant.Opened));
         }
 
         void Invoke(string handler, object sender, EventArgs e)

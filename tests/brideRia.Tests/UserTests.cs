@@ -9,18 +9,7 @@ namespace brideRia.Tests
     /// <summary>The sample plant with ICAMUSERS=TRUE: users, groups and rights in the database.</summary>
     public sealed class UsersFixture : PlantFixture
     {
-        /// <summary>What the desktop's opener (xdg-open, first on PATH here) was given.</summary>
-        public readonly string Opened;
-
-        public UsersFixture() : base("TRUE")
-        {
-            string dir = Path.Combine(Root, "opener");
-            Opened = Path.Combine(dir, "opened.txt");
-            Directory.CreateDirectory(dir);
-            File.WriteAllText(Path.Combine(dir, "xdg-open"), "#!/bin/sh\necho \"$1\" >> \"" + Opened + "\"\n");
-            System.Diagnostics.Process.Start("chmod", "+x \"" + Path.Combine(dir, "xdg-open") + "\"").WaitForExit();
-            System.Environment.SetEnvironmentVariable("PATH", dir + ":" + System.Environment.GetEnvironmentVariable("PATH"));
-        }
+        public UsersFixture() : base("TRUE") { }
     }
 
     [CollectionDefinition("users")]
@@ -207,7 +196,9 @@ namespace brideRia.Tests
             Command("UserGroupReport");
             Assert.Contains("default", File.ReadAllText(html));
             Assert.Contains("DefaultGroup", File.ReadAllText(csv));
-            Assert.True(PlantFixture.WaitFor(() => File.Exists(plant.Opened) && File.ReadAllText(plant.Opened).Contains("UserGroupReport.csv")));
+            // the desktop's opener gets each file by its path
+            Assert.True(PlantFixture.WaitFor(() => File.Exists(plant.Opened) && File.ReadAllLines(plant.Opened).Contains(csv)));
+            Assert.Contains(html, File.ReadAllLines(plant.Opened));
         }
     }
 }
