@@ -41,14 +41,14 @@ namespace brideRia.Tests
         }
 
         /// <summary>Answers the dialogs to come in turn; each next one is awaited before the action that may open it.</summary>
-        static void Answer(params Action<Form>[] steps)
+        internal static void Answer(params Action<Form>[] steps)
         {
             if (steps.Length > 0)
                 PlantFixture.OnDialog(f => { Answer(steps.Skip(1).ToArray()); steps[0](f); });
         }
 
         /// <summary>Fills the named text boxes of a dialog and presses OK.</summary>
-        static Action<Form> Ok(params string[] boxValues)
+        internal static Action<Form> Ok(params string[] boxValues)
         {
             return f =>
             {
@@ -58,19 +58,24 @@ namespace brideRia.Tests
             };
         }
 
-        static Action<Form> Reply(DialogResult result) { return f => f.DialogResult = result; }
+        internal static Action<Form> Reply(DialogResult result) { return f => f.DialogResult = result; }
 
         /// <summary>The code's fixed admin password that tree edits ask for in ICAMUSERS=FALSE mode.</summary>
-        static readonly Action<Form> Admin = Ok("tblPwd", "ADMIN_PASSWORD_PLACEHOLDER");
+        internal static readonly Action<Form> Admin = Ok("tblPwd", "ADMIN_PASSWORD_PLACEHOLDER");
 
         /// <summary>A right-click on a node of a tree, then a click on an entry (language key) of the menu it opens.</summary>
         void Menu(TreeNode node, string key)
+        {
+            Menu(plant.Main, node, key);
+        }
+
+        internal static void Menu(MainForm main, TreeNode node, string key)
         {
             node.EnsureVisible();
             var click = new MouseEventArgs(MouseButtons.Right, 1, node.Bounds.X + 2, node.Bounds.Y + 2, 0);
             foreach (string raise in new[] { "OnMouseDown", "OnMouseUp" })
                 typeof(Control).GetMethod(raise, System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).Invoke(node.TreeView, new object[] { click });
-            var menu = plant.Field<TreeViewContextMenu>("tvContextMenu");
+            var menu = (TreeViewContextMenu)typeof(MainForm).GetField("tvContextMenu", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).GetValue(main);
             menu.Items.Cast<ToolStripItem>().First(i => i.Text == Globals.Lang.GetMsg(key)).PerformClick();
             menu.Close();
         }
