@@ -1,4 +1,3 @@
-using System;
 using System.IO;
 using System.Linq;
 using System.Windows.Forms;
@@ -61,7 +60,7 @@ namespace brideRia.Tests
                 ((Button)f.Controls.Find("BtnOk", true)[0]).PerformClick();
             });
             PlantTests.Menu(plant.Main, tree.Nodes[0], "lib_9");
-            Assert.Equal(3, Convert.ToInt32(plant.Scalar("SELECT COUNT(*) FROM T_Machine m JOIN T_Serveur s ON s.ID = m.IDServeur WHERE s.Name = 'Server1'")));
+            Assert.Equal(3, System.Convert.ToInt32(plant.Scalar("SELECT COUNT(*) FROM T_Machine m JOIN T_Serveur s ON s.ID = m.IDServeur WHERE s.Name = 'Server1'")));
             Assert.True(PlantFixture.WaitFor(() => tree.Nodes.Find("T01", true).Any()));
         }
     }
