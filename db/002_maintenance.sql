@@ -75,7 +75,8 @@ CREATE TABLE [dbo].[Consumable] (
     [UnitWarningLevel] int NULL,
     [UnitAlarmLevel] int NULL,
     [ConsumableCategoryID] int NOT NULL,
-    CONSTRAINT [PK_Consumable] PRIMARY KEY ([ConsumableID])
+    CONSTRAINT [PK_Consumable] PRIMARY KEY ([ConsumableID]),
+    CONSTRAINT [FK_Consumable_ConsumableCategory] FOREIGN KEY ([ConsumableCategoryID]) REFERENCES [dbo].[ConsumableCategory] ([ConsumableCategoryID])
 )
 GO
 
@@ -457,7 +458,8 @@ CREATE TABLE [dbo].[Locker] (
     [Deep] int NOT NULL,
     [Width] int NOT NULL,
     [StoreID] int NOT NULL,
-    CONSTRAINT [PK_Locker] PRIMARY KEY ([LockerID])
+    CONSTRAINT [PK_Locker] PRIMARY KEY ([LockerID]),
+    CONSTRAINT [FK_Locker_Store] FOREIGN KEY ([StoreID]) REFERENCES [dbo].[Store] ([StoreID])
 )
 GO
 

@@ -62,8 +62,9 @@ namespace LorroTro
         {
             // If the configured root is blank, this is an empty string, so the existence check
             // fails and the "not defined" message is shown. A root of "C:\Data" gives
-            // "C:\Data\Document".
-            get { var path = Globals.DocumentsPath; ; return String.IsNullOrWhiteSpace(path) ? string.Empty : Path.Combine(path, "Document"); }
+            // "C:\Data\Document". A relative root is made absolute from the working folder: the files
+            // are joined to it with '\', which Mono maps only in absolute paths.
+            get { var path = Globals.DocumentsPath; ; return String.IsNullOrWhiteSpace(path) ? string.Empty : Path.Combine(Path.GetFullPath(path), "Document"); }
         }
 
         public List<int> ExcludedDocumentIDs

@@ -349,8 +349,7 @@ namespace LorroTro
                     if (DialogResult.OK.Equals(child.ShowDialog(this)))
                     {
                         this.LoadData(null);
-                        BrightIdeasSoftware.TreeListView.Branch branch = this.TlvEquipmentGroupTree.TreeModel.GetBranch(this.TlvEquipmentGroupTree.SelectedObject);
-                        this.TlvEquipmentGroupTree.Expand(branch.Model);
+                        this.TlvEquipmentGroupTree.Expand(this.TlvEquipmentGroupTree.Roots.Cast<HierarchicalEquipmentGroupTree>().First(g => g.ID == parentId));
                     }
                 }
                 else

@@ -598,7 +598,8 @@ namespace LorroTro
                                                                             Position = 0,
                                                                             Duration = wo.DurationSum ?? 0,
                                                                             TimeUsed = wo.TimeUsedSum ?? 0,
-                                                                            EnumPriority = (Priority)wo.Priority
+                                                                            EnumPriority = (Priority)wo.Priority,
+                                                                            EnumMaintenanceType = (MaintenanceType)wo.MaintenanceType
                                                                         })
                                                                     .OrderByDescending(x => x.ID).ToList();
 

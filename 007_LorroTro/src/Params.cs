@@ -228,9 +228,7 @@ namespace LorroTro
 				}
 				try	{
 					pluginInit.GetParamValue("DOCUMENTSPATH", out fDocumentsPath);
-					// The documents path is upper-cased, so later comparisons against it must be
-					// case-insensitive.
-					fDocumentsPath = fDocumentsPath.Trim().ToUpper();
+					fDocumentsPath = fDocumentsPath.Trim();
 				} catch (Exception ex) {
 					fErrorMsg += ex.Message + "\r\n";
 					fErrorCode = ErrCode.Minor;
@@ -273,7 +271,7 @@ namespace LorroTro
 					fBreakdownForDisconnectedMachines = param.ToUpper()=="TRUE";
 				
 				if (pluginInit.TryGetParamValue("BREAKDOWNFORDISCONNECTEDMACHINESEXENAME", out param))
-					fBreakdownForDisconnectedMachinesExeName = param.ToUpper();
+					fBreakdownForDisconnectedMachinesExeName = param;
 				if (pluginInit.TryGetParamValue("MACHINESDISCONNECTED", out param))
 					fMachinesDisconnected.AddRange(ParseList(param, ',')); // Assume ',' as separator.
 			}

@@ -154,6 +154,7 @@ namespace SqlServerStandIn
                 conn = new SqliteConnection("Data Source=" + path + ";Version=3;Default Timeout=30;Journal Mode=WAL;Synchronous=Normal");
                 conn.Open();
                 Pragma("PRAGMA busy_timeout=30000");
+                Pragma("PRAGMA foreign_keys=ON"); // as SQL Server, a row still referenced by a FOREIGN KEY is not deleted
                 if (create)
                 {
                     Pragma("CREATE TABLE IF NOT EXISTS __tds_procs(name TEXT PRIMARY KEY COLLATE NOCASE, params TEXT, body TEXT)");
@@ -778,6 +779,7 @@ namespace SqlServerStandIn
                 if (m.StartsWith("no such table: ")) throw new SqlError(208, "Invalid object name '" + m.Substring(15) + "'.");
                 if (m.StartsWith("no such column: ")) throw new SqlError(207, "Invalid column name '" + m.Substring(16) + "'.");
                 if (m.Contains("already exists")) throw new SqlError(2714, "There is already an object named " + m);
+                if (m.Contains("FOREIGN KEY constraint failed")) throw new SqlError(547, "The statement conflicted with a FOREIGN KEY or REFERENCE constraint: " + m);
                 throw new SqlError(ex.ErrorCode == SQLiteErrorCode.Constraint ? 2627 : 102, m);
             }
         }

@@ -1,4 +1,5 @@
 using System;
+using System.IO;
 using System.Linq;
 using System.Windows.Forms;
 using BrightIdeasSoftware;
@@ -14,6 +15,17 @@ namespace LorroTro.Tests
         static System.Collections.Generic.IEnumerable<T> All<T>(Control c) { return c.Controls.Cast<Control>().SelectMany(x => All<T>(x).Concat(x is T ? new[] { (T)(object)x } : new T[0])); }
 
         int Int(string sql, params object[] values) { return Convert.ToInt32(f.Scalar(sql, values)); }
+
+        /// <summary>Opens a list's context menu as a right-click does; clicks the item when the menu offers it.</summary>
+        static bool Menu(Control list, string item)
+        {
+            list.ContextMenuStrip.Show(list, System.Drawing.Point.Empty);
+            var i = list.ContextMenuStrip.Items.Find(item, false)[0];
+            bool offered = i.Available && i.Enabled;
+            list.ContextMenuStrip.Close();
+            if (offered) i.PerformClick();
+            return offered;
+        }
 
         [Fact]
         public void WorkOrderTabShowsTheSampleWorkOrders()
@@ -137,10 +149,10 @@ namespace LorroTro.Tests
             Assert.Equal(2, Int("SELECT TreeLocationID FROM Store WHERE StoreName = 'Spare parts'"));
         }
     
-        /// <summary>A breakdown with one task, selected in the work order list; returns its ID.</summary>
-        int NewWorkOrder(string name)
+        /// <summary>A breakdown (or a work order of the given type) with one task, selected in the work order list; returns its ID.</summary>
+        int NewWorkOrder(string name, int type = 3)
         {
-            int id = Int("INSERT INTO WorkOrder (WorkOrderName, WorkOrderState, MaintenanceType, Priority, Criticality, GenerationTag, EquipmentID) VALUES (@p0, 1, 3, 1, 0, @p1, 2); SELECT SCOPE_IDENTITY()", name, DateTime.Now);
+            int id = Int("INSERT INTO WorkOrder (WorkOrderName, WorkOrderState, MaintenanceType, Priority, Criticality, GenerationTag, EquipmentID) VALUES (@p0, 1, @p2, 1, 0, @p1, 2); SELECT SCOPE_IDENTITY()", name, DateTime.Now, type);
             f.Scalar("INSERT INTO WorkTask (WorkTaskName, WorkTaskState, Position, ExecutionDate, Duration, NeedExtern, TimeUsed, MaintenanceOperationID, WorkOrderID) VALUES ('Check', 1, 1, @p0, 5, 0, 0, 1, @p1)", DateTime.Now, id);
             f.Tab("TbpWorkOrders");
             var list = f.Find<TreeListView>("TlvWorkOrder");
@@ -155,10 +167,21 @@ namespace LorroTro.Tests
         {
             var id = NewWorkOrder("Door sensor");
             PlantFixture.OnDialog(box => box.DialogResult = DialogResult.Yes);
-            PlantFixture.Call(f.Find<CtlWorkOrderList>("CtlWorkOrderList1"), "MnuWorkOrderReject_Click", null, EventArgs.Empty);
+            Assert.True(Menu(f.Find<TreeListView>("TlvWorkOrder"), "MnuWorkOrderReject"));
             Assert.Equal(6, Int("SELECT WorkOrderState FROM WorkOrder WHERE WorkOrderID = @p0", id));
             Assert.NotNull(f.Scalar("SELECT CloseDate FROM WorkOrder WHERE WorkOrderID = @p0", id) as DateTime?);
             Assert.DoesNotContain(f.Find<TreeListView>("TlvWorkOrder").Objects.Cast<HierarchicalWorkOrder>(), w => w.ID == id);
+        }
+
+        /// <summary>Work orders: a preventive order moved in its context menu gets the chosen execution date.</summary>
+        [Fact]
+        public void PreventiveWorkOrderMovedToTheChosenDate()
+        {
+            var id = NewWorkOrder("Greasing", 1);
+            var date = DateTime.Today.AddDays(9).AddHours(10);
+            PlantFixture.OnDialog(form => { ((FormDateTimeSelect)form).NewDateTime = date; ((Button)form.Controls.Find("BtnOk", true)[0]).PerformClick(); });
+            Assert.True(Menu(f.Find<TreeListView>("TlvWorkOrder"), "MnuWorkOrderMove"));
+            Assert.Equal(date, f.Scalar("SELECT ExecutionDate FROM WorkOrder WHERE WorkOrderID = @p0", id));
         }
 
         /// <summary>Work orders: deleting one first names its tasks as constraints, then removes the tasks with the order.</summary>
@@ -265,6 +288,122 @@ namespace LorroTro.Tests
             PlantFixture.OnDialog(question => question.DialogResult = DialogResult.Yes);
             PlantFixture.Call(ctl, "MnuEquipmentLink_Click", null, EventArgs.Empty);
             Assert.Equal(3, Int("SELECT IcamnetID FROM Equipment WHERE EquipmentID = @p0", id));
+        }
+
+        /// <summary>Work orders, breakdown for a disconnected machine: the program named in the ini (mixed case) is started with the
+        /// machine's MDE address and the server's folder.</summary>
+        [Fact]
+        public void BreakdownForADisconnectedMachineStartsTheProgram()
+        {
+            string program = Path.Combine(f.Root, "Breakdown.sh"), args = program + ".args";
+            File.WriteAllText(program, "#!/bin/sh\necho \"$@\" > \"$0.args\"\n");
+            System.Diagnostics.Process.Start("chmod", "+x " + program).WaitForExit();
+            var machine = new TreeNode { Name = "M01", Tag = f.Machine("M01") };
+            var root = new TreeNode { Tag = f.Entreprise };
+            root.Nodes.Add(new TreeNode("Server1", new[] { new TreeNode("Fraisage", new[] { machine }) }) { Tag = f.Server });
+            f.Pm.ObjectSelected(machine);
+            f.Tab("TbpWorkOrders");
+            PlantFixture.OnDialog(form =>
+            {
+                var tree = All<TreeListView>(form).First();
+                tree.SelectedObject = tree.Objects.Cast<HierarchicalEquipment>().First(e => e.Name == "M01");
+                form.AcceptButton.PerformClick();
+            });
+            f.Find<Button>("BtnBreakdownDisconnectedMachine").PerformClick();
+            Assert.True(PlantFixture.WaitFor(() => File.Exists(args)));
+            Assert.StartsWith("127.0.0.1 " + f.Plant + " article=", File.ReadAllText(args));
+        }
+
+        /// <summary>Equipment documents: a file added by copy (documents folder given relative, as the sample ini has it) is
+        /// stored as the document folder's &lt;id&gt;.txt and linked to the equipment.</summary>
+        [Fact]
+        public void DocumentAddedByCopyIsStoredInTheDocumentFolder()
+        {
+            string source = Path.Combine(f.Root, "plan.txt");
+            File.WriteAllText(source, "plan");
+            f.Tab("TbpEquipments");
+            var list = f.Find<ObjectListView>("OlvEquipment");
+            Assert.True(PlantFixture.WaitFor(() => list.Items.Count > 0));
+            list.SelectedObject = list.Objects.Cast<object>().First(o => (int)o.GetType().GetProperty("EquipmentID").GetValue(o) == 2);
+            PlantFixture.OnDialog(detail =>
+            {
+                PlantFixture.OnDialog(form =>
+                {
+                    form.Controls.Find("TxtDocumentName", true)[0].Text = "Plan";
+                    form.Controls.Find("TxtDocumentPathName", true)[0].Text = source;
+                    form.Controls.Find("TxtFilename", true)[0].Text = source;
+                    var type = (ComboBox)form.Controls.Find("CmbDocumentType", true)[0];
+                    type.SelectedIndex = type.Items.Cast<object>().ToList().FindIndex(i => i.ToString().Contains("Text"));
+                    ((Button)form.Controls.Find("BtnOk", true)[0]).PerformClick();
+                }, detail);
+                Menu(detail.Controls.Find("OlvDocument", true)[0], "MnuDocumentAddCopy");
+                detail.DialogResult = DialogResult.Cancel;
+            });
+            Assert.True(Menu(list, "MnuEquipmentModify"));
+            int id = Int("SELECT d.DocumentID FROM Document d JOIN Document_TableLink l ON l.DocumentID = d.DocumentID WHERE d.DocumentName = 'Plan' AND l.TableLinkID = 2");
+            Assert.Equal("plan", File.ReadAllText(Path.Combine(f.Root, "documents", "Document", id + ".txt")));
+        }
+
+        /// <summary>Consumables: one added in the category Oils gets the next article number of the category.</summary>
+        [Fact]
+        public void ConsumableAddedGetsTheNextArticleNumber()
+        {
+            f.Tab("TbpConsumables");
+            var list = f.Find<ObjectListView>("OlvConsumable");
+            Assert.True(PlantFixture.WaitFor(() => list.Items.Count > 0));
+            string number = null;
+            PlantFixture.OnDialog(form =>
+            {
+                var category = (ComboBox)form.Controls.Find("CmbCategory", true)[0];
+                category.SelectedIndex = category.Items.Cast<object>().ToList().FindIndex(i => i.ToString() == "Oils");
+                number = form.Controls.Find("TxtNumberRenvevik", true)[0].Text;
+                string[] fields = { "TxtMark", "Lubricants Ltd", "TxtReferenceArticle", "LUB-46", "TxtUnitPrice", "12", "TxtAlarmLevel", "1", "TxtWarningLevel", "2" };
+                for (int i = 0; i < fields.Length; i += 2)
+                    form.Controls.Find(fields[i], true)[0].Text = fields[i + 1];
+                ((Button)form.Controls.Find("BtnOK", true)[0]).PerformClick();
+                form.DialogResult = DialogResult.Cancel; // the form is cleared for the next entry
+            });
+            Assert.True(Menu(list, "MnuConsumableAdd"));
+            Assert.Equal("OILS0000002", number);
+            Assert.Equal("LUB-46", f.Scalar("SELECT s.ReferenceConsumable FROM Consumable c JOIN Supplier_Consumable s ON s.ConsumableID = c.ConsumableID WHERE c.ConsumableName = 'OILS0000002'"));
+        }
+
+        /// <summary>Maintenance categories: one added under the group Milling is stored and shown in the expanded group.</summary>
+        [Fact]
+        public void CategoryAddedUnderAGroupIsShown()
+        {
+            f.Tab("TbpMaintenanceCategories");
+            var tree = f.Find<TreeListView>("TlvEquipmentGroupTree");
+            Assert.True(PlantFixture.WaitFor(() => tree.Items.Count > 0));
+            tree.SelectedObject = tree.Roots.Cast<HierarchicalEquipmentGroupTree>().First(g => g.Name == "Milling");
+            PlantFixture.OnDialogOk("TxtMaintenanceCategoryIndex", "2", "TxtMaintenanceCategoryName", "Electrical");
+            Assert.True(Menu(tree, "MnuEquipmentGroupCategoryAdd"));
+            Assert.Equal(1, Int("SELECT EquipmentGroupID FROM MaintenanceCategory WHERE MaintenanceCategoryName = 'Electrical'"));
+            Assert.Contains(tree.Items.Cast<OLVListItem>(), i => ((HierarchicalEquipmentGroupTree)i.RowObject).Name == "Electrical");
+        }
+
+        /// <summary>Stores and consumable categories: a store that holds lockers and a category in use are not deleted; the user
+        /// is told why.</summary>
+        [Fact]
+        public void StoreWithLockersAndCategoryInUseAreKept()
+        {
+            Assert.Equal("Error", DeleteAnswered("TbpStores", "OlvStore", "Main store", "MnuStoreDelete"));
+            Assert.Equal(1, Int("SELECT COUNT(*) FROM Store WHERE StoreName = 'Main store'"));
+            Assert.Equal("Error", DeleteAnswered("TbpConsumableCategories", "OlvConsumableCategory", "Oils", "MnuConsumableCategoryDelete"));
+            Assert.Equal(1, Int("SELECT COUNT(*) FROM ConsumableCategory WHERE ConsumableCategoryName = 'Oils'"));
+        }
+
+        /// <summary>Deletes the named row of a list through its context menu, answering Yes; returns the title of the dialog that follows.</summary>
+        string DeleteAnswered(string tab, string listName, string row, string item)
+        {
+            f.Tab(tab);
+            var list = f.Find<ObjectListView>(listName);
+            Assert.True(PlantFixture.WaitFor(() => list.Items.Count > 0));
+            list.SelectedObject = list.Objects.Cast<object>().First(o => o.GetType().GetProperties().Any(p => row.Equals(p.GetValue(o))));
+            string told = null;
+            PlantFixture.OnDialog(question => { PlantFixture.OnDialog(error => { told = error.Text; error.DialogResult = DialogResult.OK; }, question); question.DialogResult = DialogResult.Yes; });
+            Assert.True(Menu(list, item));
+            return told;
         }
     }
 }

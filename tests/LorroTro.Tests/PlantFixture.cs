@@ -25,7 +25,10 @@ namespace LorroTro.Tests
         {
             string sample = Path.Combine(Repo, "007_LorroTro", "sample");
             Directory.CreateDirectory(Path.Combine(Root, "documents", "Document"));
-            Ini("DradenorPlugin.ini", "DOCUMENTSPATH", Path.Combine(Root, "documents"));
+            // The documents folder relative to the working folder, as the sample ini gives it; the breakdown program of the
+            // disconnected machines is a script of the test.
+            Ini("DradenorPlugin.ini", "DOCUMENTSPATH", Uri.UnescapeDataString(new Uri(Environment.CurrentDirectory + "/").MakeRelativeUri(new Uri(Path.Combine(Root, "documents"))).ToString()),
+                "BREAKDOWNFORDISCONNECTEDMACHINES", "TRUE", "BREAKDOWNFORDISCONNECTEDMACHINESEXENAME", Path.Combine(Root, "Breakdown.sh"));
             Ini("brideRia.ini", "LANGUAGE", "E", "ICAMUSERS", "TRUE");
             StartSql();
             foreach (string batch in Regex.Split(File.ReadAllText(Path.Combine(sample, "dradenor_sample.sql")), @"^GO\s*$", RegexOptions.Multiline).Where(b => b.Trim().Length > 0))
