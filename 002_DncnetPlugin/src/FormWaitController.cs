@@ -75,6 +75,12 @@ namespace DncnetPlugin
 				formWait.Invoke(new MethodInvoker(() => { this.Close(); }));
 				return;
 			}
+			// Not shown yet: the dialog thread closes it once shown (Mono disposes a form closed before
+			// it has its window, and the dialog thread would then wait for ever on it).
+			if (!this.formWait.IsHandleCreated)
+			{
+				return;
+			}
 			this.formWait.Close();
 		}
 	}
