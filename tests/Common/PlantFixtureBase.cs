@@ -30,7 +30,7 @@ namespace Tests.Common
         public PluginsManager Pm;
         public AvailablePlugin Plugin;
         public MainServeur Server;
-        public readonly Form Host = new Form();
+        public readonly Form Host;
         readonly Process[] servers = new Process[2];
 
         /// <summary>config/ copied under a temp folder; the application's and Server1's ports made free ones;
@@ -54,6 +54,7 @@ namespace Tests.Common
             File.Copy(ConfigIni, Path.Combine(Path.GetDirectoryName(typeof(PluginsManager).Assembly.Location), "config.ini"), true);
             // brideRia's Program.Main shows its splash first; the main window closes it once its plugins are loaded.
             SplashScreen.ShowSplash();
+            Host = new Form();
         }
 
         /// <summary>Sets keys of an ini of the configuration (a path relative to config/), as an administrator would.</summary>
