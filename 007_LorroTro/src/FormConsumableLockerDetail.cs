@@ -38,9 +38,7 @@ namespace LorroTro
                 // Store must be selected before locker, and locker before depth and width. Each
                 // selection change reloads the next combo's list and would discard a selection
                 // made earlier.
-                CmbStoreName.SelectedItem = ActLocker.Store.StoreName;
                 CmbStoreName.SelectedIndex = CmbStoreName.FindStringExact(ActLocker.Store.StoreName);
-                CmbLocker.SelectedItem = ActLocker.LockerName;
                 CmbLocker.SelectedIndex = CmbLocker.FindStringExact(ActLocker.LockerName);
                 CmbDeep.SelectedItem = ActLockerConsumable.DeepPos;
                 CmbDeep.SelectedIndex = CmbDeep.FindStringExact(ActLockerConsumable.DeepPos.ToString());
