@@ -33,7 +33,8 @@ CREATE TABLE [dbo].[Document_TableLink] (
     [DocumentID] int NOT NULL,
     [TableLinkID] int NOT NULL,
     [TableName] nvarchar(255) NOT NULL,
-    CONSTRAINT [PK_Document_TableLink] PRIMARY KEY ([DocumentID], [TableLinkID], [TableName])
+    CONSTRAINT [PK_Document_TableLink] PRIMARY KEY ([DocumentID], [TableLinkID], [TableName]),
+    CONSTRAINT [FK_Document_TableLink_Document] FOREIGN KEY ([DocumentID]) REFERENCES [dbo].[Document] ([DocumentID])
 )
 GO
 

@@ -488,8 +488,8 @@ namespace LorroTro
                                               select item2).FirstOrDefault();
 
                 // When the document is linked to more than one record, only this record's link row
-                // is removed and the document and its file stay. Otherwise the document row is
-                // deleted, and then its file.
+                // is removed and the document and its file stay. Otherwise the link row is deleted,
+                // then the document row, and then its file.
                 if (docLinkItems.Count > 1)
                 {
                     if (Globals.DbManager.DeleteObject( docLink))
@@ -503,6 +503,7 @@ namespace LorroTro
                     // recorded path, not after the original name. For example, DocumentPath
                     // "D:\Data\Document", ID 42 and "plan.pdf" give "D:\Data\Document\42.pdf".
                     string sFileName = string.Format(@"{0}\{1}{2}", DocumentPath, documentID.ToString(), System.IO.Path.GetExtension(doc.PathFileName));
+                    Globals.DbManager.DeleteObject(docLink);
                     if (Globals.DbManager.DeleteObject(doc))
                     {
                         if (System.IO.File.Exists(sFileName))
