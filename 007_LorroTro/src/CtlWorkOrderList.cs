@@ -1078,6 +1078,7 @@ namespace LorroTro
             TlvWorkOrder.SmallImageList = ImlPicture;
             TlvWorkOrder.TabIndex = 1;
             TlvWorkOrder.UseCompatibleStateImageBehavior = false;
+            TlvWorkOrder.UseFiltering = true;
             TlvWorkOrder.View = View.Details;
             TlvWorkOrder.VirtualMode = true;
             TlvWorkOrder.FormatRow += TlvWorkOrder_FormatRow;
