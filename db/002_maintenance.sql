@@ -448,7 +448,8 @@ CREATE TABLE [dbo].[Document] (
     [Description] nvarchar(max) NULL,
     [PathFileName] nvarchar(max) NOT NULL,
     [DocumentTypeID] int NULL,
-    CONSTRAINT [PK_Document] PRIMARY KEY ([DocumentID])
+    CONSTRAINT [PK_Document] PRIMARY KEY ([DocumentID]),
+    CONSTRAINT [FK_Document_DocumentType] FOREIGN KEY ([DocumentTypeID]) REFERENCES [dbo].[DocumentType] ([DocumentTypeID])
 )
 GO
 
