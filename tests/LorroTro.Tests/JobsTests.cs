@@ -94,6 +94,37 @@ namespace LorroTro.Tests
             finally { f.Global("StoreModeTypeComplex", true); }
         }
     
+        /// <summary>Consumables: a placement opens with its store and locker; moved to another position it is stored there with a
+        /// movement in the history, and the host's window stays.</summary>
+        [Fact]
+        public void ConsumablePlacementOpensWithItsPlaceAndMoves()
+        {
+            f.Tab("TbpConsumables");
+            var list = f.Find<ObjectListView>("OlvConsumable");
+            Assert.True(PlantFixture.WaitFor(() => list.Items.Count > 0));
+            list.SelectedObject = list.Objects.Cast<object>().First(o => (int)o.GetType().GetProperty("ConsumableID").GetValue(o) == 1);
+            string place = null;
+            PlantFixture.OnDialog(detail =>
+            {
+                var placements = (ObjectListView)detail.Controls.Find("OlvConsumableLocker", true)[0];
+                placements.SelectedObject = placements.Objects.Cast<object>().First();
+                PlantFixture.OnDialog(form =>
+                {
+                    place = form.Controls.Find("CmbStoreName", true)[0].Text + "/" + form.Controls.Find("CmbLocker", true)[0].Text;
+                    ((ComboBox)form.Controls.Find("CmbDeep", true)[0]).SelectedIndex = 1;
+                    ((ComboBox)form.Controls.Find("CmbWidth", true)[0]).SelectedIndex = 2;
+                    ((Button)form.Controls.Find("BtnOk", true)[0]).PerformClick();
+                }, detail);
+                Menu(placements, "MnuConsumableLockerModify");
+                detail.DialogResult = DialogResult.Cancel;
+            });
+            Assert.True(Menu(list, "MnuConsumableModify"));
+            Assert.Equal("Main store/L1", place);
+            Assert.Equal(4, Int("SELECT Quantity FROM Locker_Consumable WHERE ConsumableID = 1 AND DeepPos = 2 AND Width = 3"));
+            Assert.Equal(1, Int("SELECT COUNT(*) FROM Consumable_History WHERE ConsumableID = 1 AND MovementType = 3"));
+            Assert.False(f.Host.IsDisposed);
+        }
+
         /// <summary>Maintenance maps: generating the weekly map over 4 weeks makes 4 preventive work orders on M01 with a task per
         /// operation; the preview's OK keeps them, its Cancel would remove them.</summary>
         [Fact]
@@ -182,6 +213,27 @@ namespace LorroTro.Tests
             PlantFixture.OnDialog(form => { ((FormDateTimeSelect)form).NewDateTime = date; ((Button)form.Controls.Find("BtnOk", true)[0]).PerformClick(); });
             Assert.True(Menu(f.Find<TreeListView>("TlvWorkOrder"), "MnuWorkOrderMove"));
             Assert.Equal(date, f.Scalar("SELECT ExecutionDate FROM WorkOrder WHERE WorkOrderID = @p0", id));
+        }
+
+        /// <summary>Work orders: the text typed narrows the list to the matching orders, and unticking "corrective" hides the breakdowns.</summary>
+        [Fact]
+        public void WorkOrderListNarrowsToTheTextAndTheTypesTicked()
+        {
+            NewWorkOrder("Hydraulic hose", 1);
+            var list = f.Find<TreeListView>("TlvWorkOrder");
+            var text = f.Find<TextBox>("TxtFilter");
+            var corrective = f.Find<CheckBox>("ChbCorrective");
+            Func<string[]> shown = () => list.Items.Cast<OLVListItem>().Select(i => ((HierarchicalWorkOrder)i.RowObject).Name).ToArray();
+            try
+            {
+                text.Text = "Spindle";
+                Assert.Equal(new[] { "Spindle noise" }, shown());
+                text.Text = "";
+                corrective.Checked = false;
+                Assert.DoesNotContain("Spindle noise", shown());
+                Assert.Contains("Hydraulic hose", shown());
+            }
+            finally { text.Text = ""; corrective.Checked = true; }
         }
 
         /// <summary>Work orders: deleting one first names its tasks as constraints, then removes the tasks with the order.</summary>
@@ -321,11 +373,7 @@ namespace LorroTro.Tests
         {
             string source = Path.Combine(f.Root, "plan.txt");
             File.WriteAllText(source, "plan");
-            f.Tab("TbpEquipments");
-            var list = f.Find<ObjectListView>("OlvEquipment");
-            Assert.True(PlantFixture.WaitFor(() => list.Items.Count > 0));
-            list.SelectedObject = list.Objects.Cast<object>().First(o => (int)o.GetType().GetProperty("EquipmentID").GetValue(o) == 2);
-            PlantFixture.OnDialog(detail =>
+            EditEquipment(2, detail =>
             {
                 PlantFixture.OnDialog(form =>
                 {
@@ -337,11 +385,42 @@ namespace LorroTro.Tests
                     ((Button)form.Controls.Find("BtnOk", true)[0]).PerformClick();
                 }, detail);
                 Menu(detail.Controls.Find("OlvDocument", true)[0], "MnuDocumentAddCopy");
-                detail.DialogResult = DialogResult.Cancel;
             });
-            Assert.True(Menu(list, "MnuEquipmentModify"));
             int id = Int("SELECT d.DocumentID FROM Document d JOIN Document_TableLink l ON l.DocumentID = d.DocumentID WHERE d.DocumentName = 'Plan' AND l.TableLinkID = 2");
             Assert.Equal("plan", File.ReadAllText(Path.Combine(f.Root, "documents", "Document", id + ".txt")));
+        }
+
+        /// <summary>Equipment documents: a document linked to this equipment alone is deleted with its link row and its file.</summary>
+        [Fact]
+        public void DocumentDeletedGoesWithItsLinkAndFile()
+        {
+            int id = Int("INSERT INTO Document (DocumentName, PathFileName, DocumentTypeID) VALUES ('Old plan', 'old.txt', 2); SELECT SCOPE_IDENTITY()");
+            f.Scalar("INSERT INTO Document_TableLink (DocumentID, TableLinkID, TableName) VALUES (@p0, 1, 'Equipment')", id);
+            string file = Path.Combine(f.Root, "documents", "Document", id + ".txt");
+            File.WriteAllText(file, "old");
+            EditEquipment(1, detail =>
+            {
+                var tab = (TabPage)detail.Controls.Find("TpaEquipmentDocumentation", true)[0];
+                ((TabControl)tab.Parent).SelectedTab = tab;
+                var documents = (ObjectListView)tab.Controls.Find("OlvDocument", true)[0];
+                documents.SelectedObject = documents.Objects.Cast<CtlDocumentList.ModelDocument>().First(d => d.DocumentID == id);
+                PlantFixture.OnDialog(question => question.DialogResult = DialogResult.Yes, detail);
+                Menu(documents, "MnuDocumentDelete");
+            });
+            Assert.Equal(0, Int("SELECT COUNT(*) FROM Document_TableLink WHERE DocumentID = @p0", id));
+            Assert.Equal(0, Int("SELECT COUNT(*) FROM Document WHERE DocumentID = @p0", id));
+            Assert.False(File.Exists(file));
+        }
+
+        /// <summary>Opens the equipment's detail form from the equipment list's menu, acts in it, then closes it.</summary>
+        void EditEquipment(int id, Action<Form> act)
+        {
+            f.Tab("TbpEquipments");
+            var list = f.Find<ObjectListView>("OlvEquipment");
+            Assert.True(PlantFixture.WaitFor(() => list.Items.Count > 0));
+            list.SelectedObject = list.Objects.Cast<object>().First(o => (int)o.GetType().GetProperty("EquipmentID").GetValue(o) == id);
+            PlantFixture.OnDialog(detail => { act(detail); detail.DialogResult = DialogResult.Cancel; });
+            Assert.True(Menu(list, "MnuEquipmentModify"));
         }
 
         /// <summary>Consumables: one added in the category Oils gets the next article number of the category.</summary>
@@ -391,6 +470,22 @@ namespace LorroTro.Tests
             Assert.Equal(1, Int("SELECT COUNT(*) FROM Store WHERE StoreName = 'Main store'"));
             Assert.Equal("Error", DeleteAnswered("TbpConsumableCategories", "OlvConsumableCategory", "Oils", "MnuConsumableCategoryDelete"));
             Assert.Equal(1, Int("SELECT COUNT(*) FROM ConsumableCategory WHERE ConsumableCategoryName = 'Oils'"));
+        }
+
+        /// <summary>Document types: an unused one is deleted; one that a document uses is kept and the user is told why.</summary>
+        [Fact]
+        public void UnusedDocumentTypeGoesAndUsedOneIsKept()
+        {
+            f.Scalar("INSERT INTO DocumentType (DocumentTypeName, Filter) VALUES ('Photo', '*.jpg'); INSERT INTO Document (DocumentName, PathFileName, DocumentTypeID) VALUES ('Manual M01', 'm01.pdf', 1)");
+            f.Tab("TbpDocumentTypes");
+            var list = f.Find<ObjectListView>("OlvDocumentType");
+            Assert.True(PlantFixture.WaitFor(() => list.Items.Count > 0));
+            list.SelectedObject = list.Objects.Cast<CtlDocumentTypeList.ModelDocumentType>().First(t => t.Name == "Photo");
+            PlantFixture.OnDialog(question => question.DialogResult = DialogResult.Yes);
+            Assert.True(Menu(list, "MnuDocumentTypeDelete"));
+            Assert.Equal(0, Int("SELECT COUNT(*) FROM DocumentType WHERE DocumentTypeName = 'Photo'"));
+            Assert.Equal("Error", DeleteAnswered("TbpDocumentTypes", "OlvDocumentType", "Manual", "MnuDocumentTypeDelete"));
+            Assert.Equal(1, Int("SELECT COUNT(*) FROM DocumentType WHERE DocumentTypeName = 'Manual'"));
         }
 
         /// <summary>Deletes the named row of a list through its context menu, answering Yes; returns the title of the dialog that follows.</summary>
