@@ -273,7 +273,7 @@ namespace AlraLio
                 this.comboType.ValueMember = "ID";
                 this.comboType.DataSource = this.noteTypeList;
                 this.comboType.DataBindings.Add("SelectedValue", bindingSource, "IDType");
-                ccbType.TextBoxChild.DataBindings.Add("Text", bindingSource, "TypeNote").Format += this.ConvertNoteType;
+                ccbType.TextBoxChild.DataBindings.Add("Text", bindingSource, "TypeNote", false, DataSourceUpdateMode.Never).Format += this.ConvertNoteType;
 
                 this.tbCreateur.DataBindings.Add("Text", bindingSource, "Createur");
                 System.Windows.Forms.Binding bindingDateCreation = new System.Windows.Forms.Binding("Text", bindingSource, "DateCreation");
@@ -284,13 +284,13 @@ namespace AlraLio
                 this.comboAlarme.ValueMember = "Key";
                 this.comboAlarme.DataSource = this.alarmTypeList;
                 this.comboAlarme.DataBindings.Add("SelectedValue", bindingSource, "TypeAlarme");
-                this.ccbAlarme.TextBoxChild.DataBindings.Add("Text", bindingSource, "TypeAlarme").Format += this.ConvertAlarm;
+                this.ccbAlarme.TextBoxChild.DataBindings.Add("Text", bindingSource, "TypeAlarme", false, DataSourceUpdateMode.Never).Format += this.ConvertAlarm;
 
                 this.comboNiveau.DisplayMember = "Value";
                 this.comboNiveau.ValueMember = "Key";
                 this.comboNiveau.DataSource = this.priorityLevelList;
                 this.comboNiveau.DataBindings.Add("SelectedValue", bindingSource, "NivImportance");
-                this.ccbNiveau.TextBoxChild.DataBindings.Add("Text", bindingSource, "NivImportance").Format += this.ConvertNiveau;
+                this.ccbNiveau.TextBoxChild.DataBindings.Add("Text", bindingSource, "NivImportance", false, DataSourceUpdateMode.Never).Format += this.ConvertNiveau;
 
                 this.comboEnvoi.DisplayMember = "Value";
                 this.comboEnvoi.ValueMember = "Key";

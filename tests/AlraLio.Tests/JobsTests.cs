@@ -143,6 +143,23 @@ namespace AlraLio.Tests
         }
 
         /// <summary>
+        /// A note shown, the host's window closed (Fichier > Quitter): Mono validates every control first, and the
+        /// read-only type, alarm and level boxes do not refuse the close.
+        /// </summary>
+        [Fact]
+        public void WindowClosesWithANoteShown()
+        {
+            plant.Select(plant.Machine("M01"));
+            plant.Find<DataGridView>("dgNotes").Rows[Array.IndexOf(Titles(), "Graissage M01")].Selected = true;
+            bool refused = true;
+            FormClosingEventHandler keep = (s, e) => { refused = e.Cancel; e.Cancel = true; }; // the window stays for the other tests
+            plant.Host.FormClosing += keep;
+            plant.Host.Close();
+            plant.Host.FormClosing -= keep;
+            Assert.False(refused);
+        }
+
+        /// <summary>
         /// Filtre > Afficher, "Elevé" unticked: the level-3 note "Graissage M01" leaves the list at once.
         /// </summary>
         [Fact]
