@@ -24,3 +24,6 @@ INSERT INTO [dbo].[Document_TableLink] ([DocumentID], [TableLinkID], [TableName]
 INSERT INTO [dbo].[MDE_CALENDAR] ([GROUPE], [THEDATE], [EQUIPE_NR]) VALUES ('Fraisage', '2026-01-01 06:00:00', 1)
 INSERT INTO [dbo].[Document] ([DocumentName], [Description], [PathFileName], [DocumentTypeID]) VALUES (N'Graissage', N'Consigne graissage', N'graissage.txt', 1)
 INSERT INTO [dbo].[Document_TableLink] ([DocumentID], [TableLinkID], [TableName]) VALUES (2, 2, N'T_Note')
+INSERT INTO [dbo].[DocumentType] ([DocumentTypeName], [Filter]) VALUES (N'Page', N'*.html')
+INSERT INTO [dbo].[Document] ([DocumentName], [Description], [PathFileName], [DocumentTypeID]) VALUES (N'Plan de graissage', N'Points de graissage', N'graissage.html', 3)
+INSERT INTO [dbo].[Document_TableLink] ([DocumentID], [TableLinkID], [TableName]) VALUES (3, 2, N'T_Note')

@@ -413,9 +413,10 @@ namespace AlraLio
                 }
                 try
                 {
-                    // Stored trimmed.
+                    // Stored trimmed and, when set, absolute (a relative one is taken from the working folder): the previews need an absolute path.
                     pluginInit.GetParamValue("DOCUMENTSPATH", out fDocumentsPath);
                     fDocumentsPath = fDocumentsPath.Trim(); // not upper-cased: file names are case-sensitive under Mono on Linux
+                    if (fDocumentsPath != "") fDocumentsPath = Path.GetFullPath(fDocumentsPath);
                 }
                 catch (Exception E)
                 {

@@ -1,4 +1,5 @@
 using System;
+using System.Collections.Generic;
 using System.Linq;
 using System.Reflection;
 using System.Windows.Forms;
@@ -325,7 +326,8 @@ namespace AlraLio.Tests
         }
 
         /// <summary>
-        /// A row of "Graissage M01", then a double-click on its document: the text preview shows the copied file.
+        /// A row of "Graissage M01", then a double-click on each of its documents: the text preview shows the copied
+        /// file, the HTML one opens in the preview window (DOCUMENTSPATH is relative, as in the sample configuration).
         /// </summary>
         [Fact]
         public void DocumentOfANoteIsPreviewed()
@@ -334,11 +336,15 @@ namespace AlraLio.Tests
             plant.Find<DataGridView>("dgNotes").Rows[Array.IndexOf(Titles(), "Graissage M01")].Selected = true;
             var list = plant.Plugin.Instance.MainUserControl.Controls.Find("ctlDocumentList", true)[0];
             var olv = list.Controls.OfType<BrightIdeasSoftware.ObjectListView>().First();
-            olv.SelectedObject = olv.Objects.Cast<object>().Single();
-            string shown = null;
-            PlantFixture.OnDialog(preview => { shown = preview.Controls.Find("pnlPreview", true)[0].Controls[0].Text; preview.Close(); });
-            PlantFixture.Call(olv, "OnDoubleClick", EventArgs.Empty);
-            Assert.StartsWith("Graisser les glissieres", shown);
+            var shown = new List<string>();
+            foreach (string name in new[] { "Graissage", "Plan de graissage" })
+            {
+                olv.SelectedObject = olv.Objects.Cast<CtlDocumentList.ModelDocument>().Single(d => d.Name == name);
+                PlantFixture.OnDialog(preview => { var c = preview.Controls.Find("pnlPreview", true)[0].Controls[0]; shown.Add(c is WebBrowser ? c.GetType().Name : c.Text); preview.Close(); });
+                PlantFixture.Call(olv, "OnDoubleClick", EventArgs.Empty);
+            }
+            Assert.StartsWith("Graisser les glissieres", shown[0]);
+            Assert.Equal("HtmlPreview", shown[1]);
         }
 
         /// <summary>

@@ -19,7 +19,9 @@ namespace AlraLio.Tests
             string sample = Path.Combine(Repo, "001_AlraLio", "sample"), docs = Path.Combine(Root, "documents");
             Copy(Path.Combine(Config, "documents"), docs);
             Copy(Path.Combine(sample, "documents"), docs);
-            Ini("EvderexPlugin.ini", "DOCUMENTSPATH", docs);
+            // brideRia runs in its folder (start.sh); DOCUMENTSPATH relative to it, as in the sample configuration
+            System.Environment.CurrentDirectory = Root;
+            Ini("EvderexPlugin.ini", "DOCUMENTSPATH", "documents");
             StartSql();
             DbName(Path.Combine("plant", "Server1", "dncnetclient.dbparams"), "icamnet");
             using (var c = new SqlConnection(Sql))
