@@ -388,9 +388,9 @@ namespace brideRia
 					currentMachine = fEntreprise.MachineList.Where((MainMachine ma) => ma.MachineID == objectID).FirstOrDefault();
 					T_Machine t_Machine2 = Globals.DbConnector.DbEntities.T_Machine.Where((T_Machine item) => item.ID == objectID).FirstOrDefault();
 					text += $"{removeText} {machineLabel} {currentMachine.Serveur.Name}/{currentMachine.Atelier.Name}/{currentMachine.Name}.{Environment.NewLine}";
-					if (!previewMode)
+					if (!previewMode && Globals.DbManager.DeleteObject(t_Machine2))
 					{
-						Globals.DbManager.DeleteObject(t_Machine2);
+						fEntreprise.RemoveMachine(currentMachine);
 					}
 					break;
 				}

@@ -212,7 +212,8 @@ namespace brideRia.Tests
         }
 
         /// <summary>
-        /// Manage standard view: the layout read from dncnet.ini, once confirmed, stores T01 in workshop Tournage.
+        /// Manage standard view: the layout read from dncnet.ini, once confirmed, stores T01 in workshop Tournage;
+        /// T01 removed again from the company's menu leaves the main tree at once.
         /// </summary>
         [Fact]
         public void StandardViewFromDncnetIniStoresTheMachines()
@@ -228,6 +229,20 @@ namespace brideRia.Tests
                 Assert.Equal(DialogResult.OK, form.ShowDialog());
             }
             Assert.Equal("Tournage", plant.Scalar("SELECT a.Name FROM T_Machine m JOIN T_Atelier a ON a.ID = m.IDAtelier WHERE m.Name = 'T01'"));
+
+            Answer(Admin, f =>
+            {
+                var tlv = (ListView)f.Controls.Find("TlvServerAtelierMachine", true)[0];
+                tlv.Items.Cast<ListViewItem>().First(i => i.Text.Trim() == "T01").Selected = true;
+                tlv.ContextMenuStrip.Items["removeToolStripMenuItem"].PerformClick();
+                ((Button)f.Controls.Find("BtnOk", true)[0]).PerformClick();
+            }, yes => yes.DialogResult = DialogResult.Yes, done => done.DialogResult = DialogResult.OK, msg53 => msg53.DialogResult = DialogResult.OK);
+            var menu = plant.Field<TreeViewContextMenu>("tvContextMenu");
+            menu.Show(plant.Find<TreeView>("tvStandard").Nodes[0], System.Drawing.Point.Empty, null);
+            menu.Items.Cast<ToolStripItem>().First(i => i.Text == Globals.Lang.GetMsg("lib_9")).PerformClick();
+            menu.Close();
+            Assert.Null(plant.Scalar("SELECT ID FROM T_Machine WHERE Name = 'T01'"));
+            Assert.Null(Node("tvStandard", "T01"));
         }
 
         /// <summary>
