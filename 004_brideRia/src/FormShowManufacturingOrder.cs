@@ -360,10 +360,13 @@ namespace brideRia
         {
             try
             {
+                // Mono's preview leaves its own controller on the document: the one before it is put back for Print.
+                PrintController controller = LvpManufacturingOrder.PrintController;
                 PrintPreviewDialog preview = new PrintPreviewDialog();
                 preview.UseAntiAlias = true;
                 preview.Document = LvpManufacturingOrder;
                 preview.ShowDialog(this);
+                LvpManufacturingOrder.PrintController = controller;
             }
             catch (Exception exp)
             {

@@ -308,7 +308,8 @@ namespace brideRia.Tests
         }
 
         /// <summary>
-        /// The manufacturing orders screen of a workshop reads each machine's 4715 file.
+        /// The manufacturing orders screen of a workshop reads each machine's 4715 file; its print preview leaves
+        /// the document's print controller for Print (with no printer, Mono's preview tells of a printer error).
         /// </summary>
         [Fact]
         public void ManufacturingOrdersReadThe4715File()
@@ -319,6 +320,12 @@ namespace brideRia.Tests
                 form.Show();
                 var orders = ((BrightIdeasSoftware.ObjectListView)form.Controls.Find("OlvManufacturingOrder", true)[0]).Objects.Cast<FormShowManufacturingOrder.ModelManufacturingOrder>().ToList();
                 Assert.Equal("OF1234/PIECE-7/M01", string.Join("|", orders.Select(o => o.ManufacturingOrder + "/" + o.Article + "/" + o.Machine)));
+
+                var document = (System.Drawing.Printing.PrintDocument)typeof(FormShowManufacturingOrder).GetField("LvpManufacturingOrder", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).GetValue(form);
+                var controller = document.PrintController;
+                PlantFixture.OnDialog(f => { foreach (Form d in Application.OpenForms.Cast<Form>().Where(d => d.Modal).Reverse().ToList()) d.Close(); });
+                ((Button)form.Controls.Find("BtnPrintPreview", true)[0]).PerformClick();
+                Assert.Same(controller, document.PrintController);
             }
         }
 
