@@ -132,9 +132,10 @@ namespace BrightIdeasSoftware
             return h + 4;
         }
 
+        // Text is drawn unclipped (trimmed to its cell still): Mono's printing surface loses the text clipped to a layout rectangle.
         private void DrawRow(Graphics g, List<string> texts, List<ColumnHeader> columns, float scale, float x, float y, float h, Font font, BlockFormat format, bool isTitle)
         {
-            using (StringFormat sf = new StringFormat())
+            using (StringFormat sf = new StringFormat(StringFormatFlags.NoClip))
             {
                 if (!format.CanWrap) sf.FormatFlags |= StringFormatFlags.NoWrap;
                 sf.Trimming = StringTrimming.EllipsisCharacter;
@@ -156,7 +157,7 @@ namespace BrightIdeasSoftware
         {
             string[] parts = text.Split('\t');
             StringAlignment[] aligns = { StringAlignment.Near, StringAlignment.Center, StringAlignment.Far };
-            using (StringFormat sf = new StringFormat())
+            using (StringFormat sf = new StringFormat(StringFormatFlags.NoClip))
                 for (int i = 0; i < parts.Length && i < 3; i++)
                 {
                     sf.Alignment = parts.Length == 1 ? StringAlignment.Center : aligns[i];
