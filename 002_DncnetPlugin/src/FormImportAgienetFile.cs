@@ -92,7 +92,7 @@ namespace DncnetPlugin
                         fileList.Add(f.Name);
                         // Splitting on both CR and LF with empty entries removed yields one line
                         // per entry, which the anchored pattern needs.
-                        string[] lines = file.Split(Environment.NewLine.ToCharArray(), StringSplitOptions.RemoveEmptyEntries);
+                        string[] lines = file.Split(new[] { '\r', '\n' }, StringSplitOptions.RemoveEmptyEntries);
                         foreach (string s in lines)
                         {
                             m = Regex.Match(s, USINGFILENAMEMATCHSTRING, RegexOptions.IgnoreCase);

@@ -602,7 +602,7 @@ namespace DncnetPlugin
                 // Les TbDeco se nomment <pot>-<pièce>_<pièce><ext>.
                 if (pieceName.Contains("_"))
                     pieceName = pieceName.Substring(0, pieceName.IndexOf('_'));
-                bool isNew = !File.Exists(filePath);
+                bool isNew = pieceName == Globals.PluginParams.IsoDocTbDecoModelName;
                 if (isCopy || isNew)
                 {
                     string newName = InputBox.getInputBox(Globals.Lang.GetMsg("msg_81"), Globals.Lang.GetMsg("mnuDocTbDecoNew"), isNew ? string.Empty : pieceName, Globals.Lang.GetMsg("btnOk"), Globals.Lang.GetMsg("btnCancel"), getParentForm()).ToUpper();
@@ -612,7 +612,7 @@ namespace DncnetPlugin
                 }
                 string workDir = string.IsNullOrEmpty(Globals.PluginParams.IsoDocTbDecoWorkingDir) ? currentServer.TempDir : Globals.PluginParams.IsoDocTbDecoWorkingDir;
                 string workPath = Path.Combine(workDir, string.Format("{0}-{1}{2}", currentPot.Name, pieceName, extDoc));
-                string source = isNew ? Path.Combine(currentServer.BinDir, "TEMPLATES", Globals.PluginParams.IsoDocTbDecoModelName + extDoc) : filePath;
+                string source = filePath; // New passes the pot's model, DOC\<pot>-<model><ext>
                 if (File.Exists(source))
                     File.Copy(source, workPath, true);
                 // Le programme du poste (xdg-open sous Unix) est attendu s'il tourne encore.

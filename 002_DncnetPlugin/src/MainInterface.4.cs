@@ -410,7 +410,7 @@ namespace DncnetPlugin
                                                     // marker on a line of its own. Regex.Split treats
                                                     // the separator as a pattern, and empty pieces are
                                                     // dropped below.
-                                                    var separator = string.Format("{0}{1}{0}", Environment.NewLine, DNCNET_NEXT_FILE_AGIESBR1);
+                                                    var separator = string.Format("{0}{1}{0}", @"\r?\n", DNCNET_NEXT_FILE_AGIESBR1);
                                                     var contentList = System.Text.RegularExpressions.Regex.Split(fileContent, separator);
                                                     var newContentList = new List<string>();
 
@@ -436,7 +436,7 @@ namespace DncnetPlugin
                                                             // separated by spaces, and lines 2 onward form the
                                                             // first program. For example, the lines "%", "A.ISO
                                                             // B.ISO", "G0..." give the names A.ISO and B.ISO.
-                                                            var firstFileContentArray = contentList[0].Split(Environment.NewLine.ToCharArray(), StringSplitOptions.RemoveEmptyEntries);
+                                                            var firstFileContentArray = contentList[0].Split(new[] { '\r', '\n' }, StringSplitOptions.RemoveEmptyEntries);
                                                             if (firstFileContentArray.Length > 2)
                                                             {
                                                                 fileNames = firstFileContentArray[1].Replace("  ", " ").Split(" ".ToCharArray(), StringSplitOptions.RemoveEmptyEntries);

@@ -472,7 +472,7 @@ namespace DncnetPlugin
 
                     StreamReader reader = new StreamReader(response.GetResponseStream());
                     // Recherche des fichiers et récupération
-                    string[] files = reader.ReadToEnd().Split(Environment.NewLine.ToCharArray(), StringSplitOptions.RemoveEmptyEntries);
+                    string[] files = reader.ReadToEnd().Split(new[] { '\r', '\n' }, StringSplitOptions.RemoveEmptyEntries);
                     foreach (string fileName in files)
                     {
                         // The local name is the root pot name, a dash, the listed name minus its

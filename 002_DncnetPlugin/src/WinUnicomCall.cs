@@ -759,7 +759,8 @@ namespace DncnetPlugin
                     resFilePath = tempDir + resFilePath + ".txt";
 
                     // Arguments are joined with "_NEXTARG_" into one string rather than passed
-                    // separately, so paths with spaces pass through as one piece. The errorMessage
+                    // separately, and quoted, so paths with spaces pass through as one piece and
+                    // keep their backslashes (Mono drops those outside quotes). The errorMessage
                     // appended here is always "" because it was cleared above.
                     string argParam = callType;
                     argParam += ARG_SEPARATOR_FOR_WinUnicomCallFromiCAMNet + resFilePath;
@@ -770,7 +771,7 @@ namespace DncnetPlugin
                     argParam += ARG_SEPARATOR_FOR_WinUnicomCallFromiCAMNet + limitFileNb.ToString();
                     argParam += ARG_SEPARATOR_FOR_WinUnicomCallFromiCAMNet + errorMessage;
 
-                    syreTix.Utils.ShellAndWait(canRunPath, argParam);
+                    syreTix.Utils.ShellAndWait(canRunPath, "\"" + argParam + "\"");
 
                     try
                     {
