@@ -169,7 +169,9 @@ namespace IcamServerStandIn
         /// <summary>
         /// Files dropped in the input folder, named &lt;pot&gt;-&lt;name&gt;&lt;ext&gt;: programs and their
         /// files go into DataDir\&lt;pot&gt;, documents (&lt;prog&gt;_&lt;doc&gt;) into DOC, images into IMG;
-        /// a file of no known pot goes to Dncnet_A. The clients are told with a °-message T 46.
+        /// a file of no known pot goes to Dncnet_A. A program received from an NC (.tmp, .tmp1...) is
+        /// filed under its ident line "(&lt;pot&gt;-&lt;name&gt;)" with the DNC extension. The clients are
+        /// told with a °-message T 46.
         /// </summary>
         void FileInput()
         {
@@ -180,6 +182,7 @@ namespace IcamServerStandIn
                     if (File.GetLastWriteTime(path) > DateTime.Now.AddSeconds(-1)) continue;
                     string file = Path.GetFileName(path);
                     string ext = Path.GetExtension(file).ToLower();
+                    if (ext.StartsWith(".tmp")) { file = File.ReadLines(path).First().Trim().Trim('(', ')') + ExtDnc; ext = ExtDnc.ToLower(); }
                     int dash = file.IndexOf('-');
                     string pot = dash > 0 ? file.Substring(0, dash) : "";
                     string potDir = Path.Combine(Settings.Local(DataDir), pot);

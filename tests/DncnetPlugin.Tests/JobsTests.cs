@@ -1,5 +1,7 @@
 using System.IO;
 using System.Linq;
+using System.Net;
+using System.Net.Sockets;
 using System.Windows.Forms;
 using Xunit;
 using static DncnetPlugin.Tests.PlantFixture;
@@ -55,6 +57,68 @@ namespace DncnetPlugin.Tests
                 if (fi != null) return (T)fi.GetValue(o);
             }
             return default(T);
+        }
+
+        /// <summary>Runs a job with M01's dncnet.ini fields changed (index, value, ...) as the server reads them, then puts them back.</summary>
+        void AsM01(System.Action job, params object[] fields)
+        {
+            var m01 = f.Server.Machines.Values.First(m => m.Name == "M01");
+            var param = typeof(brideRia.MainMachine).GetField("fDncParams", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic);
+            var old = (string[])param.GetValue(m01);
+            var changed = old.Concat(Enumerable.Repeat("", 80)).ToArray();
+            for (int i = 0; i < fields.Length; i += 2) changed[(int)fields[i]] = (string)fields[i + 1];
+            System.Action<string[]> select = p =>
+            {
+                param.SetValue(m01, p);
+                Call(Field<object>(f.Plugin.Instance.MainUserControl, "currentServer"), "SetListPots");
+                f.Pm.ObjectSelected(new TreeNode("M01") { Tag = m01 });
+            };
+            select(changed);
+            try { job(); }
+            finally { select(old); }
+        }
+
+        /// <summary>The NC's FTP server in passive mode: NLST &lt;pattern&gt; lists the files of dir that match, a line each with CRLF; RETR sends one.</summary>
+        static int NcFtp(string dir)
+        {
+            var control = new TcpListener(IPAddress.Loopback, 0);
+            control.Start();
+            new System.Threading.Thread(() =>
+            {
+                while (true)
+                    using (var c = control.AcceptTcpClient())
+                    {
+                        var r = new StreamReader(c.GetStream());
+                        var w = new StreamWriter(c.GetStream()) { AutoFlush = true, NewLine = "\r\n" };
+                        TcpListener data = null;
+                        w.WriteLine("220 NC");
+                        for (string line; (line = r.ReadLine()) != null && !line.StartsWith("QUIT");)
+                        {
+                            string cmd = line.Split(' ')[0], arg = line.Substring(cmd.Length).Trim().TrimStart('/');
+                            if (cmd == "USER") w.WriteLine("331 password");
+                            else if (cmd == "PASS") w.WriteLine("230 logged in");
+                            else if (cmd == "PWD") w.WriteLine("257 \"/\"");
+                            else if (cmd == "CWD") w.WriteLine("250 ok");
+                            else if (cmd == "PASV")
+                            {
+                                data = new TcpListener(IPAddress.Loopback, 0);
+                                data.Start();
+                                int port = ((IPEndPoint)data.LocalEndpoint).Port;
+                                w.WriteLine("227 Passive (127,0,0,1,{0},{1})", port / 256, port % 256);
+                            }
+                            else if (cmd == "NLST" || cmd == "RETR")
+                            {
+                                w.WriteLine("150 data");
+                                byte[] bytes = cmd == "RETR" ? File.ReadAllBytes(Path.Combine(dir, arg)) : System.Text.Encoding.ASCII.GetBytes(string.Concat(Directory.GetFiles(dir, arg).Select(x => Path.GetFileName(x) + "\r\n")));
+                                using (var d = data.AcceptTcpClient()) d.GetStream().Write(bytes, 0, bytes.Length);
+                                data.Stop();
+                                w.WriteLine("226 done");
+                            }
+                            else w.WriteLine("200 ok");
+                        }
+                    }
+            }) { IsBackground = true }.Start();
+            return ((IPEndPoint)control.LocalEndpoint).Port;
         }
 
         [Fact]
@@ -362,6 +426,79 @@ namespace DncnetPlugin.Tests
                 Assert.Equal(f.Plant + "/Dncnet_Temp/M01-PART1_gamme.pdf", File.ReadAllText(args).Trim());
             }
             finally { System.Environment.SetEnvironmentVariable("PATH", path); }
+        }
+
+        /// <summary>The JOB folder takes the NC's programs from its FTP listing (CRLF lines) as &lt;pot&gt;-&lt;number&gt;.</summary>
+        [Fact]
+        public void JobFolderFetchesTheNcProgramsUnderTheirNames()
+        {
+            string nc = Path.Combine(f.Root, "nc");
+            Directory.CreateDirectory(nc);
+            File.WriteAllText(Path.Combine(nc, "O1001"), "%\r\nO1001\r\n%\r\n");
+            File.WriteAllText(Path.Combine(nc, "O1002"), "%\r\nO1002\r\n%\r\n");
+            Directory.CreateDirectory(f.Path2("M01", "JOB"));
+            var parameters = typeof(MainClass).Assembly.GetType("DncnetPlugin.Globals").GetProperty("PluginParams", System.Reflection.BindingFlags.Static | System.Reflection.BindingFlags.NonPublic).GetValue(null);
+            parameters.GetType().GetField("fJobFtpUri", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).SetValue(parameters, "ftp://{0}:" + NcFtp(nc) + "/O");
+            try
+            {
+                Select("M01-PART1");
+                // The folder tree, opened anew so that it holds JOB (and closed after, as the other tests expect).
+                if (!f.Find<SplitContainer>("spcFilesIsoList").Panel1Collapsed) Call(f.Find<Control>("PboChangeIsoView"), "OnClick", System.EventArgs.Empty);
+                Call(f.Find<Control>("PboChangeIsoView"), "OnClick", System.EventArgs.Empty);
+                var tree = f.Find<TreeView>("trvDirTree");
+                Answering(() => tree.SelectedNode = tree.Nodes[0].Nodes["JOB"], Reply(DialogResult.Yes));
+                Assert.Equal(new[] { "M01-1001.dnc", "M01-1002.dnc" }, Directory.GetFiles(f.Path2("M01", "JOB")).Select(Path.GetFileName).OrderBy(s => s));
+                Assert.Equal(new[] { "M01-1001", "M01-1002" }, Listed());
+            }
+            finally
+            {
+                Call(f.Find<Control>("PboChangeIsoView"), "OnClick", System.EventArgs.Empty);
+                Directory.Delete(f.Path2("M01", "JOB"), true);
+            }
+        }
+
+        /// <summary>
+        /// NC receive with EIP600: WinUniCom (here a script that records its argument and plays the NC) gets
+        /// whole paths, and the program it receives is filed by the plant server under the ident asked.
+        /// </summary>
+        [Fact]
+        public void Eip600ReceiveFilesTheProgramWinUniComReceived()
+        {
+            string args = Path.Combine(f.Root, "winunicom-args.txt"), exe = f.Path2("WinUnicom", "WinUnicomCallFromiCAMNet.exe");
+            Directory.CreateDirectory(f.Path2("WinUnicom"));
+            System.Diagnostics.Process.Start("ln", "-s WinUnicom " + f.Path2("Winunicom")).WaitForExit(); // the code spells it both ways
+            File.WriteAllText(f.Path2("WinUnicom", "EIP600.dat"), "");
+            File.WriteAllText(exe, @"#!/bin/sh
+printf '%s' ""$1"" > '" + args + @"'
+f() { printf '%s' ""$1"" | awk -F_NEXTARG_ ""{print \$$2}"" | tr '\\' /; }
+printf '%%\r\nG0X0\r\n' > ""$(f ""$1"" 4)""
+printf 'RESULT=0\r\n%s\r\n' ""$1"" > ""$(f ""$1"" 2)""
+");
+            System.Diagnostics.Process.Start("chmod", "+x " + exe).WaitForExit();
+            AsM01(() =>
+            {
+                Select("M01-PART1");
+                Answering(() => Handler("mnuIsoNCReceive_Click", null, System.EventArgs.Empty), Type("PART8"), Reply(DialogResult.OK));
+            }, 5, "", 7, "EIP600", 8, "COM1");
+            Assert.Contains(f.Plant + "\\Winunicom\\Temp\\WinUnicomCallFromiCAMNetExeResult.txt", File.ReadAllText(args));
+            string program = f.Path2("M01", "M01-PART8.dnc");
+            Assert.True(WaitFor(() => File.Exists(program)));
+            Assert.Equal("(M01-PART8)", File.ReadLines(program).First());
+        }
+
+        /// <summary>TbDeco New (offered when the pot's model DOC\&lt;pot&gt;-TBDECOMODEL.PART exists) asks the piece name and files the piece made from the model.</summary>
+        [Fact]
+        public void TbDecoNewAsksThePieceNameAndMakesItFromTheModel()
+        {
+            File.WriteAllText(f.Path2("M01", "DOC", "M01-TBDECOMODEL.PART"), "modele");
+            AsM01(() =>
+            {
+                Select("M01-PART1");
+                Answering(() => Handler("mnuDocTbDecoNew_Click", null, System.EventArgs.Empty), Type("bride"), Reply(DialogResult.Yes));
+            }, 73, "2");
+            string piece = f.Path2("M01", "DOC", "M01-BRIDE_BRIDE.PART");
+            Assert.True(WaitFor(() => File.Exists(piece)));
+            Assert.Equal("modele", File.ReadAllText(piece));
         }
 
         /// <summary>Files dropped on the documents tab are filed by the server among the program's documents; the progress window closes.</summary>
