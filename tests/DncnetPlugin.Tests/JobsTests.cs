@@ -486,6 +486,31 @@ printf 'RESULT=0\r\n%s\r\n' ""$1"" > ""$(f ""$1"" 2)""
             Assert.Equal("(M01-PART8)", File.ReadLines(program).First());
         }
 
+        /// <summary>Import through AGIENET1 files the job as a zip holding the .JOB, the .JOR and the files its CRLF .JOR uses.</summary>
+        [Fact]
+        public void AgienetImportZipsTheJobWithTheFilesItUses()
+        {
+            string agie = Path.Combine(f.Root, "agie");
+            Directory.CreateDirectory(agie);
+            File.WriteAllText(Path.Combine(agie, "J1.JOR"), ".LONGNAME BRIDE;\r\nAGIE.USING_1 IMPORT COUNT_1 P1.ISO;\r\n");
+            foreach (string name in new[] { "J1.JOB", "P1.ISO", "P1.ISR" })
+                File.WriteAllText(Path.Combine(agie, name), name);
+            AsM01(() =>
+            {
+                Select("M01-PART1");
+                Answering(() => Click("mnuIsoImport"), dialog =>
+                {
+                    Call(dialog.Controls.Find("dgvFilesToChoose", true)[0], "OnRowEnter", new DataGridViewCellEventArgs(0, 0));
+                    OnDialog(box => box.DialogResult = DialogResult.Yes, dialog);
+                    ((Button)dialog.Controls.Find("btnOk", true)[0]).PerformClick();
+                });
+            }, 7, "AGIENET1", 8, agie);
+            string zip = f.Path2("M01", "M01-BRIDE.zip.dnc");
+            Assert.True(WaitFor(() => File.Exists(zip)));
+            using (var entries = System.IO.Compression.ZipFile.OpenRead(zip))
+                Assert.Equal(new[] { "J1.JOB", "J1.JOR", "P1.ISO", "P1.ISR" }, entries.Entries.Select(e => e.FullName).OrderBy(s => s));
+        }
+
         /// <summary>TbDeco New (offered when the pot's model DOC\&lt;pot&gt;-TBDECOMODEL.PART exists) asks the piece name and files the piece made from the model.</summary>
         [Fact]
         public void TbDecoNewAsksThePieceNameAndMakesItFromTheModel()
