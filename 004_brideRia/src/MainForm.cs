@@ -832,7 +832,7 @@ namespace brideRia
                 // are positions in that order. DNCNet gives Standard, Groupes, Pots, or Standard,
                 // Pots when DncnetMaskGgroupTab is set, so Pots is index 2 or 1 depending on that
                 // setting. MDENet gives Standard, Groupes, Perso, then TEM when the TEM interface
-                // is on.
+                // is on or in TEM mode.
                 if (e.TabPage.Text.EndsWith("DNCNet"))
                 {
                     if (!Globals.AppParams.DncnetMaskGgroupTab)
@@ -846,7 +846,7 @@ namespace brideRia
                 {
                     tabCTrees.TabPages.Add(tpGroupes);
                     tabCTrees.TabPages.Add(tpPerso);
-                    if (Globals.AppParams.TemInterface.ToUpper() == "TRUE")
+                    if (Globals.AppParams.TemInterface.ToUpper() == "TRUE" || runMode == RunMode.TEM)
                     {
                         if (tpTEM.Controls.Count > 0 && tpTEM.Controls[0] is IcamTreeView)
                         {

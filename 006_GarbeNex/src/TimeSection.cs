@@ -48,9 +48,9 @@ namespace GarbeNex
         private static StringFormat format;
 
         /// <summary>
-        /// Draws a tick mark centred on (x, y) with an optional label below it. Both are scaled by
-        /// the smaller of the two ratios, capped at 2. For example, ratios of 1.5 and 3 give a
-        /// scale of 1.5 and a font size of 12.75.
+        /// Draws a tick mark centred on (x, y) with an optional label below it, drawn only when there
+        /// is room for it (both ratios above 0). Both are scaled by the smaller of the two ratios,
+        /// capped at 2. For example, ratios of 1.5 and 3 give a scale of 1.5 and a font size of 12.75.
         /// </summary>
         public static void DrawTimeSection(Graphics g, float x, float y, float widthRatio, float heightRatio, string label)
         {
@@ -65,7 +65,7 @@ namespace GarbeNex
 
             g.DrawLine(pen, x, y1, x, y2);
 
-            if (!string.IsNullOrEmpty(label))
+            if (!string.IsNullOrEmpty(label) && widthRatio > 0 && heightRatio > 0)
             {
                 float scale;
 
