@@ -352,9 +352,8 @@ namespace GarbeNex
         /// <returns>le texte du code</returns>
         internal string GetCodeMde(int code)
         {
-            // The bounds test uses code % 50, but the array read below uses code itself. Codes 51
-            // and above never reach that read. Code 51 gets the text of state 1 plus a suffix, and
-            // every code above 51 shares one generic message.
+            // Code 51 gets the text of state 1 plus a suffix, every code above 51 shares one generic
+            // message, and code 50 (state 0 out of team) reads the text of state 0.
             if (code % 50 < fEtatsTxt.Length)
             {
                 if (code == 51)
@@ -362,7 +361,7 @@ namespace GarbeNex
                 else if (code > 51)
                     return Globals.Lang.GetMsg("msg_3");
                 else
-                    return fEtatsTxt[code];
+                    return fEtatsTxt[code % 50];
             }
             else
                 return code.ToString();
@@ -486,8 +485,7 @@ namespace GarbeNex
         /// <returns>la couleur du code</returns>
         internal System.Drawing.Color GetColorMde(int code)
         {
-            // The check uses code % 50, but the read uses code itself. For codes from 0 to 49
-            // these are the same value.
+            // Code 50 (state 0 out of team) reads the colour of state 0.
             if (fListColorCodes.ContainsKey(code % 50))
             {
                 if (code == 51)
@@ -495,7 +493,7 @@ namespace GarbeNex
                 else if (code > 51)
                     return System.Drawing.Color.Gray;
                 else
-                    return fListColorCodes[code];                
+                    return fListColorCodes[code % 50];                
             }
             else
                 return System.Drawing.Color.Transparent;
@@ -614,7 +612,7 @@ namespace GarbeNex
         {
             // Each line has the form "<number> <text>". It is split at the first space only, so
             // the text may itself contain spaces.
-            string rebutCausesINI = fBinDir + @"\mdenet_ini\rebutcauses.txt";
+            string rebutCausesINI = fBinDir + @"\MDENET_INI\rebutcauses.txt";
             fListRebutCausesText = new Dictionary<int, string>();
 
             if (System.IO.File.Exists(rebutCausesINI))
