@@ -98,13 +98,22 @@ CREATE TABLE [dbo].[ARTICLEDAYEXPORT] (
     CONSTRAINT [PK_ARTICLEDAYEXPORT] PRIMARY KEY ([ID])
 )
 GO
--- 006 demo data: copies the logs of [@from, @to) so that they end at @at, in MDE_LOG and, with bdenet.ini DBTABLESYEAR=yes,
--- from each MDE_LOG_<year> into the MDE_LOG_<year> of the row's new date.
+-- 006 demo data: empties the window the copies fill, then copies the logs of [@from, @to) so that they end at @at, in
+-- MDE_LOG and, with bdenet.ini DBTABLESYEAR=yes, from each MDE_LOG_<year> into the MDE_LOG_<year> of the row's new date.
 CREATE PROCEDURE [dbo].[SP_CopyDemoLogs]
     @from datetime, @to datetime, @at datetime
 AS
 BEGIN
     DECLARE @s int = DATEDIFF(second, @to, @at)
+    DELETE FROM [dbo].[MDE_LOG] WHERE [THEDATE] >= DATEADD(second, @s, @from) AND [THEDATE] < @at
+    DECLARE @u int = YEAR(DATEADD(second, @s, @from))
+    WHILE @u <= YEAR(@at)
+    BEGIN
+        IF EXISTS (SELECT * FROM sysobjects WHERE name = 'MDE_LOG_' + CAST(@u AS varchar(4)))
+            EXEC('DELETE FROM [dbo].[MDE_LOG_' + CAST(@u AS varchar(4)) + '] WHERE [THEDATE] >= ''' + CONVERT(varchar(23), DATEADD(second, @s, @from), 121)
+                + ''' AND [THEDATE] < ''' + CONVERT(varchar(23), @at, 121) + '''')
+        SET @u = @u + 1
+    END
     INSERT INTO [dbo].[MDE_LOG] ([THEDATE], [MACHINE_NAME], [OPERATION_CODE], [ARTICLE], [NUMBER_OF_GOOD_PIECES], [NUMBER_OF_BAD_PIECES],
                                  [TIME_OF_CYCLE_SECONDS], [CAUSE_OF_BAD_PIECES], [WORKER_NR], [EQUIPE_NR], [EQUIPE_DEF], [RESERVE_1], [RESERVE_2], [RESERVE_3])
     SELECT DATEADD(second, @s, [THEDATE]), [MACHINE_NAME], [OPERATION_CODE], [ARTICLE], [NUMBER_OF_GOOD_PIECES],
