@@ -1871,6 +1871,7 @@ namespace GarbeNex
             try
             {
                 serverId = int.Parse(Globals.CurrentServer.StrId);
+                createMdeTable_MDE_CALENDAR_PUBLIC_HOLIDAYS_ifNotExist();
 
                 req = "INSERT INTO MDE_CALENDAR_PUBLIC_HOLIDAYS (THEDATE) VALUES (@theDate)";
 
