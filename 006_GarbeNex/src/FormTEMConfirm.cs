@@ -159,12 +159,12 @@ namespace GarbeNex
 					{
 						this.lblUser.Visible = true;
 						List<string> list = new List<string>();
-						if (File.Exists(Globals.CurrentServer.BinDir + "\\mdenet_ini\\users.txt"))
+						if (File.Exists(Globals.CurrentServer.BinDir + "\\MDENET_INI\\users.txt"))
 						{
 							// A read error is swallowed, and names read before it are kept.
 							try
 							{
-								StreamReader streamReader = new StreamReader(File.Open(Globals.CurrentServer.BinDir + "\\mdenet_ini\\users.txt", FileMode.Open), System.Text.Encoding.GetEncoding("iso-8859-15"));
+								StreamReader streamReader = new StreamReader(File.Open(Globals.CurrentServer.BinDir + "\\MDENET_INI\\users.txt", FileMode.Open), System.Text.Encoding.GetEncoding("iso-8859-15"));
 								while (!streamReader.EndOfStream)
 								{
 									string item = "";

@@ -418,7 +418,7 @@ namespace GarbeNex
         private static void sendStateChangeWithMoreInfo(string codeT, string stateDetailIndex, string actUser, string title, Color colorState, Image imageState, string tcpStateMessage)
         {
             bool found = false;
-            string fullFilePath = CurrentServer.BinDir + @"\mdenet_ini\StateChangeMoreInfo.ini";
+            string fullFilePath = CurrentServer.BinDir + @"\MDENET_INI\StateChangeMoreInfo.ini";
 
             if (File.Exists(fullFilePath))
             {
