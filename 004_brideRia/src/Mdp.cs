@@ -338,7 +338,7 @@ namespace brideRia
         }
         else
         {
-          string[] lines = syreTix.Utils.WriteSafeFileReadAllLines(filePath, Encoding.Default);
+          string[] lines = syreTix.Utils.WriteSafeFileReadAllLines(filePath, Encoding.GetEncoding(1252));
 
           int p;
           string[] l;
@@ -377,7 +377,7 @@ namespace brideRia
           }
           else
           {
-            crypted = DeCryptPwd("ERAA", Encoding.Default.GetBytes(prm));
+            crypted = DeCryptPwd("ERAA", Encoding.GetEncoding(1252).GetBytes(prm));
             if (level == -1)
             {
               l = crypted.Split(' ');
