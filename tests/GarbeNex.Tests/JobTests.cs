@@ -154,6 +154,46 @@ namespace GarbeNex.Tests
         }
 
         /// <summary>
+        /// A state whose change StateChangeMoreInfo.ini (server's MDENET_INI) asks more about: FormTEMConfirm offers
+        /// the users of users.txt, and Cancel sends nothing.
+        /// </summary>
+        [Fact]
+        public void TemConfirmationCancelSendsNothing()
+        {
+            File.WriteAllText(Path.Combine(host.BinDir, "MDENET_INI", "StateChangeMoreInfo.ini"), "T6.,USER\\Utilisateur\\\n");
+            File.WriteAllText(Path.Combine(host.BinDir, "MDENET_INI", "users.txt"), "DUPONT\nMARTIN\n");
+            Machine m01 = new Machine(host.Entreprise.MachineList.First(m => m.Name == "M01")) { Server = (Server)host.Server };
+            m01.GetStatusLog();
+            string[] users = null;
+            PlantFixtureBase.OnDialog(f => { users = ((ComboBox)f.Controls.Find("cboUser", true).Single()).Items.Cast<string>().ToArray(); ((Button)f.Controls.Find("btnCancel", true).Single()).PerformClick(); });
+            bool executable; string state, cause;
+            Globals.temButton_Click(null, (Server)host.Server, m01, true, 6, 0, new TEMButton(6, 0, System.Drawing.Color.Red), out executable, out state, out cause);
+            Assert.Contains("MARTIN", users);
+            System.Threading.Thread.Sleep(1500);
+            int rows = 0;
+            try { rows = host.Mde.SqlSelect("SELECT [NR] FROM [MDE_LOG_" + DateTime.Now.Year + "] WHERE [MACHINE_NAME] = 'M01' AND [OPERATION_CODE] = 6").Tables[0].Rows.Count; } catch { }
+            Assert.Equal(0, rows);
+        }
+
+        /// <summary>
+        /// Public holidays of the calendar: added (the table made on first use), listed for the year, removed.
+        /// </summary>
+        [Fact]
+        public void PublicHolidaysAreAddedAndRemoved()
+        {
+            DateTime day = new DateTime(2026, 5, 1);
+            string error = null;
+            PlantFixtureBase.OnDialog(f => { error = f.Text; f.Close(); });
+            Assert.True(Globals.DbManager.addCalendarTemplatePublicHoliDay(day));
+            Assert.Equal(new[] { day }, Globals.DbManager.getCalendarTemplatePublicHoliDayListForYear(2026));
+            Assert.True(Globals.DbManager.removeCalendarTemplatePublicHoliDay(day));
+            Assert.Empty(Globals.DbManager.getCalendarTemplatePublicHoliDayListForYear(2026));
+            // no error message: the dialog watch gives up before the next test
+            PlantFixtureBase.WaitFor(() => error != null, 6500);
+            Assert.Null(error);
+        }
+
+        /// <summary>
         /// Recorded data of a day (FormDbData, its title translated): the history menu of an edited row
         /// (int NR of MDE_LOG_&lt;year&gt;) opens FormLogHistory with the change.
         /// </summary>
@@ -181,24 +221,27 @@ namespace GarbeNex.Tests
 
         /// <summary>
         /// Recorded data of a TEM machine (FormTEMDbData): the int columns and the float cycle time of
-        /// MDE_LOG_&lt;year&gt; in the grid, under translated headers.
+        /// MDE_LOG_&lt;year&gt; in the grid, under translated headers; a code 50 row (state 0 out of team) is listed too.
         /// </summary>
         [Fact]
         public void TemRecordedDataListsTheDay()
         {
             DateTime day = new DateTime(2026, 3, 10);
-            host.Log(new object[] { day.AddHours(7), "M01", 4, 1, 12 });
+            host.Log(new object[] { day.AddHours(7), "M01", 4, 1, 12 }, new object[] { day.AddHours(8), "M01", 50, 0, 0 });
             string[] row = null, headers = null;
+            int rows = 0;
             PlantFixtureBase.OnDialog(f =>
             {
                 DataGridView grid = (DataGridView)f.Controls.Find("dgvLogs", true).Single();
                 row = grid.Rows[0].Cells.Cast<DataGridViewCell>().Select(c => Convert.ToString(c.Value)).ToArray();
                 headers = grid.Columns.Cast<DataGridViewColumn>().Select(c => c.HeaderText).ToArray();
+                rows = grid.Rows.Count;
                 f.Close();
             });
             new FormTEMDbData().ShowDialog(new HeaderLabel(new Machine(host.Entreprise.MachineList.First(m => m.Name == "M01")), day, DrawType.Machine), (Server)host.Server, DrawType.Machine);
             Assert.Equal(new[] { "4", "A1", "12", "0", "1", "1" }, new[] { row[2], row[4], row[5], row[7], row[8], row[10] });
             Assert.Equal(new[] { "Date", "Code d'état", "Temps de cycle [s]" }, new[] { headers[0], headers[2], headers[7] });
+            Assert.Equal(2, rows);
         }
 
         /// <summary>
@@ -248,21 +291,25 @@ namespace GarbeNex.Tests
         }
 
         /// <summary>
-        /// Demo data (DEMO=TRUE, double-click on the server state, two confirmations): the logs of the
-        /// three weeks from the reference Monday are copied into MDE_LOG_&lt;year&gt; so that they end now.
+        /// Demo data (DEMO=TRUE, double-click on the server state, two confirmations), twice: the logs of the
+        /// three weeks from the reference Monday are copied into MDE_LOG_&lt;year&gt; so that they end now, in
+        /// place of the rows the window held (one copy left).
         /// </summary>
         [Fact]
         public void DemoDataCopiesTheReferenceWeeksUpToNow()
         {
             DateTime monday = new DateTime(2025, 6, 2);
-            host.Log(new object[] { monday.AddHours(30), "M02", 1, 0, 0 }, new object[] { monday.AddHours(31), "M02", 3, 0, 5 });
+            host.Log(new object[] { monday.AddHours(30), "M02", 1, 0, 0 }, new object[] { monday.AddHours(31), "M02", 3, 0, 5 }, new object[] { DateTime.Now.AddDays(-1), "M02", 4, 0, 0 });
             typeof(Params).GetField("fDemo", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).SetValue(Globals.PluginParams, true);
             Globals.PluginParams.ReferenceDateDbDemo = monday;
             string done = null;
-            PlantFixtureBase.OnDialog(a => { PlantFixtureBase.OnDialog(b => { PlantFixtureBase.OnDialog(c => { done = c.Text; c.Close(); }); b.DialogResult = DialogResult.Yes; }); a.DialogResult = DialogResult.Yes; });
             Control view = (Control)host.Plugin.Instance.MainUserControl;
             Click(view, "pbServerState");
-            typeof(Control).GetMethod("OnDoubleClick", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).Invoke(view.Controls.Find("lServerState", true).Single(), new object[] { EventArgs.Empty });
+            for (int i = 0; i < 2; i++)
+            {
+                PlantFixtureBase.OnDialog(a => { PlantFixtureBase.OnDialog(b => { PlantFixtureBase.OnDialog(c => { done = c.Text; c.Close(); }); b.DialogResult = DialogResult.Yes; }); a.DialogResult = DialogResult.Yes; });
+                typeof(Control).GetMethod("OnDoubleClick", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).Invoke(view.Controls.Find("lServerState", true).Single(), new object[] { EventArgs.Empty });
+            }
             Assert.Equal("Génération des données", done);
             var copies = host.Mde.SqlSelect("SELECT [THEDATE] FROM [MDE_LOG_" + DateTime.Now.Year + "] WHERE [MACHINE_NAME] = 'M02'").Tables[0].Rows.Cast<System.Data.DataRow>().Select(r => (DateTime)r[0]).ToList();
             Assert.Equal(2, copies.Count);
