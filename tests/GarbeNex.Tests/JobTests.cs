@@ -337,6 +337,50 @@ namespace GarbeNex.Tests
             Assert.Equal("17", File.ReadAllLines(path)[13]);
         }
 
+        /// <summary>
+        /// MDE login (mode 1 in PARAM[30], a Windows-1252 dncnetmde.mdp in the server's Dncnet_P): a wrong password is
+        /// refused and the calendar stays closed; CHEF with its password gets level 3 and the calendar setup.
+        /// </summary>
+        [Fact]
+        public void MdeLoginFollowsThePasswordFile()
+        {
+            string ini = Path.Combine(host.BinDir, "dncnet.ini"), text = File.ReadAllText(ini), param = text.Split('\n').First(l => l.StartsWith("PARAM="));
+            host.Ini(Path.Combine("plant", "Server1", "dncnet.ini"), "PARAM", param.Substring(6, param.LastIndexOf(',') - 5) + "1");
+            var server = new MainServeur(new T_Serveur { ID = 1, Name = "Server1", BinDir = host.BinDir }, host.Entreprise);
+            File.WriteAllText(ini, text);
+            // No program of the suite writes the file: each character is bytes adding up to its code + 281 ("ERAA"), then 0xFF.
+            byte[] pwd = new byte[] { 0 }.Concat("Chef42".SelectMany(c => new byte[] { 160, (byte)(c + 121), 255 })).ToArray();
+            string mdp = Path.Combine(server.PwdDir.Replace('\\', '/'), Mdp.MDEPWDFILENAME);
+            Directory.CreateDirectory(Path.GetDirectoryName(mdp));
+            File.WriteAllBytes(mdp, System.Text.Encoding.ASCII.GetBytes("CHEF,").Concat(pwd).Concat(System.Text.Encoding.ASCII.GetBytes(",3\r\n")).ToArray());
+            var globals = typeof(PluginsManager).Assembly.GetType("brideRia.Globals").GetProperty("Mdp", System.Reflection.BindingFlags.Static | System.Reflection.BindingFlags.NonPublic);
+            var setServer = typeof(Mdp).GetMethod("SetCurrentServer", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic);
+            setServer.Invoke(globals.GetValue(null), new object[] { server });
+            host.Manager.MainEventOccurs(server);
+            var menu = ((MenuStrip)((Control)host.Plugin.Instance.MainUserControl).Controls.Find("mainMenuStrip", true).Single()).Items;
+            Func<string, bool> login = password =>
+            {
+                int refused = 0;
+                PlantFixtureBase.OnDialog(a => { a.Controls.Find("tblPwd", true).Single().Text = "CHEF"; a.DialogResult = DialogResult.OK;
+                    PlantFixtureBase.OnDialog(b => { b.Controls.Find("tblPwd", true).Single().Text = password; b.DialogResult = DialogResult.OK;
+                        PlantFixtureBase.OnDialog(c => { refused++; c.Close(); }); }); });
+                menu["mnuLogin"].PerformClick();
+                ((ToolStripMenuItem)menu["mCalendrier"]).ShowDropDown();
+                ((ToolStripMenuItem)menu["mCalendrier"]).HideDropDown();
+                PlantFixtureBase.WaitFor(() => refused > 0, 6500); // the refusal comes at once; else its watch gives up before the next dialog
+                return refused == 0 && menu["mnuLogin"].Text == "Logout" && ((ToolStripMenuItem)menu["mCalendrier"]).DropDownItems["mCalSetup"].Enabled;
+            };
+            Assert.False(login("Chef24"));
+            Assert.False(((ToolStripMenuItem)menu["mCalendrier"]).DropDownItems["mCalView"].Enabled);
+            Assert.True(login("Chef42"));
+            Assert.Equal(3, Globals.CurrentServer.MdeRightLevel);
+            menu["mnuLogin"].PerformClick();
+            File.Delete(mdp);
+            server.Dispose();
+            setServer.Invoke(globals.GetValue(null), new object[] { host.Serveur });
+            host.Manager.MainEventOccurs(host.Serveur);
+        }
+
         /// <summary>A click on a button of the control, as the user makes it.</summary>
         static void Click(Control parent, string button)
         {
