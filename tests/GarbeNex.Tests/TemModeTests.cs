@@ -16,7 +16,8 @@ namespace GarbeNex.Tests
         /// brideRia started as "brideRia.exe TEM" on the sample plant (workshop Atelier1 with the MDE machine M01): the MDE
         /// plugin, handed in behind the licence check to the main window's own PluginsManager where MainForm.LoadPlugins
         /// loads it (inside MainForm_Load, before InitFormDesign selects the trees), gets its tab, and the TEM tree keeps
-        /// its timelines on screen.
+        /// its timelines on screen. A long click on M01's header opens FormDataMachine; M01's TEM button of state 4, given a
+        /// reason from its menu, sends the change, which the plant server logs in MDE_LOG.
         /// </summary>
         [Fact]
         public void TemModeShowsTheMdeView()
@@ -51,6 +52,26 @@ namespace GarbeNex.Tests
                 Assert.NotNull(view);
                 Assert.True(view.Visible && view.Height > 0);
                 Assert.Equal(1, view.MachineListCount);
+
+                // A long click (2 s) on M01's header opens its data; a short one picks it for the TEM buttons.
+                var designer = (MdeDesigner)view.Controls.Find("mdeDesigner", true)[0];
+                HostFixture.WaitFor(() => false, 1000); // the window laid out and drawn, as the user sees it
+                var at = designer.Drawer.ListHeaderLabels.GetMachineLabelFromName("M01").RectangleF;
+                var e = new MouseEventArgs(MouseButtons.Left, 1, (int)(at.X + at.Width / 2), (int)(at.Y + at.Height / 2), 0);
+                Form popup = null;
+                HostFixture.OnDialog(f => { popup = f; f.Close(); });
+                foreach (int hold in new[] { 2000, 0 })
+                    foreach (string ev in new[] { "OnMouseMove", "OnMouseDown", "OnMouseUp", "OnMouseClick" })
+                    {
+                        if (ev == "OnMouseUp") HostFixture.WaitFor(() => false, hold);
+                        typeof(Control).GetMethod(ev, BindingFlags.Instance | BindingFlags.NonPublic).Invoke(designer, new object[] { e });
+                    }
+                Assert.IsType<FormDataMachine>(popup);
+                // The button of state 4 with a reason of its menu: the plant server logs the change in MDE_LOG_<year>.
+                HostFixture.OnDialog(f => { ((ListBox)f.Controls.Find("lstMenu", true)[0]).SelectedIndex = 0; ((Button)f.Controls.Find("btnOk", true)[0]).PerformClick(); });
+                typeof(Control).GetMethod("OnClick", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(view.Controls.Find("T3", true)[0], new object[] { System.EventArgs.Empty });
+                string select = "SELECT [NR] FROM [MDE_LOG_" + System.DateTime.Now.Year + "] WHERE [MACHINE_NAME] = 'M01' AND [OPERATION_CODE] = 4 AND [THEDATE] >= @d";
+                Assert.True(HostFixture.WaitFor(() => { try { return host.Mde.SqlSelect(select, new[] { "@d" }, new[] { System.Data.DbType.DateTime }, new object[] { System.DateTime.Today }).Tables[0].Rows.Count == 1; } catch { return false; } }));
                 plugin.Unload();
             }
         }
