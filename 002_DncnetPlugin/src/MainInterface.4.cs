@@ -443,7 +443,7 @@ namespace DncnetPlugin
                                                                 sContent = firstFileContentArray[2];
                                                                 for (var lineIndex = 3; lineIndex < firstFileContentArray.Length; lineIndex++)
                                                                 {
-                                                                    sContent += Environment.NewLine + firstFileContentArray[lineIndex];
+                                                                    sContent += "\r\n" + firstFileContentArray[lineIndex];
                                                                 }
                                                             }
                                                             else

@@ -59,10 +59,21 @@ namespace DncnetPlugin.Tests
             return default(T);
         }
 
-        /// <summary>Runs a job with M01's dncnet.ini fields changed (index, value, ...) as the server reads them, then puts them back.</summary>
-        void AsM01(System.Action job, params object[] fields)
+        /// <summary>Answers the plugin's file dialog with the given file.</summary>
+        System.Action<Form> Choose(string path)
         {
-            var m01 = f.Server.Machines.Values.First(m => m.Name == "M01");
+            return dialog =>
+            {
+                var dlg = Field<FileDialog>(f.Plugin.Instance.MainUserControl, "openFileDlg");
+                Field<ComboBox>(dlg, "fileNameComboBox").Text = path;
+                Field<Button>(dlg, "openSaveButton").PerformClick();
+            };
+        }
+
+        /// <summary>Runs a job with the machine's dncnet.ini fields changed (index, value, ...) as the server reads them, then puts them back.</summary>
+        void As(string machine, System.Action job, params object[] fields)
+        {
+            var m01 = f.Server.Machines.Values.First(m => m.Name == machine);
             var param = typeof(brideRia.MainMachine).GetField("fDncParams", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic);
             var old = (string[])param.GetValue(m01);
             var changed = old.Concat(Enumerable.Repeat("", 80)).ToArray();
@@ -71,15 +82,15 @@ namespace DncnetPlugin.Tests
             {
                 param.SetValue(m01, p);
                 Call(Field<object>(f.Plugin.Instance.MainUserControl, "currentServer"), "SetListPots");
-                f.Pm.ObjectSelected(new TreeNode("M01") { Tag = m01 });
+                f.Pm.ObjectSelected(new TreeNode(machine) { Tag = m01 });
             };
             select(changed);
             try { job(); }
             finally { select(old); }
         }
 
-        /// <summary>The NC's FTP server in passive mode: NLST &lt;pattern&gt; lists the files of dir that match, a line each with CRLF; RETR sends one.</summary>
-        static int NcFtp(string dir)
+        /// <summary>The NC's FTP server in passive mode: NLST &lt;pattern&gt; lists the files of dir that match, a line each with CRLF; RETR sends one, DELE deletes one, STOR stores one; seen gets each command line.</summary>
+        static int NcFtp(string dir, System.Collections.Generic.List<string> seen)
         {
             var control = new TcpListener(IPAddress.Loopback, 0);
             control.Start();
@@ -94,6 +105,7 @@ namespace DncnetPlugin.Tests
                         w.WriteLine("220 NC");
                         for (string line; (line = r.ReadLine()) != null && !line.StartsWith("QUIT");)
                         {
+                            lock (seen) seen.Add(line);
                             string cmd = line.Split(' ')[0], arg = line.Substring(cmd.Length).Trim().TrimStart('/');
                             if (cmd == "USER") w.WriteLine("331 password");
                             else if (cmd == "PASS") w.WriteLine("230 logged in");
@@ -113,6 +125,19 @@ namespace DncnetPlugin.Tests
                                 using (var d = data.AcceptTcpClient()) d.GetStream().Write(bytes, 0, bytes.Length);
                                 data.Stop();
                                 w.WriteLine("226 done");
+                            }
+                            else if (cmd == "STOR")
+                            {
+                                w.WriteLine("150 data");
+                                using (var d = data.AcceptTcpClient())
+                                using (var file = File.Create(Path.Combine(dir, arg))) d.GetStream().CopyTo(file);
+                                data.Stop();
+                                w.WriteLine("226 stored");
+                            }
+                            else if (cmd == "DELE")
+                            {
+                                File.Delete(Path.Combine(dir, arg));
+                                w.WriteLine("250 deleted");
                             }
                             else w.WriteLine("200 ok");
                         }
@@ -345,12 +370,7 @@ namespace DncnetPlugin.Tests
             string target = Path.Combine(f.Root, "plan.txt");
             File.WriteAllText(target, "plan");
             Select("M01-PART1");
-            Answering(() => Click("mnuDocAddLink"), dialog =>
-            {
-                var dlg = Field<FileDialog>(f.Plugin.Instance.MainUserControl, "openFileDlg");
-                Field<ComboBox>(dlg, "fileNameComboBox").Text = target;
-                Field<Button>(dlg, "openSaveButton").PerformClick();
-            });
+            Answering(() => Click("mnuDocAddLink"), Choose(target));
             string link = f.Path2("M01", "DOC", "M01-PART1_plan.txt.lnk");
             Assert.True(WaitFor(() => File.Exists(link)));
             Assert.Equal(target, ((IWshRuntimeLibrary.IWshShortcut)new IWshRuntimeLibrary.WshShell().CreateShortcut(link)).TargetPath);
@@ -428,17 +448,21 @@ namespace DncnetPlugin.Tests
             finally { System.Environment.SetEnvironmentVariable("PATH", path); }
         }
 
-        /// <summary>The JOB folder takes the NC's programs from its FTP listing (CRLF lines) as &lt;pot&gt;-&lt;number&gt;.</summary>
+        /// <summary>
+        /// The JOB folder takes the NC's programs from its FTP listing (CRLF lines) as &lt;pot&gt;-&lt;number&gt;;
+        /// they can then be exported, exported as an assembly, imported over and sent back to the NC.
+        /// </summary>
         [Fact]
         public void JobFolderFetchesTheNcProgramsUnderTheirNames()
         {
+            var seen = new System.Collections.Generic.List<string>();
             string nc = Path.Combine(f.Root, "nc");
             Directory.CreateDirectory(nc);
             File.WriteAllText(Path.Combine(nc, "O1001"), "%\r\nO1001\r\n%\r\n");
             File.WriteAllText(Path.Combine(nc, "O1002"), "%\r\nO1002\r\n%\r\n");
             Directory.CreateDirectory(f.Path2("M01", "JOB"));
             var parameters = typeof(MainClass).Assembly.GetType("DncnetPlugin.Globals").GetProperty("PluginParams", System.Reflection.BindingFlags.Static | System.Reflection.BindingFlags.NonPublic).GetValue(null);
-            parameters.GetType().GetField("fJobFtpUri", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).SetValue(parameters, "ftp://{0}:" + NcFtp(nc) + "/O");
+            parameters.GetType().GetField("fJobFtpUri", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).SetValue(parameters, "ftp://{0}:" + NcFtp(nc, seen) + "/O");
             try
             {
                 Select("M01-PART1");
@@ -449,6 +473,33 @@ namespace DncnetPlugin.Tests
                 Answering(() => tree.SelectedNode = tree.Nodes[0].Nodes["JOB"], Reply(DialogResult.Yes));
                 Assert.Equal(new[] { "M01-1001.dnc", "M01-1002.dnc" }, Directory.GetFiles(f.Path2("M01", "JOB")).Select(Path.GetFileName).OrderBy(s => s));
                 Assert.Equal(new[] { "M01-1001", "M01-1002" }, Listed());
+
+                string export = Path.Combine(f.Root, "export");
+                Directory.CreateDirectory(export);
+                grid.SelectAll();
+                Answering(() => Click("mnuDirTreeExport"), dialog => { Field<FolderBrowserDialog>(f.Plugin.Instance.MainUserControl, "folderBrowserDlg").SelectedPath = export; dialog.DialogResult = DialogResult.OK; }, Reply(DialogResult.OK));
+                Assert.Equal(new[] { "M01-1001.dnc", "M01-1002.dnc" }, Directory.GetFiles(export).Select(Path.GetFileName).OrderBy(s => s));
+
+                grid.SelectAll();
+                Answering(() => Click("mnuDirTreeExportAssembly"), Reply(DialogResult.OK));
+                string assembly = f.Path2("Dncnet_A", "JobExport");
+                Assert.True(WaitFor(() => File.Exists(assembly)), "the server stand-in files JobExport from Dncnet_I");
+                string merged = File.ReadAllText(assembly);
+                Assert.True(merged.StartsWith("%\r\nO1001\r\n") && merged.EndsWith("O1002\r\n%\r\n") && merged.Count(c => c == '%') == 2, merged);
+                File.Delete(assembly);
+
+                string changed = Path.Combine(f.Root, "O1001.nc");
+                File.WriteAllText(changed, "%\r\nO1001\r\nG0X1\r\n%\r\n");
+                Select("M01-1001");
+                Answering(() => Click("mnuDirTreeImport"), Choose(changed), Reply(DialogResult.Yes));
+                Assert.True(WaitFor(() => File.ReadAllText(f.Path2("M01", "JOB", "M01-1001.dnc")).Contains("G0X1")));
+
+                Select("M01-1001");
+                Answering(() => Click("mnuDirTreeSendToNc"), Reply(DialogResult.Yes), Reply(DialogResult.OK));
+                Assert.Contains("DELE O1001", seen);
+                Assert.Contains("STOR O1001", seen);
+                Assert.DoesNotContain("", seen); // a stray "\r" before the CRLF would read as an empty line
+                Assert.Contains("G0X1", File.ReadAllText(Path.Combine(nc, "O1001")));
             }
             finally
             {
@@ -460,22 +511,23 @@ namespace DncnetPlugin.Tests
         /// <summary>
         /// NC receive with EIP600: WinUniCom (here a script that records its argument and plays the NC) gets
         /// whole paths, and the program it receives is filed by the plant server under the ident asked.
+        /// NC send with UNIV of that program: it goes to the NC over TCP, then through WinUniCom without its ident line.
         /// </summary>
         [Fact]
-        public void Eip600ReceiveFilesTheProgramWinUniComReceived()
+        public void Eip600ReceiveFilesTheProgramWinUniComReceivedAndUnivSendEndsSent()
         {
-            string args = Path.Combine(f.Root, "winunicom-args.txt"), exe = f.Path2("WinUnicom", "WinUnicomCallFromiCAMNet.exe");
+            string args = Path.Combine(f.Root, "winunicom-args.txt"), sent = Path.Combine(f.Root, "winunicom-sent.txt"), exe = f.Path2("WinUnicom", "WinUnicomCallFromiCAMNet.exe");
             Directory.CreateDirectory(f.Path2("WinUnicom"));
             System.Diagnostics.Process.Start("ln", "-s WinUnicom " + f.Path2("Winunicom")).WaitForExit(); // the code spells it both ways
             File.WriteAllText(f.Path2("WinUnicom", "EIP600.dat"), "");
             File.WriteAllText(exe, @"#!/bin/sh
 printf '%s' ""$1"" > '" + args + @"'
 f() { printf '%s' ""$1"" | awk -F_NEXTARG_ ""{print \$$2}"" | tr '\\' /; }
-printf '%%\r\nG0X0\r\n' > ""$(f ""$1"" 4)""
+case ""$1"" in convert*) cp ""$(f ""$1"" 4)"" '" + sent + @"';; *) printf '%%\r\nG0X0\r\n' > ""$(f ""$1"" 4)"";; esac
 printf 'RESULT=0\r\n%s\r\n' ""$1"" > ""$(f ""$1"" 2)""
 ");
             System.Diagnostics.Process.Start("chmod", "+x " + exe).WaitForExit();
-            AsM01(() =>
+            As("M01", () =>
             {
                 Select("M01-PART1");
                 Answering(() => Handler("mnuIsoNCReceive_Click", null, System.EventArgs.Empty), Type("PART8"), Reply(DialogResult.OK));
@@ -484,6 +536,20 @@ printf 'RESULT=0\r\n%s\r\n' ""$1"" > ""$(f ""$1"" 2)""
             string program = f.Path2("M01", "M01-PART8.dnc");
             Assert.True(WaitFor(() => File.Exists(program)));
             Assert.Equal("(M01-PART8)", File.ReadLines(program).First());
+
+            var nc = new TcpListener(IPAddress.Loopback, 0);
+            nc.Start();
+            var received = System.Threading.Tasks.Task.Run(() => { using (var c = nc.AcceptTcpClient()) return new StreamReader(c.GetStream()).ReadToEnd(); });
+            string end = null;
+            As("M01", () =>
+            {
+                Select("M01-PART8");
+                Answering(() => Click("mnuIsoNCSend"), Reply(DialogResult.OK), box => { end = Field<string>(box, "msgbox_text"); box.DialogResult = DialogResult.OK; });
+            }, 2, ((IPEndPoint)nc.LocalEndpoint).Port.ToString(), 7, "UNIV", 8, "COM1");
+            nc.Stop();
+            Assert.Contains("G0X0", received.Result);
+            Assert.StartsWith("Transmission réussie pour M01-PART8", end);
+            Assert.Equal("%\r\nG0X0\r\n", File.ReadAllText(sent));
         }
 
         /// <summary>Import through AGIENET1 files the job as a zip holding the .JOB, the .JOR and the files its CRLF .JOR uses.</summary>
@@ -495,7 +561,7 @@ printf 'RESULT=0\r\n%s\r\n' ""$1"" > ""$(f ""$1"" 2)""
             File.WriteAllText(Path.Combine(agie, "J1.JOR"), ".LONGNAME BRIDE;\r\nAGIE.USING_1 IMPORT COUNT_1 P1.ISO;\r\n");
             foreach (string name in new[] { "J1.JOB", "P1.ISO", "P1.ISR" })
                 File.WriteAllText(Path.Combine(agie, name), name);
-            AsM01(() =>
+            As("M01", () =>
             {
                 Select("M01-PART1");
                 Answering(() => Click("mnuIsoImport"), dialog =>
@@ -511,12 +577,28 @@ printf 'RESULT=0\r\n%s\r\n' ""$1"" > ""$(f ""$1"" 2)""
                 Assert.Equal(new[] { "J1.JOB", "J1.JOR", "P1.ISO", "P1.ISR" }, entries.Entries.Select(e => e.FullName).OrderBy(s => s));
         }
 
+        /// <summary>Export of an AGIESBR1 multi-program file (CRLF) into an AGIENET1 machine writes one program each into its folder.</summary>
+        [Fact]
+        public void Agiesbr1ExportSplitsTheFileIntoOneProgramEach()
+        {
+            string agie = Path.Combine(f.Root, "agienet");
+            Directory.CreateDirectory(agie);
+            File.WriteAllText(f.Path2("M01", "M01-MULTI.dnc"), "%\r\nA.ISO B.ISO\r\nG0X1\r\nM30\r\n" + MainInterface.DNCNET_NEXT_FILE_AGIESBR1 + "\r\nG0X2\r\nM30\r\n");
+            As("M02", () => As("M01", () =>
+            {
+                Select("M01-MULTI");
+                Answering(() => Click("mnuIsoExport"), dialog => ((Button)dialog.Controls.Find("btnSelect", true)[0]).PerformClick(), Reply(DialogResult.Yes));
+            }, 7, "AGIESBR1"), 7, "AGIENET1", 8, agie);
+            Assert.Equal("G0X1\r\nM30", File.ReadAllText(Path.Combine(agie, "A.ISO")));
+            Assert.Equal("G0X2\r\nM30\r\n", File.ReadAllText(Path.Combine(agie, "B.ISO")));
+        }
+
         /// <summary>TbDeco New (offered when the pot's model DOC\&lt;pot&gt;-TBDECOMODEL.PART exists) asks the piece name and files the piece made from the model.</summary>
         [Fact]
         public void TbDecoNewAsksThePieceNameAndMakesItFromTheModel()
         {
             File.WriteAllText(f.Path2("M01", "DOC", "M01-TBDECOMODEL.PART"), "modele");
-            AsM01(() =>
+            As("M01", () =>
             {
                 Select("M01-PART1");
                 Answering(() => Handler("mnuDocTbDecoNew_Click", null, System.EventArgs.Empty), Type("bride"), Reply(DialogResult.Yes));
