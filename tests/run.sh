@@ -9,6 +9,7 @@ fail=0
 for proj in $(grep -oE 'tests[\\/][^"]*\.Tests\.(cs|vb)proj' all.sln | tr '\\' '/'); do
   name=$(basename "${proj%.*}")
   echo "== $name"
-  timeout 900 xvfb-run -a mono "$RUNNER" "bin/tests/$name/$name.dll" -noappdomain -parallel none || fail=1
+  # Each project gets a user settings folder of its own (brideRia keeps the user's window layout there).
+  XDG_CONFIG_HOME=$(mktemp -d) timeout 900 xvfb-run -a mono "$RUNNER" "bin/tests/$name/$name.dll" -noappdomain -parallel none || fail=1
 done
 exit $fail

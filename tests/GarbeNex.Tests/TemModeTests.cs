@@ -27,6 +27,8 @@ namespace GarbeNex.Tests
             db.SqlNonQuery("INSERT INTO [T_Machine] ([Name],[Position],[IDAtelier],[IDServeur]) VALUES ('M01',0,1,1)");
             // Params keeps its ini files open for the process; the main window opens them again.
             typeof(syreTix.Init).GetField("filesInit", BindingFlags.NonPublic | BindingFlags.Static).SetValue(null, null);
+            // A user who has run it before: the language chosen, the window opens where it was left (InitFormDesign moves it).
+            File.WriteAllText(Path.Combine(Path.GetDirectoryName(Application.UserAppDataPath), "brideRia.ini"), "LANGUAGE=F\nTOP=88\nLEFT=88\nWIDTH=1164\nHEIGHT=698\n");
             AvailablePlugin plugin = null;
             using (var main = new MainForm(new[] { "TEM" }))
             {
