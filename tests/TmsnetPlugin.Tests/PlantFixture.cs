@@ -27,10 +27,11 @@ namespace TmsnetPlugin.Tests
             Scalar("INSERT INTO T_UserGroupFeature (Feature, DependMachine) VALUES ('TmsRight', 0)");
             Scalar("INSERT INTO T_UserGroupFeatureRight (IDUserGroup, IDUserGroupFeature, Droit, ConcernedMachines) SELECT g.ID, f.ID, 3, '' FROM T_UserGroup g, T_UserGroupFeature f WHERE g.Name = 'DefaultGroup' AND f.Feature = 'TmsRight'");
             UserManager.GetField("ICAMUsers").SetValue(null, brideRia.Enumerations.UserType.TRUE);
-            SignIn();
             var entreprise = SamplePlant();
 
             LoadPlugin("TmsnetPlugin", "TmsnetPlugin.dll", entreprise, "F");
+            // As MainForm_Load: the splash closed once the plugins are loaded, then the user signs in.
+            SignIn();
             Pm.MainEventOccurs(syreTix.VIcamNetPlugin.LOADED);
             Pm.PluginSelected(Plugin);
             Select(Machine("M01"));
