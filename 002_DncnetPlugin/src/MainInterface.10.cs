@@ -612,9 +612,9 @@ namespace DncnetPlugin
                 }
                 string workDir = string.IsNullOrEmpty(Globals.PluginParams.IsoDocTbDecoWorkingDir) ? currentServer.TempDir : Globals.PluginParams.IsoDocTbDecoWorkingDir;
                 string workPath = Path.Combine(workDir, string.Format("{0}-{1}{2}", currentPot.Name, pieceName, extDoc));
-                string source = filePath; // New passes the pot's model, DOC\<pot>-<model><ext>
-                if (File.Exists(source))
-                    File.Copy(source, workPath, true);
+                // New passes the pot's model, DOC\<pot>-<model><ext>: every case starts from the file passed.
+                if (File.Exists(filePath))
+                    File.Copy(filePath, workPath, true);
                 // Le programme du poste (xdg-open sous Unix) est attendu s'il tourne encore.
                 int pid = syreTix.Utils.Shell(workPath, "");
                 try { if (pid > 1) Process.GetProcessById(pid).WaitForExit(); }
