@@ -107,6 +107,10 @@ namespace AlraLio
                 lbDateAlarme.Visible = dateAlarme.Visible;
             };
 
+            // The pickers show no check box: a date or time set in them counts as checked.
+            dateAlarme.ValueChanged += delegate { dateAlarme.Checked = true; };
+            heureAlarme.ValueChanged += delegate { heureAlarme.Checked = true; };
+
             tbDestination.VisibleChanged += delegate
             {
                 lbDestination.Visible = tbDestination.Visible;
@@ -867,12 +871,12 @@ namespace AlraLio
             if (this.currentNoteModel != null)
             {
                 // Only alarm type 1 keeps a date and time, matching the rule that shows the
-                // pickers. The picker values are stored as they stand. Every other type clears
-                // both fields.
+                // pickers. A picker value is stored only when the picker is checked. Every other
+                // type clears both fields.
                 if (currentNoteModel.TypeAlarme == 1)
                 {
-                    currentNoteModel.DateAlarme = this.dateAlarme.Value;
-                    currentNoteModel.HeureAlarme = this.heureAlarme.Value.TimeOfDay;
+                    currentNoteModel.DateAlarme = this.dateAlarme.Checked ? (DateTime?)this.dateAlarme.Value : null;
+                    currentNoteModel.HeureAlarme = this.heureAlarme.Checked ? (TimeSpan?)this.heureAlarme.Value.TimeOfDay : null;
                 }
                 else
                 {
