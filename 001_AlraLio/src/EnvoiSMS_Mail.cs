@@ -110,12 +110,13 @@ namespace AlraLio
                 // and it is retried on the next tick.
                 bdd.DbEntities.T_Note.Where(
                 notes => note.ID == notes.ID).First().IsSend = true;
-                // Any failure here or earlier is swallowed by the empty catch, so neither the user
-                // nor the caller learns that a send failed.
+                // Any failure here or earlier is caught and written to the plugin's log; the caller
+                // does not see it.
                 bdd.SaveChanges();
             }
-            catch (Exception)
+            catch (Exception ex)
             {
+                Globals.LogSystem.WriteLog(string.Format("[EnvoiSMS_Mail.SendSMSMail] Envoi de la note {0} impossible : {1}", note.ID, ex), true);
             }
         }
 
