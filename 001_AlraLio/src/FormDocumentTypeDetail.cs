@@ -92,10 +92,11 @@ namespace AlraLio
 
             if (File.Exists(openFileDlg.FileName))
             {
-                // The preview changes only when the read succeeds. Because picbyte is an out
-                // argument, it is assigned even when the read fails.
-                if (Globals.ReadImageData(openFileDlg.FileName, out picbyte))
+                // The preview and picbyte change only when the read succeeds.
+                byte[] newbytes;
+                if (Globals.ReadImageData(openFileDlg.FileName, out newbytes))
                 {
+                    picbyte = newbytes;
                     ImageConverter ic = new ImageConverter();
                     Bitmap btm = new Bitmap((Image)ic.ConvertFrom(picbyte));
                     PtbPicture.Image = (Image)btm;
