@@ -19,14 +19,14 @@ namespace AlraLio {
             _filtre = aFiltre;
             _parent = aParent;
 
-            cbUser.DataBindings.Add("Checked", _filtre, "User");
-            cbTous.DataBindings.Add("Checked", _filtre, "PourTous");
-            cbSousObjet.DataBindings.Add("Checked", _filtre, "SousObjet");
-            cbFaible.DataBindings.Add("Checked", _filtre, "Faible");
-            cbMoyen.DataBindings.Add("Checked", _filtre, "Moyen");
-            cbEleve.DataBindings.Add("Checked", _filtre, "Eleve");
-            cbToutesNotes.DataBindings.Add("Checked", _filtre, "ToutesNotes");
-            cbSystem.DataBindings.Add("Checked", _filtre, "System");
+            cbUser.DataBindings.Add("Checked", _filtre, "User", true, DataSourceUpdateMode.OnPropertyChanged);
+            cbTous.DataBindings.Add("Checked", _filtre, "PourTous", true, DataSourceUpdateMode.OnPropertyChanged);
+            cbSousObjet.DataBindings.Add("Checked", _filtre, "SousObjet", true, DataSourceUpdateMode.OnPropertyChanged);
+            cbFaible.DataBindings.Add("Checked", _filtre, "Faible", true, DataSourceUpdateMode.OnPropertyChanged);
+            cbMoyen.DataBindings.Add("Checked", _filtre, "Moyen", true, DataSourceUpdateMode.OnPropertyChanged);
+            cbEleve.DataBindings.Add("Checked", _filtre, "Eleve", true, DataSourceUpdateMode.OnPropertyChanged);
+            cbToutesNotes.DataBindings.Add("Checked", _filtre, "ToutesNotes", true, DataSourceUpdateMode.OnPropertyChanged);
+            cbSystem.DataBindings.Add("Checked", _filtre, "System", true, DataSourceUpdateMode.OnPropertyChanged);
 
             cbToutesNotes.Visible = aParent.Utilisateur.Droit == 3; // admin
             ToutesNotesRefresh();
@@ -56,8 +56,6 @@ namespace AlraLio {
             if (!_propagate)
                 return;
 
-            // The binding writes on validation, after this handler: the new value is written first.
-            ((Control)sender).DataBindings["Checked"].WriteValue();
             _parent.FilterChanged(_filtre);
         }
 
