@@ -129,9 +129,8 @@ namespace AlraLio
                                 TxtValue.Text = string.Empty;
                             }
                         }
-                        // Rows past the end of notesLines keep whatever the box held. With the
-                        // empty array set for a new note, no box is filled and no date default
-                        // applies.
+                        // Rows past the end of notesLines keep whatever the box held. For a new
+                        // note, notesLines holds the template lines, so the defaults above apply.
                         LineNum++;
                     }
                 }
@@ -343,7 +342,7 @@ namespace AlraLio
             {
                 templateUsed = true;
 
-                notesLines = new string[0];
+                notesLines = Utils.WriteSafeFileReadAllLines(TemplateFilePath, System.Text.Encoding.Default);
 
                 DateTime dateTime = DateTime.Now;
                 // The format is day.month.year then 24-hour time. In a custom format ':' is the
@@ -616,8 +615,8 @@ namespace AlraLio
             if (Int32.TryParse(((TextBox)sender).Name.Replace("TxtCharacter", ""), out num))
             {
                 // Boxes 8 to 15 map to entries 0 to 7, in the order FillAllowedCharactersArray
-                // appended them. The entry for this box must already exist or the lookup throws.
-                string[] possibleChoices = allowedCharatersArray.ToArray()[num - 8];
+                // appended them. A box with no entry is treated as having no choice list.
+                string[] possibleChoices = (num - 8 < allowedCharatersArray.Count) ? allowedCharatersArray[num - 8] : new string[] { };
 
                 for (int i = 0; i < possibleChoices.Length; i++)
                 {
