@@ -111,7 +111,7 @@ namespace AlraLio
         }
         /// <summary>
         /// Logbook and template notes are rendered through the converter set for them; when none is
-        /// set the raw stored text is returned. A converter failure yields an empty string.
+        /// set the raw stored text is returned. A converter failure also yields the raw stored text.
         /// </summary>
         public string ContentRtf
         {
@@ -134,7 +134,7 @@ namespace AlraLio
                 }
                 catch(Exception)
                 {
-                    return string.Empty;
+                    return note.Note;
                 }
             }
             set
