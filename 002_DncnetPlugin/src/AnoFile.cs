@@ -55,7 +55,7 @@ namespace DncnetPlugin {
 						// The editor gets the server input folder so the saved program can be
 						// published from there.
 						Utils.Shell(Globals.PluginParams.EditExePath, 
-							"\"" + tmpFile + "\" -DncNetCall true -dncInputDir " + fDncPot.Serveur.InputDir + " -dncInputExt ");
+							"\"" + tmpFile + "\" -DncNetCall true -dncInputDir \"" + fDncPot.Serveur.InputDir + "\" -dncInputExt " + fDncPot.Serveur.ExtDnc);
 						return true;
 					} else {
 						errMsg = Globals.Lang.GetMsg("msg_23", Globals.PluginParams.EditExePath);
