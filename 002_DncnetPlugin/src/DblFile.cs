@@ -383,7 +383,7 @@ namespace DncnetPlugin
         /// </summary>
         private void FilterContent(string sourceFile, string destinationFile, ContentFilter filter)
         {
-            var lines = File.ReadAllLines(Path.GetFullPath(sourceFile));
+            var lines = File.ReadAllLines(Path.GetFullPath(sourceFile), Encoding.Default);
             List<string> filteredContent = new List<string>(lines.Length);
 
             foreach (var line in lines)
@@ -396,7 +396,7 @@ namespace DncnetPlugin
                 }
             }
 
-            File.WriteAllLines(Path.GetFullPath(destinationFile), filteredContent.ToArray());
+            File.WriteAllLines(Path.GetFullPath(destinationFile), filteredContent.ToArray(), Encoding.Default);
         }
 
         /// <summary>
