@@ -122,6 +122,8 @@ namespace DncnetPlugin
 
         private void StartBackGroundGetText()
         {
+            if (dblFile.BgwGetText.IsBusy)
+                return;
             Cursor.Current = Cursors.WaitCursor;
             pbarRead.Style = ProgressBarStyle.Marquee;
             dblFile.BgwGetText.RunWorkerAsync();
