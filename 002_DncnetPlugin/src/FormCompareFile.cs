@@ -27,8 +27,8 @@ namespace DncnetPlugin
         private Label lblPotMachine;
         private Label lblServer;
         /// <summary>
-        /// Keyed by the label shown in cboPotMachine. Add throws on a duplicate key, so two entries
-        /// with the same label make a server unloadable.
+        /// Keyed by the label shown in cboPotMachine. A repeated label gets a numbered suffix, so
+        /// every entry keeps its own key.
         /// </summary>
         private Dictionary<string, object> objectList = new Dictionary<string, object>();
         private DncPot selectedPot;
@@ -41,6 +41,10 @@ namespace DncnetPlugin
         private void btnCompare_Click(object sender, EventArgs e)
         {
             // This uses selectedPot, which is only set once a store or machine has been picked.
+            if (this.selectedPot == null)
+            {
+                return;
+            }
             Globals.CompareIsoFiles(this.ActPotFile, this.selectedPot.DncPath, this.cboIdentification.Text, Globals.Lang.GetMsg("FormCompareFileSource", new string[0]), Globals.Lang.GetMsg("FormCompareFileTarget", new string[0]), " -wl ", " -wr ");
         }
 
@@ -114,7 +118,7 @@ namespace DncnetPlugin
                 {
                     // The label is the first DncParams entry if there is one, otherwise the Name.
                     string str2 = (pair.Value.DncParams.Count<string>() > 0) ? pair.Value.DncParams[0] : pair.Value.Name;
-                    this.objectList.Add(str2, pair.Value);
+                    this.objectList.Add(this.UniqueLabel(str2), pair.Value);
                 }
             }
             foreach (MainAtelier atelier in serveur.AtelierList)
@@ -124,7 +128,7 @@ namespace DncnetPlugin
                     if (Globals.UserLogin.ICAMUsers.Equals(UserType.FALSE) || (machine.DncRightLevel >= 0))
                     {
                         string str3 = (machine.DncParams.Count<string>() > 0) ? machine.DncParams[0] : machine.Name;
-                        this.objectList.Add(str3, machine);
+                        this.objectList.Add(this.UniqueLabel(str3), machine);
                     }
                 }
             }
@@ -219,6 +223,17 @@ namespace DncnetPlugin
                 return 0;
             }
             return index;
+        }
+
+        private string UniqueLabel(string label)
+        {
+            string key = label;
+            int n = 2;
+            while (this.objectList.ContainsKey(key))
+            {
+                key = string.Format("{0} ({1})", label, n++);
+            }
+            return key;
         }
 
         private void FormCompareFile_Load(object sender, EventArgs e)
