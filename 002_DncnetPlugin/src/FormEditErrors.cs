@@ -7,6 +7,7 @@ namespace DncnetPlugin
     using System.Data;
     using System.Drawing;
     using System.Linq;
+    using System.Text;
     using System.Windows.Forms;
 
     public class FormEditErrors : Form
@@ -207,7 +208,31 @@ namespace DncnetPlugin
         /// </summary>
         private void FilterFiles()
         {
-            ((DataView) this.dgvFiles.DataSource).RowFilter = string.IsNullOrEmpty(this.tbFilter.Text) ? string.Format("Filename LIKE '{0}'", "*") : string.Format("Filename LIKE '{0}*'", this.tbFilter.Text.Replace("'", "''"));
+            ((DataView) this.dgvFiles.DataSource).RowFilter = string.IsNullOrEmpty(this.tbFilter.Text) ? string.Format("Filename LIKE '{0}'", "*") : string.Format("Filename LIKE '{0}*'", EscapeLikeValue(this.tbFilter.Text));
+        }
+
+        private static string EscapeLikeValue(string value)
+        {
+            StringBuilder sb = new StringBuilder(value.Length);
+            foreach (char c in value)
+            {
+                switch (c)
+                {
+                    case '[':
+                    case ']':
+                    case '*':
+                    case '%':
+                        sb.Append('[').Append(c).Append(']');
+                        break;
+                    case '\'':
+                        sb.Append("''");
+                        break;
+                    default:
+                        sb.Append(c);
+                        break;
+                }
+            }
+            return sb.ToString();
         }
 
         private List<ErrFile> GetSelectedFiles()
