@@ -454,6 +454,9 @@ namespace DncnetPlugin
     /// </summary>
     private void BtnPrint_Click(object sender, EventArgs e) {
 
+      if (!File.Exists(NoteFilePath))
+        return;
+
       Globals.PageCount = 1;
 
       Globals.PrintHeaderTokens = new List<string>();
