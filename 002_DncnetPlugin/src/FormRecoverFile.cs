@@ -298,7 +298,7 @@ namespace DncnetPlugin
          {
              // The pot name and dash are always put in front of the typed text, so typing "ABC"
              // for pot "P1" keeps rows starting with "P1-ABC".
-             string rowFilter =   $"{dncPot.Name}-{tbFilter.Text}" ;
+             string rowFilter =   $"{dncPot.Name}-{tbFilter.Text}".Replace("'", "''") ;
              ((DataView)dgvFiles.DataSource).RowFilter = string.IsNullOrEmpty(rowFilter)
                  ? string.Format("Filename LIKE '{0}'", "*")
                  : string.Format("Filename LIKE '{0}*'", rowFilter);
