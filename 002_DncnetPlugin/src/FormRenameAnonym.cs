@@ -40,6 +40,9 @@ namespace DncnetPlugin
             // own pot.
             tbPotName.Text = anoFile.PotName;
             potName = anoFile.PotName;
+            if (dncPot != null && !ReferenceEquals(dncPot, anoFile.DncPot))
+                dncPot.Dispose();
+            dncPot = null;
             tbFileName.Text = "";
             lStartComm.Text = anoFile.DncPot.StartComm;
             lEndComm.Text = anoFile.DncPot.EndComm;
