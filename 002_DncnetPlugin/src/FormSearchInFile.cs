@@ -60,7 +60,7 @@ namespace DncnetPlugin
 			// On process close, this event is fired: in such case, we do
 			// not reset this.Opacity
 			if ( !closing )
-				this.Opacity = Globals.PluginParams.ChangeOpacity / 100.0;
+				this.Opacity = trackTransp.Value / 100.0;
 		}
 
 		private void Search()
