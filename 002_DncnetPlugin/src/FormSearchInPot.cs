@@ -121,6 +121,7 @@ namespace DncnetPlugin
         return;
       if (isSearchEnable != enable)
         isSearchEnable = enable;
+      EnabledSearch();
     }
 
 
@@ -638,7 +639,7 @@ namespace DncnetPlugin
 
     private void tbTxtToSearch_DoubleClick(object sender, EventArgs e)
     {
-      if (ValidateInput())
+      if (!inSearchMode && isSearchEnable && ValidateInput())
         StartSearch();
     }
 
