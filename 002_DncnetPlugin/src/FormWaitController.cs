@@ -19,13 +19,24 @@ namespace DncnetPlugin
 			this.formWait.TopMost = true;
 			// The dialog runs its own modal loop on a separate thread, so it keeps painting while
 			// the calling thread is busy.
+			var handleReady = new ManualResetEvent(false);
+			this.formWait.HandleCreated += (sender, e) => handleReady.Set();
 			this.thread = new Thread(() =>
 			{
-				if (this.formWait == null || this.formWait.IsDisposed)
-					return;
-				this.formWait.ShowDialog();
+				try
+				{
+					if (this.formWait == null || this.formWait.IsDisposed)
+						return;
+					this.formWait.ShowDialog();
+				}
+				finally
+				{
+					handleReady.Set();
+				}
 			});
 			this.thread.Start();
+			// Waits until the dialog thread owns the window handle, so later calls are marshalled to it.
+			handleReady.WaitOne();
 		}
 
 		public void Show()
