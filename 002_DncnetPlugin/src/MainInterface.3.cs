@@ -85,8 +85,8 @@ namespace DncnetPlugin
                     if (File.Exists(srcFilepath))
                         fileHlpr.Move(tbDecoSourcePath, string.Format(@"{0}\{1}\{2}-{3}_{3}{4}", strArchiveDir, "DOC", currentPot.Name, extsupHisto, tbDecoSrcExt));
                 }
-                // Failures while copying are only logged, so the user gets no message when a save
-                // does not complete.
+                // Failures while copying are logged and shown to the user, so a save that does not
+                // complete is reported.
                 try
                 {
                     string strRootName = string.IsNullOrEmpty(rootName) ? currentPot.Name : rootName;
@@ -127,6 +127,7 @@ namespace DncnetPlugin
                 catch (Exception exception)
                 {
                     Globals.LogSystem.WriteLog(string.Format("Exception in AskForSavingFiles: {0}", exception.InnerException != null ? exception.InnerException.Message : exception.Message), true);
+                    MessageBox.Show(this, exception.InnerException != null ? exception.InnerException.Message : exception.Message, Globals.Lang.GetMsg("error"), MessageBoxButtons.OK, MessageBoxIcon.Error);
                 }
             }
         }
