@@ -690,8 +690,8 @@ namespace DncnetPlugin
                                 dncPort = "8000";
                             }
                             var commandLine = new List<string> { "IMPORT", import, currentPot.Name, currentServer.Name, currentServer.InputDir, dncHost, dncPort, currentPot.Driver };
-                            // The arguments are joined with single spaces and no quoting.
-                            var processParameters = string.Join(" ", commandLine);
+                            // The arguments are joined with single spaces, and any argument containing a space is quoted.
+                            var processParameters = string.Join(" ", commandLine.ConvertAll(s => s != null && s.Contains(" ") ? "\"" + s + "\"" : s));
                             Utils.Shell(import, processParameters);
                         }
                         else
