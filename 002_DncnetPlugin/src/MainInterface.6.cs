@@ -999,7 +999,7 @@ namespace DncnetPlugin
                 {
                     string levelNote = potFile.NoteFilePath.Split(@"\".ToCharArray()).Last();
                     string targetNoteFileName =
-                        $"{targetIsoPath}\\{(isDstChangeIndice ? levelNote.Replace(srcIsoName, targetIsoName) : levelNote)}";
+                        $"{targetIsoPath}\\{(isDstChangeIndice || isDstHasSameFileName ? levelNote.Replace(srcIsoName, targetIsoName) : levelNote)}";
 
                     // Lancement de l'opération de déplacement ou de copie
                     if (copy)
@@ -1017,7 +1017,7 @@ namespace DncnetPlugin
                 {
                     if (File.Exists(docFile.Path))
                     {
-                        string filename = isDstChangeIndice ? docFile.Name.Replace(srcIsoName, targetIsoName) : docFile.Name;
+                        string filename = isDstChangeIndice || isDstHasSameFileName ? docFile.Name.Replace(srcIsoName, targetIsoName) : docFile.Name;
                         string destFileName = targetIsoPath + "\\DOC\\" + filename;
 
                         // Lancement de l'opération de déplacement ou de copie
@@ -1037,7 +1037,7 @@ namespace DncnetPlugin
                 {
                     if (File.Exists(imgFile.Path))
                     {
-                        string filename = isDstChangeIndice ? imgFile.Name.Replace(srcIsoName, targetIsoName) : imgFile.Name;
+                        string filename = isDstChangeIndice || isDstHasSameFileName ? imgFile.Name.Replace(srcIsoName, targetIsoName) : imgFile.Name;
                         string destFileName = targetIsoPath + "\\IMG\\" + filename;
 
                         // Lancement de l'opération de déplacement ou de copie
@@ -1065,6 +1065,8 @@ namespace DncnetPlugin
         #region ARBORESCENCE HELPER FUNTIONS
         private void mnuNewDir_Click(object sender, EventArgs e)
         {
+            if (currentPot == null)
+                return;
             using (FormCreateDir fCD = new FormCreateDir())
             {
                 fCD.PotName = currentPot.Name;
