@@ -455,7 +455,7 @@ namespace DncnetPlugin
                     string sUri = Globals.PluginParams.JobFtpUri + @"*";
                     string srcFilePath;
 
-                    string extens = currentPotFile.DncPot.DncParams[67];
+                    string extens = currentPotFile.DncPot.DncParams.Length >= 68 ? currentPotFile.DncPot.DncParams[67] : string.Empty;
                     if (extens == "" || extens == ".")
                         srcFilePath = string.Format(sUri, currentPot.DncParams[1]);
                     else
