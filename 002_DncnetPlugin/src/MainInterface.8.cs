@@ -658,7 +658,7 @@ namespace DncnetPlugin {
           }
           catch (Exception ex) {
             string msg = ex.InnerException == null ? ex.Message : ex.InnerException.Message;
-            MessageBox.Show(this, Globals.Lang.GetMsg("msg_51", Path.GetFileName(sourceFile), msg), Globals.Lang.GetMsg("error"), MessageBoxButtons.OK, MessageBoxIcon.Error);
+            this.Invoke((Action)(() => MessageBox.Show(this, Globals.Lang.GetMsg("msg_51", Path.GetFileName(sourceFile), msg), Globals.Lang.GetMsg("error"), MessageBoxButtons.OK, MessageBoxIcon.Error)));
           }
           sw.Stop();
           // Rallonge pour que l'icône reste un peu plus en avant-plan. Laisse le temps physique au fichier de traverser
