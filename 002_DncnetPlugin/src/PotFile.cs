@@ -844,6 +844,7 @@ namespace DncnetPlugin
 				text = Path.Combine(text, fSubFolder);
 			}
 			string dncImgPath;
+			HashSet<string> poolImgNames = new HashSet<string>();
 			if (Directory.Exists(text))
 			{
 				try
@@ -853,8 +854,12 @@ namespace DncnetPlugin
 					IEnumerable<syreTix.FileData> enumerable = syreTix.FastDirectoryEnumerator.EnumerateFiles(text, fFileNameWithoutExt + "*.img");
 					foreach (syreTix.FileData item in enumerable)
 					{
-						imgFile = new ImgFile(this, item.Path);
-						fImgFiles.Add(imgFile.FileName, imgFile);
+						poolImgNames.Add(item.Name);
+						if (!fImgFiles.ContainsKey(item.Name))
+						{
+							imgFile = new ImgFile(this, item.Path);
+							fImgFiles.Add(imgFile.FileName, imgFile);
+						}
 					}
 				}
 				catch
@@ -873,6 +878,7 @@ namespace DncnetPlugin
 					// The list starts as all known keys; each image found again is removed from
 					// it, and the keys left over are stale and dropped from the dictionary.
 					List<string> list = (from fImgFile in fImgFiles
+					where !poolImgNames.Contains(fImgFile.Key)
 					select fImgFile.Key).ToList();
 					IEnumerable<syreTix.FileData> enumerable = syreTix.FastDirectoryEnumerator.EnumerateFiles(dncImgPath, fFileNameWithoutExt + "_*", Globals.PluginParams.ImgExtensions);
 					foreach (syreTix.FileData item2 in enumerable)
@@ -916,6 +922,7 @@ namespace DncnetPlugin
 			}
 			catch
 			{
+				throw;
 			}
 		}
 
