@@ -115,10 +115,14 @@ namespace DncnetPlugin
 						cancelToken.ThrowIfCancellationRequested();
 						if (wholeWord)
 						{
-							// Whole-word mode checks only the first occurrence in each line, so a
-							// later standalone match on the same line is missed.
+							// Whole-word mode checks each occurrence in the line until one stands alone.
 							index = text.IndexOf(searchedString, stringComparison);
 							result = IsWholeWord(searchedString, index, text);
+							while (!result && index > -1 && index < text.Length)
+							{
+								index = text.IndexOf(searchedString, index + 1, stringComparison);
+								result = IsWholeWord(searchedString, index, text);
+							}
 						}
 						else
 						{
@@ -159,6 +163,10 @@ namespace DncnetPlugin
 			if (wholeWord)
 			{
 				int index = text.IndexOf(searchedString, start, stringComparison);
+				while (!IsWholeWord(searchedString, index, text) && index > -1 && index < text.Length)
+				{
+					index = text.IndexOf(searchedString, index + 1, stringComparison);
+				}
 				if (IsWholeWord(searchedString, index, text))
 				{
 					result = new WordPos();
