@@ -72,7 +72,7 @@ namespace DncnetPlugin
                     this.tbDecoMachineIdDescriptor = str;
                 // Reads TBDECOICAMNETMACHINEIDS00, 01, … up to 99 and stops at the first missing
                 // number, so a gap hides every later entry. Entries must be "a,b"; any other shape
-                // is skipped. A repeated first part makes Add throw.
+                // is skipped. A repeated first part keeps the later entry.
                 for (int index = 0; index < 100; ++index)
                 {
                     string empty = string.Empty;
@@ -80,7 +80,7 @@ namespace DncnetPlugin
                         break;
                     string[] strArray = empty.Split(',');
                     if (strArray.Length == 2)
-                        this.tbDecoIcamnetMachineIds.Add(strArray[0].Trim(), strArray[1].Trim());
+                        this.tbDecoIcamnetMachineIds[strArray[0].Trim()] = strArray[1].Trim();
                 }
             }
         }
