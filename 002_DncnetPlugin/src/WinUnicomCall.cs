@@ -117,10 +117,11 @@ namespace DncnetPlugin
                     bool needToStopWhileTransmit = false;
                     // In unit mode this loop sends one unit per pass until the user answers -1. A
                     // unit that isn't found only skips that pass, because needToStopWhileTransmit
-                    // is never reset and later passes send nothing. Without units the loop runs
+                    // is reset at the start of each pass. Without units the loop runs
                     // once.
                     while (needWhileTransmit)
                     {
+                        needToStopWhileTransmit = false;
 
                         string tempDir = getTempDir(ProgDir);
                         //find a free file name no existing in tempDir
@@ -185,10 +186,9 @@ namespace DncnetPlugin
                                 String wantedPartOfProg = "";
                                 for (int i = 0; i < progParts.Length; i++)
                                 {
-                                    // This is a prefix match, so asking for unit 1 picks the first
-                                    // part whose number starts with 1, which can be unit 12 if it
-                                    // comes first in the file.
-                                    if (progParts[i].StartsWith(unitValue.ToString()))
+                                    // The number must not be followed by another digit, so asking
+                                    // for unit 1 does not pick unit 12.
+                                    if (progParts[i].StartsWith(unitValue.ToString()) && (progParts[i].Length == unitValue.ToString().Length || !char.IsDigit(progParts[i][unitValue.ToString().Length])))
                                     {
                                         wantedPartOfProg = progParts[i];
                                         break;
