@@ -48,7 +48,7 @@ namespace brideRia
             fMachine = machine;
             if (fMachine.DncParams[7].Equals("NFS"))
             {
-                fFile4715 = String.Format("{0}\\{1}\\{2}", fMachine.Serveur.DataDir, fMachine.Name, NAME4715, fMachine.Serveur.ExtDnc);
+                fFile4715 = String.Format("{0}\\{1}\\{2}{3}", fMachine.Serveur.DataDir, fMachine.Name, NAME4715, fMachine.Serveur.ExtDnc);
             }
             else
             {
