@@ -83,7 +83,7 @@ namespace brideRia
                 {
                     lbAddresses.Items.Add(s);
                 }
-                lbAddresses.SelectedIndex = 0;
+                if (lbAddresses.Items.Count > 0) lbAddresses.SelectedIndex = 0;
                 // The first address is preselected and stays the result unless the user picks
                 // another.
                 fIpAdr = (string)lbAddresses.SelectedItem;
