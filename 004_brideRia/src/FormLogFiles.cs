@@ -134,8 +134,8 @@ namespace brideRia
                 // Dnc names are expected to start with six digits read as yyyyMM; a file is kept
                 // when its month lies in the range.
                 filesToDisplay = Directory.GetFiles(serveur.LogDir, "?????? *.log").Where
-                    (file => int.Parse(Path.GetFileName(file).Substring(0, 6)) >= yearMonthFrom
-                     && (int.Parse(Path.GetFileName(file).Substring(0, 6)) <= yearMonthTo)
+                    (file => { int fileYearMonth; return int.TryParse(Path.GetFileName(file).Substring(0, 6), out fileYearMonth) && fileYearMonth >= yearMonthFrom
+                     && (fileYearMonth <= yearMonthTo); }
                     ).ToList();
             }
             else if (rbMde.Checked)
@@ -167,8 +167,8 @@ namespace brideRia
                 int yearMonthTo = int.Parse(dtpTo.Value.ToString("yyyy"));
 
                 filesToDisplay = Directory.GetFiles(serveur.LogDir, "????_*_mde.log").Where
-                    (file => int.Parse(Path.GetFileName(file).Substring(0, 4)) >= yearMonthFrom
-                     && (int.Parse(Path.GetFileName(file).Substring(0, 4)) <= yearMonthTo)
+                    (file => { int fileYear; return int.TryParse(Path.GetFileName(file).Substring(0, 4), out fileYear) && fileYear >= yearMonthFrom
+                     && (fileYear <= yearMonthTo); }
                     ).ToList();
             }
             else if (rbSelFiles.Checked)
