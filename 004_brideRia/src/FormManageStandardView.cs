@@ -385,8 +385,15 @@ namespace brideRia
 				}
 				case 2:
 				{
-					currentMachine = fEntreprise.MachineList.Where((MainMachine ma) => ma.MachineID == objectID).FirstOrDefault();
-					T_Machine t_Machine2 = Globals.DbConnector.DbEntities.T_Machine.Where((T_Machine item) => item.ID == objectID).FirstOrDefault();
+					string machineName = deletedSAMModel.Node.Name;
+					string serverName = (deletedSAMModel.Node.ParentNodeKey ?? string.Empty).Split('\\').First();
+					currentMachine = ((objectID != 0) ? fEntreprise.MachineList.Where((MainMachine ma) => ma.MachineID == objectID).FirstOrDefault() : fEntreprise.MachineList.Where((MainMachine ma) => ma.Name == machineName && ma.Serveur.Name == serverName).FirstOrDefault());
+					if (currentMachine == null)
+					{
+						break;
+					}
+					int machineID = currentMachine.MachineID;
+					T_Machine t_Machine2 = Globals.DbConnector.DbEntities.T_Machine.Where((T_Machine item) => item.ID == machineID).FirstOrDefault();
 					text += $"{removeText} {machineLabel} {currentMachine.Serveur.Name}/{currentMachine.Atelier.Name}/{currentMachine.Name}.{Environment.NewLine}";
 					if (!previewMode && Globals.DbManager.DeleteObject(t_Machine2))
 					{
@@ -643,6 +650,12 @@ namespace brideRia
 			IEnumerable<ServerAtelierMachineModel> enumerable = e.SourceModels.Cast<ServerAtelierMachineModel>();
 			if (e.DropTargetLocation == DropTargetLocation.Background)
 			{
+				// Only servers may become roots of the structure.
+				if (enumerable.Any((ServerAtelierMachineModel x) => x.Node.Level != 0))
+				{
+					e.InfoMessage = infoMsg6;
+					return;
+				}
 				// Dropping roots onto the background of their own tree would change nothing.
 				if (e.SourceListView == e.ListView && enumerable.All((ServerAtelierMachineModel x) => x.Parent == null))
 				{
@@ -738,8 +751,13 @@ namespace brideRia
 			removeToolStripMenuItem.Text = Globals.Lang.GetMsg("FormManageStandardViewRemoveToolStripMenuItem");
 			modifyToolStripMenuItem.Text = Globals.Lang.GetMsg("lib_5");
 			// The add-workshop item is offered only when exactly one root is selected and it is a
-			// server. Both branches read the first selected row, so at least one row must be
-			// selected.
+			// server. Both branches read the first selected row, so the menu does not open when
+			// no row is selected.
+			if (TlvServerAtelierMachine.SelectedObjects.Count == 0)
+			{
+				e.Cancel = true;
+				return;
+			}
 			if ((from x in TlvServerAtelierMachine.SelectedObjects.Cast<ServerAtelierMachineModel>()
 				where x.Parent == null
 				select x).Count() == 1)
@@ -775,7 +793,7 @@ namespace brideRia
 					serverAtelierMachineModel.Children.Add(new ServerAtelierMachineModel
 					{
 						Node = new HierarchicalItemNode(1, 0, retVal, serverAtelierMachineModel.ChildCount + 1, string.Empty, serverAtelierMachineModel.Node.NodeKey, serverAtelierMachineModel.Node.ID),
-						Parent = null,
+						Parent = serverAtelierMachineModel,
 						DataForChildren = new ArrayList()
 					});
 					TlvServerAtelierMachine.RefreshObjects(TlvServerAtelierMachine.Roots as ArrayList);
@@ -848,7 +866,7 @@ namespace brideRia
 					{
 						serverAtelierMachineModel3 = new ServerAtelierMachineModel
 						{
-							Node = item.Parent.Node,
+							Node = item.Parent.Parent.Node,
 							Parent = null,
 							DataForChildren = new ArrayList()
 						};
@@ -1074,6 +1092,10 @@ namespace brideRia
 		{
 			XmlSerializer xmlSerializer = new XmlSerializer(typeof(List<HierarchicalItemNode>));
 			List<HierarchicalItemNode> result = new List<HierarchicalItemNode>();
+			if (!File.Exists(fEntreprise.ServeurList[0].OutDir + "\\EntrepriseConfiguration.xml"))
+			{
+				return result;
+			}
 			using (StreamReader textReader = new StreamReader(fEntreprise.ServeurList[0].OutDir + "\\EntrepriseConfiguration.xml"))
 			{
 				result = (xmlSerializer.Deserialize(textReader) as List<HierarchicalItemNode>);
@@ -1443,7 +1465,7 @@ namespace brideRia
 				{
 					if (Globals.LookForAdminRight(Enumerations.RightType.Ica, sender.ToString() + " " + selectedItem.Name))
 					{
-						int serveurID = (TlvServerAtelierMachine.SelectedObject as ServerAtelierMachineModel).Node.ID;
+						int serveurID = selectedItem.Node.ID;
 						T_Serveur t_Serveur = Globals.DbConnector.DbEntities.T_Serveur.Where((T_Serveur item) => item.ID == serveurID).FirstOrDefault();
 						FormNewServeur formNewServeur = new FormNewServeur();
 						formNewServeur.TopMost = true;
@@ -1459,7 +1481,7 @@ namespace brideRia
 				}
 				else if (selectedItem.Node.Level == 1 && Globals.LookForAdminRight(Enumerations.RightType.Ica, sender.ToString() + " " + selectedItem.Name))
 				{
-					int atelierID = (TlvServerAtelierMachine.SelectedObject as ServerAtelierMachineModel).Node.ID;
+					int atelierID = selectedItem.Node.ID;
 					T_Atelier t_Atelier = Globals.DbConnector.DbEntities.T_Atelier.Where((T_Atelier item) => item.ID == atelierID).FirstOrDefault();
 					int serveurID2 = t_Atelier.T_Serveur.ID;
 					FormNewAtelierGroupe formNewAtelierGroupe = new FormNewAtelierGroupe();
