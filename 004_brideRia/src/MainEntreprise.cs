@@ -164,9 +164,8 @@ namespace brideRia
 
         public bool AddMachine(MainMachine machine)
         {
-            // Adds to a freshly built dictionary from the Machines getter, so the machine is not
-            // kept anywhere.
-            this.Machines.Add(machine.MachineID, machine);
+            // Adds to the company's own machine list, the one RemoveMachine works on.
+            fMachineList.Add(machine);
             return true;
         }
 
