@@ -148,7 +148,7 @@ namespace brideRia
           {
             switch (rightType)
             {
-              case Enumerations.RightType.Ica: selctedObjRightLevel = fServer.PotsCommuns[key].UsrRightLevel; break;
+              case Enumerations.RightType.Ica: selctedObjRightLevel = fServer.PotsCommuns[key].IcaRightLevel; break;
               case Enumerations.RightType.Usr: selctedObjRightLevel = fServer.PotsCommuns[key].UsrRightLevel; break;
               case Enumerations.RightType.Com: selctedObjRightLevel = fServer.PotsCommuns[key].ComRightLevel; break;
               case Enumerations.RightType.Dnc: selctedObjRightLevel = fServer.PotsCommuns[key].DncRightLevel; break;
