@@ -191,7 +191,7 @@ namespace brideRia
             string mainType = assemblyName + ".MainClass";
             typ = asm.GetType(mainType);
 
-            if (typ.IsSubclassOf(typeof(VIcamNetPlugin)))
+            if (typ != null && typ.IsSubclassOf(typeof(VIcamNetPlugin)))
             {
                 ap = new AvailablePlugin(typ.Name, typ.FullName, FilePath);
                 // The first file found for an assembly name wins; later ones are ignored without
