@@ -85,9 +85,12 @@ namespace brideRia
                 return;
             }
 
-            if (splashScreen.InvokeRequired)
+            if (Thread.CurrentThread != splashThread)
             {
-                splashScreen.Invoke(new MethodInvoker(SplashScreen.CloseScreen));
+                SplashScreen form = splashScreen;
+                // The handle is created on the splash thread; wait for it so Invoke can reach that thread.
+                SpinWait.SpinUntil(() => form.IsHandleCreated);
+                form.Invoke(new MethodInvoker(SplashScreen.CloseScreen));
                 return;
             }
 
