@@ -314,10 +314,10 @@ namespace brideRia
             if (Globals.LookForAdminRight(Enumerations.RightType.Ica, sender.ToString()))
             {
                 FormNewMachine aForm = new FormNewMachine();
-                // The result of this dialog is not checked, so subscribers can receive whatever
-                // ReturnedObject holds, including after a cancel.
-                aForm.ShowDialog(currentTreeNode);
-                OnAddItemDone(aForm.ReturnedObject);
+                if (aForm.ShowDialog(currentTreeNode) == DialogResult.OK)
+                {
+                    OnAddItemDone(aForm.ReturnedObject);
+                }
             }
         }
 
@@ -463,11 +463,14 @@ namespace brideRia
         {
             //modif GroupePerso
 
-            var obj = ((currentTreeNode.Tag as MainGroupePerso).Clone());
-            FormNewAtelierGroupe aForm = new FormNewAtelierGroupe();
-            if (aForm.ShowDialog(currentTreeNode) == DialogResult.OK)
+            if (Globals.LookForAdminRight(Enumerations.RightType.Ica, sender.ToString() + " " + currentTreeNode.Text))
             {
-                OnModifItemDone(obj, aForm.ReturnedObject);
+                var obj = ((currentTreeNode.Tag as MainGroupePerso).Clone());
+                FormNewAtelierGroupe aForm = new FormNewAtelierGroupe();
+                if (aForm.ShowDialog(currentTreeNode) == DialogResult.OK)
+                {
+                    OnModifItemDone(obj, aForm.ReturnedObject);
+                }
             }
         }
 
