@@ -85,11 +85,11 @@ namespace brideRia
             try
             {
                 List<UserAD> lstUsers = new List<UserAD>();
-                DirectoryEntry dirEntry = new DirectoryEntry(Globals.AppParams.ICAMUsersADName);
+                using DirectoryEntry dirEntry = new DirectoryEntry(Globals.AppParams.ICAMUsersADName);
                 // Binds with AuthenticationTypes.None, using the directory path and search filter
                 // from the application parameters.
                 dirEntry.AuthenticationType = AuthenticationTypes.None;
-                DirectorySearcher dirSearch = new DirectorySearcher(dirEntry);
+                using DirectorySearcher dirSearch = new DirectorySearcher(dirEntry);
                 dirSearch.Filter = Globals.AppParams.ICAMUsersADFilter;
                 dirSearch.PropertiesToLoad.Add("objectguid");
                 dirSearch.PropertiesToLoad.Add("name");
@@ -100,7 +100,7 @@ namespace brideRia
                 dirSearch.PropertiesToLoad.Add("st");
                 dirSearch.PropertiesToLoad.Add("departmentNumber");
                 dirSearch.PropertiesToLoad.Add("employeeNumber");
-                SearchResultCollection src = dirSearch.FindAll();
+                using SearchResultCollection src = dirSearch.FindAll();
                 if (src != null)
                 {
                     for (int index = 0; index < src.Count; index++)

@@ -13,7 +13,7 @@ namespace System.DirectoryServices
 {
     public enum AuthenticationTypes { None = 0, Secure = 1 }
 
-    public class DirectoryEntry
+    public class DirectoryEntry : ComponentModel.Component
     {
         public DirectoryEntry(string path) { Path = path; }
         public string Path { get; private set; }
@@ -21,7 +21,7 @@ namespace System.DirectoryServices
         public string NativeGuid { get; internal set; }
     }
 
-    public class DirectorySearcher
+    public class DirectorySearcher : ComponentModel.Component
     {
         public DirectorySearcher(DirectoryEntry searchRoot) { SearchRoot = searchRoot; }
         public DirectoryEntry SearchRoot { get; private set; }
@@ -38,9 +38,12 @@ namespace System.DirectoryServices
         }
     }
 
-    public class SearchResultCollection : ReadOnlyCollection<SearchResult>
+    public class SearchResultCollection : ReadOnlyCollection<SearchResult>, IDisposable
     {
         internal SearchResultCollection(IList<SearchResult> results) : base(results) { }
+
+        // The results are read whole from the file: no directory handle is held.
+        public void Dispose() { }
     }
 
     public class SearchResult
