@@ -336,6 +336,12 @@ namespace brideRia
 							}
 							}
 						}
+						else
+						{
+							System.Windows.Forms.MessageBox.Show(groupName + " NOT added."
+                                , groupTitle, MessageBoxButtons.OK, MessageBoxIcon.Hand);
+							ok = false;
+						}
                     }
                     else
                     {
@@ -362,7 +368,10 @@ namespace brideRia
                     }
                     // The form is cleared only on success; on a validation failure it stays filled
                     // so the user can correct the input.
-                    groupEditCtl.Clear();
+                    if (ok)
+                    {
+                        groupEditCtl.Clear();
+                    }
                 }
             }
             else
