@@ -444,7 +444,7 @@ namespace brideRia
                 // A,B,C and the user's next entry is C, so A and B get "" and C gets "X". The
                 // break at groups.Count stops the index past the last group when a value matches
                 // none of them.
-                while (!groups[posiGrName].Equals(dicGroupUsers.Value))
+                while (posiGrName < groups.Count && !groups[posiGrName].Equals(dicGroupUsers.Value))
                 {
                     isInGroup[posiGrName] = string.Empty;
                     posiGrName++;
@@ -456,7 +456,7 @@ namespace brideRia
                 }
                 // Checked again because the loop above may leave by the break with posiGrName
                 // equal to groups.Count.
-                if (groups[posiGrName].Equals(dicGroupUsers.Value))
+                if (posiGrName < groups.Count && groups[posiGrName].Equals(dicGroupUsers.Value))
                 {
                     isInGroup[posiGrName] = "X";
                     posiGrName++;
