@@ -249,7 +249,7 @@ namespace syreTix
                     DbParameter tmpParam = update.CreateParameter();
                     tmpParam.ParameterName = ParamNames[i];
                     tmpParam.DbType = DbTypes[i];
-                    tmpParam.Value = Values[i];
+                    tmpParam.Value = (Values[i] == null ? DBNull.Value : Values[i]);
                     update.Parameters.Add(tmpParam);
                     // for debug : current request with the parameter values
                     object aValue = update.Parameters[update.Parameters.Count - 1].Value;
