@@ -378,6 +378,8 @@ namespace syreTix
 					itm = items[cnt];
 					ctlName = itm.Tag;
 					EditItemCtl itmCtl = ItemsCtl[itm.Tag];
+					itmCtl.ChangedValue -= new EditItemCtl.ChangedValueHandler(editItemCtl_ChangedValue);
+					itmCtl.EnterPressed -= new EditItemCtl.EnterPressedHandler(itmCtl_EnterPressed);
 					itmCtl.ChangedValue += new EditItemCtl.ChangedValueHandler(editItemCtl_ChangedValue);
 					itmCtl.EnterPressed += new EditItemCtl.EnterPressedHandler(itmCtl_EnterPressed);
 					itmCtl.BackColor = BackColor;
@@ -462,12 +464,13 @@ namespace syreTix
 		/// <summary>
 		/// Savoir et dire si il y a eu des changements
 		/// </summary>
+		private bool fChanged;
 		public bool Changed {
-			// Changed is stored as the reset button's visibility; Visible reads false while this
-			// control is not displayed, even after true was set.
-			get { return btnResetAll.Visible; }
+			// Changed is kept in fChanged and shown as the reset button's visibility.
+			get { return fChanged; }
 			set
 			{
+				fChanged = value;
 				btnResetAll.Visible = value;
 			}
 
