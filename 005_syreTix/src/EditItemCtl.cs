@@ -149,7 +149,7 @@ namespace syreTix
                         // The first choice equal to the value's text wins when choices repeat. If
                         // none matches, no index is set, and the list, which was just cleared,
                         // stays unselected.
-                        if ((j == -1) && (Item.ValueChoices[i] == Item.Value.ToString()))
+                        if ((j == -1) && (Item.Value != null) && (Item.ValueChoices[i] == Item.Value.ToString()))
                             j = i;
                     }
                     if (j != -1)
@@ -586,7 +586,13 @@ namespace syreTix
                         else
                         {
                             controlValueInt64AndMinMax();
-                            Item.setValueInt64(Int64.Parse(textBox.Text));
+                            if (textBox.Text.Length == 0)
+                            {
+                                textBox.BackColor = Color.Red;
+                                doAfter = false;
+                            }
+                            else
+                                Item.setValueInt64(Int64.Parse(textBox.Text));
                         }
                         break;
                     case EditItem.ItemType.ValDouble:
@@ -598,7 +604,13 @@ namespace syreTix
                         else
                         {
                             controlValueDoubleAndMinMax();
-                            Item.setValueDouble(Double.Parse(textBox.Text));
+                            if (textBox.Text.Length == 0)
+                            {
+                                textBox.BackColor = Color.Red;
+                                doAfter = false;
+                            }
+                            else
+                                Item.setValueDouble(Double.Parse(textBox.Text));
                         }
                         break;
                     case EditItem.ItemType.ValBool:
