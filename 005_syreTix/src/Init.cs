@@ -233,12 +233,14 @@ namespace syreTix
 			else
 			{
 				Param param = new Param();
-				param.Name = aParamName;
+				param.Name = aParamName.ToUpper();
 				param.Values = aParamArray;
 				param.Value = string.Join(",", aParamArray);
 				fParamsList.Add(param);
 			}
-			SaveToFile();
+			string saveError = SaveToFile();
+			if (!String.IsNullOrEmpty(saveError))
+				throw new Exception(string.Format("Parameters not saved to {0} ! {1}", filePath, saveError));
 		}
 		public string SetParamValueDict(Dictionary<string, string> aParamNameValue)
 		{
@@ -329,7 +331,7 @@ namespace syreTix
 				//Création du système de surveillance de fichier si nécessaire
 				if (withFileSystemWatcher)
 				{
-					fsw = new System.IO.FileSystemWatcher(Path.GetDirectoryName(filePath), Path.GetFileName(filePath));
+					fsw = new System.IO.FileSystemWatcher(Path.GetDirectoryName(Path.GetFullPath(filePath)), Path.GetFileName(filePath));
 					fsw.Changed += new System.IO.FileSystemEventHandler(fsw_Changed);
 					fsw.NotifyFilter = System.IO.NotifyFilters.LastWrite;
 					fsw.EnableRaisingEvents = true;
@@ -343,8 +345,17 @@ namespace syreTix
 			// Events are switched off while listeners run so that a reload caused by this change
 			// does not fire again recursively.
 			fsw.EnableRaisingEvents = false;
-			OnIniFileChanged();
-			fsw.EnableRaisingEvents = true;
+			try
+			{
+				OnIniFileChanged();
+			}
+			catch (Exception)
+			{
+			}
+			finally
+			{
+				fsw.EnableRaisingEvents = true;
+			}
 		}
 
 		//Callback fichier initialisation modifié
