@@ -72,9 +72,8 @@ namespace syreTix
 						DateTime d1, d2;
 						DateTime.TryParse(txt1, out d1);
 						DateTime.TryParse(txt2, out d2);
-						// Unparsable dates become DateTime.MinValue; a gap above about 68 years
-						// overflows the int cast.
-						compareResult = (int)(d1 - d2).TotalSeconds;
+						// Unparsable dates become DateTime.MinValue.
+						compareResult = DateTime.Compare(d1, d2);
 						break;
 				}
 			}
