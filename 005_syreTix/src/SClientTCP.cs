@@ -233,6 +233,7 @@ namespace syreTix
 					fSendCompleted = true;
 
 					if (DataSent != null) { DataSent(client, new EventArgsDataSent(aString, client.Client)); }
+					client = null;
 					return 0;
 				}
 				client.Close();
@@ -393,6 +394,7 @@ namespace syreTix
 			{
 				// Runs on success and on error, so client is always released and the next
 				// asynchronous send can start.
+				stringToSend = null; bytesToSend = null;
 				if (client != null) { client.Close(); client = null; }
 			}
 		}
