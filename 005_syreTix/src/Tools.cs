@@ -741,15 +741,18 @@ namespace syreTix
         #endregion
         #region GetImageFromFile
         /// <summary>
-        /// Loading from a stream that is then closed can make later drawing of some formats fail,
-        /// because GDI+ may still read from the stream.
+        /// The file is copied to a memory stream that stays open with the image, because GDI+ may
+        /// still read from the stream when the image is drawn or saved.
         /// </summary>
         public static Image GetImageFromFile(string imagePath)
         {
             Image l_image;
             using (FileStream a_Stream = new FileStream(imagePath, FileMode.Open, FileAccess.Read))
             {
-                l_image = Image.FromStream(a_Stream);
+                MemoryStream l_Memory = new MemoryStream();
+                a_Stream.CopyTo(l_Memory);
+                l_Memory.Position = 0;
+                l_image = Image.FromStream(l_Memory);
                 a_Stream.Close();
             }
             return l_image;
@@ -825,7 +828,7 @@ namespace syreTix
                 // Si il y a le droit de lire, on peu ouvrir un fichier du répertoire
                 // sinon une exception sera déclenché dans le try de la fonction HasReadPermissionOnDir
                 if (writeAllow)
-                    File.OpenRead(path + @"\IdentLine" + extdnc);
+                    File.OpenRead(path + @"\IdentLine" + extdnc).Close();
                 
                 return writeAllow && !writeDeny;
             }
@@ -859,14 +862,21 @@ namespace syreTix
                 if (accessRules == null)
                     return false;
 
+                WindowsIdentity currentUser = WindowsIdentity.GetCurrent();
                 //Pour chaque droit, on test si l'user courant à le droit d'écriture 
                 foreach (FileSystemAccessRule rule in accessRules)
                 {
                     if ((FileSystemRights.Write & rule.FileSystemRights) != FileSystemRights.Write)
                         continue;
 
+                    if (!rule.IdentityReference.Equals(currentUser.User) && (currentUser.Groups == null || !currentUser.Groups.Contains(rule.IdentityReference)))
+                        continue;
+
                     if (rule.AccessControlType == AccessControlType.Allow)
                         writeAllow = true;
+
+                    else if (rule.AccessControlType == AccessControlType.Deny)
+                        writeDeny = true;
                 }
                 return writeAllow && !writeDeny;
             }
