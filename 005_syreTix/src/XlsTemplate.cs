@@ -35,7 +35,7 @@ namespace syreTix
                     if (!int.TryParse(aStr, out fOverviewBeginRow)) fOverviewBeginRow = 1;
                 if (aInit.TryGetParamValue("overviewBeginCol", out aStr))
                     if (!int.TryParse(aStr, out fOverviewBeginCol)) fOverviewBeginCol = 1;
-                if (aInit.TryGetParamValue("maxLogOperationCode", out aStr)) if (!int.TryParse(aStr, out fMaxLogOperationCode)) fMaxLogOperationCode = 12; else fMaxLogOperationCode = System.Math.Max(1000, fMaxLogOperationCode);
+                if (aInit.TryGetParamValue("maxLogOperationCode", out aStr)) if (!int.TryParse(aStr, out fMaxLogOperationCode)) fMaxLogOperationCode = 12; else fMaxLogOperationCode = System.Math.Min(1000, fMaxLogOperationCode);
             }
             aInit.Dispose();
         }
