@@ -103,17 +103,17 @@ namespace syreTix
                 byte[] readData = new Byte[512];
                 if (service.Connected)
                 {
-                    // Reading stops as soon as no bytes are buffered, so a reply still arriving in
-                    // several packets can come back cut short and then fail the ENDRESP check in
-                    // ParseResponse.
+                    // Reading goes on until the reply ends with ENDRESP and ENDLINE or the server
+                    // closes the connection, so a reply arriving in several packets is read whole.
+                    int NoOfBytes;
                     do
                     {
-                        int NoOfBytes = ns.Read(readData, 0, readData.Length);
+                        NoOfBytes = ns.Read(readData, 0, readData.Length);
                         // If a multibyte character is split across two 512-byte reads, decoding
                         // each chunk on its own corrupts that character.
                         response.Append(System.Text.Encoding.Default.GetString(readData, 0, NoOfBytes));
                     }
-                    while (ns.DataAvailable);
+                    while (NoOfBytes > 0 && !response.ToString().EndsWith(ServerComm.ENDRESP + ServerComm.ENDLINE));
                 }
                 // The connection is closed before parsing, so parsing needs nothing more from the
                 // server.
