@@ -121,7 +121,10 @@ namespace GarbeNex
       // Loading through a stream that is then closed keeps the file unlocked, so the plan can
       // later be overwritten or its folder renamed while it is shown.
       FileStream fStream = new FileStream(imgPath, FileMode.Open, FileAccess.Read);
-      bckgImg = Image.FromStream(fStream);
+      using (Image tmpImg = Image.FromStream(fStream))
+      {
+        bckgImg = new Bitmap(tmpImg);
+      }
       if (fStream != null)
       {
         fStream.Close(); // ferme le fichier
@@ -197,9 +200,8 @@ namespace GarbeNex
                 if (result)
                 {
                     // The rename takes only the new folder's name and not its full path;
-                    // GetFileNameWithoutExtension drops anything after the last dot, so a workshop
-                    // name that contains a dot would be cut short.
-                    result = Globals.RenameDirectoryFromServer(oldImgDir, Path.GetFileNameWithoutExtension(newImgDir), out msg);
+                    // GetFileName keeps the whole name, dots included.
+                    result = Globals.RenameDirectoryFromServer(oldImgDir, Path.GetFileName(newImgDir), out msg);
                 }
                 if (!result)
                 {
@@ -319,8 +321,8 @@ namespace GarbeNex
       // time.
       parent.Controls.Clear();
       Parent = parent;
-      // Handlers are attached with += on every display, so each redisplay adds another MouseDown
-      // subscription to every machine.
+      // Handlers are detached before being attached on every display, so each machine keeps a
+      // single MouseDown subscription.
       InitMachines();
       Height = Parent.Height - 4;
       // The 4 pixel margin keeps the plan inside the host's borders.
@@ -351,6 +353,7 @@ namespace GarbeNex
         foreach (KeyValuePair<int, Machine> pair in ListMachines)
         {
           pair.Value.ContextMenuStrip = cmsMachine;
+          pair.Value.MouseDown -= new MouseEventHandler(Machine_MouseDown);
           pair.Value.MouseDown += new MouseEventHandler(Machine_MouseDown);
           pair.Value.InitState(ttMachine);
         }
@@ -509,11 +512,11 @@ namespace GarbeNex
       if (fCurrentMachine != null)
       {
         Server aServer = null;
-        // aServer stays null whenever this workshop's server is not the current one, and the
-        // BinDir lookup below then fails.
+        // aServer stays null whenever this workshop's server is not the current one, and no
+        // program path is then found.
         if (this.Server.Name == Globals.CurrentServer.Name) aServer = this.Server;
         
-        string execPath = string.Format(@"{0}\dncnet_sap\" + @fCurrentMachine.Name + @"\" + Globals.PluginParams.Dncnet4715App + ".exe", aServer.SrvParams.BinDir);
+        string execPath = aServer == null ? string.Empty : string.Format(@"{0}\dncnet_sap\" + @fCurrentMachine.Name + @"\" + Globals.PluginParams.Dncnet4715App + ".exe", aServer.SrvParams.BinDir);
         machSecurity = fCurrentMachine.MainMachine.MdeRightLevel;
         mnuTEMButtons.Visible = fCurrentMachine.MainMachine.IsMde && !(machSecurity < Globals.PluginParams.RightLevelTemButtonsAccess);
         // Production orders require rights of 2 or more and a program installed specifically for
