@@ -1270,21 +1270,25 @@ namespace GarbeNex
                     // starts at DateBegin and the last one ends at DateBegin plus one day.
                     if (RowDateBegin.AddDays(1).CompareTo(DateEnd) == 0 && tag != null && recDefList.Count > 0 && recDefList[0].DateBegin.CompareTo(DateBegin) == 0 && recDefList[recDefList.Count - 1].DateEnd.CompareTo(DateEnd) == 0)
                     {
-                        tag.recDefBegin = DateBegin;
-                        tag.recDefEnd = DateEnd;
-                        tag.recDefList = recDefList;
-                        succeeded = true;
-                        CalendarTeamOneLine calLine = getCalLineForRow(rowIndex);
-                        if (calLine != null)
-                        {
-                            calLine.setCalendarTeamRecDefListOneDay(tag.recDefList, DateBegin, DateEnd, false);
-                        }
+                        bool setResult = true;
                         if (doSetValuesToEditPartOfListView)
                         {
-                            bool setResult = setCalendarTeamRecDefListOneDayToEdit(rowIndex, tag.recDefList, DateBegin, DateEnd);
+                            setResult = setCalendarTeamRecDefListOneDayToEdit(rowIndex, recDefList, DateBegin, DateEnd);
                             if (!setResult)
                             {
                                 MessageBox.Show("GarbeNex.CalendarTeamListView.setCalendarTeamRecDefListOneDay problem." + Environment.NewLine + "detail: method setCalendarTeamRecDefListOneDayToEdit failed with these parameters" + Environment.NewLine + "Please printscreen this message and contact prileVel");
+                            }
+                        }
+                        if (setResult)
+                        {
+                            tag.recDefBegin = DateBegin;
+                            tag.recDefEnd = DateEnd;
+                            tag.recDefList = recDefList;
+                            succeeded = true;
+                            CalendarTeamOneLine calLine = getCalLineForRow(rowIndex);
+                            if (calLine != null)
+                            {
+                                calLine.setCalendarTeamRecDefListOneDay(tag.recDefList, DateBegin, DateEnd, false);
                             }
                         }
                     }
