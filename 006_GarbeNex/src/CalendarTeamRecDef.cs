@@ -484,6 +484,13 @@ namespace GarbeNex
                     for (int i = 0; i < recDefList.Count; i++)
                     {
                         CalendarTeamRecDef calendarTeamRec = recDefList[i];
+                        if (calendarTeamRec.DateBegin.CompareTo(DateBeginSet) < 0 && calendarTeamRec.DateEnd.CompareTo(DateBeginSet) > 0)
+                        {
+                            calendarTeamRec = new CalendarTeamRecDef();
+                            calendarTeamRec.TeamNr = recDefList[i].TeamNr;
+                            calendarTeamRec.DateBegin = DateBeginSet;
+                            calendarTeamRec.DateEnd = recDefList[i].DateEnd;
+                        }
                         if (calendarTeamRec.DateBegin.CompareTo(DateBeginSet) >= 0)
                         {
                             mustInsertLast = (i == (recDefList.Count - 1));
