@@ -509,7 +509,7 @@ namespace GarbeNex
         /// <summary>
         /// Machines without an MDE IP address are left out of the clause. The closing parenthesis
         /// is added only while handling the last index, either after that machine's condition or as
-        /// "1=1)" when the last machine is skipped.
+        /// "1=0)" when the last machine is skipped.
         /// </summary>
         internal DataSet GetDataMde(Machine[] machines, DateTime startDate, DateTime stopDate)
         {
@@ -525,7 +525,7 @@ namespace GarbeNex
                         whereMachines += " or ";
                 }
                 else if (i == machines.Length - 1)
-                    whereMachines += "1=1)";
+                    whereMachines += "1=0)";
             }
             return GetDataMde(whereMachines, startDate, stopDate);
         }
