@@ -247,10 +247,13 @@ namespace GarbeNex
 			if (y2 > layoutY2)
 				y2 = layoutY2;
 
-			// Row indexes come from the clamped y range; i2 is capped to the last line but i1 is
-			// not checked, so an empty line list cannot be read here.
+			// Row indexes come from the clamped y range; both are capped to the last line, and
+			// with an empty line list no line date is read here.
 			i1 = (int)Math.Round((y1 - layoutY1) / deltaY);
 			i2 = (int)Math.Round((y2 - layoutY1) / deltaY);
+
+			if (i1 >= listLogLines.Count)
+				i1 = listLogLines.Count - 1;
 
 			if (i2 >= listLogLines.Count)
 				i2 = listLogLines.Count - 1;
@@ -260,11 +263,15 @@ namespace GarbeNex
 				case DrawType.Machine:
 					// Rows run newest first, so the lower row gives the start date and the upper
 					// row the end date.
+					if (listLogLines.Count == 0)
+						break;
 					data.DateFrom = listLogLines.GetLine(i2).Date.Date;
 					data.DateTo = listLogLines.GetLine(i1).Date.Date;
 					break;
 
 				case DrawType.GroupeOneDay:
+					if (listLogLines.Count == 0)
+						break;
 					data.DateFrom = listLogLines.GetLine(i2).Date.Date;
 					data.DateTo = listLogLines.GetLine(i1).Date.Date;
 					break;
