@@ -47,11 +47,12 @@ namespace GarbeNex
         private string saveDirectoryPath;
         private void Export()
         {
-            // Opening the template sits outside the try, so a missing template throws on the
-            // worker thread without going through ShowError.
-            System.IO.FileStream fs = new FileStream($"{xlsTemplatePath}\\{"Indicateurs_TRS_V4"}.xlsx", FileMode.Open);
+            // Opening the template sits inside the try, so a missing template is reported
+            // through ShowError.
+            System.IO.FileStream fs = null;
             try
             {
+                fs = new FileStream($"{xlsTemplatePath}\\{"Indicateurs_TRS_V4"}.xlsx", FileMode.Open, FileAccess.Read);
                 using (ExcelPackage p = new ExcelPackage(fs))
                 {
                     // File name example: a range from 2024-01-05 08:00 to 2024-01-06 08:00 gives
@@ -88,7 +89,7 @@ namespace GarbeNex
             }
             finally
             {
-                fs.Close();
+                fs?.Close();
             }
         }
 
