@@ -41,7 +41,7 @@ namespace GarbeNex
 			int i;
 
 			DataRowCollection rows;
-			Excel.Application xl;
+			Excel.Application xl = null;
 			Excel.Workbook worksheets;
 			Excel.Worksheet woOld = null;
 			Excel.Worksheet woOverview = null;
@@ -100,12 +100,14 @@ namespace GarbeNex
 				}
 
 				woOverview.Activate();
-				// Excel is only shown after all data is written; on error it stays hidden.
+				// Excel is only shown after all data is written; on error it is closed.
 				xl.Visible = true;
 			}
 			catch (Exception ex)
 			{
 				Globals.LogSystem.ShowError(ex, "ExportExcel");
+				if (xl != null)
+					xl.Quit();
 			}
 		}
 	}
