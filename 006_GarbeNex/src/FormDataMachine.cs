@@ -173,10 +173,10 @@ namespace GarbeNex {
 					string normChange = string.Empty;
 					string executionType = string.Empty;
 					if (machine.StatusLog.Length > 30) {
-						jobProgram = machine.StatusLog[34];
+						jobProgram = (machine.StatusLog.Length > 34) ? machine.StatusLog[34] : string.Empty;
 						normTime = machine.StatusLog[30];
-						normChange = machine.StatusLog[33];
-						executionType = machine.StatusLog[35];
+						normChange = (machine.StatusLog.Length > 33) ? machine.StatusLog[33] : string.Empty;
+						executionType = (machine.StatusLog.Length > 35) ? machine.StatusLog[35] : string.Empty;
 					}
 					dataInfosVal[0] = machine.Name;
 					dataInfosVal[1] = machine.Server.SrvParams.GetCodeMde(state);
