@@ -367,12 +367,12 @@ namespace GarbeNex
         {
             try
             {
-                foreach (var oldLabel in oldLabels)
+                foreach (var oldLabel in (oldLabels ?? new Control[0]).OfType<FiltreLabel>())
                 {
-                    ((FiltreLabel)oldLabel).Filtre = false;
+                    oldLabel.Filtre = false;
                 }
 
-                foreach (FiltreLabel lbl in pValues.Controls)
+                foreach (FiltreLabel lbl in pValues.Controls.OfType<FiltreLabel>())
                 {
                     lbl.Filtre = false;
                 }
@@ -417,7 +417,7 @@ namespace GarbeNex
             {
                 listLogProperty = new Dictionary<string, LogProperty>();
 
-                foreach (FiltreLabel lbl in pValues.Controls)
+                foreach (FiltreLabel lbl in pValues.Controls.OfType<FiltreLabel>())
                 {
                     if (lbl.Filtre && !listLogProperty.ContainsKey(lbl.Key))
                         listLogProperty.Add(lbl.Key, lbl.LogProp);
@@ -485,7 +485,7 @@ namespace GarbeNex
 
         private void btnPrevious_Click(object sender, EventArgs e)
         {
-            if (graphElement != null && ((Log)graphElement).Previous != null)
+            if (graphElement is Log && ((Log)graphElement).Previous != null)
             {
                 try
                 {
@@ -512,7 +512,7 @@ namespace GarbeNex
 
         private void btnNext_Click(object sender, EventArgs e)
         {
-            if (graphElement != null && ((Log)graphElement).NextLog != null)
+            if (graphElement is Log && ((Log)graphElement).NextLog != null)
             {
                 try
                 {
