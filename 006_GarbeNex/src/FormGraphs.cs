@@ -487,7 +487,7 @@ namespace GarbeNex
     // exporter sur excel
     void btnExport_Click(object sender, EventArgs e)
     {
-      if (cbTemplate.SelectedIndex > 0)
+      if (cbTemplate.SelectedIndex >= 0)
       {
         ExcelExport();
         MessageBox.Show(Globals.Lang.GetMsg("msg_17"));
