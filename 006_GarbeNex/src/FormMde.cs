@@ -114,7 +114,7 @@ namespace GarbeNex
 
         void InitInterface()
         {
-            if (Globals.PluginParams.MdeFormMaximized || Globals.PluginParams.DbFormHeight == 0)
+            if (Globals.PluginParams.MdeFormMaximized || Globals.PluginParams.MdeFormHeight == 0)
             {
                 WindowState = FormWindowState.Maximized;
             }
