@@ -98,8 +98,8 @@ namespace GarbeNex
                 this.lPieces.Enabled = this.lTotalPces.Enabled = this.lCycle.Enabled = this.lDureeCalc.Enabled = false;
             }
             this.dtpEnd.Value = this.periodLog.DateStop;
-            // Buttons are added on every Init, so when the instance is reused for another period
-            // the panel also holds the earlier buttons.
+            // Buttons are rebuilt on every Init, so when the instance is reused for another period
+            // the panel holds only the buttons of the current server.
             this.InitRadioCodes();
             SetColors(this.lPart1, this.periodLog.Couleur);
             SetColors(this.lPart2, this.periodLog.Couleur);
@@ -140,6 +140,8 @@ namespace GarbeNex
 
         private void InitRadioCodes()
         {
+            while (this.pCodes.Controls.Count > 0)
+                this.pCodes.Controls[0].Dispose();
             RadioButton newCode = new RadioButton();
             int num = 2;
             // Creates one radio button per state index that has a non-empty text, with at most 13
@@ -313,8 +315,9 @@ namespace GarbeNex
             //durée des logs
             if (x == 0)
             {
-                this.lPart1.Text = ((this.dtpDateSep.Value - this.periodLog.DateStart).TotalMinutes).ToString("0.00 min");
-                this.lPart2.Text = ((this.periodLog.DateStop - this.dtpDateSep.Value).TotalMinutes).ToString("0.00 min");
+                DateTime dateSep = this.periodLog.DateStart.AddSeconds(System.Math.Round((double)this.lPart1.Width * this.timeSplitRatio));
+                this.lPart1.Text = ((dateSep - this.periodLog.DateStart).TotalMinutes).ToString("0.00 min");
+                this.lPart2.Text = ((this.periodLog.DateStop - dateSep).TotalMinutes).ToString("0.00 min");
             }
             else
             {
