@@ -123,8 +123,8 @@ namespace GarbeNex
           }
         }
 
-        // True when the last send returned 0 or less, or when nothing was sent.
-        return (ret > 0 ? 0 : 1) != 0;
+        // True when the last send returned 0, or when nothing was sent.
+        return (ret != 0 ? 0 : 1) != 0;
       }
       catch (Exception ex)
       {
