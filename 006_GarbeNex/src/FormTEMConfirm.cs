@@ -126,7 +126,7 @@ namespace GarbeNex
 			{
 				base.DialogResult = DialogResult.None;
 			}
-			if (this.txtPassword.Visible && !this.txtPassword.Text.Equals(this.wantedPassword))
+			if (this.txtPassword.Visible && !this.txtPassword.Text.ToUpper().Equals(this.wantedPassword))
 			{
 				base.DialogResult = DialogResult.None;
 			}
