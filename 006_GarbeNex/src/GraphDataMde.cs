@@ -396,13 +396,12 @@ namespace GarbeNex
                                 }
                                 else
                                 {
-                                    // FirstOrDefault returns 0 when nothing matches. That is why
-                                    // index 0 is excluded by the "> 0" test, which also means a
-                                    // match at index 0 (CODECAUSE1) is never counted here.
+                                    // The lookup gives -1 when nothing matches, so every index from
+                                    // 0 (CODECAUSE1) upward is counted by the ">= 0" test.
                                     var result = Enumerable.Range(0, this.codeCauseArray.GetLength(0))
                                                  .Where(index => this.codeCauseArray[index, 0] == checkedStateCode && this.codeCauseArray[index, 1] == checkedStateCause)
-                                                 .FirstOrDefault();
-                                    if (result > 0)
+                                                 .DefaultIfEmpty(-1).FirstOrDefault();
+                                    if (result >= 0)
                                     {
                                         timeTmp += GetTimeCodeCause(dataSet.Tables[0].Rows[i], result);
                                     }
@@ -665,8 +664,8 @@ namespace GarbeNex
                             {
                                 var result = Enumerable.Range(0, this.codeCauseArray.GetLength(0))
                                              .Where(index => this.codeCauseArray[index, 0] == checkedStateCode && this.codeCauseArray[index, 1] == checkedStateCause)
-                                             .FirstOrDefault();
-                                if (result > 0)
+                                             .DefaultIfEmpty(-1).FirstOrDefault();
+                                if (result >= 0)
                                 {
                                     timeTmp += GetTimeCodeCause(dataSet.Tables[0].Rows[i], result);
                                 }
