@@ -294,6 +294,7 @@ namespace GarbeNex
                 try
                 {
                     string[] data = Utils.WriteSafeFileReadAllLines(this.fServer.SrvParams.DataDir + "\\" + this.Name + "\\" + this.Name + "-4715.dnc", Encoding.Default);
+                    this.fDatas4715 = new string[0];
                     if (data.Length > DncLnfrn)
                     {
                         this.fDatas4715 = new string[data.Length - DncLnfrn];
