@@ -39,8 +39,8 @@ namespace GarbeNex
                 string planifwork = string.Empty;
                 string startD = string.Empty;
                 // Extra fields are read only from a long status log; shorter logs leave them
-                // empty, yet index 35 is read once the length passes 30.
-                if (fStatusLog.Length > 30)
+                // empty; index 35 is the highest one read.
+                if (fStatusLog.Length > 35)
                 {
                     project = fStatusLog[34];
                     desc = fStatusLog[30];
