@@ -679,7 +679,7 @@ namespace GarbeNex
         {
             lock (locker)
             {
-                while (isBlinking)
+                while (isBlinking && threadBlink == Thread.CurrentThread)
                 {
                     try
                     {
