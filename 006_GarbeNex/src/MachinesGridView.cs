@@ -335,7 +335,7 @@ namespace GarbeNex
 
 		private void SapCall()
 		{
-			if (currentServer != null)
+			if (currentServer != null && fCurrentMachine != null)
 			{
 				string dncnet4715App		= string.Empty;
 				// Builds <BinDir>\dncnet_sap\<machine name>\<app>.exe. This must match the path
@@ -479,6 +479,7 @@ namespace GarbeNex
 			else
 			{
 				this.mnuTEMButtons.Visible	= false;
+				this.mnuOFOuvert.Enabled	= false;
 				this.mnuSeparator1.Visible	= false;
 				this.mnuSmsMode.Visible		= false;
 			}
