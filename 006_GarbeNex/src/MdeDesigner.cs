@@ -601,6 +601,16 @@ namespace GarbeNex
             // For example, a 800x600 parent and a 200x100 selection give zoomW = 4 and zoomH = 6,
             // so zoom = 4 and the control moves to -4 times the selection corner.
             zoomOn = true;
+            if (selRect.Width < 0)
+            {
+                selRect.X += selRect.Width;
+                selRect.Width = -selRect.Width;
+            }
+            if (selRect.Height < 0)
+            {
+                selRect.Y += selRect.Height;
+                selRect.Height = -selRect.Height;
+            }
             float zoomH = (float)Parent.Height / selRect.Height;
             float zoomW = (float)Parent.Width / selRect.Width;
 
