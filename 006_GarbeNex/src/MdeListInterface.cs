@@ -103,7 +103,10 @@ namespace GarbeNex
             // a later ReCreateGrid still works from the disposed grid's pool.
             pGrid.Controls.Clear();
             if (currentGrid != null)
+            {
                 currentGrid.Dispose();
+                currentGrid.Changed = true;
+            }
         }
 
         private void CreateMachinesGrid(IPoolMachines aPool)
