@@ -75,8 +75,9 @@ namespace GarbeNex
             {
                 // The previous workshop is disposed before a new one is built, so its controls and
                 // resources are released first.
-                if (currentAtelier != null) currentAtelier.Dispose();
+                ClearCurrentAtelier();
                 CreateAtelier(atelier);
+                if (currentAtelier == null) return;
                 currentAtelier.DisplayPlan(pPlan);
                 currentAtelier.ContextMenuStrip = cmsAtelier;
                 // The movable state is reapplied because the new workshop instance does not carry
@@ -474,7 +475,7 @@ namespace GarbeNex
             {
                 // A file shorter than 4 bytes throws EndOfStreamException here; the caller's catch
                 // handles it.
-                fs = File.Open(filename, FileMode.Open);
+                fs = File.Open(filename, FileMode.Open, FileAccess.Read, FileShare.ReadWrite);
                 using (BinaryReader binReader = new BinaryReader(fs))
                 {
                     // You can read either the Big Endian (0xFF, 0xD8)
