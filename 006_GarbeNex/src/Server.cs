@@ -84,7 +84,7 @@ namespace GarbeNex
                         else
                         {
                             int.TryParse(infos[2].Trim(new char[] { 'T', ' ' }), out aEtat);
-                            aSubCause = infos[4].Trim().Split(' ');
+                            aSubCause = (infos.Length > 4 ? infos[4] : string.Empty).Trim().Split(' ');
                             if (aSubCause.Length > 0)
                             {
                                 int.TryParse(aSubCause[0].Trim(new char[] {'.', ' '}), out aCause);
@@ -99,8 +99,8 @@ namespace GarbeNex
                         if (Globals.PluginParams.ProductionT1AvecCause)
                         {
                             // Even when allowed, a production cause is kept only if field 4 starts
-                            // with a space. An empty field 4 would throw here.
-                            if (aEtat == 1 && infos[4][0] != ' ')
+                            // with a space. An empty or missing field 4 counts as not starting with one.
+                            if (aEtat == 1 && (infos.Length < 5 || infos[4].Length == 0 || infos[4][0] != ' '))
                             {
                                 aCause = 0;
                             }
