@@ -625,9 +625,8 @@ namespace GarbeNex
                     {
                         if (int.TryParse(strs[0], out reb))
                         {
-                            // A repeated cause number makes Add throw ArgumentException, and
-                            // nothing in this method catches it.
-                            fListRebutCausesText.Add(reb, strs[1]);
+                            // A repeated cause number keeps the text of its last line.
+                            fListRebutCausesText[reb] = strs[1];
                         }
                     }
                 }
@@ -710,9 +709,10 @@ namespace GarbeNex
 
                         str = "";
                         bdenetInit.TryGetParamValue("CALShowNumberDays", out str);
-                        // When the value is missing or cannot be parsed, TryParse sets this to 0
-                        // and the default of 7 is lost.
-                        int.TryParse(str, out fCALShowNumberDays);
+                        // When the value is missing or cannot be parsed, the default of 7 is kept.
+                        int showNumberDays;
+                        if (int.TryParse(str, out showNumberDays))
+                            fCALShowNumberDays = showNumberDays;
 
                         str = "";
                         bdenetInit.TryGetParamValue("CALEQUIPEBEGINROUNDMINUTES", out str);
