@@ -220,11 +220,10 @@ namespace GarbeNex
                             {
                                 var items = keyValue.Split("@".ToCharArray(), StringSplitOptions.RemoveEmptyEntries);
                                 // The literal placeholder local part means no number has been
-                                // entered yet. Only the host part is kept.
-                                if (items[0].ToUpper().Equals("SMS NUMBER"))
+                                // entered yet. Only the host part is kept, for the number the
+                                // user then enters.
+                                if (items[0].ToUpper().Equals("SMSNUMBER"))
                                 {
-                                    DestinationValid = false;
-
                                     HostName = items[1];
                                 }
                                 else if (Regex.IsMatch(items[0], PHONEPATTERN))
