@@ -34,9 +34,9 @@ namespace GarbeNex
             while (Run)
             {
                 SetBackColor(BlkCol); //Change Control's backcolor sync.
-                Thread.Sleep(1000);
+                Thread.Sleep(Speed);
                 SetBackColor(InitCol);
-                Thread.Sleep(1000);
+                Thread.Sleep(Speed);
             }
         }
 
