@@ -54,8 +54,8 @@ namespace GarbeNex
         /// </summary>
         public static void DrawTimeSection(Graphics g, float x, float y, float widthRatio, float heightRatio, string label)
         {
-            // A new brush, pen, font and format are created on every call, and none of them is
-            // disposed here.
+            // A new brush, pen, font and format are created on every call, and each of them is
+            // disposed before the method returns.
             brush = new SolidBrush(Color.Black);
             var pen = new Pen(brush, 1.0f);
 
@@ -99,7 +99,12 @@ namespace GarbeNex
                 rect = new RectangleF(rectX, rectY, rectWidth, rectHeight);
 
                 g.DrawString(label, font, brush, rect, format);
+                font.Dispose();
+                format.Dispose();
             }
+
+            pen.Dispose();
+            brush.Dispose();
         }
     }
 }
