@@ -294,6 +294,10 @@ namespace LorroTro
                                     {
                                         LoadData();
                                     }
+                                    else
+                                    {
+                                        MessageBox.Show(this, errorMsg, Globals.Lang.GetMsg("error"), MessageBoxButtons.OK, MessageBoxIcon.Error);
+                                    }
                                 }
 
                             }
@@ -309,12 +313,16 @@ namespace LorroTro
                                 {
                                     LoadData();
                                 }
+                                else
+                                {
+                                    MessageBox.Show(this, errorMsg, Globals.Lang.GetMsg("error"), MessageBoxButtons.OK, MessageBoxIcon.Error);
+                                }
                             }
                         }
                         else
                         {
-                            // This message is shown only when the locker links could not be read.
-                            // Failures of the deletions themselves show nothing.
+                            // This message is shown when the locker links could not be read.
+                            // Failures of the link deletions themselves show nothing.
                             MessageBox.Show(this, errorMsg, Globals.Lang.GetMsg("error"), MessageBoxButtons.OK, MessageBoxIcon.Error);
                         }
                     }
