@@ -116,9 +116,9 @@ namespace LorroTro
                         MnuConsumableLockerDelete.Enabled = false;
                         MnuConsumableLockerModify.Enabled = false;
                     }
-                    // The check looks at the grandparent's name, so it depends on how deeply the
-                    // control is nested. Inside the add-to-stock form the list is read-only.
-                    if (this.Parent.Parent.Name.Equals("FormConsumableAddToStockComplexDetail"))
+                    // Every handler works on the consumable detail form, so inside the stock forms
+                    // the list is read-only.
+                    if (!(this.FindForm() is FormConsumableDetail))
                     {
                         MnuConsumableLockerAdd.Enabled = false;
                         MnuConsumableLockerDelete.Enabled = false;
