@@ -211,7 +211,7 @@ namespace LorroTro
                 this.OlvDepartment.SetObjects(data);
 
                 // Every reload sorts again by name, ascending.
-                this.OlvDepartment.Sort(this.OlvDepartment.GetColumn("DepartmentName"), SortOrder.Ascending);
+                this.OlvDepartment.Sort(this.OlvColDepartmentName, SortOrder.Ascending);
 
                 // Runs after SetObjects and Sort, so the saved user layout is applied again on
                 // every reload.
