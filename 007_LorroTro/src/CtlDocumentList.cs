@@ -297,6 +297,12 @@ namespace LorroTro
             }
         }
 
+        private void OlvDocument_ItemCheck(object sender, ItemCheckEventArgs e)
+        {
+            // The row checkbox only displays Owned and cannot change it.
+            e.NewValue = e.CurrentValue;
+        }
+
         private void OlvDocument_SelectionChanged(object sender, EventArgs e)
         {
             if (OlvDocument.SelectedIndices.Count > 0)
@@ -788,6 +794,7 @@ namespace LorroTro
             this.OlvDocument.View = System.Windows.Forms.View.Details;
             this.OlvDocument.BeforeSorting += new System.EventHandler<BrightIdeasSoftware.BeforeSortingEventArgs>(this.OlvDocument_BeforeSorting);
             this.OlvDocument.SelectionChanged += new System.EventHandler(this.OlvDocument_SelectionChanged);
+            this.OlvDocument.ItemCheck += new System.Windows.Forms.ItemCheckEventHandler(this.OlvDocument_ItemCheck);
             this.OlvDocument.DoubleClick += new System.EventHandler(this.OlvDocument_DoubleClick);
             this.OlvDocument.Leave += new System.EventHandler(this.CtlDocumentList_Leave);
             // 
