@@ -373,9 +373,9 @@ namespace LorroTro
                     maintenanceCategory.ActEquipmentGroupID = parentMaintenanceCategory.EquipmentGroup.EquipmentGroupID;
                     maintenanceCategory.ActMaintenanceCategory = null;
                     maintenanceCategory.ParentMaintenanceCategory = parentMaintenanceCategory;
-                    // The node selected before the modal dialog opens is the one whose children
+                    // The parent node taken before the modal dialog opens is the one whose children
                     // are refreshed and expanded afterwards.
-                    object parent = this.TlvEquipmentGroupTree.SelectedObject;
+                    object parent = ((HierarchicalEquipmentGroupTree)this.TlvEquipmentGroupTree.SelectedObject).Level == 2 ? ((HierarchicalEquipmentGroupTree)this.TlvEquipmentGroupTree.SelectedObject).Parent : this.TlvEquipmentGroupTree.SelectedObject;
 
                     if (DialogResult.OK.Equals(maintenanceCategory.ShowDialog(this)))
                     {
