@@ -85,7 +85,7 @@ namespace LorroTro
             // Ne pas autoriser l'utilisateur à selectionner un équipement exclu
             if (TlvEquipment.SelectedIndices.Count > 0 && ExcludedEquipmentIDs != null)
             {
-                for (int i = 0; i < TlvEquipment.SelectedIndices.Count; i++)
+                for (int i = TlvEquipment.SelectedIndices.Count - 1; i >= 0; i--)
                 {
                     var item = TlvEquipment.Items[TlvEquipment.SelectedIndices[i]];
                     HierarchicalEquipment hEquipment = (HierarchicalEquipment)((BrightIdeasSoftware.OLVListItem)item).RowObject;
