@@ -249,12 +249,12 @@ namespace LorroTro
                             if (Globals.DbManager.DeleteObject(maintenancemap))
                             {
                                 // SUP des gammes generees
-                                MaintenanceMapGeneration maintenanceMapGeneration = (from item in Globals.MmsConnector.MmsEntities.MaintenanceMapGeneration
+                                List<MaintenanceMapGeneration> maintenanceMapGenerations = (from item in Globals.MmsConnector.MmsEntities.MaintenanceMapGeneration
                                                                                      where item.MaintenanceMapID == id
-                                                                                     select item).FirstOrDefault();
+                                                                                     select item).ToList();
 
                                 // A map that was never generated has no generation record.
-                                if (maintenanceMapGeneration != null)
+                                foreach (MaintenanceMapGeneration maintenanceMapGeneration in maintenanceMapGenerations)
                                 {
                                     Globals.DbManager.DeleteObject(maintenanceMapGeneration);
                                 }
