@@ -140,20 +140,34 @@ namespace LorroTro
 
         private void MnuStoreClone_Click(object sender, EventArgs e)
         {
-            string ErrorMsg;
-            Store Store;
-            // Uses SelectedStoreID rather than the selected row; it is 0 when nothing is selected.
-            Globals.EntityManagerInterface.StoreGet(SelectedStoreID, out Store, out ErrorMsg);
-            Globals.EntityManagerInterface.StoreClone(Store, out ErrorMsg);
+            try
+            {
+                string ErrorMsg;
+                Store Store;
+                // Uses SelectedStoreID rather than the selected row; it is 0 when nothing is selected.
+                if (!Globals.EntityManagerInterface.StoreGet(SelectedStoreID, out Store, out ErrorMsg)
+                    || !Globals.EntityManagerInterface.StoreClone(Store, out ErrorMsg))
+                {
+                    MessageBox.Show(this, ErrorMsg, Globals.Lang.GetMsg("error"), MessageBoxButtons.OK, MessageBoxIcon.Error);
+                    return;
+                }
 
-            // The clone's ID is only known after it is fetched back by the source store's name.
-            // From here on, Store refers to the clone, while SelectedStoreID still holds the
-            // source.
-            Globals.EntityManagerInterface.StoreGetClone(Store.StoreName, out Store, out ErrorMsg);
-            // Lockers are copied from the source store to the clone, so this has to run after the
-            // clone has been fetched back.
-            Globals.EntityManagerInterface.LockersClone(SelectedStoreID, Store.StoreID, out ErrorMsg);
-            LoadData();
+                // The clone's ID is only known after it is fetched back by the source store's name.
+                // From here on, Store refers to the clone, while SelectedStoreID still holds the
+                // source.
+                // Lockers are copied from the source store to the clone, so this has to run after the
+                // clone has been fetched back.
+                if (!Globals.EntityManagerInterface.StoreGetClone(Store.StoreName, out Store, out ErrorMsg)
+                    || !Globals.EntityManagerInterface.LockersClone(SelectedStoreID, Store.StoreID, out ErrorMsg))
+                {
+                    MessageBox.Show(this, ErrorMsg, Globals.Lang.GetMsg("error"), MessageBoxButtons.OK, MessageBoxIcon.Error);
+                }
+                LoadData();
+            }
+            catch (Exception excep)
+            {
+                ExceptionDialog.Show(this, excep);
+            }
         }
 
         private void MnuStoreDelete_Click(object sender, EventArgs e)
