@@ -137,7 +137,7 @@ namespace LorroTro
 			// as tie-breaker. Name sorts fall through to the list's default handling.
 			if (!e.ColumnToSort.AspectName.Equals("Name"))
 			{
-				OlvSupplier.ListViewItemSorter = new BrightIdeasSoftware.ColumnComparer(e.SecondaryColumnToSort, e.SecondarySortOrder, e.ColumnToSort, e.SortOrder);
+				OlvSupplier.ListViewItemSorter = new BrightIdeasSoftware.ColumnComparer(e.ColumnToSort, e.SortOrder, e.SecondaryColumnToSort, e.SecondarySortOrder);
 				e.Handled = true;
 			}
 		}
