@@ -30,6 +30,7 @@ namespace LorroTro
             object missing = System.Reflection.Missing.Value;
             object oFalse = false;
             Microsoft.Office.Interop.Excel.Application excelApplication = null;
+            Workbook excelDocument = null;
             // The current culture is captured before the switch so the finally block can restore
             // it whether or not the conversion succeeds.
             CultureInfo previousCulture = Thread.CurrentThread.CurrentCulture;
@@ -40,7 +41,7 @@ namespace LorroTro
                 // Create an instance of MS Excel.
                 excelApplication = new Microsoft.Office.Interop.Excel.Application();
                 // Open the document located at fileName.
-                Workbook excelDocument = excelApplication.Workbooks.Open(fileName,
+                excelDocument = excelApplication.Workbooks.Open(fileName,
                     missing, oFalse, missing, missing, missing, missing, missing,
                     missing, missing, missing, missing, missing, missing, missing);
                 // Save the document to HTML
@@ -56,6 +57,10 @@ namespace LorroTro
             }
             finally
             {
+                if (excelDocument != null)
+                {
+                    excelDocument.Close(oFalse, missing, missing);
+                }
                 // Stays null when creating Excel failed, so there is no instance to quit.
                 if (excelApplication != null)
                 {

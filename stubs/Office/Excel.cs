@@ -66,7 +66,7 @@ namespace Microsoft.Office.Interop.Excel
                 package = new ExcelPackage();
                 package.Workbook.Worksheets.Add("Sheet1");
             }
-            return Keep(new Workbook(package, null, "Book" + (books.Count + 1)));
+            return Keep(new Workbook(this, package, null, "Book" + (books.Count + 1)));
         }
 
         public Workbook Open(string Filename, object UpdateLinks, object ReadOnly, object Format, object Password, object WriteResPassword,
@@ -77,7 +77,7 @@ namespace Microsoft.Office.Interop.Excel
             ExcelPackage package;
             using (FileStream stream = file.OpenRead())
                 package = new ExcelPackage(stream);
-            return Keep(new Workbook(package, file.FullName, Path.GetFileNameWithoutExtension(file.Name)));
+            return Keep(new Workbook(this, package, file.FullName, Path.GetFileNameWithoutExtension(file.Name)));
         }
 
         private Workbook Keep(Workbook book)
@@ -91,6 +91,11 @@ namespace Microsoft.Office.Interop.Excel
             books.Clear();
         }
 
+        internal void Remove(Workbook book)
+        {
+            books.Remove(book);
+        }
+
         public IEnumerator GetEnumerator()
         {
             return books.GetEnumerator();
@@ -99,11 +104,13 @@ namespace Microsoft.Office.Interop.Excel
 
     public class Workbook
     {
+        private readonly Workbooks owner;
         private readonly string path;
         private readonly string name;
 
-        internal Workbook(ExcelPackage package, string path, string name)
+        internal Workbook(Workbooks owner, ExcelPackage package, string path, string name)
         {
+            this.owner = owner;
             Package = package;
             this.path = path;
             this.name = name;
@@ -123,6 +130,16 @@ namespace Microsoft.Office.Interop.Excel
                 File.WriteAllText(file, ToHtml(), Encoding.UTF8);
             else
                 Package.SaveAs(new FileInfo(file));
+        }
+
+        /// <summary>Lets go of the workbook's package and takes it out of the application's workbooks. Saving
+        /// on close is not stood in for: SaveChanges must be false.</summary>
+        public void Close(object SaveChanges, object Filename, object RouteWorkbook)
+        {
+            if (SaveChanges is bool save && save)
+                throw new NotSupportedException("This stand-in closes workbooks without saving only");
+            Package.Dispose();
+            owner.Remove(this);
         }
 
         /// <summary>Each sheet as a heading and a table of the cells' displayed texts.</summary>
