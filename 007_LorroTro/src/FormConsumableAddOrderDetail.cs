@@ -54,12 +54,13 @@ namespace LorroTro
         #region Form Event Handlers
 
         /// <summary>
-        /// Expects the combo box to hold a selected supplier, because ActSupplier.SupplierID is
-        /// read right after.
+        /// Reads ActSupplier.SupplierID only when the combo box holds a selected supplier.
         /// </summary>
         private void FormConsumableAddOrderDetail_Load(object sender, EventArgs e)
         {
             ActSupplier = (Supplier)CmbSupplier.SelectedItem;
+            if (ActSupplier == null)
+                return;
 
             var query = string.Empty;
             //Gets supplier_consumables that have the same SupplierID and ConsumableID
