@@ -141,7 +141,7 @@ namespace LorroTro
             int maxWidth = ActLocker.Width;
 
             // A parse failure, such as a number beyond int range, or an exception from a save ends
-            // the add here with no message.
+            // the add here with an error shown.
             try
             {
                 //Recover quantity added
@@ -174,7 +174,7 @@ namespace LorroTro
                         // first free one takes the item. Once a save succeeds, both loops stop. A
                         // failed save breaks only the inner loop, so the scan resumes at the next
                         // depth.
-                        for (int deepPos = 1; deepPos <= ActLocker.Deep; deepPos++)
+                        for (int deepPos = 1; !isAdded && deepPos <= ActLocker.Deep; deepPos++)
                         {
                             for (int widPos = 1; widPos <= ActLocker.Width; widPos++)
                             {
@@ -198,9 +198,18 @@ namespace LorroTro
                             if (isAdded) break;
                         }
                     }
+                    if (!isAdded)
+                    {
+                        MessageBox.Show(this, "Error in ObjectAdd: " + msg, Globals.Lang.GetMsg("error"), MessageBoxButtons.OK, MessageBoxIcon.Error);
+                        this.DialogResult = DialogResult.None;
+                    }
                 }
             }
-            catch { }
+            catch (Exception error)
+            {
+                ExceptionDialog.Show(this, error);
+                this.DialogResult = DialogResult.None;
+            }
         }
 
         private void ObjectModify(Locker_Consumable lc)
@@ -277,11 +286,11 @@ namespace LorroTro
                     System.Windows.Forms.MessageBox.Show(this, Globals.Lang.GetMsg("FormConsumableAddToStockErrorUnitInOrder"), Globals.Lang.GetMsg("error"), System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Hand);
                     return;
                 }
-                else
+                else if (nonNullableCount == 1)
                 {
                     // Pending units drop by the amount added and never go below zero: 10 on order
                     // with 4 added gives 6, and 10 on order with 15 added gives 0.
-                    newNbrInOrders = ((sc.UnitInOrders - quantityToAdd) < 0) ? 0 : (sc.UnitInOrders ?? 0) - quantityToAdd;
+                    newNbrInOrders = (((sc.UnitInOrders ?? 0) - quantityToAdd) < 0) ? 0 : (sc.UnitInOrders ?? 0) - quantityToAdd;
                     Globals.EntityManagerInterface.SupplierConsumableModify(ActConsumable.ConsumableID, sc.SupplierID, sc.SupplierID, sc.ReferenceConsumable, sc.UnitPrice ?? 0, newNbrInOrders, sc.QuantityPerUnit ?? 0, out msg);
                 }
             }
@@ -290,7 +299,7 @@ namespace LorroTro
                 // A single supplier with nothing on order is left unchanged.
                 if (listSC[0].UnitInOrders != 0)
                 {
-                    newNbrInOrders = ((listSC[0].UnitInOrders - quantityToAdd) < 0) ? 0 : (listSC[0].UnitInOrders ?? 0) - quantityToAdd;
+                    newNbrInOrders = (((listSC[0].UnitInOrders ?? 0) - quantityToAdd) < 0) ? 0 : (listSC[0].UnitInOrders ?? 0) - quantityToAdd;
                     Globals.EntityManagerInterface.SupplierConsumableModify(ActConsumable.ConsumableID, listSC[0].SupplierID, listSC[0].SupplierID, listSC[0].ReferenceConsumable, listSC[0].UnitPrice ?? 0, newNbrInOrders, listSC[0].QuantityPerUnit ?? 0, out msg);
                 }
             }
@@ -337,7 +346,7 @@ namespace LorroTro
             string msg = string.Empty;
             // An existing slot for this consumable in the chosen locker is topped up; otherwise a
             // new slot is taken. BtnOk carries DialogResult.OK, so the dialog closes after this
-            // handler whatever the outcome.
+            // handler unless adding a new slot fails.
             if (this.ActLockerConsumable != null)
             {
                 this.ObjectModify(this.ActLockerConsumable);
