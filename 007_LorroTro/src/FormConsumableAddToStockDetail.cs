@@ -106,6 +106,9 @@ namespace LorroTro
             {
                 ActConsumable = actConsumable;
                 LblDescriptionConsumable.Text = actConsumable.Description;
+                ActLockerConsumable = null;
+                LblQuantityInStockNbr.Text = "0";
+                LblQuantityTotalInStockNbr.Text = TxtQuantityToAdd.Text;
                 verifyIfConsumableExistInLockerConsumable(ActLocker);
 
                 BtnOk.Enabled = true;
@@ -113,6 +116,7 @@ namespace LorroTro
             else
             {
                 MessageBox.Show(this, Globals.Lang.GetMsg("FormConsumableAddToStockDetailErrorConsumableNotFound", new string[] { TxtConsumableName.Text }), Globals.Lang.GetMsg("error"), MessageBoxButtons.OK, MessageBoxIcon.Error);
+                ActConsumable = null;
                 BtnOk.Enabled = false;
             }
         }
@@ -287,7 +291,7 @@ namespace LorroTro
                 foreach (Supplier_Consumable info in supplierInfo)
                 {
                     // on recupere la colone unit in order
-                    if (info.UnitInOrders != 0)
+                    if (info.UnitInOrders.GetValueOrDefault() != 0)
                     {
                         i++;
                         supplierToSave = info;
@@ -301,6 +305,11 @@ namespace LorroTro
                 if (i > 1)  // si il y a plusieurs supplier avec non null UnitInOrder, on ne peux pas distinguer les id et exit
                 {
                     MessageBox.Show(this, Globals.Lang.GetMsg("FormConsumableAddToStockErrorUnitInOrder"), Globals.Lang.GetMsg("error"), MessageBoxButtons.OK, MessageBoxIcon.Error);
+                    return;
+                }
+
+                if (i == 0)
+                {
                     return;
                 }
 
@@ -320,7 +329,7 @@ namespace LorroTro
                     supplierToSave.ReferenceConsumable, supplierToSave.UnitPrice.GetValueOrDefault(), unitInOrderToSave,
                     supplierToSave.QuantityPerUnit.GetValueOrDefault(), out sError);
             }
-            else if (supplierInfo[0].UnitInOrders != 0)
+            else if (supplierInfo.Count == 1 && supplierInfo[0].UnitInOrders.GetValueOrDefault() != 0)
             {
                 // un seul supplier
                 if (!(supplierInfo[0].UnitInOrders - quantityToAdd < 0))
