@@ -75,6 +75,7 @@ namespace LorroTro
             if (!Globals.EntityManagerInterface.ConsumableCategorySave(consumableCategory, out message))
             {
                 MessageBox.Show(this, message, Globals.Lang.GetMsg("error"), MessageBoxButtons.OK, MessageBoxIcon.Error);
+                DialogResult = DialogResult.None;
             }
         }
 
@@ -84,13 +85,21 @@ namespace LorroTro
         private void ObjectModify()
         {
             var message = string.Empty;
+            var oldName = ActConsumableCategory.ConsumableCategoryName;
+            var oldDescription = ActConsumableCategory.Description;
 
             // Changes go into the instance the caller passed in, before the entity manager is
             // called.
             ActConsumableCategory.ConsumableCategoryName = TxtConsumableCategoryName.Text;
             ActConsumableCategory.Description = TxtDescription.Text;
 
-            Globals.EntityManagerInterface.ConsumableCategoryModify(ActConsumableCategory, out message);
+            if (!Globals.EntityManagerInterface.ConsumableCategoryModify(ActConsumableCategory, out message))
+            {
+                ActConsumableCategory.ConsumableCategoryName = oldName;
+                ActConsumableCategory.Description = oldDescription;
+                MessageBox.Show(this, message, Globals.Lang.GetMsg("error"), MessageBoxButtons.OK, MessageBoxIcon.Error);
+                DialogResult = DialogResult.None;
+            }
         }
 
         /// <summary>
