@@ -211,6 +211,9 @@ namespace LorroTro
             string unitInOrdersSuppOne = "";
             string unitInOrdersSuppTwo = "";
 
+            bool supplierOneShown = SupplierOneExist;
+            bool supplierTwoShown = SupplierTwoExist;
+
             if (Controls["CmbSupplier1"] != null)
             {
                 supplier = (Supplier)((ComboBox)Controls["CmbSupplier1"]).SelectedItem;
@@ -251,7 +254,7 @@ namespace LorroTro
                     try
                     {
 
-                        suppCons.UnitPrice = Convert.ToDecimal(TxtUnitPrice.Text.Replace(",", "."));
+                        suppCons.UnitPrice = Convert.ToDecimal(TxtUnitPrice.Text.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture);
                         suppCons.ReferenceConsumable = TxtReferenceArticle.Text;
                         suppCons.UnitInOrders = TxtUnitInOrders.Text != "" ? int.Parse(TxtUnitInOrders.Text) : 0;
 
@@ -299,7 +302,7 @@ namespace LorroTro
                         // Rows 1 and 2 are saved only after the consumable and the main link. A
                         // row missing price or reference is reported as supplier two or three and
                         // skipped; what was already saved stays.
-                        if (SupplierOneExist)
+                        if (supplierOneShown)
                         {
                             if (priceOne.Equals("") || refSupOne.Equals(""))
                             {
@@ -329,7 +332,7 @@ namespace LorroTro
                                 }
                             }
                         }
-                        if (SupplierTwoExist)
+                        if (supplierTwoShown)
                         {
                             if (priceTwo.Equals("") || refSupTwo.Equals(""))
                             {
@@ -358,8 +361,10 @@ namespace LorroTro
                         }
 
                     }
-                    catch
+                    catch (Exception ex)
                     {
+                        MessageBox.Show(this, ex.Message, Globals.Lang.GetMsg("error"),
+                            MessageBoxButtons.OK, MessageBoxIcon.Error);
                     }
                 }
             }
@@ -480,8 +485,13 @@ namespace LorroTro
                     AddSupplierTwo();
                 }
                 // The consumable itself is written only after its supplier links. The dialog
-                // closes with OK only when the consumable could be reloaded above.
-                Globals.EntityManagerInterface.ConsumableModify(ActConsumable, out errorMessage);
+                // closes with OK only when the consumable could be reloaded above and written.
+                if (!Globals.EntityManagerInterface.ConsumableModify(ActConsumable, out errorMessage))
+                {
+                    MessageBox.Show(this, errorMessage, Globals.Lang.GetMsg("error"),
+                        MessageBoxButtons.OK, MessageBoxIcon.Error);
+                    return;
+                }
                 this.DialogResult = DialogResult.OK;
                 this.Close();
             }
@@ -532,7 +542,8 @@ namespace LorroTro
                 int unitInOrdersSup = Controls["TxtUnitInOrders2"].Text != "" ? int.Parse(Controls["TxtUnitInOrders2"].Text) : 0;
                 int unitInStockSup = 0;
                 // If a link for the selected supplier exists, the link loaded into row 2 is
-                // deleted and the row saved anew. Otherwise a new link is saved.
+                // deleted and the row saved anew. Otherwise the link loaded into row 2, if any, is
+                // deleted and a new link is saved.
                 if (Globals.EntityManagerInterface.SupplierConsumableGet(ActConsumable.ConsumableID, supp.SupplierID, out sc, out errorMessage))
                 {
                     // update
@@ -541,6 +552,10 @@ namespace LorroTro
                 }
                 else
                 { //nouveau
+                    if (supplierSupTwoID != 0)
+                    {
+                        Globals.EntityManagerInterface.SupplierConsumableDelete(ActConsumable.ConsumableID, supplierSupTwoID, out errorMessage);
+                    }
                     Globals.EntityManagerInterface.SupplierConsumableSave(ActConsumable.ConsumableID, supp.SupplierID, refSup, price, unitInOrdersSup, unitInStockSup, out errorMessage);
                 }
             }
@@ -579,15 +594,18 @@ namespace LorroTro
                 Controls.Remove(this.Controls["TxtUnitInOrders2"]);
             }
 
-            if (!SupplierOneExist)
+            if (SupplierOneExist)
             {
                 SupplierOneExist = false;
             }
 
-            if (!SupplierTwoExist)
+            if (SupplierTwoExist)
             {
                 SupplierTwoExist = false;
             }
+            nbrClickNewSupplier = 0;
+            BtnMoreSupplier.Enabled = true;
+            BtnLessSupplier.Enabled = false;
         }
 
         private void BtnOK_Click(object sender, EventArgs e)
@@ -645,7 +663,7 @@ namespace LorroTro
             txtUnitInOrdersSup.Height = this.TxtUnitInOrders.Height;
             txtUnitInOrdersSup.Location = new System.Drawing.Point(unitInOrdersX, y);
             txtUnitInOrdersSup.Anchor = System.Windows.Forms.AnchorStyles.Top | System.Windows.Forms.AnchorStyles.Right;
-            txtUnitInOrdersSup.KeyPress += new KeyPressEventHandler(TxtDecimal_KeyPress);
+            txtUnitInOrdersSup.KeyPress += new KeyPressEventHandler(TxtNumeric_KeyPress);
 
             // Extra supplier rows are named "…1" for the second supplier and "…2" for the third.
             // Every other method finds them only by these names through Controls, so the names
