@@ -153,6 +153,15 @@ namespace LorroTro
                         MessageBoxButtons.OK,
                         MessageBoxIcon.Error);
                 }
+                else if (ActConsumable == null)
+                {
+                    DialogResult = DialogResult.None;
+                    MessageBox.Show(this,
+                        Globals.Lang.GetMsg("FormConsumableAddToStockDetailErrorConsumableNotFound", TxtNumberRenvevik.Text),
+                        Globals.Lang.GetMsg("error"),
+                        MessageBoxButtons.OK,
+                        MessageBoxIcon.Error);
+                }
                 else
                 {
                     // Sauvegarde normale
@@ -165,7 +174,7 @@ namespace LorroTro
                         // in the message.
                         Globals.EntityManagerInterface.LockerConsumableGetConsumable(locker.LockerID, deepPos, width, out consumable, out msg);
                         MessageBox.Show(this,
-                            Globals.Lang.GetMsg("FormConsumableLockerDetailErrorLockerBusy", locker.LockerName, deepPos.ToString(), width.ToString(), consumable.ConsumableName),
+                            Globals.Lang.GetMsg("FormConsumableLockerDetailErrorLockerBusy", locker.LockerName, deepPos.ToString(), width.ToString(), consumable?.ConsumableName),
                             Globals.Lang.GetMsg("error"),
                             MessageBoxButtons.OK,
                             MessageBoxIcon.Error);
@@ -204,7 +213,17 @@ namespace LorroTro
             Consumable consumable;
             int deepPos = int.Parse(CmbDeep.Text);
             int width = int.Parse(CmbWidth.Text);
-            int quantity = int.Parse(TxtQuantity.Text);
+            int quantity;
+            if (!int.TryParse(TxtQuantity.Text, out quantity))
+            {
+                DialogResult = DialogResult.None;
+                MessageBox.Show(this,
+                    Globals.Lang.GetMsg("FormDetailErrorFieldEmpty", Globals.Lang.GetMsg("FormConsumableLockerDetailQuantity")),
+                    Globals.Lang.GetMsg("error"),
+                    MessageBoxButtons.OK,
+                    MessageBoxIcon.Error);
+                return;
+            }
 
             // Variable de l'ancien locker
             int actLockerID = ActLocker.LockerID;
@@ -215,6 +234,11 @@ namespace LorroTro
 
 
             // pas de changement d'emplacement
+            if ((((Locker)CmbLocker.SelectedItem).LockerID == actLockerID) && deepPos == actLockerPosDeep && width == actLockerWidth &&
+                quantity == actLockerQuantity)
+            {
+                return;
+            }
 
             // modifier simplement la quantité
             if ((((Locker)CmbLocker.SelectedItem).LockerID == actLockerID) && deepPos == actLockerPosDeep && width == actLockerWidth &&
@@ -232,7 +256,7 @@ namespace LorroTro
                     {
                         Globals.EntityManagerInterface.LockerConsumableDelete(ActLockerConsumable.ConsumableID, ActLockerConsumable.LockerID, actLockerPosDeep, actLockerWidth, actLockerQuantity, out msg);
                         String location = ActLocker.LockerName + "(" + actLockerPosDeep.ToString() + ";" + actLockerWidth.ToString() + ")";
-                        saveInHistory(location, (int)Enumerations.ConsumableMovementType.consumpsion, quantity, 0);
+                        saveInHistory(location, (int)Enumerations.ConsumableMovementType.consumpsion, quantity - actLockerQuantity, 0);
                     }
 
                     
