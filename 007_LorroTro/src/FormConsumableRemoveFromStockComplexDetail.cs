@@ -175,7 +175,6 @@ namespace LorroTro
             if (locker_Consumable != null)
             {
                 ActLockerConsumable = locker_Consumable;
-                this.ObjectModify(ActLockerConsumable);
             }
         }
 
@@ -184,6 +183,8 @@ namespace LorroTro
         {
 
             string strMessage = string.Empty;
+            if (ActLockerConsumable == null)
+                return;
             this.ObjectModify(ActLockerConsumable);
         }
 
@@ -214,8 +215,8 @@ namespace LorroTro
                 FillConsomableLocker();
 
                 // When a locker is already set, the matching position for the newly found
-                // consumable is looked up. If it exists, ObjectModify applies the withdrawal at
-                // once.
+                // consumable is looked up. If it exists, it becomes the position that OK will
+                // modify.
                 if (ActLocker != null)
                 {
                     VerifyIfConsumableExistInLockerConsumable(this.ActLocker);
