@@ -151,9 +151,20 @@ namespace LorroTro
                 this.ActConsumable = consumableEval;
                 LblDescriptionConsumable.Text = consumableEval.Description;
 
-                // The locker is looked up by a fixed name and does not depend on ActLocker.
+                // When no locker was passed in, the locker is looked up by a fixed name.
                 Globals.EntityManagerInterface.LockerGet("DefaultLocker", out lockerEval, out strMessageErr);
-                VerifyIfConsumableExistInLockerConsumable(lockerEval);
+                if (this.ActLocker == null)
+                {
+                    this.ActLocker = lockerEval;
+                }
+                Locker_Consumable lockerConsumableEval;
+                Globals.EntityManagerInterface.LockerConsumableGetLockerConsumableFromConsumable(this.ActLocker.LockerID, ActConsumable.ConsumableID, out lockerConsumableEval, out strMessageErr);
+                this.ActLockerConsumable = lockerConsumableEval;
+                if (lockerConsumableEval != null)
+                {
+                    LblQuantityInStockNbr.Text = lockerConsumableEval.Quantity.ToString();
+                }
+                TxtQuantityToAdd_TextChanged(this, EventArgs.Empty);
                 BtnOk.Enabled = true;
             }
             else
