@@ -203,24 +203,26 @@ namespace LorroTro
 
 
 
-            ActLocker.LockerName = TxtLockerName.Text;
-            // Name and ID are written into the locker's existing Store object rather than
-            // replacing it.
-            ActLocker.Store.StoreName = CmbStoreName.Text;
-            ActLocker.Store.StoreID = ((Store)CmbStoreName.SelectedItem).StoreID;
-            ActLocker.Layer = !String.IsNullOrEmpty(TxtLayer.Text) ? Int32.Parse(TxtLayer.Text) : 0;
-
             int intValue;
             Int32.TryParse(TxtLayer.Text, out intValue);
-            ActLocker.Layer = intValue;
-
-            ActLocker.Width = !String.IsNullOrEmpty(TxtWidth.Text) ? Int32.Parse(TxtWidth.Text) : 0;
-            ActLocker.Deep = !String.IsNullOrEmpty(TxtDeep.Text) ? Int32.Parse(TxtDeep.Text) : 0;
+            int width;
+            Int32.TryParse(TxtWidth.Text, out width);
+            int deep;
+            Int32.TryParse(TxtDeep.Text, out deep);
 
             // Same rule as in ObjectAdd: nothing is sent while width or depth is 0, and each zero
             // field gets its own message.
-            if (ActLocker.Deep != 0 && ActLocker.Width != 0)
+            if (deep != 0 && width != 0)
             {
+                ActLocker.LockerName = TxtLockerName.Text;
+                // Name and ID are written into the locker's existing Store object rather than
+                // replacing it.
+                ActLocker.Store.StoreName = CmbStoreName.Text;
+                ActLocker.Store.StoreID = ((Store)CmbStoreName.SelectedItem).StoreID;
+                ActLocker.Layer = intValue;
+                ActLocker.Width = width;
+                ActLocker.Deep = deep;
+
                 if (!Globals.EntityManagerInterface.LockerModify(ActLocker, out message))
                 {
                     MessageBox.Show(this, message, Globals.Lang.GetMsg("error"), MessageBoxButtons.OK, MessageBoxIcon.Error);
@@ -229,15 +231,16 @@ namespace LorroTro
             }
             else
             {
+                DialogResult = DialogResult.None;
 
-                if (ActLocker.Width == 0)
+                if (width == 0)
                 {
                     MessageBox.Show(this, Globals.Lang.GetMsg("FormDetailErrorFieldEmpty",
                                                               Globals.Lang.GetMsg("FormLockerDetailWidth")),
                                     Globals.Lang.GetMsg("error"), MessageBoxButtons.OK, MessageBoxIcon.Hand);
 
                 }
-                if (ActLocker.Deep == 0)
+                if (deep == 0)
                 {
                     MessageBox.Show(this, Globals.Lang.GetMsg("FormDetailErrorFieldEmpty",
                                                               Globals.Lang.GetMsg("FormLockerDetailDeep")),
