@@ -166,6 +166,8 @@ namespace LorroTro
             // The show button is offered only while the list panel is collapsed.
             BtnShowExisting.Visible = splitContainer1.Panel2Collapsed;
 
+            BtnOk.Enabled = !String.IsNullOrEmpty(TxtMaintenanceOperationName.Text);
+
             TxtMaintenanceOperationName.Select();
         }
 
@@ -319,8 +321,15 @@ namespace LorroTro
         {
             MaintenanceOperation mo = new MaintenanceOperation();
             mo.MaintenanceOperationName = TxtMaintenanceOperationName.Text;
-            // An empty duration is stored as 0. Any other text goes through int.Parse.
-            mo.Duration = String.IsNullOrEmpty(TxtDuration.Text) ? 0 : int.Parse(TxtDuration.Text);
+            // An empty duration is stored as 0. Any other text must parse as an integer, else the
+            // dialog stays open.
+            int duration = 0;
+            if (!String.IsNullOrEmpty(TxtDuration.Text) && !int.TryParse(TxtDuration.Text, out duration))
+            {
+                this.DialogResult = System.Windows.Forms.DialogResult.None;
+                return;
+            }
+            mo.Duration = duration;
             mo.NeedExtern = ChbNeedExtern.Checked;
             mo.Description = TxtDescription.Text;
 
@@ -404,8 +413,15 @@ namespace LorroTro
                                         Where(item => item.MaintenanceOperationID == this.ActMaintenanceOperation.MaintenanceOperationID).
                                         FirstOrDefault();
 
+            int duration = 0;
+            if (!String.IsNullOrEmpty(TxtDuration.Text) && !int.TryParse(TxtDuration.Text, out duration))
+            {
+                this.DialogResult = System.Windows.Forms.DialogResult.None;
+                return;
+            }
+
             mo.MaintenanceOperationName = TxtMaintenanceOperationName.Text;
-            mo.Duration = String.IsNullOrEmpty(TxtDuration.Text) ? 0 : int.Parse(TxtDuration.Text);
+            mo.Duration = duration;
             mo.NeedExtern = ChbNeedExtern.Checked;
             mo.Description = TxtDescription.Text;
             
