@@ -69,6 +69,7 @@ namespace LorroTro
                 // For a new node, the path starts as the parent path plus "/". The first keystroke
                 // in the name box replaces it through TextChanged.
                 this.TxtFullTreeName.Text = string.IsNullOrEmpty(this.ParentFullTreeName) ? string.Empty : string.Format("{0}/", this.ParentFullTreeName);
+                this.BtnOk.Enabled = !string.IsNullOrEmpty(this.TxtTreeNodeName.Text);
             }
             TxtTreeNodeName.Select();
         }
