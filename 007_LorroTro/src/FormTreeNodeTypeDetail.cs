@@ -18,6 +18,7 @@ namespace LorroTro
         /// none is chosen.
         /// </summary>
         private byte[] picbyte;
+        private bool bLoaded;
 
         public FormTreeNodeTypeDetail()
         {
@@ -70,6 +71,7 @@ namespace LorroTro
                 GetNextLevel();
                 CboTreeNodeType.Select();
             }
+            bLoaded = true;
         }
         /// <summary>
         /// BtnOk has DialogResult OK, so the dialog closes after this handler unless a failed save
@@ -159,8 +161,8 @@ namespace LorroTro
             BtnOk.Enabled = !string.IsNullOrEmpty(TxtTreeNodeName.Text);
 
             // Index 0 is set by FillCboTreeNodeType before Load finishes, so no level is computed
-            // here for it. Load's else branch calls GetNextLevel itself.
-            if (CboTreeNodeType.SelectedIndex == 0)
+            // here for it while loading. Load's else branch calls GetNextLevel itself.
+            if (CboTreeNodeType.SelectedIndex == 0 && !bLoaded)
             {
                 return;
             }
