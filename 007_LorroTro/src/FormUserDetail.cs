@@ -122,7 +122,10 @@ namespace LorroTro
                     {
                         int userId = this.ObjectAdd();
                         if (userId > 0)
+                        {
                             ActUser = Globals.MmsConnector.MmsEntities.User.Where(item => item.UserID == userId).FirstOrDefault();
+                            this.GetPhoneNumbers();
+                        }
                         else return;
                     }
                     else
