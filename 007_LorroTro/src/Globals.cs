@@ -161,9 +161,11 @@ namespace LorroTro
             while (parentNode != null)
             {
                 path = string.Format("{0}{1}{2}", parentNode.TreeNodeItemName, separator, path);
-                int parentNodeID = parentNode.TreeNodeItemID;
+                if (parentNode.TreeNodeItem2 == null)
+                    break;
+                int parentNodeID = parentNode.TreeNodeItem2.TreeNodeItemID;
 
-                // The parent is looked up by ID, so the loop ends when no matching row exists.
+                // The parent is looked up by ID; the loop ends when there is no parent or no matching row.
                 parentNode =
                     Globals.MmsConnector.MmsEntities.TreeNodeItem.Where(treeNode => treeNode.TreeNodeItemID == parentNodeID).FirstOrDefault();
             }
@@ -387,6 +389,10 @@ namespace LorroTro
                     UserID = table.Rows[index]["DBUSERNAME"].ToString();
                     Password = table.Rows[index]["DBPASSWD"].ToString();
                     InitialCatalog = table.Rows[index]["DBNAME"].ToString();
+                }
+                else
+                {
+                    throw new InvalidOperationException("Connection name not found in params file.");
                 }
             }
 
