@@ -39,6 +39,7 @@ namespace LorroTro
             // EquipmentGroupID from the parent argument rather than from the row.
             var cs = Globals.MmsConnector.MmsEntities.MaintenanceCategory.Where(item => item.MaintenanceCategory2.MaintenanceCategoryID == ID).Select(item => new HierarchicalCategory() { ID = item.MaintenanceCategoryID, Index = item.MaintenanceCategoryIndex, Name = item.MaintenanceCategoryName, Cause = item.Cause, Color = item.Color, OperatorAccess = item.OperatorAccess, EquipmentGroupID = parent.EquipmentGroupID }).ToList();
             
+            cs.ForEach(c => c.Parent = parent);
             children.AddRange(cs);
             
             return children;
