@@ -46,6 +46,8 @@ namespace LorroTro
                     // The message key is "EquipmentState" plus the enum member name. An undefined
                     // StateInt gives a null name, so the key is just "EquipmentState".
                     equipment.State = Globals.Lang.GetMsg("EquipmentState" + System.Enum.GetName(typeof(EquipmentState), equipment.StateInt));
+                    equipment.Parent = parent;
+                    equipment.EquipmentGroupID = parent.EquipmentGroupID;
                     children.Add(equipment);
             }
             return children;
