@@ -834,7 +834,7 @@ namespace LorroTro
         {
             if (this.TbcMainInterface.SelectedTab != null)
             {
-                this.LoadSpecificTab();
+                this.BeginInvoke(new MethodInvoker(this.LoadSpecificTab));
             }
         }
 
@@ -842,7 +842,7 @@ namespace LorroTro
         {
             if (this.TbcParameters.SelectedTab != null)
             {
-                this.LoadSpecificTab();
+                this.BeginInvoke(new MethodInvoker(this.LoadSpecificTab));
             }
         }
 
