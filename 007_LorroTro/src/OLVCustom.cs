@@ -79,7 +79,7 @@ namespace LorroTro
             int columnIndex = this.Columns["ToolFailure"].Index;
             this.CustomSorter = delegate(OLVColumn column, SortOrder order)
             {
-                this.ListViewItemSorter = new ColumnComparer(this.AllColumns[columnIndex], SortOrder.Descending, column, order);
+                this.ListViewItemSorter = new ColumnComparer(this.GetColumn(columnIndex), SortOrder.Descending, column, order);
             };
         }
         #endregion
