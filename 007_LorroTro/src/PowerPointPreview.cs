@@ -28,6 +28,7 @@ namespace LorroTro
         {
             object missing = System.Reflection.Missing.Value;
             Microsoft.Office.Interop.PowerPoint.Application powerPointApplication = null;
+            Presentation powerPointPreso = null;
             // Saved so the finally block always puts the thread back on its previous culture.
             CultureInfo previousCulture = Thread.CurrentThread.CurrentCulture;
 
@@ -38,7 +39,7 @@ namespace LorroTro
                 // Create an instance of MS PowerPoint.
                 powerPointApplication = new Microsoft.Office.Interop.PowerPoint.Application();
                 // Open the document located at fileName.
-                Presentation powerPointPreso =
+                powerPointPreso =
                    powerPointApplication.Presentations.Open(
                         fileName,
                         Microsoft.Office.Core.MsoTriState.msoFalse, //ReadOnly
@@ -49,7 +50,7 @@ namespace LorroTro
                 string targetPath = System.IO.Path.Combine(System.IO.Path.GetTempPath(), System.Environment.GetFolderPath(System.Environment.SpecialFolder.InternetCache) +
              g.ToString() + ".html");
                 // Produces the file that Preview navigates to afterwards; a failure here still
-                // quits PowerPoint before the exception propagates.
+                // closes the presentation before the exception propagates.
                 powerPointPreso.SaveAs(
                     targetPath,
                     PpSaveAsFileType.ppSaveAsHTML,
@@ -59,9 +60,13 @@ namespace LorroTro
             {
                 // Null if PowerPoint could not be started, in which case there is nothing to
                 // close.
-                if (powerPointApplication != null)
+                if (powerPointPreso != null)
                 {
-                    // Close the PowerPoint application.
+                    powerPointPreso.Close();
+                }
+                if (powerPointApplication != null && powerPointApplication.Presentations.Count == 0)
+                {
+                    // Close the PowerPoint application when no other presentations remain open.
                     powerPointApplication.Quit();
                 }
                 Thread.CurrentThread.CurrentCulture = previousCulture;

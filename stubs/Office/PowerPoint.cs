@@ -29,6 +29,11 @@ namespace Microsoft.Office.Interop.PowerPoint
 
     public class Presentations
     {
+        private readonly List<Presentation> open = new List<Presentation>();
+
+        /// <summary>The presentations opened and not yet closed.</summary>
+        public int Count { get { return open.Count; } }
+
         public Presentation Open(string FileName, MsoTriState ReadOnly, MsoTriState Untitled, MsoTriState WithWindow)
         {
             var slides = new List<List<string>>();
@@ -41,17 +46,26 @@ namespace Microsoft.Office.Interop.PowerPoint
                     slides.Add(slide.Slide.Descendants<Drawing.Paragraph>().Select(p => p.InnerText).Where(t => t.Length > 0).ToList());
                 }
             }
-            return new Presentation(Path.GetFileNameWithoutExtension(FileName), slides);
+            var presentation = new Presentation(this, Path.GetFileNameWithoutExtension(FileName), slides);
+            open.Add(presentation);
+            return presentation;
+        }
+
+        internal void Remove(Presentation presentation)
+        {
+            open.Remove(presentation);
         }
     }
 
     public class Presentation
     {
+        private readonly Presentations owner;
         private readonly string name;
         private readonly List<List<string>> slides;
 
-        internal Presentation(string name, List<List<string>> slides)
+        internal Presentation(Presentations owner, string name, List<List<string>> slides)
         {
+            this.owner = owner;
             this.name = name;
             this.slides = slides;
         }
@@ -70,6 +84,12 @@ namespace Microsoft.Office.Interop.PowerPoint
                 html.Append("</div>\n");
             }
             File.WriteAllText(FileName, html.Append("</body></html>\n").ToString(), Encoding.UTF8);
+        }
+
+        /// <summary>Takes the presentation out of the application's open presentations.</summary>
+        public void Close()
+        {
+            owner.Remove(this);
         }
     }
 
