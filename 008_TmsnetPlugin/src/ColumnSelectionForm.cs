@@ -71,7 +71,7 @@ namespace TmsnetPlugin
 
             // ColumnComparer orders by ToolFailure descending and uses the clicked column only to
             // break ties.
-            this.CustomSorter = delegate(OLVColumn column, SortOrder order) { this.ListViewItemSorter = new ColumnComparer(this.AllColumns[toolFailureIndex], SortOrder.Descending, column, order); };
+            this.CustomSorter = delegate(OLVColumn column, SortOrder order) { this.ListViewItemSorter = new ColumnComparer((OLVColumn)this.Columns[toolFailureIndex], SortOrder.Descending, column, order); };
         }
     }
 
