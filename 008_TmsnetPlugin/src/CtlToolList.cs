@@ -187,7 +187,7 @@ namespace TmsnetPlugin
                 (index >= 0) &&
                 (index <= OlvToolData.Columns.Count - 1))
             {
-                column = OlvToolData.AllColumns[index];
+                column = (OLVColumn)OlvToolData.Columns[index];
                 try
                 {
                     if (Enum.TryParse<SortOrder>(values[2], out sortOrder))
