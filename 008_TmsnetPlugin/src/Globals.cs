@@ -123,7 +123,7 @@ namespace TmsnetPlugin
         {
             TMSNET_DBEntities entities = new TMSNET_DBEntities();
 
-            if (dbParams != null)
+            if (dbParams != null && dbParams.DataSource != null)
             {
                 // The builder starts from the default Entity Framework string, so only the server,
                 // credentials, catalog and integrated security keys are replaced and every other
