@@ -123,6 +123,8 @@ namespace TmsnetPlugin
         /// <param name="lang"></param>
         protected override void ResetLanguage(string lang)
         {
+            if (mainInterface == null)
+                return;
             // The language must be reset before Translate so the controls pick up the new strings.
             Globals.Lang.ResetLanguage(lang);
             Globals.LangCode = lang;
