@@ -14,7 +14,7 @@ namespace TmsnetPlugin
         public Page(ExcelRange pageRange)
         {
             this.pageRange = pageRange;
-            this.values = (object[,])pageRange.Value;
+            this.values = pageRange.Value as object[,] ?? new object[,] { { pageRange.Value } };
 
         }
         public ExcelRange PageRange
