@@ -944,8 +944,8 @@ namespace TmsnetPlugin
         }
 
         /// <summary>
-        /// Returns 0 when the named column is not a property. int.Parse throws on a null or
-        /// non-integer value, and that exception reaches FormatRow.
+        /// Returns 0 when the named column is not a property, or when its value is null or not an
+        /// integer.
         /// </summary>
         private int GetValueColumn(TMSSettings_History model, string columnName)
         {
@@ -954,7 +954,8 @@ namespace TmsnetPlugin
             {
                 if (property.Name == columnName)
                 {
-                    return int.Parse(model.GetType().GetProperty(columnName).GetValue(model, null)?.ToString() ?? "");
+                    int parsedValue;
+                    return int.TryParse(model.GetType().GetProperty(columnName).GetValue(model, null)?.ToString(), out parsedValue) ? parsedValue : 0;
                 }
             }
             return 0;
