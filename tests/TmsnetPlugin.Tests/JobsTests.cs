@@ -198,6 +198,31 @@ namespace TmsnetPlugin.Tests
             Assert.Contains(Rows(), r => r.MachineName == "M01" && r.ToolNr == "012");
         }
 
+        /// <summary>
+        /// A list grouped by a column that follows a hidden one: leaving the tab saves the grouping, and the
+        /// restore at the next start groups by that column again.
+        /// </summary>
+        [Fact]
+        public void GroupingIsRestoredOnItsColumnWithHiddenColumns()
+        {
+            plant.Select(plant.Machine("M01"));
+            var list = plant.Find<CtlToolList>("ctlMainToolList");
+            try
+            {
+                list.OlvToolData.ShowGroups = true;
+                list.OlvToolData.AlwaysGroupByColumn = list.OlvToolData.AllColumns.First(c => c.Name == "RequestDate");
+                plant.Pm.PluginSelected(new AvailablePlugin("MainClass", "Other.MainClass", "OtherPlugin.dll"));
+                list.RestoreGroupState("False");
+                list.RestoreGroupState(plant.UserParam("STATE_BYGROUP_TMSRENVEVIK"));
+                Assert.Equal("RequestDate", list.OlvToolData.AlwaysGroupByColumn?.Name);
+            }
+            finally
+            {
+                list.RestoreGroupState("False");
+                plant.Select(plant.Machine("M01"));
+            }
+        }
+
         /// <summary>CO (ISCO=TRUE) starts &lt;AppDir&gt;\&lt;EXENAMECO&gt; as written, with the first server's data folder, address and port.</summary>
         [Fact]
         public void CoStartsTheCoProgramWithItsArguments()
