@@ -88,7 +88,7 @@ namespace DncnetPlugin
                         // temp copy. A failed move throws, and the catch turns that into errMsg
                         // without launching anything.
                         MoveToTemp();
-                        syreTix.Utils.Shell(Globals.PluginParams.EditExePath, "\"" + fTempFilePath + "\" -DncNetCall true -dncInputDir " + fServeur.InputDir + " -dncInputExt " + fServeur.ExtEdt);
+                        syreTix.Utils.Shell(Globals.PluginParams.EditExePath, "\"" + fTempFilePath + "\" -DncNetCall true -dncInputDir \"" + fServeur.InputDir + "\" -dncInputExt " + fServeur.ExtEdt);
                         return true;
                     }
 
