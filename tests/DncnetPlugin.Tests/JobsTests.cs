@@ -552,6 +552,29 @@ printf 'RESULT=0\r\n%s\r\n' ""$1"" > ""$(f ""$1"" 2)""
             Assert.Equal("%\r\nG0X0\r\n", File.ReadAllText(sent));
         }
 
+        /// <summary>NC send with EIP600 of a program in units sends the unit asked: unit 1, not unit 12 written before it.</summary>
+        [Fact]
+        public void Eip600SendOfAUnitSendsThatUnit()
+        {
+            string sent = Path.Combine(f.Root, "winunicom-unit.txt");
+            Directory.CreateDirectory(f.Path2("WinUnicom"));
+            System.Diagnostics.Process.Start("ln", "-s WinUnicom " + f.Path2("Winunicom")).WaitForExit();
+            File.WriteAllText(f.Path2("WinUnicom", "EIP600.dat"), "");
+            File.WriteAllText(f.Path2("WinUnicom", "WinUnicomCallFromiCAMNet.exe"), @"#!/bin/sh
+f() { printf '%s' ""$1"" | awk -F_NEXTARG_ ""{print \$$2}"" | tr '\\' /; }
+cp ""$(f ""$1"" 4)"" '" + sent + @"'
+printf 'RESULT=0\r\n%s\r\n' ""$1"" > ""$(f ""$1"" 2)""
+");
+            System.Diagnostics.Process.Start("chmod", "+x " + f.Path2("WinUnicom", "WinUnicomCallFromiCAMNet.exe")).WaitForExit();
+            File.WriteAllText(f.Path2("M01", "M01-UNITS.dnc"), "%%%(UNIT12)\r\nG0X12\r\n%%%(UNIT1)\r\nG0X1\r\n");
+            As("M01", () =>
+            {
+                Select("M01-UNITS");
+                Answering(() => Click("mnuIsoNCSend"), Type("1"), Reply(DialogResult.OK), Type("-1"), Reply(DialogResult.OK));
+            }, 7, "EIP600", 8, "COM1");
+            Assert.Equal(";%%%(UNIT1)\r\nG0X1\r\n", File.ReadAllText(sent));
+        }
+
         /// <summary>Import through AGIENET1 files the job as a zip holding the .JOB, the .JOR and the files its CRLF .JOR uses.</summary>
         [Fact]
         public void AgienetImportZipsTheJobWithTheFilesItUses()
