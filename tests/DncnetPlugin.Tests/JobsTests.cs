@@ -319,6 +319,31 @@ namespace DncnetPlugin.Tests
             Assert.True(WaitFor(() => grid.Rows.Count > 1), "closing the search lists the pot again");
         }
     
+        /// <summary>A whole-word search finds a program whose line holds the word after a longer word that begins with it.</summary>
+        [Fact]
+        public void WholeWordSearchFindsTheWordAfterALongerOne()
+        {
+            File.WriteAllText(f.Path2("M01", "M01-WORDS.dnc"), "%\r\n(M01-WORDS)\r\nN10 M30 M3\r\n%\r\n");
+            f.Pm.MainEventOccurs(syreTix.VIcamNetPlugin.REFRESH_F5);
+            Click("mnuSearch");
+            Form search = Application.OpenForms.OfType<FormSearchInPot>().Single();
+            try
+            {
+                search.Controls.Find("rbInProg", true).OfType<RadioButton>().First().Checked = true;
+                search.Controls.Find("cbWholeWord", true).OfType<CheckBox>().First().Checked = true;
+                search.Controls.Find("tbTxtToSearch", true).OfType<TextBox>().First().Text = "M3";
+                search.Controls.Find("btnSearch", true).OfType<Button>().First().PerformClick();
+                Assert.True(WaitFor(() => !Listed().Contains("M01-PART2")), "the search lists its results in place of the pot");
+                Assert.Contains("M01-WORDS", Listed());
+            }
+            finally
+            {
+                search.Controls.Find("cbWholeWord", true).OfType<CheckBox>().First().Checked = false;
+                search.Close();
+                Application.DoEvents();
+            }
+        }
+
         /// <summary>F5 from the host rereads the pot: a program filed meanwhile is listed.</summary>
         [Fact]
         public void RefreshFromTheHostListsANewProgram()
