@@ -730,8 +730,8 @@ namespace brideRia
                 {
                     if (boolIsAddMode)
                     {
-                        // Nothing below runs if AddUser fails. The form stays in edit mode, and
-                        // userEditCtl is still cleared below.
+                        // If AddUser fails, the form stays in edit mode with its values and
+                        // the error is shown.
                         if (brideRia.UserManager.AddUser(strUser, strPassword, Guid.Empty,true))
                         {
                             this.SetViewModeUser(UserManagerCtl.ViewMode.View);
@@ -766,6 +766,11 @@ namespace brideRia
                                 }
                             }
                         }
+                        else
+                        {
+                            MessageBox.Show(strUser + " NOT added.", strTitle, MessageBoxButtons.OK, MessageBoxIcon.Hand);
+                            return;
+                        }
                     }
                     else
                     {
@@ -783,8 +788,8 @@ namespace brideRia
                             MessageBox.Show(strUser + " password NOT modified.", strTitle, MessageBoxButtons.OK, MessageBoxIcon.Hand);
                         }
                     }
-                    // The editor is cleared after any attempt that passed the checks, whether or
-                    // not the save succeeded. After a failed check it keeps its values so they can
+                    // The editor is cleared after any attempt that passed the checks, unless
+                    // adding the user failed. After a failed check it keeps its values so they can
                     // be corrected.
                     this.userEditCtl.Clear();
                 }

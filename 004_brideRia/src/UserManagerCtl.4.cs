@@ -364,6 +364,7 @@ namespace brideRia
 					{
 						System.Windows.Forms.MessageBox.Show(groupName + " NOT modified."
                             , groupTitle, MessageBoxButtons.OK, MessageBoxIcon.Hand);
+						ok = false;
 					}
                     }
                     // The form is cleared only on success; on a validation failure it stays filled
