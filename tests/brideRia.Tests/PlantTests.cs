@@ -353,6 +353,48 @@ namespace brideRia.Tests
         }
 
         /// <summary>
+        /// A log in the DNC log folder whose name starts with no month is left out of the search by date.
+        /// </summary>
+        [Fact]
+        public void LogSearchSkipsANameWithoutAMonth()
+        {
+            string logDir = Path.Combine(plant.Plant, "Dncnet_Log"), other = Path.Combine(logDir, "backup DNC.log");
+            File.WriteAllText(Path.Combine(logDir, DateTime.Now.ToString("yyyyMM") + " DNC.log"), DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss") + "\tM01 envoi O3000\n");
+            File.WriteAllText(other, DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss") + "\tM01 envoi O4000\n");
+            try
+            {
+                using (var form = new FormLogFiles(plant.Main.Entreprise.ServeurList.First(s => s.Name == "Server1")))
+                {
+                    form.Show();
+                    ((RadioButton)form.Controls.Find("rbDnc", true)[0]).Checked = true;
+                    form.Controls.Find("tbSearch", true)[0].Text = "m01";
+                    ((Button)form.Controls.Find("btnSearch", true)[0]).PerformClick();
+                    Assert.Contains("O3000", form.Controls.Find("tbFile", true)[0].Text);
+                }
+            }
+            finally
+            {
+                File.Delete(other);
+            }
+        }
+
+        /// <summary>
+        /// Manage standard view: a right click on the layout with no row selected opens no menu.
+        /// </summary>
+        [Fact]
+        public void StandardViewMenuNeedsASelectedRow()
+        {
+            using (var form = new FormManageStandardView(plant.Find<TreeView>("tvStandard").Nodes[0], plant.Main.Entreprise) { Reorder = true })
+            {
+                form.Show();
+                var tlv = (ListView)form.Controls.Find("TlvServerAtelierMachine", true)[0];
+                tlv.SelectedItems.Clear();
+                tlv.ContextMenuStrip.Show(tlv, System.Drawing.Point.Empty);
+                Assert.False(tlv.ContextMenuStrip.Visible);
+            }
+        }
+
+        /// <summary>
         /// DncNet HW Ping sends ICMP to the machine's address (dncnet.ini [1], here this machine).
         /// </summary>
         [Fact]
