@@ -258,7 +258,7 @@ namespace syreTix
 				else
 				{
 					param = new Param();
-					param.Name = item.Key;
+					param.Name = item.Key.ToUpper();
 					param.Value = item.Value;
 					param.Values = item.Value.Split(new Char[] { ',' });
 					fParamsList.Add(param);
@@ -282,7 +282,7 @@ namespace syreTix
 			else
 			{
 				Param param = new Param();
-				param.Name = aParamName;
+				param.Name = aParamName.ToUpper();
 				param.Values = aParamValue.Split(new Char[] { ',' });
 				param.Value = aParamValue;
 				fParamsList.Add(param);
