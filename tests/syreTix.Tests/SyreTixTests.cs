@@ -158,6 +158,52 @@ namespace syreTix.Tests
         }
 
         [Fact]
+        public void ServerComm_ReadsAReplyThatArrivesInTwoParts()
+        {
+            TcpListener listener = new TcpListener(IPAddress.Loopback, 0);
+            listener.Start();
+            Thread t = new Thread(() =>
+            {
+                using (TcpClient client = listener.AcceptTcpClient())
+                {
+                    NetworkStream ns = client.GetStream();
+                    byte[] buffer = new byte[4096];
+                    ns.Read(buffer, 0, buffer.Length);
+                    byte[] first = Encoding.Default.GetBytes("%BEGIN_RESP%\n%OK%\n");
+                    ns.Write(first, 0, first.Length);
+                    Thread.Sleep(300);
+                    byte[] rest = Encoding.Default.GetBytes("42%\n%END_RESP%\n");
+                    ns.Write(rest, 0, rest.Length);
+                }
+            });
+            t.Start();
+            try
+            {
+                ServerComm comm = new ServerComm("127.0.0.1", ((IPEndPoint)listener.LocalEndpoint).Port, 5000);
+                Assert.True(comm.SendCommand(DbName.IcamNet, ServerComm.DNCDELETE, "a.iso", out string err, out string[] messages), err);
+                Assert.Equal(new[] { "42" }, messages);
+            }
+            finally { t.Join(); listener.Stop(); }
+        }
+
+        [Fact]
+        public void SClientTcp_SendsAsynchronouslyAfterASynchronousSend()
+        {
+            TcpListener listener = new TcpListener(IPAddress.Loopback, 0);
+            listener.Start();
+            int port = ((IPEndPoint)listener.LocalEndpoint).Port;
+            try
+            {
+                Assert.Equal(0, SClientTCP.SendStringSync("°M1-S11-ON-5)", "127.0.0.1", port, 5000, out string err));
+                listener.AcceptTcpClient().Close();
+                Assert.True(SClientTCP.SendString("alive", "127.0.0.1", port));
+                using (TcpClient client = listener.AcceptTcpClient())
+                    Assert.Equal("alive", new StreamReader(client.GetStream(), Encoding.Default).ReadToEnd());
+            }
+            finally { listener.Stop(); }
+        }
+
+        [Fact]
         public void ServerTcp_ReceivesOneMessagePerConnection_AndMultiSessionTakesTheNextPort()
         {
             int port = FreePort();
