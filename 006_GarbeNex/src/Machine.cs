@@ -228,6 +228,8 @@ namespace GarbeNex
                     }
                     else if (this.fStatusLog.Length > 35)
                     {
+                        // A message without field 4 counts as one with an empty cause.
+                        string cause = serverMsgParams.Length > 4 ? serverMsgParams[4] : string.Empty;
                         this.fStatusLog[1] = retCode;
                         this.fStatusLog[2] = serverMsgParams[1];
                         this.fStatusLog[3] = serverMsgParams[3];
@@ -236,7 +238,7 @@ namespace GarbeNex
                         // writes its cause into them.
                         if (serverMsgParams[2].Equals("T1") || serverMsgParams[2].Equals("T13"))
                         {
-                            this.fStatusLog[8] = serverMsgParams[4];
+                            this.fStatusLog[8] = cause;
                             if (serverMsgParams.Length > 5)
                             {
                                 this.fStatusLog[10] = !string.IsNullOrEmpty(serverMsgParams[5]) ? serverMsgParams[5] : this.fStatusLog[10]; //Gcode file name
@@ -256,10 +258,10 @@ namespace GarbeNex
                         }
                         else
                         {
-                            this.fStatusLog[6] = string.Format("{0}", serverMsgParams[4].Trim(' '));
-                            this.fStatusLog[7] = string.Format(" {0}", serverMsgParams[4].Trim(' '));
+                            this.fStatusLog[6] = string.Format("{0}", cause.Trim(' '));
+                            this.fStatusLog[7] = string.Format(" {0}", cause.Trim(' '));
                             // Field 15 holds "state,cause", for example "2,1005".
-                            this.fStatusLog[15] = string.Format("{0},{1}", this.fStatusLog[1], serverMsgParams[4].Trim(' '));
+                            this.fStatusLog[15] = string.Format("{0},{1}", this.fStatusLog[1], cause.Trim(' '));
 
                             if (serverMsgParams.Length > 5)
                             {
