@@ -100,12 +100,14 @@ namespace GarbeNex
         private void DisplayNone()
         {
             // The panel is emptied and the grid disposed, but currentGrid keeps its reference, so
-            // a later ReCreateGrid still works from the disposed grid's pool.
+            // a later ReCreateGrid still works from the disposed grid's pool. Its servers are
+            // released too, so no live state line reaches the disposed rows.
             pGrid.Controls.Clear();
             if (currentGrid != null)
             {
                 currentGrid.Dispose();
                 currentGrid.Changed = true;
+                ClearServeurs();
             }
         }
 
