@@ -88,6 +88,34 @@ namespace GarbeNex.Tests
         }
 
         /// <summary>
+        /// The machine list of Server1, shown again after a workshop (no list of its own) was selected, follows
+        /// the plant server's live state lines, also one that stops after the state ("^M01¦0¦T4").
+        /// </summary>
+        [Fact]
+        public void MachineListShownAgainFollowsLiveStates()
+        {
+            host.Serveur.ReorderMachines();
+            using (Form form = new Form())
+            {
+                MdeListInterface view = new MdeListInterface { Dock = DockStyle.Fill };
+                form.Controls.Add(view);
+                form.Show();
+                foreach (object tag in new object[] { host.Serveur, host.Atelier, host.Serveur })
+                    view.ObjectSelected(new TreeNode() { Tag = tag });
+                MachinesGridView grid = Find<MachinesGridView>(view);
+                Assert.False(grid == null || grid.IsDisposed);
+                Machine m01 = grid.ListMachines.Values.Single(m => m.Name == "M01");
+                using (var udp = new System.Net.Sockets.UdpClient())
+                {
+                    byte[] line = System.Text.Encoding.Default.GetBytes("^M01¦0¦T4");
+                    udp.Send(line, line.Length, "127.0.0.1", host.Serveur.UdpPort);
+                }
+                Assert.True(PlantFixtureBase.WaitFor(() => m01.State == 4));
+                view.ObjectSelected(new TreeNode() { Tag = host.Atelier });
+            }
+        }
+
+        /// <summary>
         /// SMS settings: switching a machine's SMS alarm off rewrites &lt;machine&gt;-SMS.dnc through the plant server
         /// (start 23:59:59, end 00:00:00), which the workshop menu then reads as "never".
         /// </summary>
