@@ -295,7 +295,8 @@ namespace GarbeNex
         {
             try
             {
-                new FormGraphs().ShowDialog(fMainObject, fDrawer.GetDateBoundsFromSelRect(rect));
+                // A selection dragged up or to the left has a negative width or height.
+                new FormGraphs().ShowDialog(fMainObject, fDrawer.GetDateBoundsFromSelRect(RectangleF.FromLTRB(Math.Min(rect.Left, rect.Right), Math.Min(rect.Top, rect.Bottom), Math.Max(rect.Left, rect.Right), Math.Max(rect.Top, rect.Bottom))));
             }
             catch (Exception exc)
             {
