@@ -168,7 +168,7 @@ namespace LorroTro
             // Handled stops the built-in sort. TreeNodeType keeps the default sorting.
             if (!e.ColumnToSort.AspectName.Equals("TreeNodeType"))
             {
-                OlvTreeNodeType.ListViewItemSorter = new ColumnComparer(e.SecondaryColumnToSort, e.SecondarySortOrder, e.ColumnToSort, e.SortOrder);
+                OlvTreeNodeType.ListViewItemSorter = new ColumnComparer(e.ColumnToSort, e.SortOrder, e.SecondaryColumnToSort, e.SecondarySortOrder);
                 e.Handled = true;
             }
         }
