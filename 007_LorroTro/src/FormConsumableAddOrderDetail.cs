@@ -120,7 +120,7 @@ namespace LorroTro
             var unitInOrder = 0;
             ActSupplier = (Supplier)CmbSupplier.SelectedItem;
             //Gets supplier_consumables that have the same SupplierID and ConsumableID as the current consumable and the supplier selected in the ComboBox
-            if (Globals.EntityManagerInterface.SupplierConsumableGet(ActConsumable.ConsumableID, ActSupplier.SupplierID,
+            if (ActSupplier != null && Globals.EntityManagerInterface.SupplierConsumableGet(ActConsumable.ConsumableID, ActSupplier.SupplierID,
                     out Supplier_Consumable supplier_Consumable, out query))
             {
                 ActSupplierConsumable = supplier_Consumable;
@@ -161,7 +161,7 @@ namespace LorroTro
         {
             var query = string.Empty;
             ActSupplier = (Supplier)CmbSupplier.SelectedItem;
-            if (Globals.EntityManagerInterface.SupplierConsumableGet(ActConsumable.ConsumableID, ActSupplier.SupplierID,
+            if (ActSupplier != null && Globals.EntityManagerInterface.SupplierConsumableGet(ActConsumable.ConsumableID, ActSupplier.SupplierID,
                 out Supplier_Consumable supplier_Consumable, out query))
             {
                 ActSupplierConsumable = supplier_Consumable;
