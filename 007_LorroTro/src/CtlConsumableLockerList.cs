@@ -355,7 +355,7 @@ namespace LorroTro
         {
             try
             {
-                if (Globals.StoreModeTypeComplex)
+                if (Globals.StoreModeTypeComplex && this.FindForm() is FormConsumableDetail)
                 {
                     EditObject();
                 }
