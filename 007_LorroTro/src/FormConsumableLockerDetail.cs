@@ -294,7 +294,7 @@ namespace LorroTro
                     Globals.EntityManagerInterface.LockerGet(((Locker)CmbLocker.SelectedItem).LockerID, out lockerForMsg, out msg);
                     // Cas des emplacements déjà utilisés
                     MessageBox.Show(this,
-                        Globals.Lang.GetMsg("FormConsumableLockerDetailErrorLockerBusy", lockerForMsg.LockerName, deepPos.ToString(), width.ToString(), consumable.ConsumableName),
+                        Globals.Lang.GetMsg("FormConsumableLockerDetailErrorLockerBusy", lockerForMsg.LockerName, deepPos.ToString(), width.ToString(), consumable?.ConsumableName),
                         Globals.Lang.GetMsg("error"),
                         MessageBoxButtons.OK,
                         MessageBoxIcon.Error);
