@@ -93,6 +93,32 @@ namespace LorroTro.Tests
             }
             finally { f.Global("StoreModeTypeComplex", true); }
         }
+
+        /// <summary>Consumables (simple store mode): a name typed into the removal form, then 2 removed, takes 2 once.</summary>
+        [Fact]
+        public void StockRemovedByTypedNameIsTakenOnce()
+        {
+            f.Global("StoreModeTypeComplex", false);
+            try
+            {
+                f.Tab("TbpConsumables");
+                var ctl = f.Find<CtlConsumableList>("CtlConsumableList1");
+                f.Find<ObjectListView>("OlvConsumable").SelectedObject = null;
+                PlantFixture.Call(ctl, "CmsConsumable_Opening", null, new System.ComponentModel.CancelEventArgs());
+                f.Scalar("INSERT INTO Consumable (ConsumableName, Description, UnitInStock, ConsumableCategoryID) VALUES ('FILT0000005', 'Oil filter', 5, 2); " +
+                    "INSERT INTO Locker_Consumable (LockerID, ConsumableID, DeepPos, Width, Quantity) SELECT l.LockerID, c.ConsumableID, 1, 1, 5 FROM Locker l, Consumable c WHERE l.LockerName = 'DefaultLocker' AND c.ConsumableName = 'FILT0000005'");
+                PlantFixture.OnDialog(form =>
+                {
+                    form.Controls.Find("TxtConsumableName", true)[0].Text = "FILT0000005";
+                    PlantFixture.Call(form, "TxtConsumableName_Leave", null, EventArgs.Empty);
+                    form.Controls.Find("TxtQuantityToRemove", true)[0].Text = "2";
+                    ((Button)form.Controls.Find("BtnOk", true)[0]).PerformClick();
+                });
+                PlantFixture.Call(ctl, "MnuConsumableRemoveToStock_Click", null, EventArgs.Empty);
+                Assert.Equal(3, Int("SELECT lc.Quantity FROM Locker_Consumable lc JOIN Consumable c ON c.ConsumableID = lc.ConsumableID WHERE c.ConsumableName = 'FILT0000005'"));
+            }
+            finally { f.Global("StoreModeTypeComplex", true); }
+        }
     
         /// <summary>Consumables: a placement opens with its store and locker; moved to another position it is stored there with a
         /// movement in the history, and the host's window stays.</summary>
