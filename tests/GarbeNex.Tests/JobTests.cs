@@ -204,6 +204,22 @@ namespace GarbeNex.Tests
         }
 
         /// <summary>
+        /// A confirmation password written in lower case in StateChangeMoreInfo.ini: typed as written, OK accepts it.
+        /// </summary>
+        [Fact]
+        public void TemConfirmationTakesThePasswordAsWritten()
+        {
+            File.WriteAllText(Path.Combine(host.BinDir, "MDENET_INI", "StateChangeMoreInfo.ini"), "T6.,PASSWORD\\Mot de passe\\secret\n");
+            Machine m01 = new Machine(host.Entreprise.MachineList.First(m => m.Name == "M01")) { Server = (Server)host.Server };
+            m01.GetStatusLog();
+            DialogResult result = DialogResult.None;
+            PlantFixtureBase.OnDialog(f => { f.Controls.Find("txtPassword", true).Single().Text = "secret"; ((Button)f.Controls.Find("btnOk", true).Single()).PerformClick(); result = f.DialogResult; f.DialogResult = DialogResult.Cancel; });
+            bool executable; string state, cause;
+            Globals.temButton_Click(null, (Server)host.Server, m01, true, 6, 0, new TEMButton(6, 0, System.Drawing.Color.Red), out executable, out state, out cause);
+            Assert.Equal(DialogResult.OK, result);
+        }
+
+        /// <summary>
         /// Public holidays of the calendar: added (the table made on first use), listed for the year, removed.
         /// </summary>
         [Fact]
