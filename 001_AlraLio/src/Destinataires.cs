@@ -96,10 +96,10 @@ namespace AlraLio
 				}
 				catch (Exception exc)
 				{
-					var exceptionceptionMessage = "Erreur durant l'analyse d'un nom générique : " + (exc.InnerException == null ? exc.Message : exc.InnerException.Message);
+					var exceptionMessage = "Erreur durant l'analyse d'un nom générique : " + (exc.InnerException == null ? exc.Message : exc.InnerException.Message);
 					
-					Globals.LogSystem.ShowError(exceptionceptionMessage, "GetDestinataireList");
-					Globals.LogSystem.WriteLog(exceptionceptionMessage, true);
+					Globals.LogSystem.ShowError(exceptionMessage, "GetDestinataireList");
+					Globals.LogSystem.WriteLog(exceptionMessage, true);
 				}
 
 				// Also reached when the pattern fails to parse, so that user falls back to one
