@@ -43,8 +43,7 @@ namespace AlraLio
                     // saves the current picture again.
                     picbyte = ActDocumentType.Picture;
                     ImageConverter ic = new ImageConverter();
-                    Bitmap btm = new Bitmap((Image)ic.ConvertFrom(picbyte));
-                    PtbPicture.Image = (Image)btm;
+                    PtbPicture.Image = new Bitmap((Image)ic.ConvertFrom(picbyte));
                 }
             }
             TxtDocumentTypeName.Select();
@@ -98,8 +97,7 @@ namespace AlraLio
                 {
                     picbyte = newbytes;
                     ImageConverter ic = new ImageConverter();
-                    Bitmap btm = new Bitmap((Image)ic.ConvertFrom(picbyte));
-                    PtbPicture.Image = (Image)btm;
+                    PtbPicture.Image = new Bitmap((Image)ic.ConvertFrom(picbyte));
                 }
             }
         }
