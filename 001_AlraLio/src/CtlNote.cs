@@ -487,7 +487,7 @@ namespace AlraLio
             if (ccbAlarme.Visible)
             {
                 if (noteItem != null &&
-                    noteItem.TypeAlarme == 1)
+                    noteItem.TypeAlarme == Globals.AL_UNIQUE)
                 {
                     DateTime? dateTime = noteItem.DateAlarme;
                     this.dateAlarme.Checked = dateTime.HasValue;
@@ -629,8 +629,8 @@ namespace AlraLio
                 int at = (int)alarmType;
                 // Alarm types 1 and 2 show the level, and type 0 hides it. The keys come from
                 // BuildAlarmTypeList.
-                visibility = (at == 1 ||
-                    at == 2);
+                visibility = (at == Globals.AL_UNIQUE ||
+                    at == Globals.AL_ON_OPEN);
             }
 
             this.ccbNiveau.Visible = visibility;
@@ -665,7 +665,7 @@ namespace AlraLio
                 int at = (int)alarmType;
                 // Only alarm type 1 shows the alarm date and time, and the send mode and address
                 // (EnvoiSMS_Mail sends unique alarms when due).
-                visibility = (at == 1);
+                visibility = (at == Globals.AL_UNIQUE);
             }
 
             this.dateAlarme.Visible = visibility;
@@ -700,8 +700,8 @@ namespace AlraLio
             if (alarmType != null)
             {
                 int at = (int)alarmType;
-                visiblity = (at == 1 ||
-                    at == 2);
+                visiblity = (at == Globals.AL_UNIQUE ||
+                    at == Globals.AL_ON_OPEN);
             }
 
             // The button text is refreshed even when the button ends up hidden. Hiding the button
@@ -873,7 +873,7 @@ namespace AlraLio
                 // Only alarm type 1 keeps a date and time, matching the rule that shows the
                 // pickers. A picker value is stored only when the picker is checked. Every other
                 // type clears both fields.
-                if (currentNoteModel.TypeAlarme == 1)
+                if (currentNoteModel.TypeAlarme == Globals.AL_UNIQUE)
                 {
                     currentNoteModel.DateAlarme = this.dateAlarme.Checked ? (DateTime?)this.dateAlarme.Value : null;
                     currentNoteModel.HeureAlarme = this.heureAlarme.Checked ? (TimeSpan?)this.heureAlarme.Value.TimeOfDay : null;

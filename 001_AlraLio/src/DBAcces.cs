@@ -203,9 +203,9 @@ namespace AlraLio
                     (from alNote in
                          (from alNoteDest in
                               (from noteDest in Globals.DbConnector.DbEntities.Note_Destinataire
-                               where noteDest.IDDestinataire == idUser && (noteDest.Quittance == null || noteDest.T_Note.TypeAlarme == 2) &&
+                               where noteDest.IDDestinataire == idUser && (noteDest.Quittance == null || noteDest.T_Note.TypeAlarme == Globals.AL_ON_OPEN) &&
                                         // Si l'heure de l'alarme est sur cet horaire là ou sur une date sans heure
-                                     ((noteDest.T_Note.TypeAlarme == 1 && noteDest.T_Note.HeureAlarme != null && DateTime.Now.CompareTo(noteDest.T_Note.HeureAlarme.Value) > 0) || (noteDest.T_Note.TypeAlarme == 2))
+                                     ((noteDest.T_Note.TypeAlarme == Globals.AL_UNIQUE && noteDest.T_Note.HeureAlarme != null && DateTime.Now.CompareTo(noteDest.T_Note.HeureAlarme.Value) > 0) || (noteDest.T_Note.TypeAlarme == Globals.AL_ON_OPEN))
                                select noteDest)
                           select alNoteDest.T_Note).ToList()
                      where notePredicate.Invoke(alNote)

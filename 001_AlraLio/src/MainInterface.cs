@@ -543,7 +543,7 @@ namespace AlraLio
                     tNote = DBAcces.Refresh(tNote);
                     // Recipients are kept only for types with alarms and a non-zero alarm type.
                     // Otherwise the dialog's choice is ignored.
-                    if (tNote.T_Type.IsNoteWithAlarm && tNote.TypeAlarme != 0)
+                    if (tNote.T_Type.IsNoteWithAlarm && tNote.TypeAlarme != Globals.AL_AUCUNE)
                     {
                         EntityCollection<Note_Destinataire> entityDestinataires = tNote.Note_Destinataire;
                         foreach (DestinataireModel dest in noteModel.Destinataires)
@@ -927,7 +927,7 @@ namespace AlraLio
                         EntityCollection<Note_Destinataire> noteDestinataires = note.Note_Destinataire;
                         // Taken before any removal so the backward loops keep fixed bounds.
                         int oldDestinatairesCount = noteDestinataires.Count;
-                        if(note.T_Type.IsNoteWithAlarm && note.TypeAlarme != 0)
+                        if(note.T_Type.IsNoteWithAlarm && note.TypeAlarme != Globals.AL_AUCUNE)
                         {
                             // Key is the user/team key of each recipient chosen in the dialog. Two
                             // entries with the same key make Dictionary.Add throw
@@ -3195,9 +3195,9 @@ namespace AlraLio
                 {
                     if( typeNoteEnum == T_Type.NoteTypes.Custom || typeNoteEnum == T_Type.NoteTypes.Standard)
                     {
-                        result = note.NivImportance == 3 && this.filtre.Eleve ||
-                                 note.NivImportance == 2 && this.filtre.Moyen ||
-                                 note.NivImportance == 1 && this.filtre.Faible;
+                        result = note.NivImportance == Globals.NIV_ELEVE && this.filtre.Eleve ||
+                                 note.NivImportance == Globals.NIV_MOYEN && this.filtre.Moyen ||
+                                 note.NivImportance == Globals.NIV_FAIBLE && this.filtre.Faible;
                     }
                     else
                     {

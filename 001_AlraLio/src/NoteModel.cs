@@ -203,7 +203,7 @@ namespace AlraLio
             {
                 // The DateAlarme and HeureAlarme null tests always pass because both getters fall
                 // back to now; only IsDocNote and TypeAlarme can yield null.
-                if (!IsDocNote && TypeAlarme != 0 && DateAlarme != null && HeureAlarme != null)
+                if (!IsDocNote && TypeAlarme != Globals.AL_AUCUNE && DateAlarme != null && HeureAlarme != null)
                 {
                     DateTime d = DateAlarme.Value;
                     TimeSpan t = HeureAlarme.Value;
