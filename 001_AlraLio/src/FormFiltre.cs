@@ -28,7 +28,7 @@ namespace AlraLio {
             cbToutesNotes.DataBindings.Add("Checked", _filtre, "ToutesNotes", true, DataSourceUpdateMode.OnPropertyChanged);
             cbSystem.DataBindings.Add("Checked", _filtre, "System", true, DataSourceUpdateMode.OnPropertyChanged);
 
-            cbToutesNotes.Visible = aParent.Utilisateur.Droit == 3; // admin
+            cbToutesNotes.Visible = aParent.Utilisateur.Droit == Globals.DR_ADMIN;
             ToutesNotesRefresh();
 
             // These handlers are attached after the bindings. _propagate stays false until Load,

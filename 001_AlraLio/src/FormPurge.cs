@@ -47,9 +47,9 @@ namespace AlraLio
 
             // Only rights level 3 may use the filters for notes with no object, creator or
             // recipient; for others these boxes stay disabled and unchecked.
-            cbSansCreat.Enabled = utilisateur.Droit == 3;
-            cbSansDest.Enabled = utilisateur.Droit == 3;
-            cbSansObj.Enabled = utilisateur.Droit == 3;
+            cbSansCreat.Enabled = utilisateur.Droit == Globals.DR_ADMIN;
+            cbSansDest.Enabled = utilisateur.Droit == Globals.DR_ADMIN;
+            cbSansObj.Enabled = utilisateur.Droit == Globals.DR_ADMIN;
 
             if (all)
                 this.Text = Globals.Lang.GetMsg("msg_21");            
