@@ -675,7 +675,7 @@ namespace AlraLio
 
         private void RefreshVisibilityForDestinataire()
         {
-            bool visiblity = false;
+            bool visibility = false;
             object alarmType = null;
 
             if (this.ccbAlarme.Visible)
@@ -700,14 +700,14 @@ namespace AlraLio
             if (alarmType != null)
             {
                 int at = (int)alarmType;
-                visiblity = (at == Globals.AL_UNIQUE ||
+                visibility = (at == Globals.AL_UNIQUE ||
                     at == Globals.AL_ON_OPEN);
             }
 
             // The button text is refreshed even when the button ends up hidden. Hiding the button
             // also hides lbDestinataire through its VisibleChanged handler.
             this.RefreshTextDestinataire();
-            btnDestinataire.Visible = visiblity;
+            btnDestinataire.Visible = visibility;
         }
 
         private void RefreshTextDestinataire()

@@ -199,17 +199,17 @@ namespace TmsnetPlugin
         private int ReadMinRightLevelToTreatParam(Init initFileModule)
         {
             string minRightLevelParam;
-            int minuRightLevel = 2;
+            int minRightLevel = 2;
             initFileModule.TryGetParamValue("MINRIGHTLEVELTOTREAT", out minRightLevelParam);
             if (minRightLevelParam.Equals(string.Empty))
             {
                 WriteLog("TmsRenvevikModule paramètre MINRIGHTLEVELTOTREAT manquant", true);
-                return minuRightLevel;
+                return minRightLevel;
             }
 
             try
             {
-                minuRightLevel = int.Parse(minRightLevelParam);
+                minRightLevel = int.Parse(minRightLevelParam);
             }
             catch (Exception exc)
             {
@@ -218,7 +218,7 @@ namespace TmsnetPlugin
                 throw new ApplicationException(msgError, exc);
             }
 
-            return minuRightLevel;
+            return minRightLevel;
 
         }
 
