@@ -76,7 +76,7 @@ namespace DncnetPlugin
                 for (int index = 0; index < 100; ++index)
                 {
                     string empty = string.Empty;
-                    if (!init.TryGetParamValue(string.Format("TBDECOICAMNETMACHINEIDS{0:00}", (object)index), out empty))
+                    if (!init.TryGetParamValue(string.Format("TBDECOICAMNETMACHINEIDS{0:00}", index), out empty))
                         break;
                     string[] strArray = empty.Split(',');
                     if (strArray.Length == 2)
