@@ -92,7 +92,7 @@ namespace DncnetPlugin
                         return true;
                     }
 
-                    errMsg = Globals.Lang.GetMsg("msg_23", new string[] { Globals.PluginParams.EditExePath });
+                    errMsg = Globals.Lang.GetMsg("msg_23", Globals.PluginParams.EditExePath);
                     return false;
                 }
 
@@ -104,7 +104,7 @@ namespace DncnetPlugin
                     return true;
                 }
 
-                errMsg = Globals.Lang.GetMsg("msg_23", new string[] { edtPath });
+                errMsg = Globals.Lang.GetMsg("msg_23", edtPath);
                 return false;
             }
             catch(Exception e)

@@ -45,7 +45,7 @@ namespace DncnetPlugin
             {
                 return;
             }
-            Globals.CompareIsoFiles(this.ActPotFile, this.selectedPot.DncPath, this.cboIdentification.Text, Globals.Lang.GetMsg("FormCompareFileSource", new string[0]), Globals.Lang.GetMsg("FormCompareFileTarget", new string[0]), " -wl ", " -wr ");
+            Globals.CompareIsoFiles(this.ActPotFile, this.selectedPot.DncPath, this.cboIdentification.Text, Globals.Lang.GetMsg("FormCompareFileSource"), Globals.Lang.GetMsg("FormCompareFileTarget"), " -wl ", " -wr ");
         }
 
         private void cboPotMachine_SelectedIndexChanged(object sender, EventArgs e)
@@ -101,7 +101,7 @@ namespace DncnetPlugin
             // give "X\P1", and that equal path is skipped so a file is never compared with itself.
             if (found && !this.ActPotFile.FilePath.Equals(string.Format("{0}\\{1}", this.selectedPot.DncPath, this.cboIdentification.Text)))
             {
-                Globals.CompareIsoFiles(this.ActPotFile, this.selectedPot.DncPath, this.cboIdentification.Text, Globals.Lang.GetMsg("FormCompareFileSource", new string[0]), Globals.Lang.GetMsg("FormCompareFileTarget", new string[0]), " -wl ", " -wr ");
+                Globals.CompareIsoFiles(this.ActPotFile, this.selectedPot.DncPath, this.cboIdentification.Text, Globals.Lang.GetMsg("FormCompareFileSource"), Globals.Lang.GetMsg("FormCompareFileTarget"), " -wl ", " -wr ");
             }
         }
 
@@ -354,12 +354,12 @@ namespace DncnetPlugin
 
         private void Translate()
         {
-            this.Text = Globals.Lang.GetMsg("FormCompareFileTitle", new string[0]);
-            this.btnCompare.Text = Globals.Lang.GetMsg("FormCompareFileBtnCompare", new string[0]);
-            this.btnCancel.Text = Globals.Lang.GetMsg("btnCancel", new string[0]);
-            this.lblServer.Text = Globals.Lang.GetMsg("FormCompareFileLblServer", new string[0]);
-            this.lblPotMachine.Text = Globals.Lang.GetMsg("FormCompareFileLblPotMachine", new string[0]);
-            this.lblIdentification.Text = Globals.Lang.GetMsg("FormCompareFileLblIdentification", new string[0]);
+            this.Text = Globals.Lang.GetMsg("FormCompareFileTitle");
+            this.btnCompare.Text = Globals.Lang.GetMsg("FormCompareFileBtnCompare");
+            this.btnCancel.Text = Globals.Lang.GetMsg("btnCancel");
+            this.lblServer.Text = Globals.Lang.GetMsg("FormCompareFileLblServer");
+            this.lblPotMachine.Text = Globals.Lang.GetMsg("FormCompareFileLblPotMachine");
+            this.lblIdentification.Text = Globals.Lang.GetMsg("FormCompareFileLblIdentification");
         }
 
         public PotFile ActPotFile { get; set; }

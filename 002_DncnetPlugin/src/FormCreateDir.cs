@@ -37,7 +37,7 @@ namespace DncnetPlugin
             // accepted, at least one and at most 50 through MaxLength. Anything else gets msg_33.
             if (this.txtDirName.Text.Equals("JOB", StringComparison.CurrentCultureIgnoreCase))
             {
-                this.txtErrorMsg.Text = Globals.Lang.GetMsg("msg_65", new string[] { this.txtDirName.Text });
+                this.txtErrorMsg.Text = Globals.Lang.GetMsg("msg_65", this.txtDirName.Text);
                 this.DialogResult = DialogResult.None;
             }
             else if (Regex.Match(this.txtDirName.Text, @"^([A-Za-z0-9_\-]+)$", RegexOptions.IgnoreCase).Success)
@@ -70,7 +70,7 @@ namespace DncnetPlugin
                     if (!flag)
                     {
                         // str holds the reply of the last request that was sent.
-                        MessageBox.Show(this, Globals.Lang.GetMsg("msg_88", new string[] { this.PotPath + @"\" + this.txtDirName.Text, str }));
+                        MessageBox.Show(this, Globals.Lang.GetMsg("msg_88", this.PotPath + @"\" + this.txtDirName.Text, str));
                         this.DialogResult = DialogResult.None;
                     }
                     else
@@ -81,13 +81,13 @@ namespace DncnetPlugin
                 }
                 else
                 {
-                    this.txtErrorMsg.Text = Globals.Lang.GetMsg("msg_34", new string[0]);
+                    this.txtErrorMsg.Text = Globals.Lang.GetMsg("msg_34");
                     this.DialogResult = DialogResult.None;
                 }
             }
             else
             {
-                this.txtErrorMsg.Text = Globals.Lang.GetMsg("msg_33", new string[0]);
+                this.txtErrorMsg.Text = Globals.Lang.GetMsg("msg_33");
                 this.DialogResult = DialogResult.None;
             }
         }
@@ -119,10 +119,10 @@ namespace DncnetPlugin
         private void FormCreateDir_Load(object sender, EventArgs e)
         {
             // The title is prefixed with PotName.
-            this.Text = this.PotName + ": " + Globals.Lang.GetMsg("FormCreateDirTitle", new string[0]);
-            this.btnOk.Text = Globals.Lang.GetMsg("FormCreateDirBtnOk", new string[0]);
-            this.btnCancel.Text = Globals.Lang.GetMsg("btnCancel", new string[0]);
-            this.lblDirName.Text = Globals.Lang.GetMsg("lblDirName", new string[0]);
+            this.Text = this.PotName + ": " + Globals.Lang.GetMsg("FormCreateDirTitle");
+            this.btnOk.Text = Globals.Lang.GetMsg("FormCreateDirBtnOk");
+            this.btnCancel.Text = Globals.Lang.GetMsg("btnCancel");
+            this.lblDirName.Text = Globals.Lang.GetMsg("lblDirName");
             this.txtDirName.Focus();
         }
 

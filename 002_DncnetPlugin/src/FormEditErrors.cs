@@ -77,7 +77,7 @@ namespace DncnetPlugin
                 int currentIndex = this.GetCurrentIndex();
                 List<ErrFile> selectedFiles = this.GetSelectedFiles();
                 string str2 = string.Join(Environment.NewLine, (from f in selectedFiles select f.FileName).ToArray<string>());
-                if (MessageBox.Show(Globals.Lang.GetMsg((selectedFiles.Count > 1) ? "msg_3" : "msg_0", new string[]{str2}), Globals.Lang.GetMsg("question", new string[0]), MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button2) == DialogResult.Yes)
+                if (MessageBox.Show(Globals.Lang.GetMsg((selectedFiles.Count > 1) ? "msg_3" : "msg_0", new string[]{str2}), Globals.Lang.GetMsg("question"), MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button2) == DialogResult.Yes)
                 {
                     // Deletion stops at the first failure. Files deleted before that stay deleted
                     // and logged, and the list is still reloaded.
@@ -85,13 +85,13 @@ namespace DncnetPlugin
                     {
                         if (!file2.Delete(out str))
                         {
-                            MessageBox.Show(Globals.Lang.GetMsg("msg_21", new string[]{file2.FileName, str}), Globals.Lang.GetMsg("warning", new string[0]), MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
+                            MessageBox.Show(Globals.Lang.GetMsg("msg_21", file2.FileName, str), Globals.Lang.GetMsg("warning"), MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
                             break;
                         }
                         // A user name is logged only for Person or Administrator logins; otherwise
                         // an empty name is logged.
                         string loggedUserName = (Globals.UserLogin.ICAMUsers == UserType.TRUE || Globals.UserLogin.ICAMUsers == UserType.AD) ? Globals.UserLogin.LoggedUserName : string.Empty;
-                        this.owner.MsgLog(loggedUserName, "S", 0x10, new string[] { file2.FileNameWithoutExt, Globals.Lang.GetMsg("msg_13", new string[0]) });
+                        this.owner.MsgLog(loggedUserName, "S", 0x10, new string[] { file2.FileNameWithoutExt, Globals.Lang.GetMsg("msg_13") });
                     }
                     this.LoadData(currentIndex);
                 }
@@ -99,7 +99,7 @@ namespace DncnetPlugin
             else
             {
                 string str3 = (Globals.UserLogin.ICAMUsers == UserType.TRUE || Globals.UserLogin.ICAMUsers == UserType.AD) ? string.Format("({0})", Globals.UserLogin.LoggedUserName) : string.Empty;
-                MessageBox.Show(Globals.Lang.GetMsg("msg_30", new string[]{str3}), Globals.Lang.GetMsg("warning", new string[0]), MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
+                MessageBox.Show(Globals.Lang.GetMsg("msg_30", str3), Globals.Lang.GetMsg("warning"), MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
             }
         }
 
@@ -129,7 +129,7 @@ namespace DncnetPlugin
                 if (sizeMaxExceeded)
                 {
                     this.lFilesMsg.Text = this.lFilesMsg.Text + (string.IsNullOrEmpty(this.lFilesMsg.Text) ? string.Empty : " / ")  ;
-                    this.lFilesMsg.Text = this.lFilesMsg.Text + Globals.Lang.GetMsg("msg_2", new string[]{Globals.PluginParams.MaxIsoLines.ToString()});
+                    this.lFilesMsg.Text = this.lFilesMsg.Text + Globals.Lang.GetMsg("msg_2", Globals.PluginParams.MaxIsoLines.ToString());
                     this.lFilesMsg.ForeColor = Color.Red;
                 }
             }
@@ -143,13 +143,13 @@ namespace DncnetPlugin
 
         private void FormEditErrors_Load(object sender, EventArgs e)
         {
-            this.dgvFiles.Columns["Filename"].HeaderText = Globals.Lang.GetMsg("chName", new string[0]);
-            this.dgvFiles.Columns["Date"].HeaderText = Globals.Lang.GetMsg("FormEditErrorsDate", new string[0]);
-            this.Text = Globals.Lang.GetMsg("FormEditErrors", new string[0]);
-            this.lFilter.Text = Globals.Lang.GetMsg("lFiltre", new string[0]);
-            this.btnEdit.Text = Globals.Lang.GetMsg("btnEdit", new string[0]);
-            this.btnDelete.Text = Globals.Lang.GetMsg("btnDelete", new string[0]);
-            this.btnClose.Text = Globals.Lang.GetMsg("btnClose", new string[0]);
+            this.dgvFiles.Columns["Filename"].HeaderText = Globals.Lang.GetMsg("chName");
+            this.dgvFiles.Columns["Date"].HeaderText = Globals.Lang.GetMsg("FormEditErrorsDate");
+            this.Text = Globals.Lang.GetMsg("FormEditErrors");
+            this.lFilter.Text = Globals.Lang.GetMsg("lFiltre");
+            this.btnEdit.Text = Globals.Lang.GetMsg("btnEdit");
+            this.btnDelete.Text = Globals.Lang.GetMsg("btnDelete");
+            this.btnClose.Text = Globals.Lang.GetMsg("btnClose");
             this.Init();
             this.LoadData();
         }
@@ -190,14 +190,14 @@ namespace DncnetPlugin
             {
                 if ((this.currentErrFile != null) && !this.currentErrFile.Edit(out str))
                 {
-                    MessageBox.Show(Globals.Lang.GetMsg("msg_26", new string[]{str}), Globals.Lang.GetMsg("warning", new string[0]), MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
+                    MessageBox.Show(Globals.Lang.GetMsg("msg_26", str), Globals.Lang.GetMsg("warning"), MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
                 }
                 this.Init();
             }
             else
             {
                 string str2 = (Globals.UserLogin.ICAMUsers == UserType.TRUE || Globals.UserLogin.ICAMUsers == UserType.AD) ? string.Format("({0})", Globals.UserLogin.LoggedUserName) : string.Empty;
-                MessageBox.Show(Globals.Lang.GetMsg("msg_30", new string[]{str2}), Globals.Lang.GetMsg("warning", new string[0]), MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
+                MessageBox.Show(Globals.Lang.GetMsg("msg_30", str2), Globals.Lang.GetMsg("warning"), MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
             }
         }
 

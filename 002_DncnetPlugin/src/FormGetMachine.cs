@@ -65,10 +65,10 @@ namespace DncnetPlugin
 
         private void Translate()
         {
-            Text = Globals.Lang.GetMsg("FormGetMachine", new string[0]);
-            lMachine.Text = Globals.Lang.GetMsg("lMachine", new string[0]);
-            btnCancel.Text = Globals.Lang.GetMsg("btnCancel", new string[0]);
-            btnSelect.Text = Globals.Lang.GetMsg("btnSelect", new string[0]);
+            Text = Globals.Lang.GetMsg("FormGetMachine");
+            lMachine.Text = Globals.Lang.GetMsg("lMachine");
+            btnCancel.Text = Globals.Lang.GetMsg("btnCancel");
+            btnSelect.Text = Globals.Lang.GetMsg("btnSelect");
         }
 
         /// <summary>

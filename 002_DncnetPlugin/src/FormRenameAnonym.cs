@@ -70,7 +70,7 @@ namespace DncnetPlugin
             {
                 // The warning takes the configured maximum line count as its argument and stays
                 // red until the form is closed.
-                lFilesMsg.Text = Globals.Lang.GetMsg("msg_2", new string[] { Globals.PluginParams.MaxIsoLines.ToString() });
+                lFilesMsg.Text = Globals.Lang.GetMsg("msg_2", Globals.PluginParams.MaxIsoLines.ToString());
                 lFilesMsg.ForeColor = Color.Red;
             }
         }
@@ -91,7 +91,7 @@ namespace DncnetPlugin
             }
             else
                 MessageBox.Show(Globals.Lang.GetMsg("msg_30", new string[] { ((Globals.UserLogin.ICAMUsers.Equals(UserType.TRUE)) || (Globals.UserLogin.ICAMUsers.Equals(UserType.AD))) ? string.Format("({0})", Globals.UserLogin.LoggedUserName) : string.Empty }),
-                                                    Globals.Lang.GetMsg("warning", new string[0]), MessageBoxButtons.OK, MessageBoxIcon.Warning);
+                                                    Globals.Lang.GetMsg("warning"), MessageBoxButtons.OK, MessageBoxIcon.Warning);
         }
 
         private void btnDelete_Click(object sender, EventArgs e)
@@ -100,19 +100,19 @@ namespace DncnetPlugin
 
             if (Globals.Mdp.GetRightLevel(RightType.Dnc, anoFile.DncPot.Serveur.Id, anoFile.DncPot.Name, false) >= 1)
             {
-                if (MessageBox.Show(Globals.Lang.GetMsg("msg_0", new string[] { anoFile.FileName }), Globals.Lang.GetMsg("question", new string[0]), MessageBoxButtons.YesNo, MessageBoxIcon.Warning) == DialogResult.Yes)
+                if (MessageBox.Show(Globals.Lang.GetMsg("msg_0", anoFile.FileName), Globals.Lang.GetMsg("question"), MessageBoxButtons.YesNo, MessageBoxIcon.Warning) == DialogResult.Yes)
                 {
                     // The trash entry is stamped with the current time. On failure the form stays
                     // open and nothing is logged.
                     if (!anoFile.DncPot.Serveur.TrashFile(anoFile.FilePath, DateTime.Now, out errMsg))
                     {
-                        MessageBox.Show(Globals.Lang.GetMsg("msg_21", new string[] { anoFile.FileName, errMsg }), Globals.Lang.GetMsg("warning", new string[0]), MessageBoxButtons.OK, MessageBoxIcon.Warning);
+                        MessageBox.Show(Globals.Lang.GetMsg("msg_21", anoFile.FileName, errMsg), Globals.Lang.GetMsg("warning"), MessageBoxButtons.OK, MessageBoxIcon.Warning);
                     }
                     else
                     {
                         // The user name goes into the log only for the ICAM9 and ICAM12 login
                         // types. Otherwise an empty name is logged.
-                        owner.MsgLog(((Globals.UserLogin.ICAMUsers.Equals(UserType.TRUE)) || (Globals.UserLogin.ICAMUsers.Equals(UserType.AD))) ? Globals.UserLogin.LoggedUserName : string.Empty, anoFile.DncPot.Name, 16, new string[] { anoFile.FileNameWithoutExt, Globals.Lang.GetMsg("msg_13", new string[0]) });
+                        owner.MsgLog(((Globals.UserLogin.ICAMUsers.Equals(UserType.TRUE)) || (Globals.UserLogin.ICAMUsers.Equals(UserType.AD))) ? Globals.UserLogin.LoggedUserName : string.Empty, anoFile.DncPot.Name, 16, new string[] { anoFile.FileNameWithoutExt, Globals.Lang.GetMsg("msg_13") });
                         owner.RefreshAnonymes();
                         Close();
                     }
@@ -120,7 +120,7 @@ namespace DncnetPlugin
             }
             else
                 MessageBox.Show(Globals.Lang.GetMsg("msg_30", new string[] { ((Globals.UserLogin.ICAMUsers.Equals(UserType.TRUE)) || (Globals.UserLogin.ICAMUsers.Equals(UserType.AD))) ? string.Format("({0})", Globals.UserLogin.LoggedUserName) : string.Empty }),
-                                Globals.Lang.GetMsg("warning", new string[0]), MessageBoxButtons.OK, MessageBoxIcon.Warning);
+                                Globals.Lang.GetMsg("warning"), MessageBoxButtons.OK, MessageBoxIcon.Warning);
 
             // If the form is shown modally, setting this closes it on every path, including after
             // a refusal or a No answer.
@@ -139,7 +139,7 @@ namespace DncnetPlugin
                     (anoFile.DncPot.AddIdentSeparators.Count == 1 && (string.IsNullOrEmpty(tbFileName1_2.Text) || string.IsNullOrEmpty(tbFileName2_2.Text))) ||
                     (anoFile.DncPot.AddIdentSeparators.Count >= 2 && (string.IsNullOrEmpty(tbFileName1_3.Text) || string.IsNullOrEmpty(tbFileName2_3.Text) || string.IsNullOrEmpty(tbFileName3_3.Text))))
                 {
-                    MessageBox.Show(Globals.Lang.GetMsg("msg_37", new string[0]), Globals.Lang.GetMsg("warning", new string[0]), MessageBoxButtons.OK, MessageBoxIcon.Warning);
+                    MessageBox.Show(Globals.Lang.GetMsg("msg_37"), Globals.Lang.GetMsg("warning"), MessageBoxButtons.OK, MessageBoxIcon.Warning);
                     return;
                 }
 
@@ -150,16 +150,16 @@ namespace DncnetPlugin
 
                 if (!anoFile.InsertIdentAndSave(GetIdentificationPart(), out errMsg))
                 {
-                    MessageBox.Show(Globals.Lang.GetMsg("msg_25", new string[] { errMsg }), Globals.Lang.GetMsg("warning", new string[0]), MessageBoxButtons.OK, MessageBoxIcon.Warning);
+                    MessageBox.Show(Globals.Lang.GetMsg("msg_25", errMsg), Globals.Lang.GetMsg("warning"), MessageBoxButtons.OK, MessageBoxIcon.Warning);
                     return;
                 }
 
-                MessageBox.Show(Globals.Lang.GetMsg("msg_19", new string[] { errMsg }), Globals.Lang.GetMsg("information", new string[0]), MessageBoxButtons.OK, MessageBoxIcon.Information);
+                MessageBox.Show(Globals.Lang.GetMsg("msg_19", errMsg), Globals.Lang.GetMsg("information"), MessageBoxButtons.OK, MessageBoxIcon.Information);
                 Close();
             }
             else
                 MessageBox.Show(Globals.Lang.GetMsg("msg_30", new string[] { ((Globals.UserLogin.ICAMUsers.Equals(UserType.TRUE)) || (Globals.UserLogin.ICAMUsers.Equals(UserType.AD))) ? string.Format("({0})", Globals.UserLogin.LoggedUserName) : string.Empty }),
-                                Globals.Lang.GetMsg("warning", new string[0]), MessageBoxButtons.OK, MessageBoxIcon.Warning);
+                                Globals.Lang.GetMsg("warning"), MessageBoxButtons.OK, MessageBoxIcon.Warning);
         }
 
         private void btnRename_Click(object sender, EventArgs e)
@@ -173,7 +173,7 @@ namespace DncnetPlugin
                     (anoFile.DncPot.AddIdentSeparators.Count == 1 && (string.IsNullOrEmpty(tbFileName1_2.Text) || string.IsNullOrEmpty(tbFileName2_2.Text))) ||
                     (anoFile.DncPot.AddIdentSeparators.Count >= 2 && (string.IsNullOrEmpty(tbFileName1_3.Text) || string.IsNullOrEmpty(tbFileName2_3.Text) || string.IsNullOrEmpty(tbFileName3_3.Text))))
                 {
-                    MessageBox.Show(Globals.Lang.GetMsg("msg_37", new string[0]), Globals.Lang.GetMsg("warning", new string[0]), MessageBoxButtons.OK, MessageBoxIcon.Warning);
+                    MessageBox.Show(Globals.Lang.GetMsg("msg_37"), Globals.Lang.GetMsg("warning"), MessageBoxButtons.OK, MessageBoxIcon.Warning);
                     return;
                 }
 
@@ -182,19 +182,19 @@ namespace DncnetPlugin
 
                 if (!anoFile.RenameIdentAndSave(GetIdentificationPart(), out errMsg))
                 {
-                    MessageBox.Show(Globals.Lang.GetMsg("msg_25", new string[] { errMsg }), Globals.Lang.GetMsg("warning", new string[0]), MessageBoxButtons.OK, MessageBoxIcon.Warning);
+                    MessageBox.Show(Globals.Lang.GetMsg("msg_25", errMsg), Globals.Lang.GetMsg("warning"), MessageBoxButtons.OK, MessageBoxIcon.Warning);
                     return;
                 }
 
                 // This runs after the pot swap, so the reported name uses the new pot's name. For
                 // example, pot "P1" with parts "A" and "B" joined by "_" gives "P1-A_B".
                 newFileName = string.Format("{0}-{1}", anoFile.DncPot.Name, GetIdentificationPart());
-                MessageBox.Show(Globals.Lang.GetMsg("msg_75", new string[] { newFileName }), Globals.Lang.GetMsg("information", new string[0]), MessageBoxButtons.OK, MessageBoxIcon.Information);
+                MessageBox.Show(Globals.Lang.GetMsg("msg_75", newFileName), Globals.Lang.GetMsg("information"), MessageBoxButtons.OK, MessageBoxIcon.Information);
                 Close();
             }
             else
                 MessageBox.Show(Globals.Lang.GetMsg("msg_30", new string[] { ((Globals.UserLogin.ICAMUsers.Equals(UserType.TRUE)) || (Globals.UserLogin.ICAMUsers.Equals(UserType.AD))) ? string.Format("({0})", Globals.UserLogin.LoggedUserName) : string.Empty }),
-                                Globals.Lang.GetMsg("warning", new string[0]), MessageBoxButtons.OK, MessageBoxIcon.Warning);
+                                Globals.Lang.GetMsg("warning"), MessageBoxButtons.OK, MessageBoxIcon.Warning);
         }
 
         /// <summary>
@@ -218,7 +218,7 @@ namespace DncnetPlugin
                 // goes back to the original name and any pot that was looked up is disposed.
                 if (dncPot == null || Globals.Mdp.GetRightLevel(RightType.Dnc, dncPot.Serveur.Id, dncPot.Name, true) < 2)
                 {
-                    MessageBox.Show(Globals.Lang.GetMsg("msg_57", new string[] { tbPotName.Text }), Globals.Lang.GetMsg("warning", new string[0]), MessageBoxButtons.OK, MessageBoxIcon.Warning);
+                    MessageBox.Show(Globals.Lang.GetMsg("msg_57", tbPotName.Text), Globals.Lang.GetMsg("warning"), MessageBoxButtons.OK, MessageBoxIcon.Warning);
                     tbPotName.Text = potName;
                     if (dncPot != null)
                     {

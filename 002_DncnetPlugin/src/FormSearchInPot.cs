@@ -317,7 +317,7 @@ namespace DncnetPlugin
                  else if (foundFiles.Count == 1)
                      msg = Globals.Lang.GetMsg("msg_134_1");
                  else
-                     msg = Globals.Lang.GetMsg("msg_134_2", new string[] { foundFiles.Count.ToString() });
+                     msg = Globals.Lang.GetMsg("msg_134_2", foundFiles.Count.ToString());
              }
              // After the await this finally runs on the UI thread, so controls are updated
              // directly. inSearchMode is cleared last, so Pots, ClearPots, UpdateTitle and
@@ -341,7 +341,7 @@ namespace DncnetPlugin
             var pot = entry.Value;
             var potKey = entry.Key;
             string potKeyLocal = potKey + "-";
-            string progressMsg = Globals.Lang.GetMsg("msg_135", new string[] { pot.Name });
+            string progressMsg = Globals.Lang.GetMsg("msg_135", pot.Name);
             progress.Report(progressMsg);
             // Tables are loaded only on first use. Identity search needs IsoFilesTable; the other
             // modes check ListIsoFilesObj.
@@ -392,7 +392,7 @@ namespace DncnetPlugin
                     int len = (potKey + "-").Length;
                     if (item.iso.Length >= len)
                     {
-                        progress.Report(progressMsg + " " + Globals.Lang.GetMsg("msg_136", new string[] { item.iso }));
+                        progress.Report(progressMsg + " " + Globals.Lang.GetMsg("msg_136", item.iso));
                         if (SearchTools.FindInIdentLight(item.iso.Substring(len), textToSearch, 
                                                     searchOptions.wholeWord, searchOptions.respectCase))
                         {
@@ -452,7 +452,7 @@ namespace DncnetPlugin
                     if (IsSearchable(pot, filename))
                     {
                         string shortFileName = pot.Driver == "NFS" ? filename : Path.GetFileNameWithoutExtension(filename);
-                        progress.Report(progressMsg + " " +  Globals.Lang.GetMsg("msg_136", new string[] { shortFileName }));
+                        progress.Report(progressMsg + " " +  Globals.Lang.GetMsg("msg_136", shortFileName));
 
                         switch (searchOptions.whereToSearch)
                         {

@@ -274,7 +274,7 @@ namespace DncnetPlugin {
                     // inside the two lines reserved above.
                     posY = localTopPos + (linesPerPage * PrintFont.GetHeight(g));
 
-                    g.DrawString(Lang.GetMsg("msg_63", new string[] { PageCount.ToString() }),
+                    g.DrawString(Lang.GetMsg("msg_63", PageCount.ToString()),
                         PrintFont,
                         Brushes.Black,
                         rightMargin / 2,
@@ -407,20 +407,20 @@ namespace DncnetPlugin {
             #region Verify CompareIso Executable
             try {
                 if (!new FileInfo(compExePath).Exists) {
-                    string msg = Globals.Lang.GetMsg("msg_109", new string[] { compExePath });
+                    string msg = Globals.Lang.GetMsg("msg_109", compExePath);
                     string title = Globals.Lang.GetMsg("msg_108");
                     MessageBox.Show(null, msg, title, MessageBoxButtons.OK);
                     err = true;
                 }
             }
             catch (System.IO.PathTooLongException) {
-                string msg = Globals.Lang.GetMsg("msg_110", new string[] { compExePath });
+                string msg = Globals.Lang.GetMsg("msg_110", compExePath);
                 string title = Globals.Lang.GetMsg("msg_108");
                 MessageBox.Show(null, msg, title, MessageBoxButtons.OK);
                 err = true;
             }
             catch (System.NotSupportedException) {
-                string msg = Globals.Lang.GetMsg("msg_111", new string[] { compExePath });
+                string msg = Globals.Lang.GetMsg("msg_111", compExePath);
                 string title = Globals.Lang.GetMsg("msg_108");
                 MessageBox.Show(null, msg, title, MessageBoxButtons.OK);
                 err = true;
@@ -432,7 +432,7 @@ namespace DncnetPlugin {
                 err = true;
             }
             catch (Exception ex) when (ex is System.Security.SecurityException || ex is UnauthorizedAccessException) {
-                string msg = Globals.Lang.GetMsg("msg_113", new string[] { compExePath });
+                string msg = Globals.Lang.GetMsg("msg_113", compExePath);
                 string title = Globals.Lang.GetMsg("msg_108");
                 MessageBox.Show(null, msg, title, MessageBoxButtons.OK);
                 err = true;

@@ -796,7 +796,7 @@ namespace DncnetPlugin
                 }
                 catch (Exception ex)
                 {
-                    MessageBox.Show(this, Globals.Lang.GetMsg("msg_61", new string[] { ex.Message }), Globals.Lang.GetMsg("error"), MessageBoxButtons.OK, MessageBoxIcon.Error);
+                    MessageBox.Show(this, Globals.Lang.GetMsg("msg_61", ex.Message), Globals.Lang.GetMsg("error"), MessageBoxButtons.OK, MessageBoxIcon.Error);
                 }
             }
         }

@@ -19,7 +19,7 @@ namespace DncnetPlugin
         // ------------------------------------------------------------------------
         private void mnuRemoveDir_Click(object sender, EventArgs e)
         {
-            DialogResult result = MessageBox.Show(this, Globals.Lang.GetMsg("msg_35", new string[] { currentPot.Name }), Globals.Lang.GetMsg("question"), MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2);
+            DialogResult result = MessageBox.Show(this, Globals.Lang.GetMsg("msg_35", currentPot.Name), Globals.Lang.GetMsg("question"), MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2);
             if (result == DialogResult.Yes)
             {
                 try
@@ -35,7 +35,7 @@ namespace DncnetPlugin
                     }
                     else
                     {
-                        MessageBox.Show(this, Globals.Lang.GetMsg("msg_106", new string[] { currentPot.DncPath, stderr }));
+                        MessageBox.Show(this, Globals.Lang.GetMsg("msg_106", currentPot.DncPath, stderr));
                     }
                 }
 
@@ -74,14 +74,14 @@ namespace DncnetPlugin
                             catch (Exception ex)
                             {
                                 isOk = false;
-                                MessageBox.Show(this, Globals.Lang.GetMsg("msg_47", new string[] { iso.FileName, ex.Message }), Globals.Lang.GetMsg("msg_45"), MessageBoxButtons.OK, MessageBoxIcon.Hand);
+                                MessageBox.Show(this, Globals.Lang.GetMsg("msg_47", iso.FileName, ex.Message), Globals.Lang.GetMsg("msg_45"), MessageBoxButtons.OK, MessageBoxIcon.Hand);
                             }
                         }
                         // The success message appears only when every file was copied; each
                         // failure has already shown its own message.
                         if (isOk)
                         {
-                            MessageBox.Show(this, Globals.Lang.GetMsg("msg_53", new string[] { filesNames }), Globals.Lang.GetMsg("mnuFileExport"), MessageBoxButtons.OK, MessageBoxIcon.Information);
+                            MessageBox.Show(this, Globals.Lang.GetMsg("msg_53", filesNames), Globals.Lang.GetMsg("mnuFileExport"), MessageBoxButtons.OK, MessageBoxIcon.Information);
                         }
                     }
                 }
@@ -114,7 +114,7 @@ namespace DncnetPlugin
                         catch (Exception ex)
                         {
                             isOk = false;
-                            MessageBox.Show(this, Globals.Lang.GetMsg("msg_47", new string[] { iso.FileName, ex.Message }), Globals.Lang.GetMsg("msg_45"), MessageBoxButtons.OK, MessageBoxIcon.Hand);
+                            MessageBox.Show(this, Globals.Lang.GetMsg("msg_47", iso.FileName, ex.Message), Globals.Lang.GetMsg("msg_45"), MessageBoxButtons.OK, MessageBoxIcon.Hand);
                         }
                     }
 
@@ -133,7 +133,7 @@ namespace DncnetPlugin
                     File.Move(currentServer.TempDir + @"\JobExport", currentServer.InputDir + @"\JobExport");
                     if (isOk)
                     {
-                        MessageBox.Show(this, Globals.Lang.GetMsg("msg_53", new string[] { filesNames }), Globals.Lang.GetMsg("mnuFileExport"), MessageBoxButtons.OK, MessageBoxIcon.Information);
+                        MessageBox.Show(this, Globals.Lang.GetMsg("msg_53", filesNames), Globals.Lang.GetMsg("mnuFileExport"), MessageBoxButtons.OK, MessageBoxIcon.Information);
                     }
                 }
             }
@@ -155,7 +155,7 @@ namespace DncnetPlugin
                 {
                     if (openFileDlg.ShowDialog() == DialogResult.OK)
                     {
-                        if (MessageBox.Show(this, Globals.Lang.GetMsg("msg_66", new string[] { currentPotFile.FileNameWithoutExt, openFileDlg.SafeFileName }), Globals.Lang.GetMsg("question"), MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2).Equals(DialogResult.Yes))
+                        if (MessageBox.Show(this, Globals.Lang.GetMsg("msg_66", currentPotFile.FileNameWithoutExt, openFileDlg.SafeFileName), Globals.Lang.GetMsg("question"), MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2).Equals(DialogResult.Yes))
                         {
                             var fileHelper = new FileHelper(currentPotFile.DncPot.Serveur);
                             // The chosen disk file overwrites the selected program in place.
@@ -210,7 +210,7 @@ namespace DncnetPlugin
                 RefreshAnonymes();
                 RefreshErreurs();
                 // The count is read after the refresh so it matches the grid.
-                lNbrFiles.Text = Globals.Lang.GetMsg("txt_2", new string[] { dgvIso.Rows.Count.ToString() });
+                lNbrFiles.Text = Globals.Lang.GetMsg("txt_2", dgvIso.Rows.Count.ToString());
             }
         }
 
@@ -230,7 +230,7 @@ namespace DncnetPlugin
                 foreach (PotFile iso in listIso)
                     filesNames = filesNames + iso.FileNameWithoutExt + Environment.NewLine;
 
-                if (MessageBox.Show(this, Globals.Lang.GetMsg("msg_67", new string[] { filesNames }), Globals.Lang.GetMsg("mnuDirTreeSendToNc"), MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2).Equals(DialogResult.Yes))
+                if (MessageBox.Show(this, Globals.Lang.GetMsg("msg_67", filesNames), Globals.Lang.GetMsg("mnuDirTreeSendToNc"), MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2).Equals(DialogResult.Yes))
                 {
                     // Connecte le FTP
                     string ftpResult = string.Empty;
@@ -356,7 +356,7 @@ namespace DncnetPlugin
                     RefreshDoubles();
                     RefreshAnonymes();
                     RefreshErreurs();
-                    lNbrFiles.Text = Globals.Lang.GetMsg("txt_2", new string[] { dgvIso.Rows.Count.ToString() });
+                    lNbrFiles.Text = Globals.Lang.GetMsg("txt_2", dgvIso.Rows.Count.ToString());
                 }
             }
         }
@@ -589,7 +589,7 @@ namespace DncnetPlugin
 
                         using (FormMoveOrCopy dlgConfirm = new FormMoveOrCopy())
                         {
-                            if (dlgConfirm.Show(this, Globals.Lang.GetMsg("msg_32", new string[] { filesNames, nod2.Text }), Globals.Lang.GetMsg("msg_94"), Globals.Lang.GetMsg("btnMove"), Globals.Lang.GetMsg("btnCopy"), Globals.Lang.GetMsg("btnCancel"), Globals.PluginParams.PotToArchiveFileCopy).Equals(DialogResult.OK))
+                            if (dlgConfirm.Show(this, Globals.Lang.GetMsg("msg_32", filesNames, nod2.Text), Globals.Lang.GetMsg("msg_94"), Globals.Lang.GetMsg("btnMove"), Globals.Lang.GetMsg("btnCopy"), Globals.Lang.GetMsg("btnCancel"), Globals.PluginParams.PotToArchiveFileCopy).Equals(DialogResult.OK))
                             {
                                 // The move/copy choice is saved only when it changed, and it
                                 // becomes the default next time.
@@ -606,15 +606,15 @@ namespace DncnetPlugin
                                     // reported.
                                     if (iso.Double)
                                     {
-                                        msg = Globals.Lang.GetMsg("msg_58", new string[] { iso.FileName });
+                                        msg = Globals.Lang.GetMsg("msg_58", iso.FileName);
                                     }
                                     else if (iso.Locked)
                                     {
-                                        msg = Globals.Lang.GetMsg("msg_59", new string[] { iso.FileName });
+                                        msg = Globals.Lang.GetMsg("msg_59", iso.FileName);
                                     }
                                     else if (File.Exists(iso.TempVerrouFilePath))
                                     {
-                                        msg = Globals.Lang.GetMsg("msg_60", new string[] { iso.FileName });
+                                        msg = Globals.Lang.GetMsg("msg_60", iso.FileName);
                                     }
                                     if (string.IsNullOrEmpty(msg))
                                     {
@@ -645,7 +645,7 @@ namespace DncnetPlugin
                         // The user name is added to the message only for non-SSO and dongle
                         // logins.
                         var msgUser = brideRia.Enumerations.UserType.TRUE.Equals(Globals.UserLogin.ICAMUsers) || brideRia.Enumerations.UserType.AD.Equals(Globals.UserLogin.ICAMUsers) ? string.Format("({0})", Globals.UserLogin.LoggedUserName) : string.Empty;
-                        MessageBox.Show(this, Globals.Lang.GetMsg("msg_30", new string[] { msgUser }), Globals.Lang.GetMsg("warning"), MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
+                        MessageBox.Show(this, Globals.Lang.GetMsg("msg_30", msgUser), Globals.Lang.GetMsg("warning"), MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
                     }
                 }
                 else
@@ -823,7 +823,7 @@ namespace DncnetPlugin
                 }
                 else
                 {
-                    MessageBox.Show(Globals.Lang.GetMsg("msg_97", new string[] { currentPotFile.DncPot.Name }), Globals.Lang.GetMsg("warning"), MessageBoxButtons.OK, MessageBoxIcon.Warning);
+                    MessageBox.Show(Globals.Lang.GetMsg("msg_97", currentPotFile.DncPot.Name), Globals.Lang.GetMsg("warning"), MessageBoxButtons.OK, MessageBoxIcon.Warning);
                 }
             }
         }
