@@ -91,7 +91,7 @@ namespace DncnetPlugin
                         // A user name is logged only for Person or Administrator logins; otherwise
                         // an empty name is logged.
                         string loggedUserName = (Globals.UserLogin.ICAMUsers == UserType.TRUE || Globals.UserLogin.ICAMUsers == UserType.AD) ? Globals.UserLogin.LoggedUserName : string.Empty;
-                        this.owner.MsgLog(loggedUserName, "S", 0x10, new string[] { file2.FileNameWithoutExt, Globals.Lang.GetMsg("msg_13") });
+                        this.owner.MsgLog(loggedUserName, "S", 16, file2.FileNameWithoutExt, Globals.Lang.GetMsg("msg_13"));
                     }
                     this.LoadData(currentIndex);
                 }

@@ -112,7 +112,7 @@ namespace DncnetPlugin
                     {
                         // The user name goes into the log only for the ICAM9 and ICAM12 login
                         // types. Otherwise an empty name is logged.
-                        owner.MsgLog(((Globals.UserLogin.ICAMUsers.Equals(UserType.TRUE)) || (Globals.UserLogin.ICAMUsers.Equals(UserType.AD))) ? Globals.UserLogin.LoggedUserName : string.Empty, anoFile.DncPot.Name, 16, new string[] { anoFile.FileNameWithoutExt, Globals.Lang.GetMsg("msg_13") });
+                        owner.MsgLog(((Globals.UserLogin.ICAMUsers.Equals(UserType.TRUE)) || (Globals.UserLogin.ICAMUsers.Equals(UserType.AD))) ? Globals.UserLogin.LoggedUserName : string.Empty, anoFile.DncPot.Name, 16, anoFile.FileNameWithoutExt, Globals.Lang.GetMsg("msg_13"));
                         owner.RefreshAnonymes();
                         Close();
                     }
