@@ -54,23 +54,23 @@ namespace DncnetPlugin
             string key = (string)this.cboPotMachine.Items[this.cboPotMachine.SelectedIndex];
             // An entry can be a MainMachine or a DncPotCommun. Both are turned into a DncPot by
             // name through a Serveur built on their own server.
-            object obj2 = this.objectList[key];
+            object entry = this.objectList[key];
             // The program list is emptied first so programs from the previous store never remain.
             this.cboIdentification.Text = string.Empty;
             this.cboIdentification.Items.Clear();
             MainServeur sourceServeur = null;
             DncPot dncPotByName = null;
-            if (obj2 is MainMachine)
+            if (entry is MainMachine)
             {
-                sourceServeur = (obj2 as MainMachine).Serveur;
+                sourceServeur = (entry as MainMachine).Serveur;
                 Serveur serveur = new Serveur(sourceServeur);
-                dncPotByName = serveur.GetDncPotByName((obj2 as MainMachine).Name);
+                dncPotByName = serveur.GetDncPotByName((entry as MainMachine).Name);
             }
-            else if (obj2 is DncPotCommun)
+            else if (entry is DncPotCommun)
             {
-                sourceServeur = (obj2 as DncPotCommun).Serveur;
+                sourceServeur = (entry as DncPotCommun).Serveur;
                 Serveur serveur2 = new Serveur(sourceServeur);
-                dncPotByName = serveur2.GetDncPotByName((obj2 as DncPotCommun).Name);
+                dncPotByName = serveur2.GetDncPotByName((entry as DncPotCommun).Name);
             }
             // This stays null when the name resolves to no DncPot.
             this.selectedPot = dncPotByName;
@@ -117,8 +117,8 @@ namespace DncnetPlugin
                 if (Globals.UserLogin.ICAMUsers.Equals(UserType.FALSE) || (pair.Value.DncRightLevel >= 0))
                 {
                     // The label is the first DncParams entry if there is one, otherwise the Name.
-                    string str2 = (pair.Value.DncParams.Count<string>() > 0) ? pair.Value.DncParams[0] : pair.Value.Name;
-                    this.objectList.Add(this.UniqueLabel(str2), pair.Value);
+                    string label = (pair.Value.DncParams.Count<string>() > 0) ? pair.Value.DncParams[0] : pair.Value.Name;
+                    this.objectList.Add(this.UniqueLabel(label), pair.Value);
                 }
             }
             foreach (MainAtelier atelier in serveur.AtelierList)
@@ -127,16 +127,16 @@ namespace DncnetPlugin
                 {
                     if (Globals.UserLogin.ICAMUsers.Equals(UserType.FALSE) || (machine.DncRightLevel >= 0))
                     {
-                        string str3 = (machine.DncParams.Count<string>() > 0) ? machine.DncParams[0] : machine.Name;
-                        this.objectList.Add(this.UniqueLabel(str3), machine);
+                        string label = (machine.DncParams.Count<string>() > 0) ? machine.DncParams[0] : machine.Name;
+                        this.objectList.Add(this.UniqueLabel(label), machine);
                     }
                 }
             }
             this.cboPotMachine.Text = string.Empty;
             this.cboPotMachine.Items.Clear();
-            foreach (KeyValuePair<string, object> pair2 in this.objectList)
+            foreach (KeyValuePair<string, object> entry in this.objectList)
             {
-                this.cboPotMachine.Items.Add(pair2.Key);
+                this.cboPotMachine.Items.Add(entry.Key);
             }
             if (this.cboPotMachine.Items.Count > 0)
             {
@@ -170,9 +170,9 @@ namespace DncnetPlugin
             found = false;
             if (this.ActPotFile.DncPot.DncParams[3].Equals("4"))
             {
-                foreach (object obj2 in this.cboIdentification.Items)
+                foreach (object item in this.cboIdentification.Items)
                 {
-                    if (((string)obj2).Equals(this.ActPotFile.FileName))
+                    if (((string)item).Equals(this.ActPotFile.FileName))
                     {
                         found = true;
                         break;
@@ -190,25 +190,25 @@ namespace DncnetPlugin
         private int GetPotFileIndex()
         {
             int index = 0;
-            bool flag = false;
-            string str = string.Empty;
+            bool found = false;
+            string potName = string.Empty;
             try
             {
                 if (this.ActPotFile.DncPot.DncParams[3].Equals("4"))
                 {
                     // Uses the text before the first '-', so "M12-P100" gives "M12".
-                    str = this.ActPotFile.FileName.Split("-".ToCharArray(), 2)[0];
+                    potName = this.ActPotFile.FileName.Split("-".ToCharArray(), 2)[0];
                 }
                 else
                 {
-                    str = this.ActPotFile.DncPot.Name;
+                    potName = this.ActPotFile.DncPot.Name;
                 }
-                foreach (object obj2 in this.cboPotMachine.Items)
+                foreach (object item in this.cboPotMachine.Items)
                 {
                     // Only the first space-separated word of each label is compared.
-                    if (((string)obj2).Split(" ".ToCharArray(), 2)[0].Equals(str))
+                    if (((string)item).Split(" ".ToCharArray(), 2)[0].Equals(potName))
                     {
-                        flag = true;
+                        found = true;
                         break;
                     }
                     index++;
@@ -216,9 +216,9 @@ namespace DncnetPlugin
             }
             catch
             {
-                flag = false;
+                found = false;
             }
-            if (!flag)
+            if (!found)
             {
                 return 0;
             }
@@ -339,14 +339,14 @@ namespace DncnetPlugin
             {
                 this.cboServer.Items.Add(serveur2);
             }
-            foreach (object obj2 in this.cboServer.Items)
+            foreach (object item in this.cboServer.Items)
             {
                 // Matching is by Name. Setting SelectedItem fills the store list through
                 // cboServer_SelectedIndexChanged. With no match, nothing is selected and the other
                 // lists stay empty.
-                if (((MainServeur)obj2).Name.Equals(this.ActServer.Name))
+                if (((MainServeur)item).Name.Equals(this.ActServer.Name))
                 {
-                    this.cboServer.SelectedItem = obj2;
+                    this.cboServer.SelectedItem = item;
                     break;
                 }
             }

@@ -45,32 +45,32 @@ namespace DncnetPlugin
                 // An existing folder gets msg_34 and nothing is sent.
                 if (!Directory.Exists(this.PotPath + @"\" + this.txtDirName.Text))
                 {
-                    bool flag = false;
-                    string str = string.Empty;
+                    bool created = false;
+                    string reply = string.Empty;
                     List<string> list = new List<string> {
                         this.PotPath + @"\" + this.txtDirName.Text
                     };
                     // The command is "MKDIR%\t" followed by the paths joined with "%\t". The name
                     // pattern excludes braces, so string.Format cannot throw here.
-                    flag = Globals.SrvComm.SendCommand(syreTix.DbName.IcamNet, "%CLIENTCOMMAND", string.Format("MKDIR%\t" + string.Join("%\t", list), new object[0]), out str);
-                    if (flag)
+                    created = Globals.SrvComm.SendCommand(syreTix.DbName.IcamNet, "%CLIENTCOMMAND", string.Format("MKDIR%\t" + string.Join("%\t", list), new object[0]), out reply);
+                    if (created)
                     {
                         list.Clear();
                         list.Add(this.PotPath + @"\" + this.txtDirName.Text + @"\DOC");
                         // Each subfolder is requested only if the previous request succeeded. A
                         // later failure leaves the folders already made in place.
-                        flag = Globals.SrvComm.SendCommand(syreTix.DbName.IcamNet, "%CLIENTCOMMAND", string.Format("MKDIR%\t" + string.Join("%\t", list), new object[0]), out str);
+                        created = Globals.SrvComm.SendCommand(syreTix.DbName.IcamNet, "%CLIENTCOMMAND", string.Format("MKDIR%\t" + string.Join("%\t", list), new object[0]), out reply);
                     }
-                    if (flag)
+                    if (created)
                     {
                         list.Clear();
                         list.Add(this.PotPath + @"\" + this.txtDirName.Text + @"\IMG");
-                        flag = Globals.SrvComm.SendCommand(syreTix.DbName.IcamNet, "%CLIENTCOMMAND", string.Format("MKDIR%\t" + string.Join("%\t", list), new object[0]), out str);
+                        created = Globals.SrvComm.SendCommand(syreTix.DbName.IcamNet, "%CLIENTCOMMAND", string.Format("MKDIR%\t" + string.Join("%\t", list), new object[0]), out reply);
                     }
-                    if (!flag)
+                    if (!created)
                     {
-                        // str holds the reply of the last request that was sent.
-                        MessageBox.Show(this, Globals.Lang.GetMsg("msg_88", this.PotPath + @"\" + this.txtDirName.Text, str));
+                        // reply is the answer to the last request that was sent.
+                        MessageBox.Show(this, Globals.Lang.GetMsg("msg_88", this.PotPath + @"\" + this.txtDirName.Text, reply));
                         this.DialogResult = DialogResult.None;
                     }
                     else

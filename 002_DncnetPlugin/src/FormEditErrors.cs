@@ -71,21 +71,21 @@ namespace DncnetPlugin
         {
             if (Globals.Mdp.GetRightLevel(RightType.Dnc, this.serverId, string.Empty, true) >= 1)
             {
-                string str;
+                string errMsg;
                 // The index is taken before deletion. LoadData clamps it, so deleting the last
                 // rows selects the new last row.
                 int currentIndex = this.GetCurrentIndex();
                 List<ErrFile> selectedFiles = this.GetSelectedFiles();
-                string str2 = string.Join(Environment.NewLine, (from f in selectedFiles select f.FileName).ToArray<string>());
-                if (MessageBox.Show(Globals.Lang.GetMsg((selectedFiles.Count > 1) ? "msg_3" : "msg_0", new string[]{str2}), Globals.Lang.GetMsg("question"), MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button2) == DialogResult.Yes)
+                string fileNames = string.Join(Environment.NewLine, (from f in selectedFiles select f.FileName).ToArray<string>());
+                if (MessageBox.Show(Globals.Lang.GetMsg((selectedFiles.Count > 1) ? "msg_3" : "msg_0", fileNames), Globals.Lang.GetMsg("question"), MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button2) == DialogResult.Yes)
                 {
                     // Deletion stops at the first failure. Files deleted before that stay deleted
                     // and logged, and the list is still reloaded.
                     foreach (ErrFile file2 in selectedFiles)
                     {
-                        if (!file2.Delete(out str))
+                        if (!file2.Delete(out errMsg))
                         {
-                            MessageBox.Show(Globals.Lang.GetMsg("msg_21", file2.FileName, str), Globals.Lang.GetMsg("warning"), MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
+                            MessageBox.Show(Globals.Lang.GetMsg("msg_21", file2.FileName, errMsg), Globals.Lang.GetMsg("warning"), MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
                             break;
                         }
                         // A user name is logged only for Person or Administrator logins; otherwise
@@ -98,8 +98,8 @@ namespace DncnetPlugin
             }
             else
             {
-                string str3 = (Globals.UserLogin.ICAMUsers == UserType.TRUE || Globals.UserLogin.ICAMUsers == UserType.AD) ? string.Format("({0})", Globals.UserLogin.LoggedUserName) : string.Empty;
-                MessageBox.Show(Globals.Lang.GetMsg("msg_30", str3), Globals.Lang.GetMsg("warning"), MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
+                string userName = (Globals.UserLogin.ICAMUsers == UserType.TRUE || Globals.UserLogin.ICAMUsers == UserType.AD) ? string.Format("({0})", Globals.UserLogin.LoggedUserName) : string.Empty;
+                MessageBox.Show(Globals.Lang.GetMsg("msg_30", userName), Globals.Lang.GetMsg("warning"), MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
             }
         }
 
@@ -185,19 +185,19 @@ namespace DncnetPlugin
 
         private void Edit()
         {
-            string str;
+            string errMsg;
             if (Globals.Mdp.GetRightLevel(RightType.Dnc, this.serverId, string.Empty, true) >= 1)
             {
-                if ((this.currentErrFile != null) && !this.currentErrFile.Edit(out str))
+                if ((this.currentErrFile != null) && !this.currentErrFile.Edit(out errMsg))
                 {
-                    MessageBox.Show(Globals.Lang.GetMsg("msg_26", str), Globals.Lang.GetMsg("warning"), MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
+                    MessageBox.Show(Globals.Lang.GetMsg("msg_26", errMsg), Globals.Lang.GetMsg("warning"), MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
                 }
                 this.Init();
             }
             else
             {
-                string str2 = (Globals.UserLogin.ICAMUsers == UserType.TRUE || Globals.UserLogin.ICAMUsers == UserType.AD) ? string.Format("({0})", Globals.UserLogin.LoggedUserName) : string.Empty;
-                MessageBox.Show(Globals.Lang.GetMsg("msg_30", str2), Globals.Lang.GetMsg("warning"), MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
+                string userName = (Globals.UserLogin.ICAMUsers == UserType.TRUE || Globals.UserLogin.ICAMUsers == UserType.AD) ? string.Format("({0})", Globals.UserLogin.LoggedUserName) : string.Empty;
+                MessageBox.Show(Globals.Lang.GetMsg("msg_30", userName), Globals.Lang.GetMsg("warning"), MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
             }
         }
 

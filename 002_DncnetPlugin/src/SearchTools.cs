@@ -192,11 +192,11 @@ namespace DncnetPlugin
 		{
 			if (index > -1)
 			{
-				bool flag = index == 0;
-				bool flag2 = index + searchedString.Length == text.Length;
-				bool flag3 = flag || !char.IsLetterOrDigit(text[index - 1]);
-				bool flag4 = flag2 || !char.IsLetterOrDigit(text[index + searchedString.Length]);
-				return flag3 && flag4;
+				bool atStart = index == 0;
+				bool atEnd = index + searchedString.Length == text.Length;
+				bool separatedBefore = atStart || !char.IsLetterOrDigit(text[index - 1]);
+				bool separatedAfter = atEnd || !char.IsLetterOrDigit(text[index + searchedString.Length]);
+				return separatedBefore && separatedAfter;
 			}
 			return false;
 		}
