@@ -231,43 +231,43 @@ namespace DncnetPlugin
 			{
 				fImgFiles = new Dictionary<string, ImgFile>();
 			}
-			string text = fDncPot.IsArchiveDir ? fDncPot.RootName : fDncPot.Name;
-			string text2;
+			string potName = fDncPot.IsArchiveDir ? fDncPot.RootName : fDncPot.Name;
+			string fileName;
 			if (IsInSubPool)
 			{
-				text2 = Path.GetFileName(fFileName);
+				fileName = Path.GetFileName(fFileName);
 			}
 			else
 			{
-				text2 = fFileName;
+				fileName = fFileName;
 			}
 			// A pool prefix is stripped from the short name: in pool "P1", "P1-0042.dnc" gives
 			// "0042". The test uses the file name but the removal uses the name without extension,
 			// which is the same prefix.
-			if (text2.StartsWith(text + "-"))
+			if (fileName.StartsWith(potName + "-"))
 			{
-				fAbsoluteFileName = fFileNameWithoutExt.Remove(0, (text + "-").Length);
+				fAbsoluteFileName = fFileNameWithoutExt.Remove(0, (potName + "-").Length);
 			}
 			else
 			{
 				fAbsoluteFileName = fFileNameWithoutExt;
 			}
-			string text3;
+			string subFolderPrefix;
 			if (IsInSubPool)
 			{
-				text3 = this.fSubFolder + "\\";
+				subFolderPrefix = this.fSubFolder + "\\";
 			}
 			else
 			{
-				text3 = "";
+				subFolderPrefix = "";
 			}
-			fNoteFilePath = fDncPot.GetNoteFilePath(text3 + fFileNameWithoutExt);
-			fPotVerrouFilePath = fDncPot.DncPath + "\\" + text3 + fFileNameWithoutExt + fDncPot.Serveur.ExtEdt;
+			fNoteFilePath = fDncPot.GetNoteFilePath(subFolderPrefix + fFileNameWithoutExt);
+			fPotVerrouFilePath = fDncPot.DncPath + "\\" + subFolderPrefix + fFileNameWithoutExt + fDncPot.Serveur.ExtEdt;
 			// On the NFS driver, duplicate and temporary copies carry the pool name as a prefix,
 			// so two pools holding the same program name do not collide in the shared directories.
-			string text4 = fDncPot.Driver.Equals("NFS") ? (text + "-") : string.Empty;
-			fDoubleFilePath = fDncPot.Serveur.DoubleDir + "\\" + text3 + text4 + fFileNameWithoutExt + fDncPot.Serveur.ExtDnc;
-			fTempVerrouFilePath = fDncPot.Serveur.TempDir + "\\" + text3 + text4 + fFileNameWithoutExt + fDncPot.Serveur.ExtEdt;
+			string nfsPrefix = fDncPot.Driver.Equals("NFS") ? (potName + "-") : string.Empty;
+			fDoubleFilePath = fDncPot.Serveur.DoubleDir + "\\" + subFolderPrefix + nfsPrefix + fFileNameWithoutExt + fDncPot.Serveur.ExtDnc;
+			fTempVerrouFilePath = fDncPot.Serveur.TempDir + "\\" + subFolderPrefix + nfsPrefix + fFileNameWithoutExt + fDncPot.Serveur.ExtEdt;
 			Refresh();
 		}
 
@@ -317,20 +317,20 @@ namespace DncnetPlugin
 					if (File.Exists(Globals.PluginParams.EditExePath))
 					{
 						CopyToTemp();
-						string text = fDncPot.DncPath + "\\SynchroParam.txt";
-						if (!File.Exists(text))
+						string synchroPath = fDncPot.DncPath + "\\SynchroParam.txt";
+						if (!File.Exists(synchroPath))
 						{
-							text = "";
+							synchroPath = "";
 						}
-						string text2 = fDncPot.DncPath + "\\EdtSplit.ini";
-						if (!File.Exists(text2))
+						string splitIniPath = fDncPot.DncPath + "\\EdtSplit.ini";
+						if (!File.Exists(splitIniPath))
 						{
-							text2 = "";
+							splitIniPath = "";
 						}
-						string text3 = readOnly ? " -ROmode true " : string.Empty;
+						string readOnlyOption = readOnly ? " -ROmode true " : string.Empty;
 						// A return code below 1 counts as a cancelled or failed launch, and the
 						// temporary copy is removed so the file no longer reads as in use.
-						if (syreTix.Utils.Shell(Globals.PluginParams.EditExePath, "\"" + fTempVerrouFilePath + "\" -renumtemplate " + fDncPot.Name + " -synchro \"" + text + "\" -splitini \"" + text2 + "\"" + text3 + " -DncNetCall true -dncInputDir \"" + fDncPot.Serveur.InputDir + "\" -dncInputExt ") < 1)
+						if (syreTix.Utils.Shell(Globals.PluginParams.EditExePath, "\"" + fTempVerrouFilePath + "\" -renumtemplate " + fDncPot.Name + " -synchro \"" + synchroPath + "\" -splitini \"" + splitIniPath + "\"" + readOnlyOption + " -DncNetCall true -dncInputDir \"" + fDncPot.Serveur.InputDir + "\" -dncInputExt ") < 1)
 						{
 							File.Delete(fTempVerrouFilePath);
 							return false;
@@ -346,21 +346,21 @@ namespace DncnetPlugin
 					errMsg = Globals.Lang.GetMsg("msg_24", Globals.PluginParams.EditExePath);
 					return false;
 				}
-				string text4 = fDncPot.Serveur.BinDir + "\\Dncnet_Edit.exe";
-				if (File.Exists(text4))
+				string editorPath = fDncPot.Serveur.BinDir + "\\Dncnet_Edit.exe";
+				if (File.Exists(editorPath))
 				{
 					CopyToTemp();
-					string text5 = this.DncPot.Driver.Equals("NFS") ? (this.DncPot.Name + "-" + fFileNameWithoutExt) : fFileNameWithoutExt;
+					string identName = this.DncPot.Driver.Equals("NFS") ? (this.DncPot.Name + "-" + fFileNameWithoutExt) : fFileNameWithoutExt;
 					// This editor's result is tested against -1 only, unlike the configured editor
 					// above, which fails on anything below 1.
-					int num = syreTix.Utils.Shell(text4, "\"" + fTempVerrouFilePath + "\" \"" + text5 + "\" " + fDncPot.Serveur.ExtEdt + " " + fDncPot.Serveur.InputDir);
-					if (num != -1 && fDncPot.DncParams[3].Equals("4"))
+					int processResult = syreTix.Utils.Shell(editorPath, "\"" + fTempVerrouFilePath + "\" \"" + identName + "\" " + fDncPot.Serveur.ExtEdt + " " + fDncPot.Serveur.InputDir);
+					if (processResult != -1 && fDncPot.DncParams[3].Equals("4"))
 					{
 						fDncPot.Serveur.TrashFile(fFilePath, DateTime.Now, out errMsg);
 					}
-					return num != -1;
+					return processResult != -1;
 				}
-				errMsg = Globals.Lang.GetMsg("msg_23", text4);
+				errMsg = Globals.Lang.GetMsg("msg_23", editorPath);
 				return false;
 			}
 			catch (Exception ex)
@@ -404,18 +404,18 @@ namespace DncnetPlugin
 							errMsg = GetErrorMsgForCauseNotEditable(causeNotEditable);
 							return false;
 						}
-						string text = fDncPot.DncPath + "\\SynchroParam.txt";
-						if (!File.Exists(text))
+						string synchroPath = fDncPot.DncPath + "\\SynchroParam.txt";
+						if (!File.Exists(synchroPath))
 						{
-							text = "";
+							synchroPath = "";
 						}
-						string text2 = fDncPot.DncPath + "\\EdtSplit.ini";
-						if (!File.Exists(text2))
+						string splitIniPath = fDncPot.DncPath + "\\EdtSplit.ini";
+						if (!File.Exists(splitIniPath))
 						{
-							text2 = "";
+							splitIniPath = "";
 						}
-						string text3 = readOnly ? " -ROmode true " : string.Empty;
-						if (syreTix.Utils.Shell(Globals.PluginParams.EditExePath, "\"" + fTempVerrouFilePath + "\" -renumtemplate " + fDncPot.Name + " -synchro \"" + text + "\" -splitini \"" + text2 + "\"" + text3 + " -DncNetCall true -dncInputDir \"" + fDncPot.Serveur.InputDir + "\" -dncInputExt ") < 1)
+						string readOnlyOption = readOnly ? " -ROmode true " : string.Empty;
+						if (syreTix.Utils.Shell(Globals.PluginParams.EditExePath, "\"" + fTempVerrouFilePath + "\" -renumtemplate " + fDncPot.Name + " -synchro \"" + synchroPath + "\" -splitini \"" + splitIniPath + "\"" + readOnlyOption + " -DncNetCall true -dncInputDir \"" + fDncPot.Serveur.InputDir + "\" -dncInputExt ") < 1)
 						{
 							File.Delete(fTempVerrouFilePath);
 							return false;
@@ -430,8 +430,8 @@ namespace DncnetPlugin
 					errMsg = Globals.Lang.GetMsg("msg_10", errMsg);
 					return false;
 				}
-				string text4 = fDncPot.Serveur.BinDir + "\\Dncnet_Edit.exe";
-				if (File.Exists(text4))
+				string editorPath = fDncPot.Serveur.BinDir + "\\Dncnet_Edit.exe";
+				if (File.Exists(editorPath))
 				{
 					try
 					{
@@ -447,15 +447,15 @@ namespace DncnetPlugin
 						errMsg = GetErrorMsgForCauseNotEditable(causeNotEditable);
 						return false;
 					}
-					string text5 = this.DncPot.Driver.Equals("NFS") ? (this.DncPot.Name + "-" + fFileNameWithoutExt) : fFileNameWithoutExt;
-					int num = syreTix.Utils.Shell(text4, "\"" + fTempVerrouFilePath + "\" \"" + text5 + "\" " + fDncPot.Serveur.ExtEdt + " " + fDncPot.Serveur.InputDir);
-					if (num != -1 && fDncPot.DncParams[3].Equals("4"))
+					string identName = this.DncPot.Driver.Equals("NFS") ? (this.DncPot.Name + "-" + fFileNameWithoutExt) : fFileNameWithoutExt;
+					int processResult = syreTix.Utils.Shell(editorPath, "\"" + fTempVerrouFilePath + "\" \"" + identName + "\" " + fDncPot.Serveur.ExtEdt + " " + fDncPot.Serveur.InputDir);
+					if (processResult != -1 && fDncPot.DncParams[3].Equals("4"))
 					{
 						fDncPot.Serveur.TrashFile(fFilePath, DateTime.Now, out errMsg);
 					}
-					return num != -1;
+					return processResult != -1;
 				}
-				errMsg = Globals.Lang.GetMsg("msg_23", text4);
+				errMsg = Globals.Lang.GetMsg("msg_23", editorPath);
 				errMsg = Globals.Lang.GetMsg("msg_10", errMsg);
 				return false;
 			}
@@ -474,20 +474,20 @@ namespace DncnetPlugin
 		private CauseNotEditable IsFileEditable()
 		{
 			CauseNotEditable result = CauseNotEditable.NONE;
-			bool flag = File.Exists(PotVerrouFilePath);
-			bool flag2 = File.Exists(TempVerrouFilePath) || File.Exists(fDoubleFilePath);
-			bool flag3 = IsFileInExclusifAccess(FilePath);
-			if (flag || flag2 || flag3)
+			bool lockedInPot = File.Exists(PotVerrouFilePath);
+			bool inUseOrDouble = File.Exists(TempVerrouFilePath) || File.Exists(fDoubleFilePath);
+			bool inExclusiveAccess = IsFileInExclusifAccess(FilePath);
+			if (lockedInPot || inUseOrDouble || inExclusiveAccess)
 			{
-				if (flag3)
+				if (inExclusiveAccess)
 				{
 					result = CauseNotEditable.CAUSE_LOCKED_IDENTIFICATION;
 				}
-				else if (flag && flag2)
+				else if (lockedInPot && inUseOrDouble)
 				{
 					result = CauseNotEditable.CAUSE_LOCKED_IDENTIFICATION;
 				}
-				else if (flag)
+				else if (lockedInPot)
 				{
 					result = CauseNotEditable.CAUSE_LOCKED_IDENTIFICATION;
 				}
@@ -568,18 +568,18 @@ namespace DncnetPlugin
 				{
 					if (File.Exists(Globals.PluginParams.EditExePath))
 					{
-						string text = fDncPot.DncPath + "\\SynchroParam.txt";
-						if (!File.Exists(text))
+						string synchroPath = fDncPot.DncPath + "\\SynchroParam.txt";
+						if (!File.Exists(synchroPath))
 						{
-							text = "";
+							synchroPath = "";
 						}
-						string text2 = fDncPot.DncPath + "\\EdtSplit.ini";
-						if (!File.Exists(text2))
+						string splitIniPath = fDncPot.DncPath + "\\EdtSplit.ini";
+						if (!File.Exists(splitIniPath))
 						{
-							text2 = "";
+							splitIniPath = "";
 						}
-						string text3 = readOnly ? " -ROmode true " : string.Empty;
-						if (syreTix.Utils.Shell(Globals.PluginParams.EditExePath, "\"" + fFilePath + "\" -renumtemplate " + fDncPot.Name + " -synchro \"" + text + "\" -splitini \"" + text2 + "\"" + text3) < 1)
+						string readOnlyOption = readOnly ? " -ROmode true " : string.Empty;
+						if (syreTix.Utils.Shell(Globals.PluginParams.EditExePath, "\"" + fFilePath + "\" -renumtemplate " + fDncPot.Name + " -synchro \"" + synchroPath + "\" -splitini \"" + splitIniPath + "\"" + readOnlyOption) < 1)
 						{
 							return false;
 						}
