@@ -112,12 +112,12 @@ namespace DncnetPlugin
             this.objectList.Clear();
             // Users of type ICAM see every entry. Others see only entries whose DncRightLevel is 0
             // or more.
-            foreach (KeyValuePair<string, DncPotCommun> pair in serveur.PotsCommuns.ToList<KeyValuePair<string, DncPotCommun>>())
+            foreach (KeyValuePair<string, DncPotCommun> pair in serveur.PotsCommuns.ToList())
             {
                 if (Globals.UserLogin.ICAMUsers.Equals(UserType.FALSE) || (pair.Value.DncRightLevel >= 0))
                 {
                     // The label is the first DncParams entry if there is one, otherwise the Name.
-                    string label = (pair.Value.DncParams.Count<string>() > 0) ? pair.Value.DncParams[0] : pair.Value.Name;
+                    string label = (pair.Value.DncParams.Count() > 0) ? pair.Value.DncParams[0] : pair.Value.Name;
                     this.objectList.Add(this.UniqueLabel(label), pair.Value);
                 }
             }
@@ -127,7 +127,7 @@ namespace DncnetPlugin
                 {
                     if (Globals.UserLogin.ICAMUsers.Equals(UserType.FALSE) || (machine.DncRightLevel >= 0))
                     {
-                        string label = (machine.DncParams.Count<string>() > 0) ? machine.DncParams[0] : machine.Name;
+                        string label = (machine.DncParams.Count() > 0) ? machine.DncParams[0] : machine.Name;
                         this.objectList.Add(this.UniqueLabel(label), machine);
                     }
                 }

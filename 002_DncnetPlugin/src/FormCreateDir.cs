@@ -52,20 +52,20 @@ namespace DncnetPlugin
                     };
                     // The command is "MKDIR%\t" followed by the paths joined with "%\t". The name
                     // pattern excludes braces, so string.Format cannot throw here.
-                    created = Globals.SrvComm.SendCommand(syreTix.DbName.IcamNet, "%CLIENTCOMMAND", string.Format("MKDIR%\t" + string.Join("%\t", list), new object[0]), out reply);
+                    created = Globals.SrvComm.SendCommand(syreTix.DbName.IcamNet, "%CLIENTCOMMAND", string.Format("MKDIR%\t" + string.Join("%\t", list)), out reply);
                     if (created)
                     {
                         list.Clear();
                         list.Add(this.PotPath + @"\" + this.txtDirName.Text + @"\DOC");
                         // Each subfolder is requested only if the previous request succeeded. A
                         // later failure leaves the folders already made in place.
-                        created = Globals.SrvComm.SendCommand(syreTix.DbName.IcamNet, "%CLIENTCOMMAND", string.Format("MKDIR%\t" + string.Join("%\t", list), new object[0]), out reply);
+                        created = Globals.SrvComm.SendCommand(syreTix.DbName.IcamNet, "%CLIENTCOMMAND", string.Format("MKDIR%\t" + string.Join("%\t", list)), out reply);
                     }
                     if (created)
                     {
                         list.Clear();
                         list.Add(this.PotPath + @"\" + this.txtDirName.Text + @"\IMG");
-                        created = Globals.SrvComm.SendCommand(syreTix.DbName.IcamNet, "%CLIENTCOMMAND", string.Format("MKDIR%\t" + string.Join("%\t", list), new object[0]), out reply);
+                        created = Globals.SrvComm.SendCommand(syreTix.DbName.IcamNet, "%CLIENTCOMMAND", string.Format("MKDIR%\t" + string.Join("%\t", list)), out reply);
                     }
                     if (!created)
                     {

@@ -76,7 +76,7 @@ namespace DncnetPlugin
                 // rows selects the new last row.
                 int currentIndex = this.GetCurrentIndex();
                 List<ErrFile> selectedFiles = this.GetSelectedFiles();
-                string fileNames = string.Join(Environment.NewLine, (from f in selectedFiles select f.FileName).ToArray<string>());
+                string fileNames = string.Join(Environment.NewLine, (from f in selectedFiles select f.FileName).ToArray());
                 if (MessageBox.Show(Globals.Lang.GetMsg((selectedFiles.Count > 1) ? "msg_3" : "msg_0", fileNames), Globals.Lang.GetMsg("question"), MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button2) == DialogResult.Yes)
                 {
                     // Deletion stops at the first failure. Files deleted before that stay deleted
