@@ -195,14 +195,14 @@ namespace brideRia
                                 // DncRight and MdeRight have -1 as their lowest right and every
                                 // other feature has 0. The same rule is repeated for the feature
                                 // list below, so both places must change together.
-                                int temp = (kvpFeature.Value.Feature.Equals("DncRight") || kvpFeature.Value.Feature.Equals("MdeRight")) ? -1 : 0;
+                                int lowestRight = (kvpFeature.Value.Feature.Equals("DncRight") || kvpFeature.Value.Feature.Equals("MdeRight")) ? -1 : 0;
                                 // The lowest right is offered only when the group does not already
                                 // have it. For example, a group holding 2 on a feature whose
                                 // lowest right is 0 gets "0: ..." first, then every listed right
                                 // except 2.
-                                if (intDroitId_Tmp != temp)
+                                if (intDroitId_Tmp != lowestRight)
                                 {
-                                    intDroitId = temp;
+                                    intDroitId = lowestRight;
                                     // This entry always uses the "_0" description text, even when
                                     // its value is -1.
                                     strDroitDescription = Globals.Lang.GetMsg("FeatureRightDescription_0");
@@ -255,10 +255,10 @@ namespace brideRia
                                 // This uses the same lowest-right rule as the group branch above
                                 // (-1 for DncRight and MdeRight, 0 otherwise). Here the tag's last
                                 // field is the group name from the loop, not a selection.
-                                int temp = (strSelectedFeature.Equals("DncRight") || strSelectedFeature.Equals("MdeRight")) ? -1 : 0;
-                                if (intDroitId_Tmp != temp)
+                                int lowestRight = (strSelectedFeature.Equals("DncRight") || strSelectedFeature.Equals("MdeRight")) ? -1 : 0;
+                                if (intDroitId_Tmp != lowestRight)
                                 {
-                                    intDroitId = temp;
+                                    intDroitId = lowestRight;
                                     strDroitDescription = Globals.Lang.GetMsg("FeatureRightDescription_0");
                                     ToolStripItem itemRight = trsMnuGroup.DropDownItems.Add(intDroitId.ToString() + ": " + strDroitDescription);
                                     itemRight.Tag = COMMAND_TYPE_CHANGE_RIGHT +
