@@ -1064,7 +1064,6 @@ namespace brideRia
 		private void SaveConfiguration()
 		{
 			XmlSerializer xmlSerializer = new XmlSerializer(typeof(List<HierarchicalItemNode>));
-			new List<HierarchicalItemNode>();
 			List<HierarchicalItemNode> list = new List<HierarchicalItemNode>();
 			foreach (TreeNode node in fEntrepriseNode.Nodes)
 			{
