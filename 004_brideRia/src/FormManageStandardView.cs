@@ -403,20 +403,20 @@ namespace brideRia
 				}
 				}
 			}
-			int num = 1;
+			int serverPosition = 1;
 			string msgChanges = string.Empty;
 			foreach (ServerAtelierMachineModel root in TlvServerAtelierMachine.Objects)
 			{
 				int serveurID = root.Node.ID;
 				currentServeur = fEntreprise.ServeurList.Where((MainServeur srv) => srv.ServeurID == serveurID).FirstOrDefault();
 				parentNode = null;
-				if (GetNodeChanges(root.Node, currentServeur.Name, num, previewMode, out msgChanges))
+				if (GetNodeChanges(root.Node, currentServeur.Name, serverPosition, previewMode, out msgChanges))
 				{
 					text += msgChanges;
 				}
 				if (root.ChildCount > 0)
 				{
-					int num2 = 1;
+					int atelierPosition = 1;
 					foreach (ServerAtelierMachineModel child in root.Children)
 					{
 						string atelierName = child.Node.Name;
@@ -427,18 +427,18 @@ namespace brideRia
 						parentNode = child.Parent;
 						if (currentAtelier == null)
 						{
-							if (GetNodeChanges(child.Node, child.Name, num2, previewMode, out msgChanges))
+							if (GetNodeChanges(child.Node, child.Name, atelierPosition, previewMode, out msgChanges))
 							{
 								text += msgChanges;
 							}
 						}
-						else if (GetNodeChanges(child.Node, currentAtelier.Name, num2, previewMode, out msgChanges))
+						else if (GetNodeChanges(child.Node, currentAtelier.Name, atelierPosition, previewMode, out msgChanges))
 						{
 							text += msgChanges;
 						}
 						if (child.ChildCount > 0)
 						{
-							int num3 = 1;
+							int machinePosition = 1;
 							foreach (ServerAtelierMachineModel child2 in child.Children)
 							{
 								string machineName = child2.Node.Name;
@@ -451,17 +451,17 @@ namespace brideRia
 									child2.Node.ID = currentMachine.MachineID;
 								}
 								parentNode = child2.Parent;
-								if (GetNodeChanges(child2.Node, child2.Name, num3, previewMode, out msgChanges))
+								if (GetNodeChanges(child2.Node, child2.Name, machinePosition, previewMode, out msgChanges))
 								{
 									text += msgChanges;
 								}
-								num3++;
+								machinePosition++;
 							}
 						}
-						num2++;
+						atelierPosition++;
 					}
 				}
-				num++;
+				serverPosition++;
 			}
 			return text;
 		}
@@ -973,15 +973,15 @@ namespace brideRia
 		private void ReadFromDncnetIni()
 		{
 			List<HierarchicalItemNode> list = new List<HierarchicalItemNode>();
-			int num = 1;
+			int serverPosition = 1;
 			fHierarchicalItemNodeList.Clear();
 			foreach (MainServeur serveur in fEntreprise.ServeurList)
 			{
 				DncnetInit dncnetInit = serveur.DncnetInit;
-				HierarchicalItemNode fHierarchicalItemNode = new HierarchicalItemNode(0, serveur.ServeurID, serveur.Name, num, string.Empty, string.Empty, 0);
+				HierarchicalItemNode fHierarchicalItemNode = new HierarchicalItemNode(0, serveur.ServeurID, serveur.Name, serverPosition, string.Empty, string.Empty, 0);
 				list.Add(fHierarchicalItemNode);
 				fHierarchicalItemNodeList.Add(fHierarchicalItemNode);
-				num++;
+				serverPosition++;
 				List<string> machines = dncnetInit.GetMachines(TypeLine.Dnc);
 				List<HierarchicalItemNode> list2 = new List<HierarchicalItemNode>();
 				foreach (string machineName in machines)
@@ -1225,16 +1225,16 @@ namespace brideRia
 		/// </summary>
 		private void MoveObjectsToSibling(TreeListView targetTree, TreeListView sourceTree, ServerAtelierMachineModel target, IList toMove, int siblingOffset)
 		{
-			ArrayList arrayList = sourceTree.Roots as ArrayList;
-			ArrayList arrayList2 = ((targetTree == sourceTree) ? arrayList : (targetTree.Roots as ArrayList));
-			bool flag = false;
-			bool flag2 = false;
+			ArrayList sourceRoots = sourceTree.Roots as ArrayList;
+			ArrayList targetRoots = ((targetTree == sourceTree) ? sourceRoots : (targetTree.Roots as ArrayList));
+			bool sourceRootsChanged = false;
+			bool targetRootsChanged = false;
 			foreach (ServerAtelierMachineModel item in toMove)
 			{
 				if (item.Parent == null)
 				{
-					flag = true;
-					arrayList.Remove(item);
+					sourceRootsChanged = true;
+					sourceRoots.Remove(item);
 				}
 				else
 				{
@@ -1244,8 +1244,8 @@ namespace brideRia
 			}
 			if (target.Parent == null)
 			{
-				flag2 = true;
-				arrayList2.InsertRange(arrayList2.IndexOf(target) + siblingOffset, toMove);
+				targetRootsChanged = true;
+				targetRoots.InsertRange(targetRoots.IndexOf(target) + siblingOffset, toMove);
 			}
 			else
 			{
@@ -1255,20 +1255,20 @@ namespace brideRia
 			// that tree.
 			if (targetTree == sourceTree)
 			{
-				if (flag || flag2)
+				if (sourceRootsChanged || targetRootsChanged)
 				{
-					sourceTree.Roots = arrayList;
+					sourceTree.Roots = sourceRoots;
 				}
 			}
 			else
 			{
-				if (flag)
+				if (sourceRootsChanged)
 				{
-					sourceTree.Roots = arrayList;
+					sourceTree.Roots = sourceRoots;
 				}
-				if (flag2)
+				if (targetRootsChanged)
 				{
-					targetTree.Roots = arrayList2;
+					targetTree.Roots = targetRoots;
 				}
 			}
 		}
