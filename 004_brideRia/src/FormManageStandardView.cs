@@ -364,22 +364,22 @@ namespace brideRia
 				case 0:
 				{
 					currentServeur = fEntreprise.ServeurList.Where((MainServeur srv) => srv.ServeurID == objectID).FirstOrDefault();
-					T_Serveur t_Serveur3 = Globals.DbConnector.DbEntities.T_Serveur.Where((T_Serveur item) => item.ID == objectID).FirstOrDefault();
+					T_Serveur t_Serveur = Globals.DbConnector.DbEntities.T_Serveur.Where((T_Serveur item) => item.ID == objectID).FirstOrDefault();
 					text += $"{removeText} {serveurLabel} {currentServeur.Name}.{Environment.NewLine}";
 					if (!previewMode)
 					{
-						Globals.DbManager.DeleteObject(t_Serveur3);
+						Globals.DbManager.DeleteObject(t_Serveur);
 					}
 					break;
 				}
 				case 1:
 				{
 					currentAtelier = fEntreprise.AtelierList.Where((MainAtelier atl) => atl.AtelierID == objectID).FirstOrDefault();
-					T_Atelier t_Atelier3 = Globals.DbConnector.DbEntities.T_Atelier.Where((T_Atelier item) => item.ID == objectID).FirstOrDefault();
+					T_Atelier t_Atelier = Globals.DbConnector.DbEntities.T_Atelier.Where((T_Atelier item) => item.ID == objectID).FirstOrDefault();
 					text += $"{removeText} {atelierLabel} {currentAtelier.Serveur.Name}/{currentAtelier.Name}.{Environment.NewLine}";
 					if (!previewMode)
 					{
-						Globals.DbManager.DeleteObject(t_Atelier3);
+						Globals.DbManager.DeleteObject(t_Atelier);
 					}
 					break;
 				}
@@ -393,9 +393,9 @@ namespace brideRia
 						break;
 					}
 					int machineID = currentMachine.MachineID;
-					T_Machine t_Machine2 = Globals.DbConnector.DbEntities.T_Machine.Where((T_Machine item) => item.ID == machineID).FirstOrDefault();
+					T_Machine t_Machine = Globals.DbConnector.DbEntities.T_Machine.Where((T_Machine item) => item.ID == machineID).FirstOrDefault();
 					text += $"{removeText} {machineLabel} {currentMachine.Serveur.Name}/{currentMachine.Atelier.Name}/{currentMachine.Name}.{Environment.NewLine}";
-					if (!previewMode && Globals.DbManager.DeleteObject(t_Machine2))
+					if (!previewMode && Globals.DbManager.DeleteObject(t_Machine))
 					{
 						fEntreprise.RemoveMachine(currentMachine);
 					}
@@ -529,23 +529,23 @@ namespace brideRia
 					{
 					case 1:
 					{
-						T_Atelier t_Atelier3 = Globals.DbConnector.DbEntities.T_Atelier.Where((T_Atelier item) => item.ID == currentAtelier.AtelierID).FirstOrDefault();
-						T_Serveur t_Serveur2 = Globals.DbConnector.DbEntities.T_Serveur.Where((T_Serveur item) => item.ID == parentNode.Node.ID).FirstOrDefault();
-						t_Atelier3.Name = currentAtelier.Name;
-						t_Atelier3.Position = currentAtelier.Position;
-						t_Atelier3.T_Serveur = t_Serveur2;
-						Globals.DbManager.ModifyObject(t_Atelier3);
+						T_Atelier t_Atelier = Globals.DbConnector.DbEntities.T_Atelier.Where((T_Atelier item) => item.ID == currentAtelier.AtelierID).FirstOrDefault();
+						T_Serveur t_Serveur = Globals.DbConnector.DbEntities.T_Serveur.Where((T_Serveur item) => item.ID == parentNode.Node.ID).FirstOrDefault();
+						t_Atelier.Name = currentAtelier.Name;
+						t_Atelier.Position = currentAtelier.Position;
+						t_Atelier.T_Serveur = t_Serveur;
+						Globals.DbManager.ModifyObject(t_Atelier);
 						break;
 					}
 					case 2:
 					{
 						currentMachine.MoveMachine(parentNode.Node.ID, nodePosition);
-						T_Machine t_Machine2 = Globals.DbConnector.DbEntities.T_Machine.Where((T_Machine item) => item.ID == currentMachine.MachineID).FirstOrDefault();
-						T_Atelier t_Atelier2 = Globals.DbConnector.DbEntities.T_Atelier.Where((T_Atelier item) => item.ID == parentNode.Node.ID).FirstOrDefault();
-						t_Machine2.Name = currentMachine.Name;
-						t_Machine2.Position = nodePosition;
-						t_Machine2.T_Atelier = t_Atelier2;
-						Globals.DbManager.ModifyObject(t_Machine2);
+						T_Machine t_Machine = Globals.DbConnector.DbEntities.T_Machine.Where((T_Machine item) => item.ID == currentMachine.MachineID).FirstOrDefault();
+						T_Atelier t_Atelier = Globals.DbConnector.DbEntities.T_Atelier.Where((T_Atelier item) => item.ID == parentNode.Node.ID).FirstOrDefault();
+						t_Machine.Name = currentMachine.Name;
+						t_Machine.Position = nodePosition;
+						t_Machine.T_Atelier = t_Atelier;
+						Globals.DbManager.ModifyObject(t_Machine);
 						break;
 					}
 					}
@@ -597,26 +597,26 @@ namespace brideRia
 				{
 				case 0:
 				{
-					T_Serveur t_Serveur3 = Globals.DbConnector.DbEntities.T_Serveur.Where((T_Serveur item) => item.ID == currentServeur.ServeurID).FirstOrDefault();
-					t_Serveur3.Name = currentServeur.Name;
-					t_Serveur3.Position = currentServeur.Position;
-					Globals.DbManager.ModifyObject(t_Serveur3);
+					T_Serveur t_Serveur = Globals.DbConnector.DbEntities.T_Serveur.Where((T_Serveur item) => item.ID == currentServeur.ServeurID).FirstOrDefault();
+					t_Serveur.Name = currentServeur.Name;
+					t_Serveur.Position = currentServeur.Position;
+					Globals.DbManager.ModifyObject(t_Serveur);
 					break;
 				}
 				case 1:
 				{
-					T_Atelier t_Atelier4 = Globals.DbConnector.DbEntities.T_Atelier.Where((T_Atelier item) => item.ID == currentAtelier.AtelierID).FirstOrDefault();
-					t_Atelier4.Name = currentAtelier.Name;
-					t_Atelier4.Position = currentAtelier.Position;
-					Globals.DbManager.ModifyObject(t_Atelier4);
+					T_Atelier t_Atelier = Globals.DbConnector.DbEntities.T_Atelier.Where((T_Atelier item) => item.ID == currentAtelier.AtelierID).FirstOrDefault();
+					t_Atelier.Name = currentAtelier.Name;
+					t_Atelier.Position = currentAtelier.Position;
+					Globals.DbManager.ModifyObject(t_Atelier);
 					break;
 				}
 				case 2:
 				{
-					T_Machine t_Machine3 = Globals.DbConnector.DbEntities.T_Machine.Where((T_Machine item) => item.ID == currentMachine.MachineID).FirstOrDefault();
-					t_Machine3.Name = currentMachine.Name;
-					t_Machine3.Position = currentMachine.Position;
-					Globals.DbManager.ModifyObject(t_Machine3);
+					T_Machine t_Machine = Globals.DbConnector.DbEntities.T_Machine.Where((T_Machine item) => item.ID == currentMachine.MachineID).FirstOrDefault();
+					t_Machine.Name = currentMachine.Name;
+					t_Machine.Position = currentMachine.Position;
+					Globals.DbManager.ModifyObject(t_Machine);
 					break;
 				}
 				}
