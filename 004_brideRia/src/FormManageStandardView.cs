@@ -1279,37 +1279,37 @@ namespace brideRia
 			// Lists the machines named in each server's settings file that are not yet in that
 			// server's machine collection. Names are sorted, each server appears at most once, and
 			// its machines become the server's children through DataForChildren.
-			List<ServerAtelierMachineModel> list = new List<ServerAtelierMachineModel>();
-			List<HierarchicalItemNode> list2 = new List<HierarchicalItemNode>();
-			List<HierarchicalItemNode> list3 = new List<HierarchicalItemNode>();
+			List<ServerAtelierMachineModel> roots = new List<ServerAtelierMachineModel>();
+			List<HierarchicalItemNode> machineNodes = new List<HierarchicalItemNode>();
+			List<HierarchicalItemNode> serverNodes = new List<HierarchicalItemNode>();
 			foreach (TreeNode node in fEntrepriseNode.Nodes)
 			{
-				List<string> list4 = new List<string>();
-				list4.AddRange(((MainServeur)node.Tag).ListMachinesFromDncnetIni);
-				list4.Sort();
-				foreach (string item2 in list4)
+				List<string> machineNames = new List<string>();
+				machineNames.AddRange(((MainServeur)node.Tag).ListMachinesFromDncnetIni);
+				machineNames.Sort();
+				foreach (string machineName in machineNames)
 				{
-					if (!((MainServeur)node.Tag).Machines.MachineExists(item2))
+					if (!((MainServeur)node.Tag).Machines.MachineExists(machineName))
 					{
-						if (!list3.Any((HierarchicalItemNode server) => server.Name == ((MainServeur)node.Tag).Name))
+						if (!serverNodes.Any((HierarchicalItemNode server) => server.Name == ((MainServeur)node.Tag).Name))
 						{
-							list3.Add(new HierarchicalItemNode(0, 0, ((MainServeur)node.Tag).Name, 0, string.Empty, string.Empty, 0));
+							serverNodes.Add(new HierarchicalItemNode(0, 0, ((MainServeur)node.Tag).Name, 0, string.Empty, string.Empty, 0));
 						}
-						string paramMachineValue = ((MainServeur)node.Tag).DncnetInit.GetParamMachineValue(TypeLine.Dnc, item2, 0);
+						string paramMachineValue = ((MainServeur)node.Tag).DncnetInit.GetParamMachineValue(TypeLine.Dnc, machineName, 0);
 						// Available machines carry ID 0 and position 0, so once dropped into the
 						// structure they are added, not moved.
-						list2.Add(new HierarchicalItemNode(2, 0, item2, 0, paramMachineValue, ((MainServeur)node.Tag).Name, ((MainServeur)node.Tag).ServeurID));
+						machineNodes.Add(new HierarchicalItemNode(2, 0, machineName, 0, paramMachineValue, ((MainServeur)node.Tag).Name, ((MainServeur)node.Tag).ServeurID));
 					}
 				}
 			}
-			foreach (HierarchicalItemNode item3 in list3)
+			foreach (HierarchicalItemNode serverNode in serverNodes)
 			{
-				string parentNodeKey = item3.NodeKey;
-				list.Add(new ServerAtelierMachineModel
+				string parentNodeKey = serverNode.NodeKey;
+				roots.Add(new ServerAtelierMachineModel
 				{
-					Node = item3,
+					Node = serverNode,
 					Parent = null,
-					DataForChildren = new ArrayList(list2.Where((HierarchicalItemNode item) => item.ParentNodeKey == parentNodeKey).ToList())
+					DataForChildren = new ArrayList(machineNodes.Where((HierarchicalItemNode item) => item.ParentNodeKey == parentNodeKey).ToList())
 				});
 			}
 			TlvAvailableMachine.CanExpandGetter = delegate(object x)
@@ -1342,7 +1342,7 @@ namespace brideRia
 				}
 				return result;
 			};
-			TlvAvailableMachine.Roots = list;
+			TlvAvailableMachine.Roots = roots;
 			TlvAvailableMachine.ExpandAll();
 		}
 
@@ -1401,24 +1401,24 @@ namespace brideRia
 		private void AvailableMachines()
 		{
 			TlvAvailableMachine.ClearObjects();
-			List<ServerAtelierMachineModel> list = new List<ServerAtelierMachineModel>();
-			List<HierarchicalItemNode> list2 = new List<HierarchicalItemNode>();
-			List<HierarchicalItemNode> list3 = new List<HierarchicalItemNode>();
+			List<ServerAtelierMachineModel> roots = new List<ServerAtelierMachineModel>();
+			List<HierarchicalItemNode> machineNodes = new List<HierarchicalItemNode>();
+			List<HierarchicalItemNode> serverNodes = new List<HierarchicalItemNode>();
 			foreach (TreeNode node in fEntrepriseNode.Nodes)
 			{
-				List<string> list4 = new List<string>();
-				list4.AddRange(((MainServeur)node.Tag).ListMachinesFromDncnetIni);
-				list4.Sort();
-				foreach (string item2 in list4)
+				List<string> machineNames = new List<string>();
+				machineNames.AddRange(((MainServeur)node.Tag).ListMachinesFromDncnetIni);
+				machineNames.Sort();
+				foreach (string machineName in machineNames)
 				{
-					if (!((MainServeur)node.Tag).Machines.MachineExists(item2))
+					if (!((MainServeur)node.Tag).Machines.MachineExists(machineName))
 					{
-						if (!list3.Any((HierarchicalItemNode server) => server.Name == ((MainServeur)node.Tag).Name))
+						if (!serverNodes.Any((HierarchicalItemNode server) => server.Name == ((MainServeur)node.Tag).Name))
 						{
-							list3.Add(new HierarchicalItemNode(0, 0, ((MainServeur)node.Tag).Name, 0, string.Empty, string.Empty, 0));
+							serverNodes.Add(new HierarchicalItemNode(0, 0, ((MainServeur)node.Tag).Name, 0, string.Empty, string.Empty, 0));
 						}
-						string paramMachineValue = ((MainServeur)node.Tag).DncnetInit.GetParamMachineValue(TypeLine.Dnc, item2, 0);
-						list2.Add(new HierarchicalItemNode(2, 0, item2, 0, paramMachineValue, ((MainServeur)node.Tag).Name, ((MainServeur)node.Tag).ServeurID));
+						string paramMachineValue = ((MainServeur)node.Tag).DncnetInit.GetParamMachineValue(TypeLine.Dnc, machineName, 0);
+						machineNodes.Add(new HierarchicalItemNode(2, 0, machineName, 0, paramMachineValue, ((MainServeur)node.Tag).Name, ((MainServeur)node.Tag).ServeurID));
 					}
 				}
 			}
@@ -1452,7 +1452,7 @@ namespace brideRia
 				}
 				return result;
 			};
-			TlvAvailableMachine.Roots = list;
+			TlvAvailableMachine.Roots = roots;
 			TlvAvailableMachine.ExpandAll();
 		}
 
