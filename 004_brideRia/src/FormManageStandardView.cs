@@ -810,25 +810,25 @@ namespace brideRia
 				// created.
 				if (item.Node.Level == 0)
 				{
-					ServerAtelierMachineModel serverAtelierMachineModel = TlvAvailableMachine.Objects.Cast<ServerAtelierMachineModel>().Where((ServerAtelierMachineModel x) => x.Node.Name == item.Node.Name).FirstOrDefault();
-					if (serverAtelierMachineModel == null)
+					ServerAtelierMachineModel availableServer = TlvAvailableMachine.Objects.Cast<ServerAtelierMachineModel>().Where((ServerAtelierMachineModel x) => x.Node.Name == item.Node.Name).FirstOrDefault();
+					if (availableServer == null)
 					{
-						serverAtelierMachineModel = new ServerAtelierMachineModel
+						availableServer = new ServerAtelierMachineModel
 						{
 							Node = new HierarchicalItemNode(0, 0, item.Node.Name, 0, string.Empty, string.Empty, 0),
 							Parent = null,
 							DataForChildren = new ArrayList()
 						};
-						TlvAvailableMachine.AddObject(serverAtelierMachineModel);
+						TlvAvailableMachine.AddObject(availableServer);
 					}
-					foreach (ServerAtelierMachineModel child in item.Children)
+					foreach (ServerAtelierMachineModel atelier in item.Children)
 					{
-						foreach (ServerAtelierMachineModel child2 in child.Children)
+						foreach (ServerAtelierMachineModel machine in atelier.Children)
 						{
-							serverAtelierMachineModel.Children.Add(new ServerAtelierMachineModel
+							availableServer.Children.Add(new ServerAtelierMachineModel
 							{
-								Node = new HierarchicalItemNode(2, 0, child2.Node.Name, 0, child2.Node.Detail, serverAtelierMachineModel.Node.Name, serverAtelierMachineModel.Node.ParentNodeID),
-								Parent = serverAtelierMachineModel,
+								Node = new HierarchicalItemNode(2, 0, machine.Node.Name, 0, machine.Node.Detail, availableServer.Node.Name, availableServer.Node.ParentNodeID),
+								Parent = availableServer,
 								DataForChildren = new ArrayList()
 							});
 						}
@@ -836,49 +836,49 @@ namespace brideRia
 				}
 				else if (item.Node.Level == 1)
 				{
-					ServerAtelierMachineModel serverAtelierMachineModel2 = TlvAvailableMachine.Objects.Cast<ServerAtelierMachineModel>().Where((ServerAtelierMachineModel x) => x.Node.Name == item.Parent.Node.Name).FirstOrDefault();
-					if (serverAtelierMachineModel2 == null)
+					ServerAtelierMachineModel availableServer = TlvAvailableMachine.Objects.Cast<ServerAtelierMachineModel>().Where((ServerAtelierMachineModel x) => x.Node.Name == item.Parent.Node.Name).FirstOrDefault();
+					if (availableServer == null)
 					{
 						// This entry reuses the server's own node object rather than a copy.
-						serverAtelierMachineModel2 = new ServerAtelierMachineModel
+						availableServer = new ServerAtelierMachineModel
 						{
 							Node = item.Parent.Node,
 							Parent = null,
 							DataForChildren = new ArrayList()
 						};
-						TlvAvailableMachine.AddObject(serverAtelierMachineModel2);
+						TlvAvailableMachine.AddObject(availableServer);
 					}
-					foreach (ServerAtelierMachineModel child3 in item.Children)
+					foreach (ServerAtelierMachineModel machine in item.Children)
 					{
-						ServerAtelierMachineModel item2 = new ServerAtelierMachineModel
+						ServerAtelierMachineModel availableMachine = new ServerAtelierMachineModel
 						{
-							Node = new HierarchicalItemNode(2, 0, child3.Node.Name, 0, child3.Node.Detail, serverAtelierMachineModel2.Node.Name, serverAtelierMachineModel2.Node.ParentNodeID),
-							Parent = serverAtelierMachineModel2,
+							Node = new HierarchicalItemNode(2, 0, machine.Node.Name, 0, machine.Node.Detail, availableServer.Node.Name, availableServer.Node.ParentNodeID),
+							Parent = availableServer,
 							DataForChildren = new ArrayList()
 						};
-						serverAtelierMachineModel2.Children.Add(item2);
+						availableServer.Children.Add(availableMachine);
 					}
 				}
 				else
 				{
-					ServerAtelierMachineModel serverAtelierMachineModel3 = TlvAvailableMachine.Objects.Cast<ServerAtelierMachineModel>().Where((ServerAtelierMachineModel x) => x.Node.Name == item.Parent.Parent.Node.Name).FirstOrDefault();
-					if (serverAtelierMachineModel3 == null)
+					ServerAtelierMachineModel availableServer = TlvAvailableMachine.Objects.Cast<ServerAtelierMachineModel>().Where((ServerAtelierMachineModel x) => x.Node.Name == item.Parent.Parent.Node.Name).FirstOrDefault();
+					if (availableServer == null)
 					{
-						serverAtelierMachineModel3 = new ServerAtelierMachineModel
+						availableServer = new ServerAtelierMachineModel
 						{
 							Node = item.Parent.Parent.Node,
 							Parent = null,
 							DataForChildren = new ArrayList()
 						};
-						TlvAvailableMachine.AddObject(serverAtelierMachineModel3);
+						TlvAvailableMachine.AddObject(availableServer);
 					}
-					ServerAtelierMachineModel item3 = new ServerAtelierMachineModel
+					ServerAtelierMachineModel availableMachine = new ServerAtelierMachineModel
 					{
-						Node = new HierarchicalItemNode(2, 0, item.Node.Name, 0, item.Node.Detail, serverAtelierMachineModel3.Node.Name, serverAtelierMachineModel3.Node.ParentNodeID),
-						Parent = serverAtelierMachineModel3,
+						Node = new HierarchicalItemNode(2, 0, item.Node.Name, 0, item.Node.Detail, availableServer.Node.Name, availableServer.Node.ParentNodeID),
+						Parent = availableServer,
 						DataForChildren = new ArrayList()
 					};
-					serverAtelierMachineModel3.Children.Add(item3);
+					availableServer.Children.Add(availableMachine);
 				}
 				TlvAvailableMachine.RebuildAll(preserveState: false);
 				TlvAvailableMachine.ExpandAll();
