@@ -503,13 +503,13 @@ namespace brideRia
 				// With no tree parent, the workshop is taken from currentAtelier. Otherwise the
 				// parent node's name and ID are used, which can be a workshop added earlier in
 				// this same pass.
-				string text2 = ((parentNode == null) ? currentAtelier.Name : parentNode.Node.Name);
-				int atelierId2 = ((parentNode == null) ? currentAtelier.AtelierID : parentNode.Node.ID);
-				msgChanges += $"{additionText}{machineLabel} {currentServeur.Name}/{text2}/{name} {positionText} {nodePosition}{Environment.NewLine}";
+				string atelierName = ((parentNode == null) ? currentAtelier.Name : parentNode.Node.Name);
+				int atelierId = ((parentNode == null) ? currentAtelier.AtelierID : parentNode.Node.ID);
+				msgChanges += $"{additionText}{machineLabel} {currentServeur.Name}/{atelierName}/{name} {positionText} {nodePosition}{Environment.NewLine}";
 				if (!previewMode)
 				{
 					T_Serveur aServeur = Globals.DbConnector.DbEntities.T_Serveur.Where((T_Serveur item) => item.ID == currentServeur.ServeurID).FirstOrDefault();
-					T_Atelier aAtelier = Globals.DbConnector.DbEntities.T_Atelier.Where((T_Atelier item) => item.ID == atelierId2).FirstOrDefault();
+					T_Atelier aAtelier = Globals.DbConnector.DbEntities.T_Atelier.Where((T_Atelier item) => item.ID == atelierId).FirstOrDefault();
 					if (!AddMachine(hierarchicalItemNode.Name, nodePosition, aAtelier, aServeur))
 					{
 						msgChanges += $"{Globals.Lang.GetMsg("error")} {additionText} {machineLabel} {name} !{Environment.NewLine}";
@@ -972,55 +972,55 @@ namespace brideRia
 
 		private void ReadFromDncnetIni()
 		{
-			List<HierarchicalItemNode> list = new List<HierarchicalItemNode>();
+			List<HierarchicalItemNode> serverNodes = new List<HierarchicalItemNode>();
 			int serverPosition = 1;
 			fHierarchicalItemNodeList.Clear();
 			foreach (MainServeur serveur in fEntreprise.ServeurList)
 			{
 				DncnetInit dncnetInit = serveur.DncnetInit;
-				HierarchicalItemNode fHierarchicalItemNode = new HierarchicalItemNode(0, serveur.ServeurID, serveur.Name, serverPosition, string.Empty, string.Empty, 0);
-				list.Add(fHierarchicalItemNode);
-				fHierarchicalItemNodeList.Add(fHierarchicalItemNode);
+				HierarchicalItemNode serverNode = new HierarchicalItemNode(0, serveur.ServeurID, serveur.Name, serverPosition, string.Empty, string.Empty, 0);
+				serverNodes.Add(serverNode);
+				fHierarchicalItemNodeList.Add(serverNode);
 				serverPosition++;
 				List<string> machines = dncnetInit.GetMachines(TypeLine.Dnc);
-				List<HierarchicalItemNode> list2 = new List<HierarchicalItemNode>();
+				List<HierarchicalItemNode> atelierNodes = new List<HierarchicalItemNode>();
 				foreach (string machineName in machines)
 				{
 					// Position is one more than the number of entries already under this server.
 					// Example: a server that already holds workshops A and B gives position 3. The
 					// count runs before the duplicate check below, so repeated groups still
 					// increase it.
-					int actPosition = fHierarchicalItemNodeList.Where((HierarchicalItemNode item) => item.ParentNodeKey == serveur.Name).ToList().Count + 1;
-					HierarchicalItemNode hierarchicalItemNode = new HierarchicalItemNode(1, 0, dncnetInit.GetGroupMachine(machineName), actPosition, string.Empty, serveur.Name, serveur.ServeurID);
-					MainAtelier mainAtelier = fEntreprise.AtelierList.Where((MainAtelier atl) => atl.Name == hierarchicalItemNode.Name && atl.Serveur.ServeurID == serveur.ServeurID).FirstOrDefault();
+					int atelierPosition = fHierarchicalItemNodeList.Where((HierarchicalItemNode item) => item.ParentNodeKey == serveur.Name).ToList().Count + 1;
+					HierarchicalItemNode atelierNode = new HierarchicalItemNode(1, 0, dncnetInit.GetGroupMachine(machineName), atelierPosition, string.Empty, serveur.Name, serveur.ServeurID);
+					MainAtelier mainAtelier = fEntreprise.AtelierList.Where((MainAtelier atl) => atl.Name == atelierNode.Name && atl.Serveur.ServeurID == serveur.ServeurID).FirstOrDefault();
 					if (mainAtelier != null)
 					{
-						hierarchicalItemNode.ID = mainAtelier.AtelierID;
+						atelierNode.ID = mainAtelier.AtelierID;
 					}
 					// Several machines can name the same group. Only the first node per key is
 					// kept, and later machines reuse the discarded node only for its key and ID,
 					// which are equal.
-					if (!list2.Any((HierarchicalItemNode group) => group.NodeKey == hierarchicalItemNode.NodeKey))
+					if (!atelierNodes.Any((HierarchicalItemNode group) => group.NodeKey == atelierNode.NodeKey))
 					{
-						list2.Add(hierarchicalItemNode);
-						fHierarchicalItemNodeList.Add(hierarchicalItemNode);
+						atelierNodes.Add(atelierNode);
+						fHierarchicalItemNodeList.Add(atelierNode);
 					}
-					string text = dncnetInit.GetParamMachineValue(TypeLine.Dnc, machineName, 0);
+					string detail = dncnetInit.GetParamMachineValue(TypeLine.Dnc, machineName, 0);
 					// When the detail starts with the machine name, whatever its case, it is
 					// rebuilt as the name, one space and the trimmed rest. Example: name "M1" and
 					// detail "m1   lathe" give "M1 lathe".
-					if (text.IndexOf(machineName, 0, StringComparison.CurrentCultureIgnoreCase) == 0)
+					if (detail.IndexOf(machineName, 0, StringComparison.CurrentCultureIgnoreCase) == 0)
 					{
-						text = machineName + " " + text.Substring(machineName.Length).Trim();
+						detail = machineName + " " + detail.Substring(machineName.Length).Trim();
 					}
 					// Machines are numbered from 1 within their workshop key. Example: the third
 					// machine under "S1\A" gets 3.
-					int actPosition2 = fHierarchicalItemNodeList.Where((HierarchicalItemNode item) => item.ParentNodeKey == hierarchicalItemNode.NodeKey).ToList().Count + 1;
-					HierarchicalItemNode fHierarchicalItemNode2 = new HierarchicalItemNode(2, 0, machineName, actPosition2, text, hierarchicalItemNode.NodeKey, hierarchicalItemNode.ID);
-					fHierarchicalItemNodeList.Add(fHierarchicalItemNode2);
+					int machinePosition = fHierarchicalItemNodeList.Where((HierarchicalItemNode item) => item.ParentNodeKey == atelierNode.NodeKey).ToList().Count + 1;
+					HierarchicalItemNode machineNode = new HierarchicalItemNode(2, 0, machineName, machinePosition, detail, atelierNode.NodeKey, atelierNode.ID);
+					fHierarchicalItemNodeList.Add(machineNode);
 				}
 			}
-			TlvServerAtelierMachine.Roots = ServerAtelierMachineModel.CreateModels(null, new ArrayList(list));
+			TlvServerAtelierMachine.Roots = ServerAtelierMachineModel.CreateModels(null, new ArrayList(serverNodes));
 			TlvServerAtelierMachine.ExpandAll();
 		}
 
@@ -1033,16 +1033,16 @@ namespace brideRia
 			// MainMachine at depths one, two and three.
 			foreach (TreeNode node in fEntrepriseNode.Nodes)
 			{
-				HierarchicalItemNode fHierarchicalItemNode = new HierarchicalItemNode(0, ((MainServeur)node.Tag).ServeurID, ((MainServeur)node.Tag).Name, ((MainServeur)node.Tag).Position, string.Empty, string.Empty, 0);
-				list.Add(fHierarchicalItemNode);
+				HierarchicalItemNode serverNode = new HierarchicalItemNode(0, ((MainServeur)node.Tag).ServeurID, ((MainServeur)node.Tag).Name, ((MainServeur)node.Tag).Position, string.Empty, string.Empty, 0);
+				list.Add(serverNode);
 				foreach (TreeNode node2 in node.Nodes)
 				{
-					HierarchicalItemNode fHierarchicalItemNode2 = new HierarchicalItemNode(1, ((MainAtelier)node2.Tag).AtelierID, ((MainAtelier)node2.Tag).Name, ((MainAtelier)node2.Tag).Position, string.Empty, fHierarchicalItemNode.NodeKey, fHierarchicalItemNode.ID);
-					list.Add(fHierarchicalItemNode2);
+					HierarchicalItemNode atelierNode = new HierarchicalItemNode(1, ((MainAtelier)node2.Tag).AtelierID, ((MainAtelier)node2.Tag).Name, ((MainAtelier)node2.Tag).Position, string.Empty, serverNode.NodeKey, serverNode.ID);
+					list.Add(atelierNode);
 					foreach (TreeNode node3 in node2.Nodes)
 					{
 						string paramMachineValue = ((MainServeur)node.Tag).DncnetInit.GetParamMachineValue(TypeLine.Dnc, ((MainMachine)node3.Tag).Name, 0);
-						HierarchicalItemNode item = new HierarchicalItemNode(2, ((MainMachine)node3.Tag).MachineID, ((MainMachine)node3.Tag).Name, ((MainMachine)node3.Tag).Position, paramMachineValue, fHierarchicalItemNode2.NodeKey, fHierarchicalItemNode2.ID);
+						HierarchicalItemNode item = new HierarchicalItemNode(2, ((MainMachine)node3.Tag).MachineID, ((MainMachine)node3.Tag).Name, ((MainMachine)node3.Tag).Position, paramMachineValue, atelierNode.NodeKey, atelierNode.ID);
 						list.Add(item);
 					}
 				}
@@ -1067,16 +1067,16 @@ namespace brideRia
 			List<HierarchicalItemNode> list = new List<HierarchicalItemNode>();
 			foreach (TreeNode node in fEntrepriseNode.Nodes)
 			{
-				HierarchicalItemNode fHierarchicalItemNode = new HierarchicalItemNode(0, ((MainServeur)node.Tag).ServeurID, ((MainServeur)node.Tag).Name, ((MainServeur)node.Tag).Position, string.Empty, string.Empty, 0);
-				list.Add(fHierarchicalItemNode);
+				HierarchicalItemNode serverNode = new HierarchicalItemNode(0, ((MainServeur)node.Tag).ServeurID, ((MainServeur)node.Tag).Name, ((MainServeur)node.Tag).Position, string.Empty, string.Empty, 0);
+				list.Add(serverNode);
 				foreach (TreeNode node2 in node.Nodes)
 				{
-					HierarchicalItemNode fHierarchicalItemNode2 = new HierarchicalItemNode(1, ((MainAtelier)node2.Tag).AtelierID, ((MainAtelier)node2.Tag).Name, ((MainAtelier)node2.Tag).Position, string.Empty, fHierarchicalItemNode.NodeKey, fHierarchicalItemNode.ID);
-					list.Add(fHierarchicalItemNode2);
+					HierarchicalItemNode atelierNode = new HierarchicalItemNode(1, ((MainAtelier)node2.Tag).AtelierID, ((MainAtelier)node2.Tag).Name, ((MainAtelier)node2.Tag).Position, string.Empty, serverNode.NodeKey, serverNode.ID);
+					list.Add(atelierNode);
 					foreach (TreeNode node3 in node2.Nodes)
 					{
 						string paramMachineValue = ((MainServeur)node.Tag).DncnetInit.GetParamMachineValue(TypeLine.Dnc, ((MainMachine)node3.Tag).Name, 0);
-						HierarchicalItemNode item = new HierarchicalItemNode(2, ((MainMachine)node3.Tag).MachineID, ((MainMachine)node3.Tag).Name, ((MainMachine)node3.Tag).Position, paramMachineValue, fHierarchicalItemNode2.NodeKey, fHierarchicalItemNode2.ID);
+						HierarchicalItemNode item = new HierarchicalItemNode(2, ((MainMachine)node3.Tag).MachineID, ((MainMachine)node3.Tag).Name, ((MainMachine)node3.Tag).Position, paramMachineValue, atelierNode.NodeKey, atelierNode.ID);
 						list.Add(item);
 					}
 				}
