@@ -66,21 +66,21 @@ namespace syreTix
             this.srvPort    = serverPort;
             this.timeout    = sendTimeout;
         }
-        public bool SendCommand(DbName dbName, string commandeType, object commmande, out string errMsg)
+        public bool SendCommand(DbName dbName, string commandeType, object commande, out string errMsg)
         {
             string[] messages;
-            return this.TrtmtCommand(dbName, commandeType, commmande, out errMsg, out messages);
+            return this.TrtmtCommand(dbName, commandeType, commande, out errMsg, out messages);
         }
-        public bool SendCommand(DbName dbName, string commandeType, object commmande, out string errMsg, out string[] messages)
+        public bool SendCommand(DbName dbName, string commandeType, object commande, out string errMsg, out string[] messages)
         {
-            return this.TrtmtCommand(dbName, commandeType, commmande, out errMsg, out messages);
+            return this.TrtmtCommand(dbName, commandeType, commande, out errMsg, out messages);
         }
 
         /// <summary>
         /// Opens one connection per command. It returns true only when the reply is well framed and
         /// says OK; every exception becomes false with errMsg set.
         /// </summary>
-        private bool TrtmtCommand(DbName dbName, string commandeType, object commmande, out string errMsg, out string[] messages)
+        private bool TrtmtCommand(DbName dbName, string commandeType, object commande, out string errMsg, out string[] messages)
         {
             NetworkStream ns;
             TcpClient service = new TcpClient();
@@ -96,7 +96,7 @@ namespace syreTix
                 ns = service.GetStream();
                 // Encoding.Default is the machine's ANSI code page, so client and server must
                 // share it for non-ASCII text to survive.
-                byte[] message = System.Text.Encoding.Default.GetBytes(CreateMessage(dbName, commandeType, commmande));
+                byte[] message = System.Text.Encoding.Default.GetBytes(CreateMessage(dbName, commandeType, commande));
                 ns.Write(message, 0, message.Length);
                 //
                 //on attend la réponse du serveur
@@ -136,57 +136,57 @@ namespace syreTix
         /// </summary>
         private string CreateMessage(DbName dbName, string commandeType, object commande)
         {
-            string commmande = "";
+            string payload = "";
             StringBuilder message = new StringBuilder();
             switch (commandeType)
             {
                 case SQL:
-                    commmande = SerializeObject(commande);
+                    payload = SerializeObject(commande);
                     break;
                 case SQLNOREFRESH:
-                    commmande = SerializeObject(commande);
+                    payload = SerializeObject(commande);
                     break;
                 case ADDOBJ:
-                    commmande = SerializeObject(commande);
+                    payload = SerializeObject(commande);
                     break;
                 case ADDOBJTOOBJ:
                     // ADDOBJTOOBJ needs an object[] with at least three items; fewer throws
                     // IndexOutOfRangeException.
                     object[] obj = (object[])commande;
-                    commmande = SerializeObject(obj[0]) + ENDPART + SerializeObject(obj[1]) + ENDPART + SerializeObject(obj[2]);
+                    payload = SerializeObject(obj[0]) + ENDPART + SerializeObject(obj[1]) + ENDPART + SerializeObject(obj[2]);
                     break;
                 case DELOBJ:
-                    commmande = SerializeObject(commande);
+                    payload = SerializeObject(commande);
                     break;
                 case MODIFOBJ:
-                    commmande = SerializeObject(commande);
+                    payload = SerializeObject(commande);
                     break;
                 case CREATETABLE:
-                    commmande = (string)commande;
+                    payload = (string)commande;
                     break;
                 case DNCMOVE:
-                    commmande = (string)commande;
+                    payload = (string)commande;
                     break;
                 case DNCCOPY:
-                    commmande = (string)commande;
+                    payload = (string)commande;
                     break;
                 case DNCDELETE:
-                    commmande = (string)commande;
+                    payload = (string)commande;
                     break;
                 case SMTPCST:
-                    commmande = (string)commande;
+                    payload = (string)commande;
                     break;
                 case SMTPSEND:
-                    commmande = (string)commande;
+                    payload = (string)commande;
                     break;
                 case SMSMAILSEND:
-                    commmande = (string)commande;
+                    payload = (string)commande;
                     break;
                 case GETTEAM:
-                    commmande = (string)commande;
+                    payload = (string)commande;
                     break;
                 case CLIENTCOMMAND:
-                    commmande = (string)commande;
+                    payload = (string)commande;
                     break;
             }
 
@@ -198,7 +198,7 @@ namespace syreTix
             message.Append(ENDLINE);
             message.Append(commandeType);
             message.Append(ENDLINE);
-            message.Append(commmande);
+            message.Append(payload);
             message.Append(ENDLINE);
             message.Append(ENDMSG);
             message.Append(ENDLINE);
