@@ -432,7 +432,7 @@ namespace syreTix
                     s = s.Substring(0, Item.MaxTextLength);
                     toolTip1.Show(getTextBoxTextOrPasswordChars() + "  -->  " + s + getLimitationCaption(), this, textBox.Left, textBox.Height, 4000);
                 }
-                restetTbTextIfNecessary(s);
+                resetTbTextIfNecessary(s);
             }
         }
         private void controlValueInt64AndMinMax()
@@ -469,7 +469,7 @@ namespace syreTix
                     else
                         s = "";
                 }
-                restetTbTextIfNecessary(s);
+                resetTbTextIfNecessary(s);
             }
         }
         /// <summary>
@@ -530,14 +530,14 @@ namespace syreTix
                     else
                         s = "";
                 }
-                restetTbTextIfNecessary(s);
+                resetTbTextIfNecessary(s);
             }
         }
         /// <summary>
         /// This writes s into the text box only when it differs, keeping the caret near its old
         /// position.
         /// </summary>
-        private void restetTbTextIfNecessary(string s)
+        private void resetTbTextIfNecessary(string s)
         {
             if (s != textBox.Text)
             {

@@ -12,7 +12,7 @@ using System.Security.Principal;
 using System.Drawing;// color
 using System.Windows.Forms;
 
-using OfficeOpenXml;// EPPlust
+using OfficeOpenXml;// EPPlus
 
 /// <summary>
 /// Contient des fonctions Utilisées par les applications Tools , Comm, Term , Admin
