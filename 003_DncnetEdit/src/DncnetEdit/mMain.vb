@@ -561,8 +561,7 @@ Module mMain
         Dim aFrmStringBox As New frmStringBox
         aFrmStringBox.Text = title
         aFrmStringBox.ShowDialog(MainForm)
-        Dim retVal As String = aFrmStringBox.TextBox1.Text
-        Return retVal
+        Return aFrmStringBox.TextBox1.Text
     End Function
 
     ''' <summary>
