@@ -270,7 +270,7 @@ namespace LorroTro
                 origin = "-";
             }
 
-            Globals.EntityManagerInterface.Consumable_HistorySave(ActConsumable.ConsumableID, origin, 1, quantityToAdd, quantityFinal, location, out sError);
+            Globals.EntityManagerInterface.Consumable_HistorySave(ActConsumable.ConsumableID, origin, (int)Enumerations.ConsumableMovementType.stockAdding, quantityToAdd, quantityFinal, location, out sError);
         }
 
         private void updateUnitInOrders(int quantityToAdd)
