@@ -79,10 +79,10 @@ namespace LorroTro
             {
                 TxtQuantityToAdd.Text = "0";
             }
-            this.LblQuantityInStockNbr.Text = locker_Consumable.Quantity.ToString() ?? "";
-            this.LblNewQuantityInLockerNbr.Text = (locker_Consumable.Quantity + int.Parse(this.TxtQuantityToAdd.Text)).ToString() ?? "";
+            this.LblQuantityInStockNbr.Text = locker_Consumable.Quantity.ToString();
+            this.LblNewQuantityInLockerNbr.Text = (locker_Consumable.Quantity + int.Parse(this.TxtQuantityToAdd.Text)).ToString();
             // Total is shown as given, without the amount to add, until the quantity text changes.
-            this.LblQuantityTotalInStockNbr.Text = this.Total.ToString() ?? "";
+            this.LblQuantityTotalInStockNbr.Text = this.Total.ToString();
             this.BtnOk.Enabled = true;
         }
 
@@ -166,7 +166,7 @@ namespace LorroTro
                             this.updateUnitInOrders(Quantity);
                             string location = ActLocker.LockerName + "(" + 1 + ";" + 1 + ")";
                             // In a new slot the final quantity equals the amount added.
-                            this.saveInHistory(location, Quantity, Convert.ToInt32(Quantity));
+                            this.saveInHistory(location, Quantity, Quantity);
                             isAdded = true;
                         }
 
@@ -189,7 +189,7 @@ namespace LorroTro
                                     {
                                         this.updateUnitInOrders(Quantity);
                                         string location = this.ActLocker.LockerName + "(" + deepPos + ";" + widPos + ")";
-                                        this.saveInHistory(location, Quantity, Convert.ToInt32(Quantity));
+                                        this.saveInHistory(location, Quantity, Quantity);
                                         isAdded = true;
                                     }
                                     break;
@@ -219,11 +219,11 @@ namespace LorroTro
             // The slot keeps its place and gains the added amount: 12 in the slot plus 5 entered
             // gives 17.
             int newQuantity = lc.Quantity + int.Parse(TxtQuantityToAdd.Text);
-            LblQuantityInStockNbr.Text = lc.Quantity.ToString() ?? "";
+            LblQuantityInStockNbr.Text = lc.Quantity.ToString();
             if (Globals.EntityManagerInterface.LockerConsumableModifyQuantity(lc.LockerID, ActConsumable.ConsumableID, lc.DeepPos, lc.Width, newQuantity, out msg))
             {
                 // This label shows the slot's new quantity.
-                this.LblQuantityTotalInStockNbr.Text = newQuantity.ToString() ?? "";
+                this.LblQuantityTotalInStockNbr.Text = newQuantity.ToString();
                 string location = this.ActLocker.LockerName + "(" + lc.DeepPos + ";" + lc.Width + ")";
                 // History records the amount added and the slot's resulting quantity. Orders are
                 // reduced only after the quantity change succeeded.
@@ -316,8 +316,8 @@ namespace LorroTro
             if (ltc != null)
             {
                 this.ActLockerConsumable = ltc;
-                this.LblQuantityInStockNbr.Text = this.ActLockerConsumable.Quantity.ToString()??"";
-                this.LblQuantityTotalInStockNbr.Text = this.ActLockerConsumable.Quantity.ToString()??"";
+                this.LblQuantityInStockNbr.Text = this.ActLockerConsumable.Quantity.ToString();
+                this.LblQuantityTotalInStockNbr.Text = this.ActLockerConsumable.Quantity.ToString();
             }
         }
         #endregion
@@ -425,14 +425,14 @@ namespace LorroTro
                 {
                     // A new slot will hold only the amount entered. The total adds it to Total: 20
                     // plus 5 shows 25.
-                    this.LblNewQuantityInLockerNbr.Text = quantityNbr.ToString() ?? "";
-                    this.LblQuantityTotalInStockNbr.Text = (Total + quantityNbr).ToString() ?? "";
+                    this.LblNewQuantityInLockerNbr.Text = quantityNbr.ToString();
+                    this.LblQuantityTotalInStockNbr.Text = (Total + quantityNbr).ToString();
                 }
                 else
                 {
                     // A slot holding 8 with 5 entered shows 13.
-                    this.LblNewQuantityInLockerNbr.Text = (ActLockerConsumable.Quantity + quantityNbr).ToString() ?? "";
-                    this.LblQuantityTotalInStockNbr.Text = (Total+quantityNbr).ToString() ?? "";
+                    this.LblNewQuantityInLockerNbr.Text = (ActLockerConsumable.Quantity + quantityNbr).ToString();
+                    this.LblQuantityTotalInStockNbr.Text = (Total+quantityNbr).ToString();
                 }
                 // Ok needs a found consumable as well as a valid number.
                 if (ActConsumable != null) this.BtnOk.Enabled = true;
