@@ -110,8 +110,8 @@ namespace LorroTro
                 this.TxtMark.Text = ActConsumable.Mark;
                 this.TxtType.Text = ActConsumable.ConsumableType;
                 this.TxtDescription.Text = ActConsumable.Description;
-                TxtAlarmLevel.Text = ActConsumable.UnitAlarmLevel.ToString() ?? "";
-                TxtWarningLevel.Text = ActConsumable.UnitWarningLevel.ToString() ?? "";
+                TxtAlarmLevel.Text = ActConsumable.UnitAlarmLevel.ToString();
+                TxtWarningLevel.Text = ActConsumable.UnitWarningLevel.ToString();
                 this.TxtComment.Text = ActConsumable.Comment;
 
                 InitializeSuppliers();
@@ -125,7 +125,7 @@ namespace LorroTro
                     {
                         qtty += q.Quantity;
                     }
-                    this.LblQtt.Text = qtty.ToString() ?? "";
+                    this.LblQtt.Text = qtty.ToString();
                 }
 
                 // fill locker list
@@ -594,15 +594,8 @@ namespace LorroTro
                 Controls.Remove(this.Controls["TxtUnitInOrders2"]);
             }
 
-            if (SupplierOneExist)
-            {
-                SupplierOneExist = false;
-            }
-
-            if (SupplierTwoExist)
-            {
-                SupplierTwoExist = false;
-            }
+            SupplierOneExist = false;
+            SupplierTwoExist = false;
             nbrClickNewSupplier = 0;
             BtnMoreSupplier.Enabled = true;
             BtnLessSupplier.Enabled = false;
@@ -824,9 +817,9 @@ namespace LorroTro
                     CmbSupplier.SelectedItem = supp.SupplierName;
                     this.CmbSupplier.Text = supp.SupplierName;
                     supplierFirstID = supp.SupplierID;
-                    this.TxtUnitPrice.Text = sc.UnitPrice.Value.ToString("0.00") ?? "";
+                    this.TxtUnitPrice.Text = sc.UnitPrice.Value.ToString("0.00");
                     this.TxtReferenceArticle.Text = sc.ReferenceConsumable;
-                    TxtUnitInOrders.Text = sc.UnitInOrders.ToString() ?? "";
+                    TxtUnitInOrders.Text = sc.UnitInOrders.ToString();
                 }
                 else if (counter == 2)
                 {
@@ -836,9 +829,9 @@ namespace LorroTro
                     ((ComboBox)Controls["CmbSupplier1"]).SelectedItem = supp.SupplierName;
                     supplierSupOneID = supp.SupplierID;
                     ((ComboBox)Controls["CmbSupplier1"]).Text = supp.SupplierName;
-                    ((TextBox)Controls["TxtUnitPrice1"]).Text = sc.UnitPrice.Value.ToString("0.00") ?? "";
-                    ((TextBox)Controls["TxtReferenceArticle1"]).Text = sc.ReferenceConsumable;
-                    ((TextBox)Controls["TxtUnitInOrders1"]).Text = sc.UnitInOrders.ToString() ?? "";
+                    Controls["TxtUnitPrice1"].Text = sc.UnitPrice.Value.ToString("0.00");
+                    Controls["TxtReferenceArticle1"].Text = sc.ReferenceConsumable;
+                    Controls["TxtUnitInOrders1"].Text = sc.UnitInOrders.ToString();
                 }
                 else
                 {
@@ -846,9 +839,9 @@ namespace LorroTro
                     ((ComboBox)Controls["CmbSupplier2"]).SelectedItem = supp.SupplierName;
                     ((ComboBox)Controls["CmbSupplier2"]).Text = supp.SupplierName;
                     supplierSupTwoID = supp.SupplierID;
-                    ((TextBox)Controls["TxtUnitPrice2"]).Text = sc.UnitPrice.Value.ToString("0.00") ?? "";
-                    ((TextBox)Controls["TxtReferenceArticle2"]).Text = sc.ReferenceConsumable;
-                    ((TextBox)Controls["TxtUnitInOrders2"]).Text = sc.UnitInOrders.ToString() ?? "";
+                    Controls["TxtUnitPrice2"].Text = sc.UnitPrice.Value.ToString("0.00");
+                    Controls["TxtReferenceArticle2"].Text = sc.ReferenceConsumable;
+                    Controls["TxtUnitInOrders2"].Text = sc.UnitInOrders.ToString();
                 }
             }
         }
@@ -865,7 +858,7 @@ namespace LorroTro
                 {
                     qtty += q.Quantity;
                 }
-                this.LblQtt.Text = qtty.ToString() ?? "";
+                this.LblQtt.Text = qtty.ToString();
             }
         }
     }
