@@ -163,7 +163,7 @@ namespace LorroTro
             string strMessage;
             // The removed amount is logged as a negative movement: removing 3 records -3, with the
             // remaining quantity beside it.
-            _ = Globals.EntityManagerInterface.Consumable_HistorySave(ActConsumable.ConsumableID, user, 2, quantityToRemove * -1, quantityFinal, location, out strMessage);
+            _ = Globals.EntityManagerInterface.Consumable_HistorySave(ActConsumable.ConsumableID, user, (int)Enumerations.ConsumableMovementType.consumpsion, quantityToRemove * -1, quantityFinal, location, out strMessage);
 
         }
 
