@@ -64,9 +64,9 @@ namespace LorroTro
                 CmbStoreName.SelectedItem = ActLocker.Store.StoreName;
                 CmbStoreName.SelectedIndex = CmbStoreName.Items.IndexOf(ActLocker.Store.StoreName);
                 CmbStoreName.Text = ActLocker.Store.StoreName;
-                TxtLayer.Text = ActLocker.Layer.ToString() ?? "";
-                TxtDeep.Text = ActLocker.Deep.ToString() ?? "";
-                TxtWidth.Text = ActLocker.Width.ToString() ?? "";
+                TxtLayer.Text = ActLocker.Layer.ToString();
+                TxtDeep.Text = ActLocker.Deep.ToString();
+                TxtWidth.Text = ActLocker.Width.ToString();
             }
             else
             {
