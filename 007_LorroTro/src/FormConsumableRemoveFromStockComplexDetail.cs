@@ -71,11 +71,11 @@ namespace LorroTro
             if (TxtQuantityToRemove.Text.Equals(""))
                 TxtQuantityToRemove.Text = "0";
 
-            LblQuantityInStockNbr.Text = locker_Consumable.Quantity.ToString() ?? "";
+            LblQuantityInStockNbr.Text = locker_Consumable.Quantity.ToString();
             // Preview of the position after removal: 10 stored minus 3 entered shows 7.
-            LblNewQuantityInLockerNbr.Text = (locker_Consumable.Quantity - int.Parse(TxtQuantityToRemove.Text)).ToString() ?? "";
+            LblNewQuantityInLockerNbr.Text = (locker_Consumable.Quantity - int.Parse(TxtQuantityToRemove.Text)).ToString();
 
-            LblQuantityTotalInStockNbr.Text = this.Total.ToString() ?? "";
+            LblQuantityTotalInStockNbr.Text = this.Total.ToString();
 
             BtnOk.Enabled = true;
             
@@ -87,12 +87,12 @@ namespace LorroTro
             {
                 var listModelConsumableLocker = locker_Consumables.Select(e => new CtlConsumableLockerList.ModelConsumableLocker
                 {
-                    LockerID = (int)e.LockerID,
+                    LockerID = e.LockerID,
                     LockerName = e.Locker.LockerName,
-                    ConsumableID = (int)e.ConsumableID,
+                    ConsumableID = e.ConsumableID,
                     ConsumableName = e.Consumable.ConsumableName,
-                    DeepPos = (int)e.DeepPos,
-                    WidthPos = (int)e.Width,
+                    DeepPos = e.DeepPos,
+                    WidthPos = e.Width,
                     QuantityPerUnit = e.Quantity
                 }).ToList();
 
@@ -124,11 +124,11 @@ namespace LorroTro
             if (NewQuantityInLocker < 0)
                 NewQuantityInLocker = 0;
 
-            LblQuantityInStockNbr.Text = lc.Quantity.ToString() ?? "";
+            LblQuantityInStockNbr.Text = lc.Quantity.ToString();
 
             if (Globals.EntityManagerInterface.LockerConsumableModifyQuantity(lc.LockerID, ActConsumable.ConsumableID, lc.DeepPos, lc.Width, NewQuantityInLocker, out strMessage))
             {
-                LblQuantityTotalInStockNbr.Text = NewQuantityInLocker.ToString() ?? "";
+                LblQuantityTotalInStockNbr.Text = NewQuantityInLocker.ToString();
 
                 // A position that reaches zero is first written as 0 and then deleted, so an
                 // emptied position leaves the locker list.
@@ -253,12 +253,12 @@ namespace LorroTro
             if (ActLockerConsumable == null)
             {
                 LblNewQuantityInLockerNbr.Text = "0";
-                LblQuantityTotalInStockNbr.Text = (Total - quantityToRemove).ToString() ?? "";
+                LblQuantityTotalInStockNbr.Text = (Total - quantityToRemove).ToString();
                 
             }
             else
             {
-                LblNewQuantityInLockerNbr.Text = (ActLockerConsumable.Quantity - quantityToRemove).ToString() ?? "";
+                LblNewQuantityInLockerNbr.Text = (ActLockerConsumable.Quantity - quantityToRemove).ToString();
 
                 // If the entry exceeds what this position holds, the user is warned and the text
                 // is reset to that stock. This raises TextChanged again with an allowed value, so
@@ -271,8 +271,8 @@ namespace LorroTro
                 }
                 else
                 {
-                    LblQuantityTotalInStockNbr.Text = (Total - quantityToRemove).ToString() ?? "";
-                    LblNewQuantityInLockerNbr.Text = (ActLockerConsumable.Quantity - quantityToRemove).ToString() ?? "";
+                    LblQuantityTotalInStockNbr.Text = (Total - quantityToRemove).ToString();
+                    LblNewQuantityInLockerNbr.Text = (ActLockerConsumable.Quantity - quantityToRemove).ToString();
                 }
             }
 
