@@ -203,8 +203,8 @@ namespace LorroTro
 
 
 
-            int intValue;
-            Int32.TryParse(TxtLayer.Text, out intValue);
+            int layer;
+            Int32.TryParse(TxtLayer.Text, out layer);
             int width;
             Int32.TryParse(TxtWidth.Text, out width);
             int deep;
@@ -219,7 +219,7 @@ namespace LorroTro
                 // replacing it.
                 ActLocker.Store.StoreName = CmbStoreName.Text;
                 ActLocker.Store.StoreID = ((Store)CmbStoreName.SelectedItem).StoreID;
-                ActLocker.Layer = intValue;
+                ActLocker.Layer = layer;
                 ActLocker.Width = width;
                 ActLocker.Deep = deep;
 
