@@ -133,7 +133,6 @@ namespace LorroTro
         // Le casier est asigné au consommable (création d'une nouvelle sauvegarde)
         private void ObjectAdd()
         {
-            Locker_Consumable lockerconsumale = new Locker_Consumable();
             string msg;
 
             Locker locker;
@@ -247,12 +246,11 @@ namespace LorroTro
                 // supprimer
                 if(quantity==0)
                 {
-                    DialogResult result = DialogResult.Yes;
-                    if (result.Equals(MessageBox.Show(this, 
+                    if (MessageBox.Show(this, 
                         Globals.Lang.GetMsg("msg_67"),
                         Globals.Lang.GetMsg("warning"),
                         MessageBoxButtons.YesNo,
-                        MessageBoxIcon.Question)))
+                        MessageBoxIcon.Question) == DialogResult.Yes)
                     {
                         Globals.EntityManagerInterface.LockerConsumableDelete(ActLockerConsumable.ConsumableID, ActLockerConsumable.LockerID, actLockerPosDeep, actLockerWidth, actLockerQuantity, out msg);
                         String location = ActLocker.LockerName + "(" + actLockerPosDeep.ToString() + ";" + actLockerWidth.ToString() + ")";
