@@ -236,7 +236,7 @@ namespace LorroTro
         {
         }
 
-        private void TxtQuantityToAdd_TextChanged(object sender, EventArgs e)
+        private void TxtQuantityToRemove_TextChanged(object sender, EventArgs e)
         {
             
             // An empty box becomes "0" so the int.Parse below has a number. The reset raises this

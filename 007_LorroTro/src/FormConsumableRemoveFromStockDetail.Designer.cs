@@ -95,7 +95,7 @@ namespace LorroTro
             this.TxtQuantityToRemove.Size = new System.Drawing.Size(237, 20);
             this.TxtQuantityToRemove.TabIndex = 1;
             this.TxtQuantityToRemove.TextAlign = System.Windows.Forms.HorizontalAlignment.Right;
-            this.TxtQuantityToRemove.TextChanged += new System.EventHandler(this.TxtQuantityToAdd_TextChanged);
+            this.TxtQuantityToRemove.TextChanged += new System.EventHandler(this.TxtQuantityToRemove_TextChanged);
             this.TxtQuantityToRemove.KeyPress += new System.Windows.Forms.KeyPressEventHandler(this.TxtNumeric_KeyPress);
             this.TxtQuantityToRemove.Leave += new System.EventHandler(this.TxtQuantity_Leave);
             // 

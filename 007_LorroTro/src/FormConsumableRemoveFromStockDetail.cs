@@ -164,7 +164,7 @@ namespace LorroTro
                 {
                     LblQuantityInStockNbr.Text = lockerConsumableEval.Quantity.ToString();
                 }
-                TxtQuantityToAdd_TextChanged(this, EventArgs.Empty);
+                TxtQuantityToRemove_TextChanged(this, EventArgs.Empty);
                 BtnOk.Enabled = true;
             }
             else
@@ -192,7 +192,7 @@ namespace LorroTro
             }
         }
 
-        private void TxtQuantityToAdd_TextChanged(object sender, EventArgs e)
+        private void TxtQuantityToRemove_TextChanged(object sender, EventArgs e)
         {
             // An empty box is reset to "0" so that int.Parse never sees an empty string. The caret
             // is moved to the end so the next digit follows the zero: typing 5 gives "05", which
