@@ -50,7 +50,7 @@ namespace LorroTro
                 TxtConsumableName.Text = ActConsumable.ConsumableName;
                 this.LblDescriptionConsumable.Text = ActConsumable.Description;
                 this.OlvConsumableLockerList.ParentConsumableID = ActConsumable.ConsumableID;
-                this.FillConsomableLocker();
+                this.FillConsumableLocker();
                 TxtQuantityToAdd.Select();
             }
             else
@@ -90,7 +90,7 @@ namespace LorroTro
         /// <summary>
         /// Méthode permettant de remplir la liste de lockerconsumable en fonction du IDConsumable actuel
         /// </summary>
-        private void FillConsomableLocker()
+        private void FillConsumableLocker()
         {
             string msg;
             //Search lockers contains the consumable
@@ -331,7 +331,7 @@ namespace LorroTro
                 formConsumableLockerDetail.ShowDialog(this);
                 // Reloaded after the locker dialog closes, so a slot created there appears in the
                 // list.
-                this.FillConsomableLocker();
+                this.FillConsumableLocker();
             }
             catch (Exception error)
             {
@@ -369,7 +369,7 @@ namespace LorroTro
                 this.ActConsumable = cons;
                 this.LblDescriptionConsumable.Text = cons.Description;
                 this.OlvConsumableLockerList.ParentConsumableID = ActConsumable.ConsumableID;
-                this.FillConsomableLocker();
+                this.FillConsumableLocker();
                 // Ok is enabled here only when a locker was chosen before the name was entered.
                 if (ActLocker != null)
                 {

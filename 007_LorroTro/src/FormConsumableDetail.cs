@@ -86,7 +86,7 @@ namespace LorroTro
         /// </summary>
         private void FormConsumableDetail_Load(object sender, EventArgs e)
         {
-            List<Supplier_Consumable> supplierListForConsomable = new List<Supplier_Consumable>();
+            List<Supplier_Consumable> supplierListForConsumable = new List<Supplier_Consumable>();
             List<Supplier> supplierList = new List<Supplier>();
             Supplier supp = new Supplier();
 
@@ -135,7 +135,7 @@ namespace LorroTro
 
                 // focus out
                 this.TxtMark.Select();
-                FillConsomableLocker();
+                FillConsumableLocker();
             }
             else
             {
@@ -429,13 +429,13 @@ namespace LorroTro
 
             if (Globals.EntityManagerInterface.ConsumableGet(ActConsumable.ConsumableID, out cons, out errorMessage))
             {
-                List<Supplier_Consumable> suppConsomable;
-                Globals.EntityManagerInterface.GetSuppliersFromConsumable(ActConsumable.ConsumableID, out suppConsomable, out errorMessage);
+                List<Supplier_Consumable> suppConsumable;
+                Globals.EntityManagerInterface.GetSuppliersFromConsumable(ActConsumable.ConsumableID, out suppConsumable, out errorMessage);
                 // Stored supplier links are matched to rows by position: the first to the main
                 // row, the second to row 1, the third to row 2. A stored link whose row has been
                 // removed is deleted.
                 int i = 0;
-                foreach (Supplier_Consumable sc in suppConsomable)
+                foreach (Supplier_Consumable sc in suppConsumable)
                 {
                     i++;
                     if (i == 1)
@@ -476,11 +476,11 @@ namespace LorroTro
                 }
                 // With only one stored link the loop never reaches row 1, so a newly shown row 1
                 // is saved here. The same holds for row 2 when at most two links are stored.
-                if (SupplierOneExist && suppConsomable.Count == 1)
+                if (SupplierOneExist && suppConsumable.Count == 1)
                 {
                     AddSupplierOne();
                 }
-                if (SupplierTwoExist && suppConsomable.Count <= 2)
+                if (SupplierTwoExist && suppConsumable.Count <= 2)
                 {
                     AddSupplierTwo();
                 }
@@ -774,7 +774,7 @@ namespace LorroTro
             BtnOK.Enabled = true;
         }
 
-        private void FillConsomableLocker()
+        private void FillConsumableLocker()
         {
             string errorMessage;
             if (Globals.EntityManagerInterface.LockerConsumableGetListFromConsumable(ActConsumable.ConsumableID, out lockerConsumableList, out errorMessage))

@@ -40,7 +40,7 @@ namespace LorroTro
                 TxtConsumableName.Text = ActConsumable.ConsumableName;
                 LblDescriptionConsumable.Text = ActConsumable.Description;
                 OlvConsumableLockerList.ParentConsumableID = ActConsumable.ConsumableID;
-                FillConsomableLocker();
+                FillConsumableLocker();
                 TxtQuantityToRemove.Select();
 
             }
@@ -81,7 +81,7 @@ namespace LorroTro
             
         }
 
-        private void FillConsomableLocker()
+        private void FillConsumableLocker()
         {
             if (Globals.EntityManagerInterface.LockerConsumableGetListFromConsumable(ActConsumable.ConsumableID, out List<Locker_Consumable> locker_Consumables, out string strMessage))
             {
@@ -212,7 +212,7 @@ namespace LorroTro
                 ActConsumable = consumable;
                 LblDescriptionConsumable.Text = consumable.Description;
                 OlvConsumableLockerList.ParentConsumableID = ActConsumable.ConsumableID;
-                FillConsomableLocker();
+                FillConsumableLocker();
 
                 // When a locker is already set, the matching position for the newly found
                 // consumable is looked up. If it exists, it becomes the position that OK will
