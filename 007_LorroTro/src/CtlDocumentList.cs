@@ -193,7 +193,7 @@ namespace LorroTro
                 {
                     foreach (TreeType objTreeType in System.Enum.GetValues(typeof(TreeType)).Cast<TreeType>())
                     {
-                        this.dTreeNodeType.Add((int)objTreeType, Globals.Lang.GetMsg(string.Format("TreeType{0}", System.Enum.GetName(typeof(TreeType), objTreeType)), new string[0]));
+                        this.dTreeNodeType.Add((int)objTreeType, Globals.Lang.GetMsg(string.Format("TreeType{0}", System.Enum.GetName(typeof(TreeType), objTreeType))));
                     }
                 }
                 // Hiding a column needs RebuildColumns before the change shows.

@@ -362,7 +362,7 @@ namespace LorroTro
                 if (((HierarchicalWorkOrder)TlvWorkOrder.SelectedObject).Parent == null)
                 {
                     var workOrderId = ((HierarchicalWorkOrder)TlvWorkOrder.SelectedObject).ID;
-                    if (MessageBox.Show(this, Globals.Lang.GetMsg("CtlWorkOrderListAskReject", new string[] { workOrderId.ToString() }), Globals.Lang.GetMsg("warning"), MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1).Equals(DialogResult.Yes))
+                    if (MessageBox.Show(this, Globals.Lang.GetMsg("CtlWorkOrderListAskReject", workOrderId.ToString()), Globals.Lang.GetMsg("warning"), MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1).Equals(DialogResult.Yes))
                     {
                         var entity = Globals.MmsConnector.MmsEntities.WorkOrder.Where(wo => wo.WorkOrderID == workOrderId).FirstOrDefault();
                         // State 6 is the value shown only when "all work orders" is checked, so a

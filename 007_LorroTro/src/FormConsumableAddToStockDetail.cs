@@ -115,7 +115,7 @@ namespace LorroTro
             }
             else
             {
-                MessageBox.Show(this, Globals.Lang.GetMsg("FormConsumableAddToStockDetailErrorConsumableNotFound", new string[] { TxtConsumableName.Text }), Globals.Lang.GetMsg("error"), MessageBoxButtons.OK, MessageBoxIcon.Error);
+                MessageBox.Show(this, Globals.Lang.GetMsg("FormConsumableAddToStockDetailErrorConsumableNotFound", TxtConsumableName.Text), Globals.Lang.GetMsg("error"), MessageBoxButtons.OK, MessageBoxIcon.Error);
                 ActConsumable = null;
                 BtnOk.Enabled = false;
             }

@@ -182,7 +182,7 @@ namespace LorroTro
             {
                 // Display text comes from the message key "TreeType" plus the enum name. The
                 // item's value is the enum's integer.
-                StringIntKvp iStringIntKvp = new StringIntKvp(new KeyValuePair<string, int>(Globals.Lang.GetMsg(string.Format("TreeType{0}", Enum.GetName(typeof(Enumerations.TreeType), item)), new string[0]), (int)item));
+                StringIntKvp iStringIntKvp = new StringIntKvp(new KeyValuePair<string, int>(Globals.Lang.GetMsg(string.Format("TreeType{0}", Enum.GetName(typeof(Enumerations.TreeType), item))), (int)item));
                 this.CboTreeNodeType.Items.Add(iStringIntKvp);
             }
 
@@ -211,16 +211,16 @@ namespace LorroTro
         }
         private void Translate()
         {
-            this.Text = Globals.Lang.GetMsg("FormTreeNodeTypeDetailTitle", new string[0]);
-            LblTreeNodeType.Text = Globals.Lang.GetMsg("FormTreeNodeTypeDetailTreeNodeType", new string[0]);
-            LblTreeLevel.Text = Globals.Lang.GetMsg("FormTreeNodeTypeDetailTreeLevel", new string[0]);
-            LblTreeTypeName.Text = Globals.Lang.GetMsg("FormTreeNodeTypeDetailTreeNodeName", new string[0]);
-            LblDescription.Text = Globals.Lang.GetMsg("FormTreeNodeTypeDetailDescription", new string[0]);
-            LblComment.Text = Globals.Lang.GetMsg("FormTreeNodeTypeDetailComment", new string[0]);
-            LblPicture.Text = Globals.Lang.GetMsg("FormTreeNodeTypeDetailPicture", new string[0]);
+            this.Text = Globals.Lang.GetMsg("FormTreeNodeTypeDetailTitle");
+            LblTreeNodeType.Text = Globals.Lang.GetMsg("FormTreeNodeTypeDetailTreeNodeType");
+            LblTreeLevel.Text = Globals.Lang.GetMsg("FormTreeNodeTypeDetailTreeLevel");
+            LblTreeTypeName.Text = Globals.Lang.GetMsg("FormTreeNodeTypeDetailTreeNodeName");
+            LblDescription.Text = Globals.Lang.GetMsg("FormTreeNodeTypeDetailDescription");
+            LblComment.Text = Globals.Lang.GetMsg("FormTreeNodeTypeDetailComment");
+            LblPicture.Text = Globals.Lang.GetMsg("FormTreeNodeTypeDetailPicture");
 
-            BtnOk.Text = Globals.Lang.GetMsg("BtnOk", new string[0]);
-            BtnCancel.Text = Globals.Lang.GetMsg("BtnCancel", new string[0]);
+            BtnOk.Text = Globals.Lang.GetMsg("BtnOk");
+            BtnCancel.Text = Globals.Lang.GetMsg("BtnCancel");
         }
   }
 }

@@ -85,7 +85,7 @@ namespace LorroTro
                 model.Parent = parent;
                 // The message key joins the WorkTaskState enum name to the "WorkTaskState" prefix;
                 // a state value with no enum member gives a null name and just the prefix as key.
-                model.StateString = Globals.Lang.GetMsg(string.Format("WorkTaskState{0}", Enum.GetName(typeof(Enumerations.WorkTaskState), model.State)), new string[0]);
+                model.StateString = Globals.Lang.GetMsg(string.Format("WorkTaskState{0}", Enum.GetName(typeof(Enumerations.WorkTaskState), model.State)));
                 // A task with no assigned user shows an empty name rather than null.
                 model.AssignedTo = model.AssignedUser != null ? string.Format("{0} {1}", model.AssignedUser.UserFirstName, model.AssignedUser.UserLastName) : string.Empty;
                 children.Add(model);
