@@ -54,7 +54,7 @@ namespace LorroTro
                 byte[] b = this.ActTreeNodeType.Picture;
                 ImageConverter ic = new ImageConverter();
                 var bitmap = new Bitmap((Image)ic.ConvertFrom(b));
-                this.PtbPicture.Image = (Image)bitmap;
+                this.PtbPicture.Image = bitmap;
             }
             if (this.ActTreeNodeItem != null && !string.IsNullOrEmpty(ActTreeNodeItem.TreeNodeItemName))
             {

@@ -59,10 +59,10 @@ namespace LorroTro
                 TxtComment.Text = ActTreeNodeType.Comment;
                 if (ActTreeNodeType.Picture != null)
                 {
-                    picbyte = ActTreeNodeType.Picture as byte[];
+                    picbyte = ActTreeNodeType.Picture;
                     ImageConverter imageconverter = new ImageConverter();
                     var bitmap = new Bitmap((Image)imageconverter.ConvertFrom(picbyte));
-                    PtbPicture.Image = (Image)bitmap;
+                    PtbPicture.Image = bitmap;
                 }
                 TxtTreeNodeName.Select();
             }
@@ -79,7 +79,6 @@ namespace LorroTro
         /// </summary>
         private void BtnOk_Click(object sender, EventArgs e)
         {
-            string strKey = string.Empty;
             if (ActTreeNodeType != null)
             { 
                 var rec = Globals.MmsConnector.MmsEntities.TreeNodeType.Where(item => (item.TreeNodeTypeID == ActTreeNodeType.TreeNodeTypeID)).FirstOrDefault();
@@ -147,7 +146,7 @@ namespace LorroTro
                 {
                     ImageConverter imageconverter = new ImageConverter();
                     var bitmap = new Bitmap((Image)imageconverter.ConvertFrom(picbyte));
-                    PtbPicture.Image = (Image)bitmap;
+                    PtbPicture.Image = bitmap;
                 }
             }
         }
