@@ -124,7 +124,7 @@ namespace GarbeNex
         }
 
         // True when the last send returned 0, or when nothing was sent.
-        return (ret != 0 ? 0 : 1) != 0;
+        return ret == 0;
       }
       catch (Exception ex)
       {
