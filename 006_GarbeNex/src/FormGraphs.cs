@@ -107,8 +107,8 @@ namespace GarbeNex
         Dictionary<int, Machine> dict = mainObject as Dictionary<int, Machine>;
         if (dict.Count>0)
         {
-          server = ((object)dict.Values.FirstOrDefault() as MachineList).Server;
-          listMachines = ((object)dict.Values.FirstOrDefault() as MachineList).Pool.ListMachines;
+          server = (dict.Values.FirstOrDefault() as MachineList).Server;
+          listMachines = (dict.Values.FirstOrDefault() as MachineList).Pool.ListMachines;
           Globals.DbManager.LogExportDbPrefix = server.SrvParams.LogExportDbPrefix;
         }        
       }
