@@ -141,24 +141,23 @@ namespace GarbeNex
 		{
 			for (int i = 0; i < infos.Length; i++)
 			{
-				string[] array = infos[i].Split(new char[]
+				string[] parts = infos[i].Split(new char[]
 				{
 					'\\'
 				});
-				string text = (array.Length != 0) ? array[0].ToUpper() : string.Empty;
-				string value = (array.Length > 1) ? array[1] : string.Empty;
-				string text2 = (array.Length > 2) ? array[2].ToUpper() : string.Empty;
-				if (!string.IsNullOrEmpty(text) && !string.IsNullOrEmpty(value))
+				string key = (parts.Length != 0) ? parts[0].ToUpper() : string.Empty;
+				string value = (parts.Length > 1) ? parts[1] : string.Empty;
+				string options = (parts.Length > 2) ? parts[2].ToUpper() : string.Empty;
+				if (!string.IsNullOrEmpty(key) && !string.IsNullOrEmpty(value))
 				{
-					string[] array2 = text2.Split(new char[]
+					string[] names = options.Split(new char[]
 					{
 						';'
 					});
-					bool flag = text == "USER";
-					if (flag)
+					if (key == "USER")
 					{
 						this.lblUser.Visible = true;
-						List<string> list = new List<string>();
+						List<string> fileUsers = new List<string>();
 						if (File.Exists(Globals.CurrentServer.BinDir + "\\MDENET_INI\\users.txt"))
 						{
 							// A read error is swallowed, and names read before it are kept.
@@ -167,11 +166,10 @@ namespace GarbeNex
 								StreamReader streamReader = new StreamReader(File.Open(Globals.CurrentServer.BinDir + "\\MDENET_INI\\users.txt", FileMode.Open), System.Text.Encoding.GetEncoding("iso-8859-15"));
 								while (!streamReader.EndOfStream)
 								{
-									string item = "";
-									item = streamReader.ReadLine();
+									string item = streamReader.ReadLine();
 									if (item.Trim() != "")
 									{
-										list.Add(item.Trim());
+										fileUsers.Add(item.Trim());
 									}
 								}
 								streamReader.Close();
@@ -180,38 +178,38 @@ namespace GarbeNex
 							{
 							}
 						}
-						if (list.Count > 0)
+						if (fileUsers.Count > 0)
 						{
-							string[] array3 = new string[array2.Length + list.Count];
-							for (int j = 0; j < array2.Length; j++)
+							string[] allNames = new string[names.Length + fileUsers.Count];
+							for (int j = 0; j < names.Length; j++)
 							{
-								array3[j] = array2[j];
+								allNames[j] = names[j];
 							}
-							for (int k = 0; k < list.Count; k++)
+							for (int k = 0; k < fileUsers.Count; k++)
 							{
-								array3[k + array2.Length] = list.ElementAt(k);
+								allNames[k + names.Length] = fileUsers.ElementAt(k);
 							}
-							array2 = array3;
+							names = allNames;
 						}
 						// Two or more options give a pick list. A single or empty option gives a
 						// text box filled with that option, or with the current user name when it
 						// is empty.
-						if (array2.Length > 1)
+						if (names.Length > 1)
 						{
 							this.cboUser.Visible = true;
-							int num = -1;
-							for (int l = 0; l < array2.Length; l++)
+							int comboIndex = -1;
+							for (int l = 0; l < names.Length; l++)
 							{
-								if (array2[l] != "")
+								if (names[l] != "")
 								{
-									this.cboUser.Items.Add(array2[l]);
-									num++;
+									this.cboUser.Items.Add(names[l]);
+									comboIndex++;
 									// Only the first case-insensitive match to the current user is
-									// selected. num counts only the non-empty names added, so it
+									// selected. comboIndex counts only the non-empty names added, so it
 									// stays equal to the combo index.
-									if (flag && this.cboUser.SelectedIndex == -1 && array2[l].Equals(this.fUserName, StringComparison.CurrentCultureIgnoreCase))
+									if (this.cboUser.SelectedIndex == -1 && names[l].Equals(this.fUserName, StringComparison.CurrentCultureIgnoreCase))
 									{
-										this.cboUser.SelectedIndex = num;
+										this.cboUser.SelectedIndex = comboIndex;
 									}
 								}
 							}
@@ -226,19 +224,19 @@ namespace GarbeNex
 						else
 						{
 							this.txtUser.Visible = true;
-							if (string.IsNullOrEmpty(text2) && this.fUserName != null)
+							if (string.IsNullOrEmpty(options) && this.fUserName != null)
 							{
-								text2 = this.fUserName;
+								options = this.fUserName;
 							}
-							this.txtUser.Text = text2;
+							this.txtUser.Text = options;
 						}
 					}
-					else if (text == "PASSWORD")
+					else if (key == "PASSWORD")
 					{
 						this.lblPassword.Visible = true;
 						this.txtPassword.Visible = true;
 						// The expected password is the options part in upper case.
-						this.wantedPassword = text2;
+						this.wantedPassword = options;
 					}
 				}
 			}
