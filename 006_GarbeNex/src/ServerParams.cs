@@ -662,11 +662,11 @@ namespace GarbeNex
                         string[] strGraphCauseDetails;
                         int cint;
 
-                        string cStr2 = string.Empty;
-                        bdenetInit.GetParamValue("DBTABLESYEAR", out cStr2);
+                        string dbTablesYear = string.Empty;
+                        bdenetInit.GetParamValue("DBTABLESYEAR", out dbTablesYear);
                         // Only "yes" turns this on, compared without regard to case. Any other
                         // value, or an empty one, leaves it off.
-                        fDbTablesYear = cStr2.Equals("yes", StringComparison.CurrentCultureIgnoreCase);
+                        fDbTablesYear = dbTablesYear.Equals("yes", StringComparison.CurrentCultureIgnoreCase);
 
                         List<string> strList = new List<string>();
                         bdenetInit.GetParamValue("COLORLABEL", out fCouleurs);
