@@ -385,18 +385,18 @@ namespace GarbeNex
 
     void Recalcul()
     {
-      DateTime date1 = dtpDateFrom.Value.Date;
-      DateTime date2 = dtpDateTo.Value.Date;
+      DateTime begin = dtpDateFrom.Value.Date;
+      DateTime end = dtpDateTo.Value.Date;
       Cursor.Current = Cursors.WaitCursor;
-      date1 = date1.Add(dtpTimeFrom.Value.TimeOfDay);
-      date2 = date2.Add(dtpTimeTo.Value.TimeOfDay);
+      begin = begin.Add(dtpTimeFrom.Value.TimeOfDay);
+      end = end.Add(dtpTimeTo.Value.TimeOfDay);
       // The full article list is passed only when a like-filter was given; otherwise the list is
       // empty.
       List<String> items = string.IsNullOrEmpty((string)articleToolType.Tag) ? 
                            new List<String>()
                           : cbArticle.Items.Cast<String>().ToList();
       // No selection passes an empty article string.
-      graphData.SetData(GetSelectedMachines(), date1, date2, cbArticle.SelectedIndex == -1 ? string.Empty : cbArticle.Items[cbArticle.SelectedIndex].ToString(), items);
+      graphData.SetData(GetSelectedMachines(), begin, end, cbArticle.SelectedIndex == -1 ? string.Empty : cbArticle.Items[cbArticle.SelectedIndex].ToString(), items);
       Cursor.Current = Cursors.Default;
     }
     #endregion
@@ -429,15 +429,15 @@ namespace GarbeNex
     void ExcelExport()
     {
       // récupérer les données pour l'exportation
-      DateTime date1 = dtpDateFrom.Value.Date;
-      DateTime date2 = dtpDateTo.Value.Date;
-      date1 = date1.Add(dtpTimeFrom.Value.TimeOfDay);
-      date2 = date2.Add(dtpTimeTo.Value.TimeOfDay);
-      DataSet ds = Globals.DbManager.GetDataMde(GetSelectedMachines(), date1, date2);
+      DateTime begin = dtpDateFrom.Value.Date;
+      DateTime end = dtpDateTo.Value.Date;
+      begin = begin.Add(dtpTimeFrom.Value.TimeOfDay);
+      end = end.Add(dtpTimeTo.Value.TimeOfDay);
+      DataSet ds = Globals.DbManager.GetDataMde(GetSelectedMachines(), begin, end);
 
       // faire l'exportation
       ExportExcel excel = new ExportExcel(listTemplates[cbTemplate.SelectedItem as string]);
-      excel.ExportToExcel(ds, date1, date2);
+      excel.ExportToExcel(ds, begin, end);
     }
     #endregion
 

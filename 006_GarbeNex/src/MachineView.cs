@@ -364,18 +364,18 @@ namespace GarbeNex
                     }
                     else if (sms.SmsMode == 2)
                     {
-                        DateTime date1 = DateTime.Now;
-                        DateTime date = date1.Date;
+                        DateTime now = DateTime.Now;
+                        DateTime today = now.Date;
                         bool marche = false;
                         // Start later than end means the window crosses midnight: e.g. 22:00-06:00
                         // is active at 23:00 or at 05:00.
                         if (sms.SmsStartTime.TimeOfDay > sms.SmsEndTime.TimeOfDay)
                         {
-                            marche = date1 <= date.Add(sms.SmsEndTime.TimeOfDay) || date1 >= date.Add(sms.SmsStartTime.TimeOfDay);
+                            marche = now <= today.Add(sms.SmsEndTime.TimeOfDay) || now >= today.Add(sms.SmsStartTime.TimeOfDay);
                         }
                         else
                         {
-                            marche = date1 >= date.Add(sms.SmsStartTime.TimeOfDay) && date1 <= date.Add(sms.SmsEndTime.TimeOfDay);
+                            marche = now >= today.Add(sms.SmsStartTime.TimeOfDay) && now <= today.Add(sms.SmsEndTime.TimeOfDay);
                         }
                         // Mode 1 is green, mode 2 green-yellow inside its window and orange
                         // outside, any other mode red.
@@ -468,16 +468,16 @@ namespace GarbeNex
                     }
                     else if (sms.SmsMode == 2)
                     {
-                        DateTime date1 = DateTime.Now;
-                        DateTime date = date1.Date;
+                        DateTime now = DateTime.Now;
+                        DateTime today = now.Date;
                         bool marche = false;
                         if (sms.SmsStartTime.TimeOfDay > sms.SmsEndTime.TimeOfDay)
                         {
-                            marche = date1 <= date.Add(sms.SmsEndTime.TimeOfDay) || date1 >= date.Add(sms.SmsStartTime.TimeOfDay);
+                            marche = now <= today.Add(sms.SmsEndTime.TimeOfDay) || now >= today.Add(sms.SmsStartTime.TimeOfDay);
                         }
                         else
                         {
-                            marche = date1 >= date.Add(sms.SmsStartTime.TimeOfDay) && date1 <= date.Add(sms.SmsEndTime.TimeOfDay);
+                            marche = now >= today.Add(sms.SmsStartTime.TimeOfDay) && now <= today.Add(sms.SmsEndTime.TimeOfDay);
                         }
                         myBrush = new SolidBrush(marche ? Color.GreenYellow : Color.Orange);
                     }
