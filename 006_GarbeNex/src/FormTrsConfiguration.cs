@@ -203,39 +203,39 @@ namespace GarbeNex
             // These seven lines always follow the code lines, in this order. The objective boxes
             // are written exactly as typed, and the booleans below are formatted as "True" or
             // "False".
-            string objectiveLine = string.Format("{0}={1}", "OBJECTIVE",
+            string objectiveLine = string.Format("{0}={1}", TrsConfiguration.OBJECTIVE,
                 TxtObjective.Text);
 
             lineConfigurations.Add(objectiveLine);
 
-            string objectiveLow = string.Format("{0}={1}", "OBJECTIVELOW",
+            string objectiveLow = string.Format("{0}={1}", TrsConfiguration.OBJECTIVELOW,
                 TxtObjectiveLow.Text);
 
             lineConfigurations.Add(objectiveLow);
 
-            string bonusNightProdLIne = string.Format("{0}={1}", "BONUSNIGHTPROD",
+            string bonusNightProdLIne = string.Format("{0}={1}", TrsConfiguration.BONUSNIGHTPROD,
                 CboBonusNightProd.Checked);
 
             lineConfigurations.Add(bonusNightProdLIne);
 
-            string nightTrsLine = string.Format("{0}={1}", "NIGHTTRS",
+            string nightTrsLine = string.Format("{0}={1}", TrsConfiguration.NIGHTTRS,
                 CboNightTrs.Checked);
 
             lineConfigurations.Add(nightTrsLine);
 
-            string showWeeksTrsLine = string.Format("{0}={1}", "SHOWWEEKSTRS",
+            string showWeeksTrsLine = string.Format("{0}={1}", TrsConfiguration.SHOWWEEKSTRS,
                 CboShowWeeksTrs.Checked);
 
             lineConfigurations.Add(showWeeksTrsLine);
 
-            string prodWithoutCountLine = string.Format("{0}={1}", "PRODWITHOUTCOUNT",
+            string prodWithoutCountLine = string.Format("{0}={1}", TrsConfiguration.PRODWITHOUTCOUNT,
                 CboProdWithoutCount.Checked);
 
             lineConfigurations.Add(prodWithoutCountLine);
 
             // This line is written even while CboWithTCG is hidden. It then carries the value that
             // was loaded or last set.
-            string tcgLine = string.Format("{0}={1}", "TEMPSCYCLEGAME", CboWithTCG.Checked);
+            string tcgLine = string.Format("{0}={1}", TrsConfiguration.WITH_TCG, CboWithTCG.Checked);
 
             lineConfigurations.Add(tcgLine);
 
@@ -249,7 +249,7 @@ namespace GarbeNex
             // DialogResult.OK, so the form still closes with OK after a failed write, and the
             // warning box is the only sign of the failure.
             if (!MdeNetUtils.WriteFileFromServer(string.Format(@"{0}\{1}\{2}", ServerBinDir,
-                    "MDENET_INI", "TRSConfiguration.ini"),
+                    "MDENET_INI", TrsConfiguration.TRS_CONFIGURATION_FILENAME),
                 configData, ServerBinDir, ServerDataDir, false, out errorMsg))
             {
                 MessageBox.Show(errorMsg, "Warning", MessageBoxButtons.OK, MessageBoxIcon.Warning);
