@@ -1976,7 +1976,7 @@ namespace GarbeNex
         internal DataSet GetPanierPleinInfo()
         {
             DataSet ds = null;
-            string variable = "PANIERPLEIN";
+            string variable = PanierPleinManager.PANIERPLEIN;
             string req = "SELECT * FROM MACHINE_STATUS WHERE VARIABLE = @variable";
             try
             {
@@ -1995,7 +1995,7 @@ namespace GarbeNex
             // run.
             if (valueM == "0" || valueM == "1")
             {
-                string variable = "PANIERPLEIN";
+                string variable = PanierPleinManager.PANIERPLEIN;
                 // Nothing is written unless PANIERPLEIN is declared in MACHINE_STATUS_VARIABLE.
                 // When it is declared, the machine's row is updated if present and inserted
                 // otherwise. The statement is run through SqlSelect, so success here only means no
