@@ -76,7 +76,7 @@ namespace GarbeNex
 
             List<string> names = new List<string>();
 
-            names.Add("ALL");
+            names.Add(CalendarTeamRecDef.CALENDAR_ALL_NAME);
 
             string title = "MDENet " + Globals.Lang.GetMsg("mCalendrier") + " - ";
 

@@ -531,7 +531,7 @@ namespace GarbeNex
                                     string calendarNameAtRow = getCalendarNameAtRow(contextMenuRowIndex);
                                     // For the "ALL" calendar, pasted gaps (TeamNr -1) become team
                                     // 0.
-                                    if (calendarNameAtRow.Equals("ALL", StringComparison.CurrentCultureIgnoreCase))
+                                    if (calendarNameAtRow.Equals(CalendarTeamRecDef.CALENDAR_ALL_NAME, StringComparison.CurrentCultureIgnoreCase))
                                     {
                                         foreach (CalendarTeamRecDef recDef in recDefListPasted)
                                         {

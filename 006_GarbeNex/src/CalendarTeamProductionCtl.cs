@@ -14,7 +14,7 @@ namespace GarbeNex {
         /// <summary>
         /// "ALL" is also the token replaced in the filled-until label text.
         /// </summary>
-        string selectedCalendarName = "ALL";
+        string selectedCalendarName = CalendarTeamRecDef.CALENDAR_ALL_NAME;
 
         public CalendarTeamProductionCtl() {
             InitializeComponent();

@@ -755,7 +755,7 @@ namespace GarbeNex
                 {
                     // For the "ALL" destination, any record with a negative TeamNr blocks the
                     // whole fill. The scan stops at the first one found.
-                    if (this.comboBoxDestinationCalendar.Text.Equals("ALL", StringComparison.CurrentCultureIgnoreCase))
+                    if (this.comboBoxDestinationCalendar.Text.Equals(CalendarTeamRecDef.CALENDAR_ALL_NAME, StringComparison.CurrentCultureIgnoreCase))
                     {
                         // we have to see if some equipes are lost
                         foreach (CalendarTeamRecDef ctrd in calTeamDayRecDefList)
