@@ -1,7 +1,7 @@
 // Stand-in for System.Windows.Forms.DataVisualization.Charting.Chart, the chart control of .NET Framework: Mono's
 // copy throws NotImplementedException as soon as a ChartArea is added. A Control that keeps its areas, series,
 // legends and titles (Elements.cs) and draws them plainly with GDI+ (columns, stacked columns and bars, lines,
-// pies and doughnuts), on screen and in SaveImage. Only what 006_GarbeNex calls.
+// pies and doughnuts), on screen and in SaveImage. Only what GarbeNex calls.
 using System.Collections.Generic;
 using System.ComponentModel;
 using System.Drawing;

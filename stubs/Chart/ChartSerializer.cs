@@ -1,5 +1,5 @@
 // Stand-in for System.Windows.Forms.DataVisualization.Charting.ChartSerializer: saves a chart's palette, areas,
-// legends, titles, series and points as XML and loads them into another chart (006_GarbeNex copies its charts
+// legends, titles, series and points as XML and loads them into another chart (GarbeNex copies its charts
 // this way before drawing them into the PDF).
 using System.Collections;
 using System.ComponentModel;

@@ -1,5 +1,5 @@
 // Stand-in for the elements of System.Windows.Forms.DataVisualization.Charting (chart areas, axes, strip lines,
-// series, data points, legends, titles and their collections): only the types and members 006_GarbeNex uses.
+// series, data points, legends, titles and their collections): only the types and members GarbeNex uses.
 // They keep what the code puts in; Chart.cs draws them.
 using System.Collections.ObjectModel;
 using System.Collections.Generic;

@@ -9,14 +9,14 @@ namespace AlraLio.Tests
 {
     /// <summary>
     /// The host once the licence check has passed: the sample configuration (config/) with the test's documents
-    /// and notes.sql rows (001_AlraLio/sample), the stand-ins, brideRia's Globals, and the plugin loaded by the
+    /// and notes.sql rows (AlraLio/sample), the stand-ins, brideRia's Globals, and the plugin loaded by the
     /// host's PluginsManager and AvailablePlugin, shown in a form with machine M01 selected.
     /// </summary>
     public sealed class PlantFixture : PlantFixtureBase
     {
         public PlantFixture() : base("alralio", "AlraLio", "EvderexPlugin.dll")
         {
-            string sample = Path.Combine(Repo, "001_AlraLio", "sample"), docs = Path.Combine(Root, "documents");
+            string sample = Path.Combine(Repo, "AlraLio", "sample"), docs = Path.Combine(Root, "documents");
             Copy(Path.Combine(Config, "documents"), docs);
             Copy(Path.Combine(sample, "documents"), docs);
             // brideRia runs in its folder (start.sh); DOCUMENTSPATH relative to it, as in the sample configuration

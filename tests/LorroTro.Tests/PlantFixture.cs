@@ -13,7 +13,7 @@ namespace LorroTro.Tests
 {
     /// <summary>
     /// The host as Program.Main leaves it once the licence check has passed: the plugin's configuration
-    /// (config/) and sample data (007_LorroTro/sample) in a temp folder, the SQL Server and plant server
+    /// (config/) and sample data (LorroTro/sample) in a temp folder, the SQL Server and plant server
     /// stand-ins on free ports, brideRia's Globals from config.ini, and the plugin loaded by the host's
     /// own PluginsManager and AvailablePlugin, shown in a form.
     /// </summary>
@@ -23,7 +23,7 @@ namespace LorroTro.Tests
 
         public PlantFixture() : base("dradenor")
         {
-            string sample = Path.Combine(Repo, "007_LorroTro", "sample");
+            string sample = Path.Combine(Repo, "LorroTro", "sample");
             Directory.CreateDirectory(Path.Combine(Root, "documents", "Document"));
             // The documents folder relative to the working folder, as the sample ini gives it; the breakdown program of the
             // disconnected machines is a script of the test.
