@@ -111,18 +111,10 @@ namespace DncnetPlugin
 					string text;
 					while ((text = streamReader.ReadLine()) != null && !result)
 					{
-						int index;
 						cancelToken.ThrowIfCancellationRequested();
 						if (wholeWord)
 						{
-							// Whole-word mode checks each occurrence in the line until one stands alone.
-							index = text.IndexOf(searchedString, stringComparison);
-							result = IsWholeWord(searchedString, index, text);
-							while (!result && index > -1 && index < text.Length)
-							{
-								index = text.IndexOf(searchedString, index + 1, stringComparison);
-								result = IsWholeWord(searchedString, index, text);
-							}
+							result = IndexOfWholeWord(searchedString, text, 0, stringComparison) > -1;
 						}
 						else
 						{
@@ -162,12 +154,8 @@ namespace DncnetPlugin
 			WordPos result = null;
 			if (wholeWord)
 			{
-				int index = text.IndexOf(searchedString, start, stringComparison);
-				while (!IsWholeWord(searchedString, index, text) && index > -1 && index < text.Length)
-				{
-					index = text.IndexOf(searchedString, index + 1, stringComparison);
-				}
-				if (IsWholeWord(searchedString, index, text))
+				int index = IndexOfWholeWord(searchedString, text, start, stringComparison);
+				if (index > -1)
 				{
 					result = new WordPos();
 					result.Start = index;
@@ -182,6 +170,19 @@ namespace DncnetPlugin
 				result.Length = searchedString.Length;
 			}
 			return result;
+		}
+
+		/// <summary>
+		/// Checks each occurrence from start until one stands alone; -1 when none does.
+		/// </summary>
+		private static int IndexOfWholeWord(string searchedString, string text, int start, StringComparison stringComparison)
+		{
+			int index = text.IndexOf(searchedString, start, stringComparison);
+			while (!IsWholeWord(searchedString, index, text) && index > -1 && index < text.Length)
+			{
+				index = text.IndexOf(searchedString, index + 1, stringComparison);
+			}
+			return IsWholeWord(searchedString, index, text) ? index : -1;
 		}
 
 		/// <summary>
