@@ -97,13 +97,9 @@ namespace DncnetPlugin
             if (e.KeyCode == Keys.Return)
             {
                 // A direct call does not apply the button's DialogResult, so OK is set here before
-                // the call, and kept only when no failure path reset it and no error text was shown.
+                // the call; every failure path of the handler resets it to None.
                 this.DialogResult = DialogResult.OK;
                 this.btnOk_Click(this.txtDirName, new EventArgs());
-                if (string.IsNullOrEmpty(this.txtErrorMsg.Text) && this.DialogResult != DialogResult.None)
-                {
-                    this.DialogResult = DialogResult.OK;
-                }
             }
         }
 
