@@ -1921,8 +1921,6 @@ namespace brideRia
         private void CreateStandardTreeView()
         {
             tvStandard.Nodes.Clear();
-            tvStandard.MouseUp -= new MouseEventHandler(tv_MouseUp);
-            tvStandard.MouseUp += new MouseEventHandler(tv_MouseUp);
             TreeNode nodeE = tvStandard.Nodes.Add(entreprise.Name);
             nodeE.Tag = entreprise;
             Globals.SetEntrepriseTreeNodeImage(nodeE);
@@ -2072,8 +2070,6 @@ namespace brideRia
         private void CreatePersoTreeView()
         {
             tvPerso.Nodes.Clear();
-            tvPerso.MouseUp -= new MouseEventHandler(tv_MouseUp);
-            tvPerso.MouseUp += new MouseEventHandler(tv_MouseUp);
             TreeNode nodeE = tvPerso.Nodes.Add(entreprise.Name);
             nodeE.Tag = entreprise;
             Globals.SetEntrepriseTreeNodeImage(nodeE);
@@ -2122,8 +2118,6 @@ namespace brideRia
                 tvTEM.ItemHeight = 45;
             }
             tvTEM.Nodes.Clear();
-            tvTEM.MouseUp -= new MouseEventHandler(tv_MouseUp);
-            tvTEM.MouseUp += new MouseEventHandler(tv_MouseUp);
             TreeNode nodeE = tvTEM.Nodes.Add(entreprise.Name);
             nodeE.Tag = entreprise;
             Globals.SetEntrepriseTreeNodeImage(nodeE);
