@@ -116,20 +116,10 @@ namespace GarbeNex
 
     private Image GetBackgroundImage(string imgPath)
     {
-      Image bckgImg = null;
       CheckImage(imgPath);
-      // Loading through a stream that is then closed keeps the file unlocked, so the plan can
+      // The image is read through a copy in memory, so the file stays unlocked and the plan can
       // later be overwritten or its folder renamed while it is shown.
-      FileStream fStream = new FileStream(imgPath, FileMode.Open, FileAccess.Read);
-      using (Image tmpImg = Image.FromStream(fStream))
-      {
-        bckgImg = new Bitmap(tmpImg);
-      }
-      if (fStream != null)
-      {
-        fStream.Close(); // ferme le fichier
-      }
-      return bckgImg;
+      return Utils.GetImageFromFile(imgPath);
     }
 
     /// <summary>
