@@ -85,8 +85,11 @@ namespace GarbeNex
 
             // A DB manager is created only when the host supplies a server. Otherwise
             // ChangeCurrentServer has to create it later.
-            if (icamNetParams.CurrentServer != null) CurrentServer = icamNetParams.CurrentServer as brideRia.MainServeur;
-            if (icamNetParams.CurrentServer != null) DbManager = new DBManager((icamNetParams.CurrentServer as brideRia.MainServeur).MdenetDbParamsFile);
+            if (icamNetParams.CurrentServer != null)
+            {
+                CurrentServer = icamNetParams.CurrentServer as brideRia.MainServeur;
+                DbManager = new DBManager(CurrentServer.MdenetDbParamsFile);
+            }
 
             Mdp = (brideRia.Mdp)icamNetParams.Mdp;
             if (icamNetParams.UserLogin is brideRia.UserLogin) UserLogin = icamNetParams.UserLogin as brideRia.UserLogin;
