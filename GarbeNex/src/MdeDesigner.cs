@@ -295,8 +295,7 @@ namespace GarbeNex
         {
             try
             {
-                // A selection dragged up or to the left has a negative width or height.
-                new FormGraphs().ShowDialog(fMainObject, fDrawer.GetDateBoundsFromSelRect(RectangleF.FromLTRB(Math.Min(rect.Left, rect.Right), Math.Min(rect.Top, rect.Bottom), Math.Max(rect.Left, rect.Right), Math.Max(rect.Top, rect.Bottom))));
+                new FormGraphs().ShowDialog(fMainObject, fDrawer.GetDateBoundsFromSelRect(rect));
             }
             catch (Exception exc)
             {
@@ -602,16 +601,7 @@ namespace GarbeNex
             // For example, a 800x600 parent and a 200x100 selection give zoomW = 4 and zoomH = 6,
             // so zoom = 4 and the control moves to -4 times the selection corner.
             zoomOn = true;
-            if (selRect.Width < 0)
-            {
-                selRect.X += selRect.Width;
-                selRect.Width = -selRect.Width;
-            }
-            if (selRect.Height < 0)
-            {
-                selRect.Y += selRect.Height;
-                selRect.Height = -selRect.Height;
-            }
+            selRect = NormalizedSelRect;
             float zoomH = (float)Parent.Height / selRect.Height;
             float zoomW = (float)Parent.Width / selRect.Width;
 
@@ -821,6 +811,15 @@ namespace GarbeNex
             }
         }
 
+        /// <summary>
+        /// The selection with a positive width and height: one dragged up or to the left has a
+        /// negative width or height.
+        /// </summary>
+        private Rectangle NormalizedSelRect
+        {
+            get { return Rectangle.FromLTRB(Math.Min(selRect.Left, selRect.Right), Math.Min(selRect.Top, selRect.Bottom), Math.Max(selRect.Left, selRect.Right), Math.Max(selRect.Top, selRect.Bottom)); }
+        }
+
         private void mnuSelZoom_Click(object sender, EventArgs e)
         {
             // Zoom before clearing, because ZoomSelection reads selRect and ClearSelRect sets it
@@ -833,7 +832,7 @@ namespace GarbeNex
         {
             if (selRectOn)
             {
-                ShowGraph(selRect);
+                ShowGraph(NormalizedSelRect);
             }
         }
 
