@@ -317,14 +317,22 @@ namespace LorroTro
             e.Handled = !char.IsDigit(e.KeyChar) && !e.KeyChar.Equals((char)Keys.Back);
         }
 
+        /// <summary>
+        /// An empty duration reads as 0. Any other text must parse as an integer, else the dialog
+        /// stays open.
+        /// </summary>
+        private bool TryReadDuration(out int duration)
+        {
+            duration = 0;
+            return String.IsNullOrEmpty(TxtDuration.Text) || int.TryParse(TxtDuration.Text, out duration);
+        }
+
         private void ObjectAdd()
         {
             MaintenanceOperation mo = new MaintenanceOperation();
             mo.MaintenanceOperationName = TxtMaintenanceOperationName.Text;
-            // An empty duration is stored as 0. Any other text must parse as an integer, else the
-            // dialog stays open.
-            int duration = 0;
-            if (!String.IsNullOrEmpty(TxtDuration.Text) && !int.TryParse(TxtDuration.Text, out duration))
+            int duration;
+            if (!TryReadDuration(out duration))
             {
                 this.DialogResult = System.Windows.Forms.DialogResult.None;
                 return;
@@ -413,8 +421,8 @@ namespace LorroTro
                                         Where(item => item.MaintenanceOperationID == this.ActMaintenanceOperation.MaintenanceOperationID).
                                         FirstOrDefault();
 
-            int duration = 0;
-            if (!String.IsNullOrEmpty(TxtDuration.Text) && !int.TryParse(TxtDuration.Text, out duration))
+            int duration;
+            if (!TryReadDuration(out duration))
             {
                 this.DialogResult = System.Windows.Forms.DialogResult.None;
                 return;
