@@ -254,7 +254,7 @@ namespace LorroTro
                     try
                     {
 
-                        suppCons.UnitPrice = Convert.ToDecimal(TxtUnitPrice.Text.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture);
+                        suppCons.UnitPrice = ReadPrice(TxtUnitPrice.Text);
                         suppCons.ReferenceConsumable = TxtReferenceArticle.Text;
                         suppCons.UnitInOrders = TxtUnitInOrders.Text != "" ? int.Parse(TxtUnitInOrders.Text) : 0;
 
@@ -314,7 +314,7 @@ namespace LorroTro
                                 {
 
                                     Supplier_Consumable suppConsOneDt = new Supplier_Consumable();
-                                    suppConsOneDt.UnitPrice = Convert.ToDecimal(string.Format("{0:0.00}", priceOne), System.Globalization.CultureInfo.InvariantCulture);
+                                    suppConsOneDt.UnitPrice = ReadPrice(string.Format("{0:0.00}", priceOne));
                                     suppConsOneDt.ReferenceConsumable = refSupOne;
                                     suppConsOneDt.UnitInOrders = unitInOrdersSuppOne != "" ? int.Parse(unitInOrdersSuppOne) : 0;
 
@@ -343,7 +343,7 @@ namespace LorroTro
                                 try
                                 {
                                     Supplier_Consumable suppConsSupTwoDt = new Supplier_Consumable();
-                                    suppConsSupTwoDt.UnitPrice = Convert.ToDecimal(priceTwo, System.Globalization.CultureInfo.InvariantCulture);
+                                    suppConsSupTwoDt.UnitPrice = ReadPrice(priceTwo);
                                     suppConsSupTwoDt.ReferenceConsumable = refSupTwo;
                                     suppConsSupTwoDt.UnitInOrders = unitInOrdersSuppTwo != "" ? int.Parse(unitInOrdersSuppTwo) : 0;
 
@@ -448,7 +448,7 @@ namespace LorroTro
                         {
                             Supplier supp = (Supplier)CmbSupplier.SelectedItem;
                             string refSup = TxtReferenceArticle.Text;
-                            decimal price = Convert.ToDecimal(TxtUnitPrice.Text.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture);
+                            decimal price = ReadPrice(TxtUnitPrice.Text);
                             int unitInOrdersSup = TxtUnitInOrders.Text != "" ? int.Parse(TxtUnitInOrders.Text) : 0;
 
                             // Both the stored and the selected supplier IDs are passed, so the
@@ -511,7 +511,7 @@ namespace LorroTro
             if (!Controls["TxtReferenceArticle1"].Text.Equals("") && !Controls["TxtUnitPrice1"].Text.Equals(""))
             {
                 string refSup = Controls["TxtReferenceArticle1"].Text;
-                decimal price = Convert.ToDecimal(Controls["TxtUnitPrice1"].Text.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture);
+                decimal price = ReadPrice(Controls["TxtUnitPrice1"].Text);
                 int unitInOrdersSup = Controls["TxtUnitInOrders1"].Text != "" ? int.Parse(Controls["TxtUnitInOrders1"].Text) : 0;
                 int unitInStockSup = 0;
                 // supplierSupOneID holds the supplier loaded into row 1, or 0 if none. Its link is
@@ -538,7 +538,7 @@ namespace LorroTro
             {
 
                 string refSup = Controls["TxtReferenceArticle2"].Text;
-                decimal price = Convert.ToDecimal(Controls["TxtUnitPrice2"].Text.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture);
+                decimal price = ReadPrice(Controls["TxtUnitPrice2"].Text);
                 int unitInOrdersSup = Controls["TxtUnitInOrders2"].Text != "" ? int.Parse(Controls["TxtUnitInOrders2"].Text) : 0;
                 int unitInStockSup = 0;
                 // If a link for the selected supplier exists, the link loaded into row 2 is
@@ -599,6 +599,14 @@ namespace LorroTro
             nbrClickNewSupplier = 0;
             BtnMoreSupplier.Enabled = true;
             BtnLessSupplier.Enabled = false;
+        }
+
+        /// <summary>
+        /// A typed price takes a comma or a dot as its decimal separator, whatever the culture.
+        /// </summary>
+        private static decimal ReadPrice(string text)
+        {
+            return Convert.ToDecimal(text.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture);
         }
 
         private void BtnOK_Click(object sender, EventArgs e)
