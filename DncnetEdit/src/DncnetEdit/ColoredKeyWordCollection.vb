@@ -38,7 +38,7 @@ Public Class ColoredKeywordCollection
     Public Sub removeItem(ByVal value As ColoredKeyword)
         Dim index As Integer = -1
         Dim ix As Integer
-        For ix = 0 To UBound(coloredKeyWords)
+        For ix = 0 To countItems() - 1
             If coloredKeyWords(ix).theWord = value.theWord And coloredKeyWords(ix).theColor.Equals(value.theColor) Then
                 index = ix
                 Exit For
@@ -153,9 +153,9 @@ Public Class ColoredKeywordCollection
 
     Public Function clone() As ColoredKeywordCollection
         Dim result As New ColoredKeywordCollection
-        ReDim result.coloredKeyWords(UBound(coloredKeyWords))
+        If Not coloredKeyWords Is Nothing Then ReDim result.coloredKeyWords(UBound(coloredKeyWords))
         Dim ix As Integer
-        For ix = 0 To UBound(result.coloredKeyWords)
+        For ix = 0 To countItems() - 1
             ' Each copy is owned by the new collection, and the changed flag is copied with them.
             result.coloredKeyWords(ix) = coloredKeyWords(ix).clone(result)
         Next
