@@ -189,10 +189,12 @@ Partial Friend Class DocumentSynchroControl
 
                             Dim signal As String
                             signal = ""
-                            If satz.SynchroCanalStr.IndexOf("1") >= 0 Then signal += "1"
-                            If satz.SynchroCanalStr.IndexOf("2") >= 0 Then signal += "2"
-                            If satz.SynchroCanalStr.IndexOf("3") >= 0 Then signal += "3"
-                            satz.SynchroCanalStr = signal
+                            If satz.SynchroCanalStr IsNot Nothing Then
+                                If satz.SynchroCanalStr.IndexOf("1") >= 0 Then signal += "1"
+                                If satz.SynchroCanalStr.IndexOf("2") >= 0 Then signal += "2"
+                                If satz.SynchroCanalStr.IndexOf("3") >= 0 Then signal += "3"
+                                satz.SynchroCanalStr = signal
+                            End If
                         End If
                         numberNotSynchro += 1
 
