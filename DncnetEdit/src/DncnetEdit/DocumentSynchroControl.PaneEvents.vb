@@ -157,10 +157,10 @@ Partial Friend Class DocumentSynchroControl
                             getSynchronisationBeginString = strSynchro
                             Exit Function
                         End If
-                        ' The stripped line is longer than the pattern here, and the original line
-                        ' is at least as long, so this index always exists. The character is read
-                        ' from the original line, not the stripped one.
-                        Dim aCarac As Char = aLine.Chars(Len(strSynchro))
+                        ' The stripped line is longer than the pattern here, and the line without
+                        ' its leading spaces is at least as long, so this index always exists. The
+                        ' character is read from that line, so a space after the pattern counts.
+                        Dim aCarac As Char = aLine.TrimStart(" "c).Chars(Len(strSynchro))
                         If Char.IsLetter(aCarac) Then
                             getSynchronisationBeginString = strSynchro
                             Exit Function
@@ -330,7 +330,7 @@ Partial Friend Class DocumentSynchroControl
         Dim idx As Integer
 
         ' When this returns False no switch frames are drawn, but synchronization lines still are.
-        If getSwitchColoredLinesToDraw(txControl.Text, switchcoloredLines, 1, linesSwitchBegin, linesSwitchDoing, linesSwitchEnded) Then
+        If getSwitchColoredLinesToDraw(txControl.Text, switchcoloredLines, If(txControl Is textControlCanal2, 2, 1), linesSwitchBegin, linesSwitchDoing, linesSwitchEnded) Then
             For idx = 1 To UBound(linesSwitchDoing)
                 txControl.drawRectAroundLine(linesSwitchDoing(idx) - 1, ColorSwitchDoing, False, True)
             Next
