@@ -77,6 +77,7 @@ Partial Friend Class DocumentSynchroControl
         ' canal, foot. switchCanal2IsBeforeCanal1 picks which canal comes first. Each non-empty
         ' part is joined with CRLF only if something comes before it that does not end with one.
         If mySynchroSwitchParams IsNot Nothing Then
+            setTextFromTheFootIfNecessary()
             ' These fields are refreshed from the boxes on every call, so edits made in the boxes
             ' are what gets joined. Canal 3 drops its empty lines like the canals (alignment pads it).
             switchLinesBeforeCanals = textControlHead.Text
