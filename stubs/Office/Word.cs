@@ -92,6 +92,11 @@ namespace Microsoft.Office.Interop.Word
             documents.Clear();
         }
 
+        internal void Remove(Document document)
+        {
+            documents.Remove(document);
+        }
+
         public IEnumerator GetEnumerator()
         {
             return documents.GetEnumerator();
@@ -122,6 +127,12 @@ namespace Microsoft.Office.Interop.Word
         public PageSetup PageSetup { get; private set; }
         public Sections Sections { get; private set; }
         public Tables Tables { get; private set; }
+
+        /// <summary>Closing drops the document unsaved; nothing is written for it when the program is shown.</summary>
+        public void Close(object SaveChanges = null)
+        {
+            Application.Documents.Remove(this);
+        }
 
         /// <summary>The whole document: its font is the document's font.</summary>
         public Range Range(object Start = null, object End = null)
@@ -641,6 +652,11 @@ namespace Microsoft.Office.Interop.Word
     public enum WdSaveFormat
     {
         wdFormatHTML = 8
+    }
+
+    public enum WdSaveOptions
+    {
+        wdDoNotSaveChanges = 0
     }
 
     public enum WdColor

@@ -21,6 +21,7 @@ Partial Class DocumentSynchroControl
             theWordDocument = theWordApplication.Documents.Add(Application.StartupPath & "\" & Application.ProductName & ".dot")
         End If
 
+        Try
         'protection if Word opens with an error
         theWordDocument.Application.ScreenUpdating = False
         theWordDocument.Application.DisplayAlerts = Word.WdAlertLevel.wdAlertsNone
@@ -280,10 +281,15 @@ Partial Class DocumentSynchroControl
         End If
 
 
-        'protection if Word opens with an error
-        theWordDocument.Application.ScreenUpdating = True
-        theWordDocument.Application.DisplayAlerts = Word.WdAlertLevel.wdAlertsAll
-        theWordDocument.Application.Visible = True
+        Catch
+            theWordDocument.Close(Word.WdSaveOptions.wdDoNotSaveChanges)
+            Throw
+        Finally
+            'protection if Word opens with an error
+            theWordApplication.ScreenUpdating = True
+            theWordApplication.DisplayAlerts = Word.WdAlertLevel.wdAlertsAll
+            theWordApplication.Visible = True
+        End Try
         theWordDocument.Application.Activate()
     End Sub
 
