@@ -177,12 +177,12 @@ Partial Class DocumentSynchroControl
         theSynchroFileParams = aSynchroFileParams
         synchroWrongMessageShowDone = False
         synchroIsWrong = False
-        mySynchroSwitchParams = aSynchroFileParams.SwitchParams
         If lines Is Nothing Or theSynchroFileParams Is Nothing Then
             ' The flag is cleared before throwing so the control does not stay in load mode.
             settingLinesAndSynchroParams = False
             Throw New Exception("DocumentSynchroControl.setLinesAndSynchroFileParams: lines or Or SynchroFileParams Is Nothing!")
         End If
+        mySynchroSwitchParams = aSynchroFileParams.SwitchParams
         textControlHead.Text = ""
         textControlCanal1.Text = ""
         textControlCanal2.Text = ""
@@ -257,7 +257,7 @@ Partial Class DocumentSynchroControl
         End If
 
         Dim notChanged As Boolean = False
-        setHasChanged(notChanged)
+        dimHasChanged = notChanged
         If theFoot IsNot Nothing Then theFoot.setText(textControlFoot.Text)
 
         If mySynchroSwitchParams IsNot Nothing Then
