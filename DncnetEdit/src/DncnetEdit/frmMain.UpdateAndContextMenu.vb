@@ -77,7 +77,7 @@ Partial Friend Class frmMain
         GetDncnetBinPath = GetSetting("DNCNET", "Admin", "BasePath", "")
         ' register bin path by new updater
         If GetDncnetBinPath = "" Then
-            If System.IO.File.Exists(".\software\DncnetEdit") Then
+            If System.IO.Directory.Exists(".\software\DncnetEdit") Then
                 GetDncnetBinPath = ".\"
             End If
         End If
@@ -133,8 +133,7 @@ Partial Friend Class frmMain
             .Filter = "ini files (*.ini)|*.ini"
             .Multiselect = False
             .FileName = "EdtSplit.ini"
-            .ShowDialog()
-            If .FileName.Length Then
+            If .ShowDialog() = System.Windows.Forms.DialogResult.OK AndAlso .FileName.Length > 0 Then
                 'get fname
                 SplitFileName = .FileName
                 .FileName = ""
