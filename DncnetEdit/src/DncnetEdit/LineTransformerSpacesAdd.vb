@@ -13,7 +13,7 @@ Public Class LineTransformerSpacesAdd
         whatToDo = CStr(Switch(InStr(1, aLine, "GOTO") <> 0, "1", InStr(1, aLine, "IF") <> 0, "1"))
         If whatToDo = "" Then
             'check first char for ; < or /, and the line for brackets
-            whatToDo = CStr(Switch(InStr(1, aLine, ";") = 1, "1", InStr(1, aLine, "<") = 1, "1", InStr(1, aLine, "(") <> 0, "2", InStr(1, aLine, "[") <> 0, "2", InStr(1, aLine, "/") = 1, "1"))
+            whatToDo = CStr(Switch(InStr(1, aLine, ";") = 1, "1", InStr(1, aLine, "<") = 1, "1", InStr(1, aLine, "/") = 1, "1", InStr(1, aLine, "(") <> 0, "2", InStr(1, aLine, "[") <> 0, "2"))
         End If
 
         If whatToDo = "" Then
