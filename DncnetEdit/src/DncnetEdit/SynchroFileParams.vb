@@ -63,10 +63,11 @@ Public Class SynchroFileParams
         Dim resOK As Boolean
         Dim switchTechnolChoicesAdded As Boolean
         Dim lineSwitching As Boolean
+        Dim streamR As StreamReader = Nothing
         Try
             Li = 0
             line = ""
-            Dim streamR As New StreamReader(File.Open(synchroFileParamsIniFileName, FileMode.Open, FileAccess.Read), System.Text.Encoding.Default)
+            streamR = New StreamReader(File.Open(synchroFileParamsIniFileName, FileMode.Open, FileAccess.Read), System.Text.Encoding.Default)
             switchTechnolChoicesAdded = False
             Do
                 line = ""
@@ -157,6 +158,7 @@ Public Class SynchroFileParams
             streamR.Close()
             streamR = Nothing
         Catch ex As Exception
+            If Not streamR Is Nothing Then streamR.Close()
             Throw New Exception("SynchroFileParams reading the file " & synchroFileParamsIniFileName & vbCrLf &
                                  "problem reading right parameters at line " & Li & vbCrLf &
                                  "line is " & line & vbCrLf, ex)
