@@ -164,9 +164,20 @@ Friend Class TextColorerCNC
                 pos = pos + 1
             End If
 
-            pos = InStr(pos, aLine, aWord, CompareMethod.Text)
+            If m9DigitCount > 0 Then
+                pos = InStr(pos, aLine, "M9", CompareMethod.Text)
+                Do While pos > 0 AndAlso Not hasThreeDigitsAfterM9(aLine, pos)
+                    pos = InStr(pos + 1, aLine, "M9", CompareMethod.Text)
+                Loop
+            Else
+                pos = InStr(pos, aLine, aWord, CompareMethod.Text)
+            End If
         Loop
     End Sub
+    Private Function hasThreeDigitsAfterM9(aLine As String, pos As Integer) As Boolean
+        Dim digits As String = Mid(aLine, pos + 2, 3)
+        Return Len(digits) = 3 AndAlso Char.IsDigit(digits(0)) AndAlso Char.IsDigit(digits(1)) AndAlso Char.IsDigit(digits(2))
+    End Function
     Public Function isDoubleForNormalWordAlgorithm(ByRef aString As String) As Boolean
         On Error GoTo Err_IsDouble
         Dim aValue As Double = CDbl(aString)
