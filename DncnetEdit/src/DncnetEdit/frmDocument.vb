@@ -67,11 +67,14 @@ Friend Class frmDocument
     Private cmdLineParams As Hashtable
     ''' <summary>
     ''' A name given again replaces the earlier value. Names are case-sensitive, except that
-    ''' "synchro" in any case starts parsing of the synchro parameters.
+    ''' "synchro" in any case is stored as "synchro" and starts parsing of the synchro parameters.
     ''' </summary>
     Public Sub addCmdLineParam(ByVal paramName As String, ByVal paramValue As String)
         If cmdLineParams Is Nothing Then
             cmdLineParams = New Hashtable()
+        End If
+        If LCase(paramName) = "synchro" Then
+            paramName = "synchro"
         End If
         If cmdLineParams.ContainsKey(paramName) Then
             cmdLineParams.Remove(paramName)
@@ -245,7 +248,9 @@ Friend Class frmDocument
                 End If
                 Dim filename As String = getFileName(getPath())
                 If doChangeExtention Then
-                    filename = filename.Substring(0, filename.Length - (getExtension.Length + 1))
+                    If getExtension() <> "" Then
+                        filename = filename.Substring(0, filename.Length - (getExtension.Length + 1))
+                    End If
                     filename = filename + extcep
                 End If
                 ' File.Move fails if the target exists, so an older copy in the input folder is
@@ -613,12 +618,16 @@ MyErrorHandler:
                     numberOfCanalsShown = Value
                     removeSynchro()
                     addSynchro(False)
-                    docSynchro.SynchroOn3canals = False
+                    If docSynchro IsNot Nothing Then
+                        docSynchro.SynchroOn3canals = False
+                    End If
                 Case 3
                     numberOfCanalsShown = Value
                     removeSynchro()
                     addSynchro(True)
-                    docSynchro.SynchroOn3canals = True
+                    If docSynchro IsNot Nothing Then
+                        docSynchro.SynchroOn3canals = True
+                    End If
             End Select
         End Set
     End Property
@@ -678,7 +687,7 @@ MyErrorHandler:
                 mainForm.EnableCutCopyCommands(True)
                 mainForm.EnableUndoPasteCommands(True)
 
-                If GetRoMopdeFromCmdLineParams() Then
+                If docSynchro IsNot Nothing AndAlso GetRoMopdeFromCmdLineParams() Then
                     docSynchro.textControlHead.ReadOnly = True
                     docSynchro.textControlCanal1.ReadOnly = True
                     docSynchro.textControlCanal2.ReadOnly = True
@@ -730,9 +739,9 @@ MyErrorHandler:
         Dim theValue As String
         GetRoMopdeFromCmdLineParams = False
         Try
-            ' Reads ROmode from the main form's active document, which may not be this one. A
+            ' Reads ROmode from this document's parameters. A
             ' value CBool cannot parse leaves the result False.
-            theValue = mainForm.getActiveDocument.getCmdLineParam("ROmode")
+            theValue = getCmdLineParam("ROmode")
             If theValue IsNot Nothing Then
                 GetRoMopdeFromCmdLineParams = CBool(theValue)
             End If
@@ -968,9 +977,13 @@ MyErrorHandler:
             ListSections = MultiProg.GetSections()
         Catch ex As Exception
             MsgBox("initSplittedData exception: " & ex.Message)
-            IsSplittedDocument = False
+            fIsSplittedDocument = False
+            ListSections = Nothing
+            MultiProg = Nothing
         End Try
-        ShowSplitFiles()
+        If ListSections IsNot Nothing Then
+            ShowSplitFiles()
+        End If
         setHasChanged(TmpFileCleaned)
     End Sub
 
@@ -1065,8 +1078,7 @@ MyErrorHandler:
             sBrowserDialog.SelectedPath = RootFolder
         End If
         sBrowserDialog.Description = loadLanguageResString("msgOpenDirSaveAll")
-        sBrowserDialog.ShowDialog()
-        If sBrowserDialog.SelectedPath <> "" Then
+        If sBrowserDialog.ShowDialog() = Windows.Forms.DialogResult.OK AndAlso sBrowserDialog.SelectedPath <> "" Then
             Cursor = Cursors.WaitCursor
             ' The chosen folder is remembered and offered the next time all sections are saved.
             ' Each section is written as its name plus ".dnc".
