@@ -145,6 +145,8 @@ Friend Class frmFileProperties
         ' The details above come from the saved file, so unsaved edits are flagged separately.
         If Me.theDocument.hasChanged() Then
             Me.LabelRemark.Text = mMain.loadLanguageResString("labelFileNotSaved")
+        Else
+            Me.LabelRemark.Text = ""
         End If
 
         fileInfo = Nothing
