@@ -150,6 +150,7 @@ Partial Friend Class frmMain
         End If
         ' This detaches the menu from the organiser before it is released.
         myOrganizer.setMenu(Nothing, Me)
+        myOrganizer.Dispose()
         myOrganizer = Nothing
 
     End Sub
