@@ -737,7 +737,7 @@ Partial Friend Class frmMain
             ' After a full loop, lineNr is one past the page's last index (118 for page 2 at 59
             ' lines). After Exit For, it is the first index past the end of the text. The result
             ' becomes e.HasMorePages for the caller.
-            If (lineNr >= txtLines.GetUpperBound(0)) Then
+            If (lineNr > txtLines.GetUpperBound(0)) Then
                 PrintOnePage = False
             Else
                 PrintOnePage = True
@@ -755,6 +755,7 @@ Partial Friend Class frmMain
                                             ByVal eventSender As Object, ByVal eventArgs As EventArgs) Handles mnuFileStatistics.Click
             Dim statForm As frmStatistics
 		
+            If getActiveDocument() Is Nothing Then Exit Sub
             statForm = New frmStatistics
             statForm.Init(getActiveDocument().textControl)
             statForm.ShowDialog()
