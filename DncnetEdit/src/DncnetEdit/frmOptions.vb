@@ -357,7 +357,7 @@ Public Class frmOptions
         If TextBoxExtensionKeyWordAdd.Text <> "" Then
             ti = -1
             For i As Integer = 0 To ListBoxExtensionKeyWords.Items.Count - 1
-                If ListBoxExtensionKeyWords.Items(i) = TextBoxExtensionKeyWordAdd.Text Then
+                If ListBoxExtensionKeyWords.Items(i) = Trim(TextBoxExtensionKeyWordAdd.Text).ToUpper Then
                     ti = i
                     Exit For
                 End If
