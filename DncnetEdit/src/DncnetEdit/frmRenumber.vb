@@ -19,6 +19,7 @@ Public Class frmRenumber
     Friend mainForm As frmMain
     Friend document As frmDocument
     Friend quick As Boolean
+    Private renumberFailed As Boolean
     #End Region
 
     #End Region
@@ -121,10 +122,12 @@ Public Class frmRenumber
                     .firstProgramLineContainsString = Me.TextBoxFirstProgramLineContainsString.Text
                     .hasChanged = True
                 End If
+                If Me.TextBoxFirstProgramLineNr.Text = "" Then Me.TextBoxFirstProgramLineNr.Text = 0
                 If .firstProgramLineNr <> CInt(Me.TextBoxFirstProgramLineNr.Text) Then
                     .firstProgramLineNr = Me.TextBoxFirstProgramLineNr.Text
                     .hasChanged = True
                 End If
+                If Me.TextBoxMinNumberOfCharForNumber.Text = "" Then Me.TextBoxMinNumberOfCharForNumber.Text = 0
                 If .minNumberOfCharForNumber <> CInt(Me.TextBoxMinNumberOfCharForNumber.Text) Then
                     .minNumberOfCharForNumber = Me.TextBoxMinNumberOfCharForNumber.Text
                     .hasChanged = True
@@ -212,6 +215,7 @@ Public Class frmRenumber
         ' get changes to renumberparam
         setValuesToRenumberParamAndSave()
         ' renumber document from renumberparamfile
+        renumberFailed = False
         renumberFromFile()
         ' write last used template to registry
         Try
@@ -221,7 +225,7 @@ Public Class frmRenumber
         Catch ex As Exception
 
         End Try
-        If Me.quick Then Me.keepIt()
+        If Me.quick And Not renumberFailed Then Me.keepIt()
     End Sub
     Private Sub cmdCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCancel.Click
         Me.Close()
@@ -447,7 +451,6 @@ Public Class frmRenumber
                     newTextLine = Textline
                 End If
                 PrintLine(b2, newTextLine) ' schreibt die veränderte Zeile in eine neue Datei
-                fileLineNr += 1
                 ' In marker mode, every line containing the marker resets the counter. The marker
                 ' line itself has already been written with the old counter, so the reset applies
                 ' from the next line.
@@ -478,6 +481,7 @@ Public Class frmRenumber
 ' Any error while reading or writing closes both files, reports the message and leaves the preview
 ' tab unshown. The partly written copy remains on disk.
 hell:
+            renumberFailed = True
             FileClose(b)
             FileClose(b2)
             Windows.Forms.Cursor.Current = Windows.Forms.Cursors.Default
