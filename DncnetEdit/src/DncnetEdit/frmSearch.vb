@@ -266,6 +266,7 @@ Public Class frmSearch
 		While findNext()
 			If (TextBoxSearchWhat.Text.Equals(TextBoxReplaceBy.Text, StringComparison.CurrentCultureIgnoreCase)) Then
 				If Not newDict.ContainsKey(searchableTextComponent.getSelStart) Then
+					newDict.Add(searchableTextComponent.getSelStart, searchableTextComponent.getSelStart)
 					replaceIt()
 					countReplaced = countReplaced + 1
 				End If
