@@ -26,7 +26,7 @@ Public Class frmSynchroDefManager
             Exit Sub
         End If
 
-        Dim writer As StreamWriter, line As Integer
+        Dim writer As StreamWriter = Nothing, line As Integer
         Try
             writer = New StreamWriter(synchroFileParamsIniFileName, _
                                                          False, System.Text.Encoding.Default)
@@ -39,6 +39,13 @@ Public Class frmSynchroDefManager
             writer.Close()
             writer = Nothing
         Catch ex As Exception
+            If writer IsNot Nothing Then
+                Try
+                    writer.Close()
+                Catch
+                End Try
+                writer = Nothing
+            End If
             MsgBox("The file " & synchroFileParamsIniFileName & vbCrLf & _
                    "problem writing right parameters at line " & line + 1 & vbCrLf _
                    & "line is " & ListView1.Items(line).Text & vbCrLf, _
@@ -106,6 +113,7 @@ Public Class frmSynchroDefManager
     End Sub
 
     Private Sub EffaceCmd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EffaceCmd.Click
+        If ListView1.SelectedItems.Count = 0 Then Exit Sub
         On Error Resume Next
         ' MultiSelect is False, so at most one item is selected.
         Dim idx As Integer = ListView1.Items.IndexOf(ListView1.SelectedItems(0))
