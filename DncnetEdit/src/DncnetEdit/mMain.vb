@@ -295,7 +295,7 @@ Module mMain
             extensions = getExtensions()
             Dim i As Integer = 0
             Do While (retVal = False And i <= UBound(extensions))
-                If fileName.ToLower.EndsWith("." & extensions(i).ToLower) Or (extensions(i) = "*" And fileName.LastIndexOf(".") < fileName.LastIndexOf("\")) Then
+                If extensions(i) IsNot Nothing AndAlso (fileName.ToLower.EndsWith("." & extensions(i).ToLower) Or (extensions(i) = "*" And fileName.LastIndexOf(".") < fileName.LastIndexOf("\"))) Then
                     retVal = True
                 End If
                 i = i + 1
