@@ -129,7 +129,7 @@ Partial Friend Class DocumentSynchroControl
 				Return True
 			ElseIf otherLines IsNot Nothing Then
 				For Each sc As synchroLine In otherLines
-					If sc.canal.canalNr = CanalNr Then
+					If sc.canal IsNot Nothing AndAlso sc.canal.canalNr = CanalNr Then
 						Return True
 					End If
 				Next sc
