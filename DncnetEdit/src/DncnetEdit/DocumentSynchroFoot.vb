@@ -233,6 +233,7 @@ Partial Public Class DocumentSynchroFoot
 			CType(aControl, System.Windows.Forms.TextBox).Text = ""
 		Next aControl
 		If theText Is Nothing Then
+			settingText = False
 			Exit Sub
 		End If
 		
