@@ -140,6 +140,7 @@ Public Class frmBackFilesManagement
             doc.loadFile()
             MsgBox(btnRestoreSelectedBakFile.Text & " ok!")
         Catch ex As Exception
+            MsgBox(btnRestoreSelectedBakFile.Text & ": " & ex.Message, MsgBoxStyle.Critical)
 
         End Try
         showFiles()
