@@ -49,6 +49,7 @@ Partial Friend Class frmMain
                 Dim merge As String = ""
 
                 Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
+                Try
 
                 For Each fn As String In Me.dlgFileDialog.FileNames
                     Using st As StreamReader = New StreamReader(fn)
@@ -75,7 +76,9 @@ Partial Friend Class frmMain
                 ' temporary file here leaves the open document's content intact.
                 Kill((dlgFileDialog.FileName + ".edt"))
 
+                Finally
                 Me.Cursor = System.Windows.Forms.Cursors.Default
+                End Try
 
             End If
 		End If
@@ -285,9 +288,11 @@ Partial Friend Class frmMain
         Dim ROmode_ As Object = getActiveDocument.getCmdLineParam("ROmode")
         If LCase(ROmode_) = "true" Then
             enablesValue = False
-            ' New and Open are only ever disabled here. Nothing in this method enables them again
-            ' when a later document is not read-only.
+            ' New and Open are disabled here, and the Else branch enables them again when a later
+            ' document is not read-only.
             EnableNewCommands(enablesValue)
+        Else
+            EnableNewCommands(True)
         End If
 
         EnableSaveCommands(enablesValue)
@@ -724,6 +729,7 @@ Partial Friend Class frmMain
 
             ligne = Nothing
             iMyFile = New StreamReader(System.IO.File.Open(Replace(Application.UserAppDataPath, Application.ProductVersion, "") + "SynchroParamDef.ini", System.IO.FileMode.Open, System.IO.FileAccess.Read), System.Text.Encoding.Default)
+            Try
 
             Do
                 ligne = ""
@@ -740,7 +746,9 @@ Partial Friend Class frmMain
 
             Loop Until ligne Is Nothing
 
+            Finally
             iMyFile.Close()
+            End Try
             iMyFile = Nothing
 
         End If
