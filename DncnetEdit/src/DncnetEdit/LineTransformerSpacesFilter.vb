@@ -15,9 +15,9 @@ Public Class LineTransformerSpacesFilter
             ' selects case "2".
             tt = Switch(InStr(1, aLine, ";") = 1, "1", _
                     InStr(1, aLine, "<") = 1, "1", _
+                    InStr(1, aLine, "/") = 1, "1", _
                     InStr(1, aLine, "(") <> 0, "2", _
-                    InStr(1, aLine, "[") <> 0, "2", _
-                    InStr(1, aLine, "/") = 1, "1")
+                    InStr(1, aLine, "[") <> 0, "2")
         End If
 
         Select Case tt
