@@ -128,6 +128,18 @@ Public Class EditorTests
     End Sub
 
     <Fact>
+    Public Sub SpacesLeaveALineBeginningWithASlash()
+        Dim f As String = Path.Combine(tempDir(), "p.nc")
+        File.WriteAllText(f, "%" & vbCrLf & "O1" & vbCrLf & "/G1 X1 (A B)" & vbCrLf & "G1X2Y3" & vbCrLf)
+        Dim main As frmMain = openEditor(f, "-DncNetCall", "true")
+        main.getActiveDocument().fileTransformation(New LineTransformerSpacesAdd)
+        Assert.Equal({"/G1 X1 (A B)", "G1 X2 Y3"}, File.ReadAllLines(f).Skip(2).ToArray)
+        main.getActiveDocument().fileTransformation(New LineTransformerSpacesFilter)
+        Assert.Equal({"/G1 X1 (A B)", "G1X2Y3"}, File.ReadAllLines(f).Skip(2).ToArray)
+        main.Dispose()
+    End Sub
+
+    <Fact>
     Public Sub QuickRenumberUsesTheTemplateNamedOnTheCommandLine()
         Dim dir As String = tempDir()
         Dim templates As String = Path.Combine(dir, "templates")
@@ -144,6 +156,20 @@ Public Class EditorTests
         Dim result() As String = File.ReadAllLines(f)
         Assert.Equal({"%", "O1000 (SAMPLE)", "$1", "N10 G90 G54", "N20 G00 X100. Z50.", "N30 M200"}, result.Take(6).ToArray)
         Assert.Equal({"N120 M30", "%"}, result.Skip(15).ToArray)
+        main.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub RenumberFromALineNumberStartsOnThatLine()
+        Dim dir As String = tempDir()
+        Dim templates As String = Path.Combine(dir, "templates")
+        Directory.CreateDirectory(templates)
+        File.WriteAllText(Path.Combine(templates, "FromLine6.renum"), File.ReadAllText(Path.Combine(dataDir, "renumberTemplates", "Standard.renum")).Replace("<firstProgramLineNr>1<", "<firstProgramLineNr>6<"))
+        SaveSetting(Application.ProductName, "Startup", "renumberTemplates", templates & Path.DirectorySeparatorChar)
+        Dim f As String = sampleCopy(dir)
+        Dim main As frmMain = openEditor(f, "-renumtemplate", "FromLine6", "-DncNetCall", "true")
+        main.getActiveDocument().renumber(True)
+        Assert.Equal({"$1", "G90 G54", "N10 G00 X100. Z50.", "N10 M200"}, File.ReadAllLines(f).Skip(2).Take(4).ToArray)
         main.Dispose()
     End Sub
 
@@ -269,6 +295,14 @@ Public Class EditorTests
         Dim main As frmMain = openEditor(f, "-splitini", Path.Combine(dataDir, "EdtSplit.ini"), "-DncNetCall", "true")
         Assert.Empty(dialogsDuring(Sub() raise(main.tbToolBar, "OnItemClicked", New ToolStripItemClickedEventArgs(main.tbToolBar.Items("tbBtnSplit")))))
         Assert.True(main.getActiveDocument().IsSplittedDocument)
+        main.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub SplitWithoutItsDefinitionFileTellsAndStaysWhole()
+        Dim main As frmMain = openEditor(sampleCopy(tempDir()), "-splitini", Path.Combine(tempDir(), "EdtSplit.ini"), "-DncNetCall", "true")
+        Assert.Single(dialogsDuring(Sub() raise(main.tbToolBar, "OnItemClicked", New ToolStripItemClickedEventArgs(main.tbToolBar.Items("tbBtnSplit")))))
+        Assert.False(main.getActiveDocument().IsSplittedDocument)
         main.Dispose()
     End Sub
 
