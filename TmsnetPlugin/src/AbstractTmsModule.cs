@@ -431,8 +431,8 @@ namespace TmsnetPlugin
 			if (model is TMSSettings_History)
 			{
 				brideRia.TMSSettings_History hist = model as TMSSettings_History;
-				string yype = hist.DataTool02;
-				if (String.IsNullOrEmpty(yype))
+				string machineType = hist.DataTool02;
+				if (String.IsNullOrEmpty(machineType))
 				{
 					MainMachine theMachine = DBAccess.FindMachineByMachineName(hist.MachineName);
 
@@ -453,7 +453,7 @@ namespace TmsnetPlugin
 				}
 				else
 				{
-					ret = yype;
+					ret = machineType;
 				}
 			}
 
