@@ -361,20 +361,20 @@ namespace TmsnetPlugin
                                 else
                                 {
                                     TmsRenvevikKitTool tmsKitTool = new TmsRenvevikKitTool(kitNr, initFileModule, language, Globals.LogSystem);
-                                    Dictionary<string, ToolInfo> ki = tmsKitTool.Read(fileInfo);
-                                    if (ki != null)
+                                    Dictionary<string, ToolInfo> kitToolInfos = tmsKitTool.Read(fileInfo);
+                                    if (kitToolInfos != null)
                                     {
                                         try
                                         {
                                             // Looked up by raw ToolNr, so the keys in the kit
                                             // sheet must match it exactly.
-                                            ToolInfo ti = ki[tms.ToolNr];
-                                            correcteur = ti.correcteur;
-                                            lgOut = ti.lgOut;
-                                            valCor = ti.valCor;
-                                            rayon = ti.rayon;
-                                            tasseau = ti.tasseau;
-                                            vqz = ti.vqz;
+                                            ToolInfo toolInfo = kitToolInfos[tms.ToolNr];
+                                            correcteur = toolInfo.correcteur;
+                                            lgOut = toolInfo.lgOut;
+                                            valCor = toolInfo.valCor;
+                                            rayon = toolInfo.rayon;
+                                            tasseau = toolInfo.tasseau;
+                                            vqz = toolInfo.vqz;
                                         }
                                         catch (KeyNotFoundException)
                                         {
@@ -493,8 +493,8 @@ namespace TmsnetPlugin
 
 
                     // sauvegarde taille et position de la fenetre de résultat dans le fichier ini
-                    WriteLocationFromIni(Globals.PluginParams.UserInit, "FORMTREATFAILURE_LOCATION", treatFailureForm.Location);
-                    WriteSizeFromIni(Globals.PluginParams.UserInit, "FORMTREATFAILURE_SIZE", treatFailureForm.Size);
+                    WriteLocationToIni(Globals.PluginParams.UserInit, "FORMTREATFAILURE_LOCATION", treatFailureForm.Location);
+                    WriteSizeToIni(Globals.PluginParams.UserInit, "FORMTREATFAILURE_SIZE", treatFailureForm.Size);
                 }
                 else
                 {
@@ -506,16 +506,16 @@ namespace TmsnetPlugin
                         toContinue = false;
                     }
 
-                    bool comfirmation = false;
+                    bool confirmation = false;
                     if (toContinue)
                     {
                         var msg = language.GetMsg("FormTreatFailure.MsgConfirmTreated");
                         var title = doublonSelected ? textButtonDoublon : textButtonTraitment;
 
-                        comfirmation = (MessageBox.Show(msg, title, MessageBoxButtons.YesNo) == DialogResult.Yes);
+                        confirmation = (MessageBox.Show(msg, title, MessageBoxButtons.YesNo) == DialogResult.Yes);
                     }
 
-                    if (comfirmation)
+                    if (confirmation)
                     {
                         // A duplicate is recorded as a treated case whose user name starts with "D
                         // - ". The name is cut to 50 characters before the prefix is added, so it
@@ -570,7 +570,7 @@ namespace TmsnetPlugin
                 if (init.TryGetParamValue(paramName, out locationText))
                 {
                     // The stored format is "x;y", written with the invariant culture by
-                    // WriteLocationFromIni. Negative coordinates are rejected, so windows placed
+                    // WriteLocationToIni. Negative coordinates are rejected, so windows placed
                     // left of or above the primary screen are not restored.
                     string[] parts = locationText.Split(';');
                     if (parts.Length >= 2)
@@ -592,7 +592,7 @@ namespace TmsnetPlugin
             return iniLocation;
         }
 
-        private void WriteLocationFromIni(Init init, string paramName, Point? location)
+        private void WriteLocationToIni(Init init, string paramName, Point? location)
         {
             string text;
             if (location.HasValue)
@@ -611,11 +611,11 @@ namespace TmsnetPlugin
             Size? iniSize = null;
             try
             {
-                string locationText;
-                if (init.TryGetParamValue(paramName, out locationText))
+                string sizeText;
+                if (init.TryGetParamValue(paramName, out sizeText))
                 {
                     // The stored format is "width;height", the same layout as the location.
-                    string[] parts = locationText.Split(';');
+                    string[] parts = sizeText.Split(';');
                     if (parts.Length >= 2)
                     {
                         int w, h;
@@ -635,7 +635,7 @@ namespace TmsnetPlugin
             return iniSize;
         }
 
-        private void WriteSizeFromIni(Init init, string paramName, Size? size)
+        private void WriteSizeToIni(Init init, string paramName, Size? size)
         {
             string text;
             if (size.HasValue)
@@ -901,7 +901,7 @@ namespace TmsnetPlugin
             else if (formatRowBy.Equals("NUMERIC"))
             {
                 string nameColumn = numericColumn;
-                int getValueColumn = GetValueColumn(tms, nameColumn);
+                int columnValue = GetValueColumn(tms, nameColumn);
                 // Every matching range overwrites the colour in dictionary order, so the last
                 // matching range wins. A lower bound of 0 makes a range open-ended downward, so it
                 // also matches negative values.
@@ -917,12 +917,12 @@ namespace TmsnetPlugin
 
                     if (binfZero)
                     {
-                        if (getValueColumn <= bsup)
+                        if (columnValue <= bsup)
                             colorRow = numericEntry.Value;
                     }
                     else
                     {
-                        if (getValueColumn >= binf && getValueColumn <= bsup)
+                        if (columnValue >= binf && columnValue <= bsup)
                             colorRow = numericEntry.Value;
                     }
 
