@@ -900,8 +900,7 @@ namespace TmsnetPlugin
             }
             else if (formatRowBy.Equals("NUMERIC"))
             {
-                string nameColumn = numericColumn;
-                int columnValue = GetValueColumn(tms, nameColumn);
+                int columnValue = GetValueColumn(tms, numericColumn);
                 // Every matching range overwrites the colour in dictionary order, so the last
                 // matching range wins. A lower bound of 0 makes a range open-ended downward, so it
                 // also matches negative values.
