@@ -1086,13 +1086,13 @@ namespace TmsnetPlugin
             // directory hides the info box but does not stop the sum.
             if (lBinDir.Count > 1)
             {
-                foreach (string BinDirs in lBinDir)
+                foreach (string binDir in lBinDir)
                 {
                     try
                     {
-                        if (DBAccess.GetDoublon(BinDirs) != 0)
+                        if (DBAccess.GetDoublon(binDir) != 0)
                         {
-                            doublon += DBAccess.GetDoublon(BinDirs);
+                            doublon += DBAccess.GetDoublon(binDir);
                         }
                     }
                     catch
@@ -1138,13 +1138,13 @@ namespace TmsnetPlugin
             // reaches zero.
             List<string> lBinDir = DBAccess.GetBinDirByObject(fMainSelectedObjData.ObjSelected);
 
-            foreach (string BinDirs in lBinDir)
+            foreach (string binDir in lBinDir)
             {
-                if (!BinDirs.Equals(string.Empty))
+                if (!binDir.Equals(string.Empty))
                 {
                     try
                     {
-                        DBAccess.ResetDoublon(BinDirs);
+                        DBAccess.ResetDoublon(binDir);
                         PanierToRecolt(fMainSelectedObjData.ObjSelected);
                     }
                     catch
@@ -1174,9 +1174,9 @@ namespace TmsnetPlugin
                 if (!potCommun.Equals(string.Empty))
                 {
                     List<string> lBinDir = DBAccess.GetBinDirByObject(fMainSelectedObjData.ObjSelected);
-                    foreach (string BinDirs in lBinDir)
+                    foreach (string binDir in lBinDir)
                     {
-                        root = GetDataDir(BinDirs);
+                        root = GetDataDir(binDir);
                         // The expected kit file is <root>\<pot>\<pot>-KIT-<kit>.dnc.
                         kitPath = root + "\\" + potCommun + "\\" + potCommun + "-KIT-" + kitName + ".dnc";
                         if (File.Exists(kitPath))
