@@ -41,9 +41,9 @@ namespace TmsnetPlugin
                   missing, missing, missing, missing, missing,
                   missing, missing, missing, missing, missing);
 
-                Object xlHtml = System.IO.Path.Combine(System.IO.Path.GetTempPath(), System.Environment.GetFolderPath(System.Environment.SpecialFolder.InternetCache) + g.ToString() + ".html");
-                Object objVersion = XlFileFormat.xlHtml;
-                xlsWorkbook.SaveAs(xlHtml, objVersion, missing, missing, missing, missing,
+                Object htmlPath = System.IO.Path.Combine(System.IO.Path.GetTempPath(), System.Environment.GetFolderPath(System.Environment.SpecialFolder.InternetCache) + g.ToString() + ".html");
+                Object fileFormat = XlFileFormat.xlHtml;
+                xlsWorkbook.SaveAs(htmlPath, fileFormat, missing, missing, missing, missing,
                   XlSaveAsAccessMode.xlExclusive, missing, missing, missing, missing, missing);
             }
             catch (Exception)
