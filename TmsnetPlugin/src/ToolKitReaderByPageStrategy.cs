@@ -27,15 +27,15 @@ namespace TmsnetPlugin
                 List<Page> pages = reader.Read();
                 if (pages.Count > 0)
                 {
-                    bool isHeaderRetrieved = true;
+                    bool isFirstPage = true;
                     foreach (Page page in pages)
                     {
                         // Only the first page goes through RetrieveToolHeader. Every page, the
                         // first included, is scanned for tools.
-                        if (isHeaderRetrieved)
+                        if (isFirstPage)
                         {
                             RetrieveToolHeader(page, result);
-                            isHeaderRetrieved = false;
+                            isFirstPage = false;
                         }
                         RetrieveToolInfo(page, result);
                     }
