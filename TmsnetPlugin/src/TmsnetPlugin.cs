@@ -448,12 +448,12 @@ namespace TmsnetPlugin
 
 		public static bool ModifyTMSSettings(TMSSettings item)
 		{
-			return Globals.DbManager.ModifyObject(item as EntityObject);
+			return Globals.DbManager.ModifyObject(item);
 		}
 
 		public static bool ModifyTMSSettingsHistory(TMSSettings_History item)
 		{
-			return Globals.DbManager.ModifyObject(item as EntityObject);
+			return Globals.DbManager.ModifyObject(item);
 		}
 
 		public static int GetDoublon(string binDirPath)
