@@ -79,7 +79,7 @@ namespace brideRia
 							Globals.Lang.GetMsg("error"), MessageBoxButtons.OK, MessageBoxIcon.Hand);
 					}
 					else if (myUserLogin.HasRightForFeatureWithPasswordConfirm("UsrRight",
-						(int)UserManager.FEATURE_USR_RIGHT_SEE_MODIF_ALL, confirmtitle, confirmtext))
+						UserManager.FEATURE_USR_RIGHT_SEE_MODIF_ALL, confirmtitle, confirmtext))
 					{
 						bool dataBaseChanged = false;
 						// RemoveUser can succeed without touching the database; the page is
@@ -112,7 +112,7 @@ namespace brideRia
         {
 			// Opening the add form only needs the right, not the password; the password is asked
 			// later, when rights are actually changed.
-			if (myUserLogin.HasRightForFeature("UsrRight", (int)UserManager.FEATURE_USR_RIGHT_SEE_MODIF_ALL))
+			if (myUserLogin.HasRightForFeature("UsrRight", UserManager.FEATURE_USR_RIGHT_SEE_MODIF_ALL))
 			{
 				// Edit mode must be set before filling groupEditCtl, because switching modes
 				// rebuilds the tab pages and docks the edit control.
@@ -177,7 +177,7 @@ namespace brideRia
                 UserGroup group = UserManager.GetGroup(tagArray[1]);
                 if (group != null)
                 {
-                    if (myUserLogin.HasRightForFeature("UsrRight", (int)UserManager.FEATURE_USR_RIGHT_SEE_MODIF_ALL))
+                    if (myUserLogin.HasRightForFeature("UsrRight", UserManager.FEATURE_USR_RIGHT_SEE_MODIF_ALL))
                     {
                         SetViewModeGroup(ViewMode.Edit);
 
@@ -438,7 +438,7 @@ namespace brideRia
 							confirmtitle, MessageBoxButtons.OK, MessageBoxIcon.Hand);
 					}
 					else if (myUserLogin.HasRightForFeatureWithPasswordConfirm("UsrRight",
-						(int)UserManager.FEATURE_USR_RIGHT_SEE_MODIF_ALL, confirmtitle, confirmtext))
+						UserManager.FEATURE_USR_RIGHT_SEE_MODIF_ALL, confirmtitle, confirmtext))
 					{
                         // if the user loggued will have his rights changed, then redisplay it
 						bool redisplayUser = UserManager.IsUserInGroup(UserManager.LoggedUser, group);
@@ -489,7 +489,7 @@ namespace brideRia
                         , new string[5] { tagArray[1], tagArray[2], oldRights, confirmMsg, "\n\n" });
 
 				if (myUserLogin.HasRightForFeatureWithPasswordConfirm("UsrRight",
-					(int)UserManager.FEATURE_USR_RIGHT_SEE_MODIF_ALL, confirmtitle, confirmtext))
+					UserManager.FEATURE_USR_RIGHT_SEE_MODIF_ALL, confirmtitle, confirmtext))
 				{
 					bool dataBaseChanged = false;
 					if (UserManager.AddUserToGroup(user, group, out dataBaseChanged))
@@ -579,7 +579,7 @@ namespace brideRia
 						confirmtitle, MessageBoxButtons.OK, MessageBoxIcon.Hand);
 				}
 				else if (myUserLogin.HasRightForFeatureWithPasswordConfirm("UsrRight",
-					(int)UserManager.FEATURE_USR_RIGHT_SEE_MODIF_ALL, confirmtitle, confirmtext))
+					UserManager.FEATURE_USR_RIGHT_SEE_MODIF_ALL, confirmtitle, confirmtext))
 				{
 					bool dataBaseChanged = false;
 					if (UserManager.RemoveUserFromGroup(user, group, out dataBaseChanged))
@@ -833,7 +833,7 @@ namespace brideRia
 									confirmtitle, MessageBoxButtons.OK, MessageBoxIcon.Hand);
 							}
 							else if (myUserLogin.HasRightForFeatureWithPasswordConfirm("UsrRight",
-								(int)UserManager.FEATURE_USR_RIGHT_SEE_MODIF_ALL, confirmtitle, confirmtext))
+								UserManager.FEATURE_USR_RIGHT_SEE_MODIF_ALL, confirmtitle, confirmtext))
 							{
 								if (UserManager.ChangeGroupRight(group.ID, fct, newRightMask, oldRightMaskToolTipText))
 								{
