@@ -418,7 +418,7 @@ namespace brideRia
                     // The rights tab is enabled only for right level 3 on UsrRight, unless
                     // ICAMUsersTabManagementUsers is set, in which case it is left as created.
                     // UserLogin_LoggedUserChanged applies the same rule after each login.
-                    if (userLogin.HasRightForFeature("UsrRight", 3))
+                    if (userLogin.HasRightForFeature("UsrRight", UserManager.FEATURE_USR_RIGHT_SEE_MODIF_ALL))
                     {
                         tabPageuserManagerCtl1.Enabled = true;
                     }
@@ -492,7 +492,7 @@ namespace brideRia
             {
                 if (tabCPlugins.Controls.ContainsKey("UserManagement") && !Globals.AppParams.ICAMUsersTabManagementUsers)
                 {
-                    if (Globals.UserLogin.HasRightForFeature("UsrRight", 3))
+                    if (Globals.UserLogin.HasRightForFeature("UsrRight", UserManager.FEATURE_USR_RIGHT_SEE_MODIF_ALL))
                     {
                         tabPageuserManagerCtl1.Enabled = true;
                     }

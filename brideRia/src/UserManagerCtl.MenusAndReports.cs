@@ -139,7 +139,7 @@ namespace brideRia
         {
             ContextMenuStripChangeUserGroupLink.Items.Clear();
 
-            if (myUserLogin.HasRightForFeature("UsrRight", 3) && GroupName != "" && UserName != "")
+            if (myUserLogin.HasRightForFeature("UsrRight", UserManager.FEATURE_USR_RIGHT_SEE_MODIF_ALL) && GroupName != "" && UserName != "")
             {
                 ToolStripItem itm = null;
 

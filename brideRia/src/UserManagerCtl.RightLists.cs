@@ -387,7 +387,7 @@ namespace brideRia
             contextMenuStripChangeDroit.Items.Clear();
             // The menu is filled only when the logged-in user holds at least level 3 on UsrRight.
             // Otherwise it stays empty after the Clear above, so no change can be offered.
-            if (myUserLogin.HasRightForFeature("UsrRight", 3))
+            if (myUserLogin.HasRightForFeature("UsrRight", UserManager.FEATURE_USR_RIGHT_SEE_MODIF_ALL))
             {
                 string featureName = listViewFeature.SelectedItems.Count > 0 ? listViewFeature.SelectedItems[0].SubItems[0].Text : string.Empty;
                 // An empty feature or group name means nothing is selected on one side, and the

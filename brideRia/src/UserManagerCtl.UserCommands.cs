@@ -24,7 +24,7 @@ namespace brideRia
                 string strSelectedUser = listViewLeft.SelectedItems.Count > 0 ? listViewLeft.SelectedItems[0].SubItems[0].Text : string.Empty;
 
                 ToolStripMenuItem trsMnuUser = new ToolStripMenuItem((Globals.Lang.GetMsg("msg_User")));
-                if (myUserLogin.HasRightForFeature("UsrRight", 3))
+                if (myUserLogin.HasRightForFeature("UsrRight", UserManager.FEATURE_USR_RIGHT_SEE_MODIF_ALL))
                 {
                     ToolStripItem itemUserAdd = trsMnuUser.DropDownItems.Add((Globals.Lang.GetMsg("msg_UserAdd")));
                     itemUserAdd.Tag = COMMAND_TYPE_USER_ADD;
@@ -34,7 +34,7 @@ namespace brideRia
                 // handler reads it as field 1.
                 if (strSelectedUser != "")
                 {
-                    if (myUserLogin.HasRightForFeature("UsrRight", 3))
+                    if (myUserLogin.HasRightForFeature("UsrRight", UserManager.FEATURE_USR_RIGHT_SEE_MODIF_ALL))
                     {
                         ToolStripItem itemUserRemove = trsMnuUser.DropDownItems.Add((Globals.Lang.GetMsg("msg_UserRemove", new string[] { strSelectedUser })));
                         itemUserRemove.Tag = COMMAND_TYPE_USER_REMOVE + TAG_NEXT_ELEMENT + strSelectedUser;
@@ -42,7 +42,7 @@ namespace brideRia
                     }
                     // Edit is offered for the user's own account or to holders of the user right,
                     // and never in AD mode.
-                    if ((strSelectedUser == myUserLogin.LoggedUserName) || ((brideRia.Globals.AppParams.ICAMUsersVar != brideRia.Enumerations.UserType.AD) && myUserLogin.HasRightForFeature("UsrRight", 3)))
+                    if ((strSelectedUser == myUserLogin.LoggedUserName) || ((brideRia.Globals.AppParams.ICAMUsersVar != brideRia.Enumerations.UserType.AD) && myUserLogin.HasRightForFeature("UsrRight", UserManager.FEATURE_USR_RIGHT_SEE_MODIF_ALL)))
                     {
                         if (brideRia.Globals.AppParams.ICAMUsersVar != brideRia.Enumerations.UserType.AD)
                         {
@@ -59,7 +59,7 @@ namespace brideRia
                     this.contextMenuStripListViewLeft.Items.Add(trsMnuUser);
                 }
 
-                if (myUserLogin.HasRightForFeature("UsrRight", 3) && strSelectedUser != "")
+                if (myUserLogin.HasRightForFeature("UsrRight", UserManager.FEATURE_USR_RIGHT_SEE_MODIF_ALL) && strSelectedUser != "")
                 {
                     //Add group for user
                     ToolStripMenuItem trsMnuUserGroup = new ToolStripMenuItem((Globals.Lang.GetMsg("msg_AddGroupForUser", new string[] { strSelectedUser })));
@@ -108,7 +108,7 @@ namespace brideRia
             {
                 string strSelectedGroup = listViewLeft.SelectedItems.Count > 0 ? listViewLeft.SelectedItems[0].SubItems[0].Text : string.Empty;
 
-                if (myUserLogin.HasRightForFeature("UsrRight", 3))
+                if (myUserLogin.HasRightForFeature("UsrRight", UserManager.FEATURE_USR_RIGHT_SEE_MODIF_ALL))
                 {
                     ToolStripMenuItem trsMnuGroup = new ToolStripMenuItem((Globals.Lang.GetMsg("msg_Group")));
                     ToolStripItem itemGroupAdd = trsMnuGroup.DropDownItems.Add((Globals.Lang.GetMsg("msg_GroupAdd")));
@@ -173,7 +173,7 @@ namespace brideRia
             // ends with one rights submenu per feature.
             if ((listViewLeft == this.ListViewGroups) || (listViewLeft == this.listViewFeatures))
             {
-                if (myUserLogin.HasRightForFeature("UsrRight", 3))
+                if (myUserLogin.HasRightForFeature("UsrRight", UserManager.FEATURE_USR_RIGHT_SEE_MODIF_ALL))
                 {
                     int intDroitId_Tmp = 0;
                     int intDroitId = 0;
@@ -294,7 +294,7 @@ namespace brideRia
             }
 
             // reports
-            if (myUserLogin.HasRightForFeature("UsrRight", 3))
+            if (myUserLogin.HasRightForFeature("UsrRight", UserManager.FEATURE_USR_RIGHT_SEE_MODIF_ALL))
             {
                 ToolStripMenuItem trsMnuReports = new ToolStripMenuItem(Globals.Lang.GetMsg("msg_UserReport"));
                 trsMnuReports.Tag = COMMAND_TYPE_USER_REPORT;
@@ -375,7 +375,7 @@ namespace brideRia
 
         private void UserReport()
         {
-            if (myUserLogin.HasRightForFeature("UsrRight", 3))
+            if (myUserLogin.HasRightForFeature("UsrRight", UserManager.FEATURE_USR_RIGHT_SEE_MODIF_ALL))
             {
                 string strReport = UserReportContentHtml();
 
@@ -404,7 +404,7 @@ namespace brideRia
 
         private void UserGroupReport()
         {
-            if (myUserLogin.HasRightForFeature("UsrRight", 3))
+            if (myUserLogin.HasRightForFeature("UsrRight", UserManager.FEATURE_USR_RIGHT_SEE_MODIF_ALL))
             {
                 // Each entry from UserGroupList becomes one line of the CSV file.
                 string strReport = String.Join(Environment.NewLine, UserGroupList().ToArray());
@@ -442,7 +442,7 @@ namespace brideRia
                 return;
             }
 
-            if (myUserLogin.HasRightForFeature("UsrRight", 3))
+            if (myUserLogin.HasRightForFeature("UsrRight", UserManager.FEATURE_USR_RIGHT_SEE_MODIF_ALL))
             {
                 this.SetViewModeUser(UserManagerCtl.ViewMode.Edit);
                 this.userEditCtl.Clear();
@@ -532,7 +532,7 @@ namespace brideRia
                 if (user != null)
                 {
                     bool boolCondition1 = (user.Utilisateur == myUserLogin.LoggedUserName);
-                    bool boolCondition2 = (myUserLogin.HasRightForFeature("UsrRight", 3));
+                    bool boolCondition2 = (myUserLogin.HasRightForFeature("UsrRight", UserManager.FEATURE_USR_RIGHT_SEE_MODIF_ALL));
                     if (boolCondition1 || boolCondition2)
                     {
                         this.SetViewModeUser(UserManagerCtl.ViewMode.Edit);
@@ -707,7 +707,7 @@ namespace brideRia
                             // This compares against UserManager.LoggedUser, while the menu and
                             // UserEdit compare against myUserLogin.LoggedUserName. Both must name
                             // the same account for the self-edit rule to hold.
-                            if (!boolReturn && brideRia.UserManager.LoggedUser.Utilisateur != userTemp.Utilisateur && myUserLogin.HasRightForFeature("UsrRight", 3))
+                            if (!boolReturn && brideRia.UserManager.LoggedUser.Utilisateur != userTemp.Utilisateur && myUserLogin.HasRightForFeature("UsrRight", UserManager.FEATURE_USR_RIGHT_SEE_MODIF_ALL))
                             {
                                 boolReturn = true;
                             }

@@ -171,7 +171,7 @@ namespace brideRia
             // Editing is allowed only for a user holding UsrRight at level 3, and never for the
             // Administrators group. A null group leaves the name empty, so only the right check
             // applies.
-            if (m_sGroupName != "Administrators" && (Globals.UserLogin.HasRightForFeature("UsrRight", 3)))
+            if (m_sGroupName != "Administrators" && (Globals.UserLogin.HasRightForFeature("UsrRight", UserManager.FEATURE_USR_RIGHT_SEE_MODIF_ALL)))
                 checkBoxAll.Enabled = true;
             else
                 checkBoxAll.Enabled = false;
@@ -492,7 +492,7 @@ namespace brideRia
         {
             if (machinesDefOriginal != Text)
             {
-                if (Globals.UserLogin.HasRightForFeature("UsrRight", 3))
+                if (Globals.UserLogin.HasRightForFeature("UsrRight", UserManager.FEATURE_USR_RIGHT_SEE_MODIF_ALL))
                 {
                     string sdefdesmachines = "";
                     // Newlines become commas and empty entries are dropped, e.g. "*", a newline,
@@ -503,7 +503,7 @@ namespace brideRia
                     string Message = Globals.Lang.GetMsg("msg_ConfirmDependMachineListChange", "\n\n", sdefdesmachines + "\n\n" + lblTitle.Text + "\n\n" + Globals.Lang.GetMsg("msg_CarefullChangeRights"));
                     // The right is checked again with a password prompt that shows the new list
                     // and the panel title.
-                    if (Globals.UserLogin.HasRightForFeatureWithPasswordConfirm("UsrRight", 3, sTitle, Message))
+                    if (Globals.UserLogin.HasRightForFeatureWithPasswordConfirm("UsrRight", UserManager.FEATURE_USR_RIGHT_SEE_MODIF_ALL, sTitle, Message))
                     {
                         // droit is passed as the level for the right. It stays 0 unless the owner
                         // sets it.
