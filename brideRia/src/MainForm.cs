@@ -1443,7 +1443,7 @@ namespace brideRia
                 }
                 currentServer = serv;
                 Globals.Mdp.SetCurrentServer(currentServer);
-                pluginManager.MainEventOccurs((object)currentServer);
+                pluginManager.MainEventOccurs(currentServer);
             }
         }
 
