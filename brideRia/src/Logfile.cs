@@ -19,10 +19,10 @@ namespace brideRia {
             // A missing or unreadable file returns an empty string rather than throwing.
             if (System.IO.File.Exists(this.FilePath)) {
                 try {
-                    string xx = Utils.WriteSafeFileReadAllText(this.FilePath, Encoding.Default);
+                    string fileText = Utils.WriteSafeFileReadAllText(this.FilePath, Encoding.Default);
                     // Null characters are replaced with '?' so the text can be shown in a text
                     // control; an embedded '\0' would otherwise cut the displayed text short.
-                    s = xx.Replace('\0', '?');
+                    s = fileText.Replace('\0', '?');
                 } catch (Exception) {
                 }
             }
