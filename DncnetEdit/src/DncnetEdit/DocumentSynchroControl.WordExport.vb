@@ -221,7 +221,7 @@ Partial Class DocumentSynchroControl
             ' Switch highlighting is drawn first, with plain synchro lines drawn after it on the
             ' same cells.
             If getSwitchColoredLinesToDraw(textControlCanal1.Text, switchcoloredLinesC1, 1, lastButOneColoredLines, lastColoredLines, switchColoredLines) Then
-                '#001 352 trace the switches from their beginning to their end
+                'trace the switches from their beginning to their end
                 'last
                 drawRectAroundWordParagraphRange(theWordDocument.Tables.Item(1).Rows.Item(5).Cells.Item(1).Range, lastColoredLines, Nothing, ColorSwitchDoing, False, True)
                 'last but one
@@ -232,7 +232,7 @@ Partial Class DocumentSynchroControl
 
 
             If getSwitchColoredLinesToDraw(textControlCanal2.Text, switchcoloredLinesC2, 2, lastButOneColoredLines, lastColoredLines, switchColoredLines) Then
-                '#001 352 trace the switches from their beginning to their end
+                'trace the switches from their beginning to their end
                 'last
                 drawRectAroundWordParagraphRange(theWordDocument.Tables.Item(1).Rows.Item(5).Cells.Item(2).Range, lastColoredLines, Nothing, ColorSwitchDoing, False, True)
                 'last but one
