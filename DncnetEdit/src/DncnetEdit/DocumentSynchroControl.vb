@@ -51,26 +51,26 @@ Partial Class DocumentSynchroControl
             Dim widthLine2 As Integer = shareBetweenCanals
             Dim widthLine3 As Integer = Me.Width - shareBetweenCanals - widthLine2
 
-            Dim switchCanal2IsBeforeCanal1 As Object = 2
-            Dim switchCanal3IsAfterCanal1Canal2 As Object = 3
+            Dim secondColumnCanal As Object = 2
+            Dim thirdColumnCanal As Object = 3
 
             If IsNothing(theSynchroFileParams) = False Then
                 ' With "132" the canal 3 column sits between canals 1 and 2 and gets the rounded
                 ' share, while canal 2 gets the remainder. The Word button is disabled in this
                 ' layout.
                 If theSynchroFileParams.LineNr6 = "132" Then
-                    switchCanal2IsBeforeCanal1 = 3
-                    switchCanal3IsAfterCanal1Canal2 = 2
+                    secondColumnCanal = 3
+                    thirdColumnCanal = 2
                 End If
             End If
             Me.btnSynchroToWord.Enabled = True
-            If switchCanal2IsBeforeCanal1 = 3 And switchCanal3IsAfterCanal1Canal2 = 2 Then
+            If secondColumnCanal = 3 And thirdColumnCanal = 2 Then
                 widthLine3 = shareBetweenCanals
                 widthLine2 = Me.Width - shareBetweenCanals - widthLine3
                 btnSynchroToWord.Enabled = False
             End If
             Me.LabelCanal1.SetBounds(0, Me.textControlHead.Top + Me.textControlHead.Height, shareBetweenCanals, heightLable)
-            If switchCanal2IsBeforeCanal1 = 3 And switchCanal3IsAfterCanal1Canal2 = 2 Then
+            If secondColumnCanal = 3 And thirdColumnCanal = 2 Then
                 Me.LabelCanal3.SetBounds(LabelCanal1.Width, Me.textControlHead.Top + Me.textControlHead.Height, widthLine3, heightLable)
                 Me.LabelCanal2.SetBounds(LabelCanal1.Width + LabelCanal3.Width, Me.textControlHead.Top + Me.textControlHead.Height, widthLine2, heightLable)
             Else
@@ -79,7 +79,7 @@ Partial Class DocumentSynchroControl
                 Me.LabelCanal3.SetBounds(LabelCanal1.Width + LabelCanal2.Width, Me.textControlHead.Top + Me.textControlHead.Height, widthLine3, heightLable)
             End If
             Me.textControlCanal1.SetBounds(0, Me.LabelCanal1.Top + Me.LabelCanal1.Height, shareBetweenCanals, heightTextControlCanal1)
-            If switchCanal2IsBeforeCanal1 = 3 And switchCanal3IsAfterCanal1Canal2 = 2 Then
+            If secondColumnCanal = 3 And thirdColumnCanal = 2 Then
                 Me.textControlCanal3.SetBounds(Me.textControlCanal1.Width, Me.LabelCanal2.Top + Me.LabelCanal2.Height, widthLine3, heightTextControlCanal1)
                 Me.textControlCanal2.SetBounds(Me.textControlCanal1.Width + Me.textControlCanal3.Width, Me.LabelCanal3.Top + Me.LabelCanal3.Height, widthLine2, heightTextControlCanal1)
             Else
