@@ -32,10 +32,10 @@ Public Class TSection
                 index -= 1
             End If
             If index = -1 Then
-                Me.Name = Me.LineBefore.TrimEnd({ChrW(13), ChrW(10)}).Replace(vbTab, " ")
+                Me.Name = Me.LineBefore.TrimEnd({ControlChars.Cr, ControlChars.Lf}).Replace(vbTab, " ")
             Else
                 If Me.LinesToShow.Count > index Then
-                    Me.Name = Me.LinesToShow(index).TrimEnd({ChrW(13), ChrW(10)}).Replace(vbTab, " ")
+                    Me.Name = Me.LinesToShow(index).TrimEnd({ControlChars.Cr, ControlChars.Lf}).Replace(vbTab, " ")
                 End If
             End If
         End If

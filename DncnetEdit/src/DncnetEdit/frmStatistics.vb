@@ -35,7 +35,7 @@ Public Class frmStatistics
         Dim i As Integer
         count = 0
         For i = 0 To m_strData.Length - 1
-            If m_strData.Chars(i) = Chr(10) Or m_strData.Chars(i) = Chr(13) Then
+            If m_strData.Chars(i) = ControlChars.Lf Or m_strData.Chars(i) = ControlChars.Cr Then
                 count = count + 1
             End If
         Next
@@ -56,7 +56,7 @@ Public Class frmStatistics
         IsControlChar = c < Chr(32)
     End Function
     Private Function IsSpaceRet(ByVal c As Char) As Boolean
-        IsSpaceRet = (c = Chr(10) Or c = Chr(13) Or c = Chr(32))
+        IsSpaceRet = (c = ControlChars.Lf Or c = ControlChars.Cr Or c = Chr(32))
     End Function
     Private Function CountWords() As Integer
         Dim count As Integer
