@@ -51,12 +51,12 @@ Partial Public Class DocumentSynchroFoot
 				aTextBox = New System.Windows.Forms.TextBox
 				
 				aLabel.Name = "Label" & aParam.param
-				aLabel.TabIndex = CInt(2 * aParam.NR)
+				aLabel.TabIndex = 2 * aParam.NR
 				aLabel.Text = CStr(aParam.NR)
 				aLabel.TextAlign = System.Drawing.ContentAlignment.MiddleRight
 				
 				aTextBox.Name = "TextBox" & CStr(aParam.NR)
-				aTextBox.TabIndex = CInt(2 * aParam.NR + 1)
+				aTextBox.TabIndex = 2 * aParam.NR + 1
 				aTextBox.Text = ""
 				aTextBox.TextAlign = System.Windows.Forms.HorizontalAlignment.Left
 				
