@@ -86,7 +86,6 @@ Module mMain
     ''' otherwise the startup folder is used.
     ''' </summary>
     Public Function getAllowedExtensionsFilePath() As String
-        Dim aFilePath As String
         Dim aDirectory As String
         With My.Computer.FileSystem
             If .DirectoryExists(Replace(Application.LocalUserAppDataPath, Application.ProductVersion, "") & "extensions") Then
@@ -102,8 +101,7 @@ Module mMain
         End If
         aDirectory = aDirectory & "extensions\"
         aDirectory = aDirectory & "DncnetEditExtensions.ini"
-        aFilePath = aDirectory
-        Return aFilePath
+        Return aDirectory
     End Function
 
     ''' <summary>
