@@ -256,8 +256,7 @@ Partial Class DocumentSynchroControl
             textForAddingTextControl = ""
         End If
 
-        Dim notChanged As Boolean = False
-        dimHasChanged = notChanged
+        dimHasChanged = False
         If theFoot IsNot Nothing Then theFoot.setText(textControlFoot.Text)
 
         If mySynchroSwitchParams IsNot Nothing Then
