@@ -52,7 +52,7 @@ namespace AlraLio
                 if (OlvDocumentType.SelectedObject != null)
                 {
                     ModelDocumentType selectedDocumentType = (ModelDocumentType)OlvDocumentType.SelectedObject;
-                    ProcessDeleteDocumenType(selectedDocumentType);
+                    ProcessDeleteDocumentType(selectedDocumentType);
                 }
             }
             catch (Exception ex)
@@ -134,7 +134,7 @@ namespace AlraLio
                 if (OlvDocumentType.SelectedObject != null)
                 {
                     ModelDocumentType selectedDocumentType = (ModelDocumentType)OlvDocumentType.SelectedObject;
-                    ProcessDeleteDocumenType(selectedDocumentType);
+                    ProcessDeleteDocumentType(selectedDocumentType);
                 }
             }
             catch (Exception ex)
@@ -170,7 +170,7 @@ namespace AlraLio
             }
         }
 
-        private void ProcessDeleteDocumenType(ModelDocumentType modelDocType)
+        private void ProcessDeleteDocumentType(ModelDocumentType modelDocType)
         {
             // Re-reads the row by ID instead of trusting the grid copy, because another session
             // may have deleted it since the list was loaded. Include("Document") loads the

@@ -267,9 +267,9 @@ namespace AlraLio
                 // property throws.
                 this.tbTitre.DataBindings.Add("Text", bindingSource, "Titre");
                 // formattingEnabled is true so that Format receives the TypeNote object and
-                // ConvertBGColorTitel can turn it into a colour.
+                // ConvertBGColorTitle can turn it into a colour.
                 System.Windows.Forms.Binding bindingTitle = this.tbTitre.DataBindings.Add("BackColor", bindingSource, "TypeNote", true);
-                bindingTitle.Format += ConvertBGColorTitel;
+                bindingTitle.Format += ConvertBGColorTitle;
                 this.tbObjet.DataBindings.Add("Text", bindingSource, "ObjectName");
                 this.cbAll.DataBindings.Add("Checked", bindingSource, "isAll");
 
@@ -306,7 +306,7 @@ namespace AlraLio
             }
         }
 
-        private void ConvertBGColorTitel(object sender, System.Windows.Forms.ConvertEventArgs eventArgs)
+        private void ConvertBGColorTitle(object sender, System.Windows.Forms.ConvertEventArgs eventArgs)
         {
             // Only colour requests are converted. A value that is not a T_Type gives the window
             // colour.

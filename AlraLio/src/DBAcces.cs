@@ -109,7 +109,7 @@ namespace AlraLio
         public static List<T_Note> GetListeFiltrees(bool selectSubObjects, Predicate<T_Note> filtre, object selectedObj)
         {
             Globals.DbConnector.DbEntities.Refresh(RefreshMode.StoreWins, Globals.DbConnector.DbEntities.T_Note);
-            List<T_Note> listeNoteMatch = GetNoteListByOject(selectedObj).ToList();
+            List<T_Note> listeNoteMatch = GetNoteListByObject(selectedObj).ToList();
             if(selectSubObjects == true && !(selectedObj is MainMachine))
             {
                 switch (GetTypeOfDBObj(selectedObj))
@@ -657,7 +657,7 @@ namespace AlraLio
         public static List<T_Type> GetDistinctNoteTypeByMainObject(object obj)
         {
             IEqualityComparer<T_Type> comparer = new NoteTypeComparer();
-            List<T_Type> res = GetNoteListByOject(obj).Select(note => note.T_Type).ToList().Distinct(comparer).ToList();
+            List<T_Type> res = GetNoteListByObject(obj).Select(note => note.T_Type).ToList().Distinct(comparer).ToList();
             return res;
         }
 
@@ -725,7 +725,7 @@ namespace AlraLio
         /// </summary>
         /// <param name="obj">Un objet quelconque</param>
         /// <returns>Requête des notes de l'objet, null si le type d'objet est inconnu</returns>
-        private static IQueryable<T_Note> GetNoteListByOject(object obj)
+        private static IQueryable<T_Note> GetNoteListByObject(object obj)
         {
 
             switch (GetTypeOfDBObj(obj))

@@ -185,7 +185,7 @@ namespace AlraLio
                 this.TxtNoteTypeKeyCode.Focus();
                 bIsValid = false;
             }
-            else if (!IsValiddKeyCode(keycode))
+            else if (!KeyCodeHasValidChars(keycode))
             {
                 ShowError("FormNoteTypeDetailTitle_Error_InvalidCharacter_Title", "FormNoteTypeDetailTitle_Error_InvalidCharacter");
                 this.TxtNoteTypeKeyCode.Focus();
@@ -279,7 +279,7 @@ namespace AlraLio
             BtnCancel.Text = Globals.Lang.GetMsg("BtnCancel");
         }
 
-        private bool IsValiddKeyCode(string keyCode)
+        private bool KeyCodeHasValidChars(string keyCode)
         {
             bool valid = true;
             foreach (Char c in keyCode)
