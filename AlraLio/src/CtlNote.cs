@@ -827,8 +827,8 @@ namespace AlraLio
 
 		#endregion
 
-		#region Event handeler
-		private void btnDestinataire_Click(object sender, EventArgs eventAgs)
+		#region Event handler
+		private void btnDestinataire_Click(object sender, EventArgs eventArgs)
         {
             // Does nothing without a subscriber or a note. Afterwards the button text is recounted
             // from the note's recipients.
@@ -860,9 +860,9 @@ namespace AlraLio
             return result;
         }
 
-        private void ShowMessageBox(string text, string titel)
+        private void ShowMessageBox(string text, string title)
         {
-            MessageBox.Show(this, text, titel, MessageBoxButtons.OK, MessageBoxIcon.Error);
+            MessageBox.Show(this, text, title, MessageBoxButtons.OK, MessageBoxIcon.Error);
         }
 
         public void CopyTo()

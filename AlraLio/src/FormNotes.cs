@@ -29,7 +29,7 @@ namespace AlraLio
         /// This holds one choice array per coded row, in row order. TxtCharacter_TextChanged
         /// indexes it by box number minus 8.
         /// </summary>
-        private List<string[]> allowedCharatersArray = new List<string[]>();
+        private List<string[]> allowedCharactersArray = new List<string[]>();
         private List<Object> formatLineList = new List<Object>();
 
         public FormNotes()
@@ -305,11 +305,11 @@ namespace AlraLio
             {
                 string[] possibleChoices = mc.Value.Replace("(", "").Replace(")", "").Split("/".ToCharArray(), StringSplitOptions.RemoveEmptyEntries);
 
-                allowedCharatersArray.Add(possibleChoices);
+                allowedCharactersArray.Add(possibleChoices);
             }
             else
             {
-                allowedCharatersArray.Add(new string[] { });
+                allowedCharactersArray.Add(new string[] { });
             }
         }
 
@@ -616,7 +616,7 @@ namespace AlraLio
             {
                 // Boxes 8 to 15 map to entries 0 to 7, in the order FillAllowedCharactersArray
                 // appended them. A box with no entry is treated as having no choice list.
-                string[] possibleChoices = (num - 8 < allowedCharatersArray.Count) ? allowedCharatersArray[num - 8] : new string[] { };
+                string[] possibleChoices = (num - 8 < allowedCharactersArray.Count) ? allowedCharactersArray[num - 8] : new string[] { };
 
                 for (int i = 0; i < possibleChoices.Length; i++)
                 {

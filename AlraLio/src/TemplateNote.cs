@@ -53,8 +53,8 @@ namespace AlraLio
             List<string> contentList     = ReadString(content, returnSeparator);
             // Content is fitted to exactly one slot per label, and any surplus is merged into the
             // last slot.
-            List<string> contenLinesTemp = NormalizeContent(contentList, labelLines.Length);
-            contentLines = contenLinesTemp.ToArray();
+            List<string> contentLinesTemp = NormalizeContent(contentList, labelLines.Length);
+            contentLines = contentLinesTemp.ToArray();
 
             // Only new notes get the current date and time, in dd.MM.yyyy HH:mm:ss form, in every
             // field whose label is a date word.
