@@ -904,26 +904,26 @@ namespace AlraLio
         /// </summary>
         private void UpdateNoteDestinataire(T_Note note)
         {
-            Dictionary<string, DestinataireModel> itemtmp = new Dictionary<string, DestinataireModel>();
+            Dictionary<string, DestinataireModel> recipientsByKey = new Dictionary<string, DestinataireModel>();
 
             foreach (DestinataireModel des in currentNoteModel.Destinataires)
             {
-                itemtmp.Add(des.Key, des);
+                recipientsByKey.Add(des.Key, des);
             }
 
-            EntityCollection<Note_Destinataire> entitys = note.Note_Destinataire;
+            EntityCollection<Note_Destinataire> entities = note.Note_Destinataire;
             // Walks backwards so that removing the entity at index i leaves the indices still to
             // visit unchanged.
-            for (int i = entitys.Count - 1; i >= 0; i--)
+            for (int i = entities.Count - 1; i >= 0; i--)
             {
-                Note_Destinataire entity = entitys.ElementAt(i);
+                Note_Destinataire entity = entities.ElementAt(i);
                 string key = DestinataireModel.CreateKeyUserTeam(entity.IDDestinataire, entity.Team);
 
                 // A kept key is taken out of the map. A second entity with the same key then falls
                 // into the else branch and is removed, so at most one entity per key survives.
-                if (itemtmp.ContainsKey(key))
+                if (recipientsByKey.ContainsKey(key))
                 {
-                    itemtmp.Remove(key);
+                    recipientsByKey.Remove(key);
                 }
                 else
                 {
@@ -933,7 +933,7 @@ namespace AlraLio
 
             // Only recipients without an existing entity are left here. Each one costs a
             // DBAcces.GetUser call.
-            foreach (DestinataireModel item in itemtmp.Values)
+            foreach (DestinataireModel item in recipientsByKey.Values)
             {
                 Note_Destinataire entity = new Note_Destinataire();
                 entity.IDNote = note.ID;

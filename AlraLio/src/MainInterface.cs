@@ -854,27 +854,27 @@ namespace AlraLio
 
             int id = note.ID;
 
-            Document tst = Globals.DbConnector.DbEntities.Document
+            Document document = Globals.DbConnector.DbEntities.Document
                 .Join(Globals.DbConnector.DbEntities.Document_TableLink, d => d.DocumentID, dtl => dtl.DocumentID, (d, dtl) => new { d, dtl })
                 .Where(h => h.dtl.TableLinkID == id && h.dtl.TableName == "T_Note" && h.d.DocumentType.DocumentTypeID == docType.DocumentTypeID)
                 .Select(h => h.d).FirstOrDefault();
-            if( tst == null)
+            if( document == null)
             {
                 MessageBox.Show(this, Globals.Lang.GetMsg("msg_64", new string[] { }), Globals.Lang.GetMsg("msg_54", new string[] { }), MessageBoxButtons.OK, MessageBoxIcon.Warning);
                 return;
             }
 
-            Preview preview = new PreviewSchema(new FormDisplaySchema() { Height = 600, Width = 400, Text = tst.DocumentName }, "pnlPreview");
+            Preview preview = new PreviewSchema(new FormDisplaySchema() { Height = 600, Width = 400, Text = document.DocumentName }, "pnlPreview");
 
-            string fullpath = tst.PathFileName;
+            string fullpath = document.PathFileName;
             try
             {
                 // -1 means the file at PathFileName could not be accessed.
-                if (Globals.ViewDocumentWithFullPath(fullpath, preview, tst.DocumentType.Filter) == -1)
+                if (Globals.ViewDocumentWithFullPath(fullpath, preview, document.DocumentType.Filter) == -1)
                 {
                     string str = "[CtlDocumentList.Objectpreview] Error during Preview, Cannot access file :: " + fullpath;
                     Globals.LogSystem.WriteLog(str, true);
-                    str = Globals.Lang.GetMsg("msg_55a", new string[] { tst.DocumentName }) + "\n\n" + Globals.Lang.GetMsg("msg_55b", new string[] { fullpath });
+                    str = Globals.Lang.GetMsg("msg_55a", new string[] { document.DocumentName }) + "\n\n" + Globals.Lang.GetMsg("msg_55b", new string[] { fullpath });
                     MessageBox.Show(str, Globals.Lang.GetMsg("msg_54", new string[] { }), MessageBoxButtons.OK, MessageBoxIcon.Warning);
                 }
             }
@@ -883,7 +883,7 @@ namespace AlraLio
                 string strErr = exc.InnerException == null ? exc.Message : exc.InnerException.Message;
                 string str = "[CtlDocumentList.Objectpreview] Error during Preview " + strErr;
                 Globals.LogSystem.WriteLog(str, true);
-                str = Globals.Lang.GetMsg("msg_57a", new string[] { tst.DocumentName }) + "\n\n" + Globals.Lang.GetMsg("msg_57b", new string[] { strErr });
+                str = Globals.Lang.GetMsg("msg_57a", new string[] { document.DocumentName }) + "\n\n" + Globals.Lang.GetMsg("msg_57b", new string[] { strErr });
                 MessageBox.Show(str, Globals.Lang.GetMsg("msg_56", new string[] { }), MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
             }
         }
