@@ -803,9 +803,9 @@ namespace AlraLio
         {
             List<KeyValuePair<int, string>> result = new List<KeyValuePair<int, string>>(3);
 
-            result.Add(new KeyValuePair<int, string>(1, Globals.Lang.GetMsg("lib_2")));
-            result.Add(new KeyValuePair<int, string>(2, Globals.Lang.GetMsg("lib_1")));
-            result.Add(new KeyValuePair<int, string>(3, Globals.Lang.GetMsg("lib_0")));
+            result.Add(new KeyValuePair<int, string>(Globals.NIV_FAIBLE, Globals.Lang.GetMsg("lib_2")));
+            result.Add(new KeyValuePair<int, string>(Globals.NIV_MOYEN, Globals.Lang.GetMsg("lib_1")));
+            result.Add(new KeyValuePair<int, string>(Globals.NIV_ELEVE, Globals.Lang.GetMsg("lib_0")));
 
             return result;
         }

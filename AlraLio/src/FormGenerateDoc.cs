@@ -59,7 +59,7 @@ namespace AlraLio
                         T_Machine = machine,
                         T_User_Createur = user,
                         IsAll = true,
-                        NivImportance = 1,
+                        NivImportance = Globals.NIV_FAIBLE,
                         DateCreation = DateTime.Now,
                         Note = string.Empty
                     };

@@ -417,7 +417,7 @@ namespace AlraLio
             // Default level 4 lies outside the 1..3 range that the grids map to icons. The note
             // filter checks the level only for standard and custom types, so logbook and CN notes
             // created with it are never hidden by the level flags.
-            var alarm  = 4;
+            var alarm  = Globals.NIV_SYSTEM;
 
             T_Note tNote;
 
@@ -446,7 +446,7 @@ namespace AlraLio
                 type = DBAcces.GetType(T_Type.NoteTypes.Standard);
                 titre = Globals.Lang.GetMsg("MainInterface_TitleStandard", new string[] { fMainSelectedObjData.Name });
                 // Standard and custom notes start at level 1 so that they match the Faible filter.
-                alarm = 1;
+                alarm = Globals.NIV_FAIBLE;
             }
             else
             {
@@ -463,7 +463,7 @@ namespace AlraLio
                     titre = menu.Text;
                     // Custom notes start addressed to specific recipients, not to everyone.
                     all = false;
-                    alarm = 1;
+                    alarm = Globals.NIV_FAIBLE;
                 }
             }
             inInternalModification++;
@@ -1602,13 +1602,13 @@ namespace AlraLio
                             Image value = null;
                             switch (note.NivImportance)
                             {
-                                case 3:
+                                case Globals.NIV_ELEVE:
                                     value = icoEleve;
                                     break;
-                                case 2:
+                                case Globals.NIV_MOYEN:
                                     value = icoMoyen;
                                     break;
-                                case 1:
+                                case Globals.NIV_FAIBLE:
                                     value = icoFaible;
                                     break;
                                 default:
@@ -1716,13 +1716,13 @@ namespace AlraLio
                     {
                         switch( level.Value)
                         {
-                            case 3:
+                            case Globals.NIV_ELEVE:
                                 value = icoEleve;
                                 break;
-                            case 2:
+                            case Globals.NIV_MOYEN:
                                 value = icoMoyen;
                                 break;
-                            case 1:
+                            case Globals.NIV_FAIBLE:
                                 value = icoFaible;
                                 break;
                             default:
