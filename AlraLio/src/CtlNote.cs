@@ -789,9 +789,9 @@ namespace AlraLio
         {
             List<KeyValuePair<int, string>> result = new List<KeyValuePair<int, string>>(3);
 
-            result.Add(new KeyValuePair<int, string>(0, Globals.Lang.GetMsg("lib_3")));
-            result.Add(new KeyValuePair<int, string>(1, Globals.Lang.GetMsg("lib_4")));
-            result.Add(new KeyValuePair<int, string>(2, Globals.Lang.GetMsg("lib_5")));
+            result.Add(new KeyValuePair<int, string>(Globals.AL_AUCUNE, Globals.Lang.GetMsg("lib_3")));
+            result.Add(new KeyValuePair<int, string>(Globals.AL_UNIQUE, Globals.Lang.GetMsg("lib_4")));
+            result.Add(new KeyValuePair<int, string>(Globals.AL_ON_OPEN, Globals.Lang.GetMsg("lib_5")));
 
             return result;
         }
@@ -817,9 +817,9 @@ namespace AlraLio
         {
             List<KeyValuePair<int, string>> result = new List<KeyValuePair<int, string>>(3);
 
-            result.Add(new KeyValuePair<int, string>(0, Globals.Lang.GetMsg("lib_3")));
-            result.Add(new KeyValuePair<int, string>(1, Globals.Lang.GetMsg("lib_19")));
-            result.Add(new KeyValuePair<int, string>(2, Globals.Lang.GetMsg("lib_20")));
+            result.Add(new KeyValuePair<int, string>(Globals.EN_AUCUN, Globals.Lang.GetMsg("lib_3")));
+            result.Add(new KeyValuePair<int, string>(Globals.EN_SMS, Globals.Lang.GetMsg("lib_19")));
+            result.Add(new KeyValuePair<int, string>(Globals.EN_MAIL, Globals.Lang.GetMsg("lib_20")));
 
 
             return result;

@@ -472,8 +472,8 @@ namespace AlraLio
             tNote.T_Type = type;
             tNote.IsAll = all;
             tNote.NivImportance = alarm;
-            tNote.TypeAlarme = 0;
-            tNote.TypeEnvoi = 0;
+            tNote.TypeAlarme = Globals.AL_AUCUNE;
+            tNote.TypeEnvoi = Globals.EN_AUCUN;
             //initiation de la date
             tNote.DateCreation = DateTime.Now;
 
