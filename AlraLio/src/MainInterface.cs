@@ -791,7 +791,7 @@ namespace AlraLio
                 T_Note note = (T_Note)dgNotes.Rows[e.RowIndex].DataBoundItem;
                 // Only rights 2 and 3 may delete or edit notes. Other levels get an information
                 // message.
-                if (fUtilisateur.Droit == 2 || fUtilisateur.Droit == 3)
+                if (fUtilisateur.Droit == Globals.DR_USER || fUtilisateur.Droit == Globals.DR_ADMIN)
                 {
                     string message = Globals.Lang.GetMsg("msg_25", new string[] { "\r\n" + dgNotes.Rows[e.RowIndex].Cells[dgNotesColTitre.Name].Value?.ToString() });
                     string caption = Globals.Lang.GetMsg("msg_26", new string[] { });
@@ -823,7 +823,7 @@ namespace AlraLio
                 {
                     this.ShowDocumentation(note);
                 }
-                else if (fUtilisateur.Droit == 2 || fUtilisateur.Droit == 3)
+                else if (fUtilisateur.Droit == Globals.DR_USER || fUtilisateur.Droit == Globals.DR_ADMIN)
                 {
                     this.EditNote(note);
                     this.dgNotes.InvalidateCell(e.ColumnIndex, e.RowIndex);
@@ -1318,7 +1318,7 @@ namespace AlraLio
             }
             else
             {
-                fUtilisateur.Droit = 2;
+                fUtilisateur.Droit = Globals.DR_USER;
             }
             // True only when a database user matched the login name.
             return isLoggedUser;
@@ -1449,7 +1449,7 @@ namespace AlraLio
             // other level disables both panels.
             switch (this.fUtilisateur.Droit)
             {
-                case 3:
+                case Globals.DR_ADMIN:
                     this.miAjoutNote.Visible = true;
                     if (!Globals.PluginParams.IsRestrictedVersion)
                     {
@@ -1472,7 +1472,7 @@ namespace AlraLio
                         this.miGenerateDoc.Visible = false;
                     }
                     break;
-                case 2:
+                case Globals.DR_USER:
                     this.miAjoutNote.Visible = true;
                     if (!Globals.PluginParams.IsRestrictedVersion)
                     {
@@ -1487,7 +1487,7 @@ namespace AlraLio
                     this.miAdministration.Visible = false;
                     this.miGenerateDoc.Visible = false;
                     break;
-                case 1:
+                case Globals.DR_ALL:
                     this.miAjoutNote.Visible = false;
                     if (!Globals.PluginParams.IsRestrictedVersion)
                     {
