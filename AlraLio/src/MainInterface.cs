@@ -417,7 +417,7 @@ namespace AlraLio
             // Default level 4 lies outside the 1..3 range that the grids map to icons. The note
             // filter checks the level only for standard and custom types, so logbook and CN notes
             // created with it are never hidden by the level flags.
-            var alarm  = Globals.NIV_SYSTEM;
+            var importance  = Globals.NIV_SYSTEM;
 
             T_Note tNote;
 
@@ -446,7 +446,7 @@ namespace AlraLio
                 type = DBAcces.GetType(T_Type.NoteTypes.Standard);
                 titre = Globals.Lang.GetMsg("MainInterface_TitleStandard", new string[] { fMainSelectedObjData.Name });
                 // Standard and custom notes start at level 1 so that they match the Faible filter.
-                alarm = Globals.NIV_FAIBLE;
+                importance = Globals.NIV_FAIBLE;
             }
             else
             {
@@ -463,7 +463,7 @@ namespace AlraLio
                     titre = menu.Text;
                     // Custom notes start addressed to specific recipients, not to everyone.
                     all = false;
-                    alarm = Globals.NIV_FAIBLE;
+                    importance = Globals.NIV_FAIBLE;
                 }
             }
             inInternalModification++;
@@ -471,7 +471,7 @@ namespace AlraLio
             tNote.Titre = titre;
             tNote.T_Type = type;
             tNote.IsAll = all;
-            tNote.NivImportance = alarm;
+            tNote.NivImportance = importance;
             tNote.TypeAlarme = Globals.AL_AUCUNE;
             tNote.TypeEnvoi = Globals.EN_AUCUN;
             //initiation de la date
