@@ -140,8 +140,8 @@ namespace AlraLio
             if (Globals.ViewDocumentWithFullPath(fileName, preview, doc.Filter) == -1)
             {
                 Globals.LogSystem.WriteLog("[CtlDocumentList.Preview] Error during Preview, Cannot access file :: " + fileName, true);
-                MessageBox.Show(Globals.Lang.GetMsg("msg_55a", new string[] { doc.Name }) + "\n\n" + Globals.Lang.GetMsg("msg_55b", new string[] { fileName }),
-                                Globals.Lang.GetMsg("msg_54", new string[] { }), MessageBoxButtons.OK, MessageBoxIcon.Warning);
+                MessageBox.Show(Globals.Lang.GetMsg("msg_55a", doc.Name) + "\n\n" + Globals.Lang.GetMsg("msg_55b", fileName),
+                                Globals.Lang.GetMsg("msg_54"), MessageBoxButtons.OK, MessageBoxIcon.Warning);
             }
         }
     }

@@ -739,7 +739,7 @@ namespace AlraLio
                 else
                 {
                     // The count is passed as text, so 3 recipients gives the parameter "3".
-                    text = Globals.Lang.GetMsg("CtlNote.MoreRecipients", new string[] { Convert.ToString(count) });
+                    text = Globals.Lang.GetMsg("CtlNote.MoreRecipients", Convert.ToString(count));
                 }
             }
 

@@ -41,7 +41,7 @@ namespace AlraLio
             DocumentType docType = entities.DocumentType.FirstOrDefault(dt => dt.DocumentTypeName == "MachineDoc");
             if (noteType == null || docType == null)
             {
-                MessageBox.Show(this, Globals.Lang.GetMsg("msg_62", new string[] { "MachineDoc" }));
+                MessageBox.Show(this, Globals.Lang.GetMsg("msg_62", "MachineDoc"));
                 return 0;
             }
             int count = 0;

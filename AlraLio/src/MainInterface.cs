@@ -424,27 +424,27 @@ namespace AlraLio
             if( !Globals.PluginParams.HasMachineDoc && sender == this.miAjoutNoteTransmFromCN)
             {
                 type = DBAcces.GetType(T_Type.NoteTypes.TransmissionFromCN);
-                titre = Globals.Lang.GetMsg("MainInterface_TitleTransmissionFromCN", new string[] { fMainSelectedObjData.Name });
+                titre = Globals.Lang.GetMsg("MainInterface_TitleTransmissionFromCN", fMainSelectedObjData.Name);
             }
             else if( !Globals.PluginParams.HasMachineDoc && sender == this.miAjoutNoteTransmToCN)
             {
                 type = DBAcces.GetType(T_Type.NoteTypes.TransmissionToCN);
-                titre = Globals.Lang.GetMsg("MainInterface_TitleTransmissionToCN", new string[] { fMainSelectedObjData.Name });
+                titre = Globals.Lang.GetMsg("MainInterface_TitleTransmissionToCN", fMainSelectedObjData.Name);
             }
             else if( !Globals.PluginParams.HasMachineDoc && sender == this.miAjoutNoteParametersCN)
             {
                 type = DBAcces.GetType(T_Type.NoteTypes.ParametersOfCN);
-                titre = Globals.Lang.GetMsg("MainInterface_TitleParametersCN", new string[] { fMainSelectedObjData.Name });
+                titre = Globals.Lang.GetMsg("MainInterface_TitleParametersCN", fMainSelectedObjData.Name);
             }
             else if( sender == this.miAjoutNoteLogbook)
             {
                 type = DBAcces.GetType(T_Type.NoteTypes.Logbook);
-                titre = Globals.Lang.GetMsg("MainInterface_TitleLogbook", new string[] { fMainSelectedObjData.Name });
+                titre = Globals.Lang.GetMsg("MainInterface_TitleLogbook", fMainSelectedObjData.Name);
             }
             else if( sender == this.miAjoutNoteStandard)
             {
                 type = DBAcces.GetType(T_Type.NoteTypes.Standard);
-                titre = Globals.Lang.GetMsg("MainInterface_TitleStandard", new string[] { fMainSelectedObjData.Name });
+                titre = Globals.Lang.GetMsg("MainInterface_TitleStandard", fMainSelectedObjData.Name);
                 // Standard and custom notes start at level 1 so that they match the Faible filter.
                 importance = Globals.NIV_FAIBLE;
             }
@@ -793,8 +793,8 @@ namespace AlraLio
                 // message.
                 if (fUtilisateur.Droit == Globals.DR_USER || fUtilisateur.Droit == Globals.DR_ADMIN)
                 {
-                    string message = Globals.Lang.GetMsg("msg_25", new string[] { "\r\n" + dgNotes.Rows[e.RowIndex].Cells[dgNotesColTitre.Name].Value?.ToString() });
-                    string caption = Globals.Lang.GetMsg("msg_26", new string[] { });
+                    string message = Globals.Lang.GetMsg("msg_25", "\r\n" + dgNotes.Rows[e.RowIndex].Cells[dgNotesColTitre.Name].Value?.ToString());
+                    string caption = Globals.Lang.GetMsg("msg_26");
                     
                     DialogResult answer = MessageBox.Show(message, caption, MessageBoxButtons.OKCancel, MessageBoxIcon.Exclamation);
 
@@ -810,7 +810,7 @@ namespace AlraLio
                 }
                 else
                 {
-                    MessageBox.Show(Globals.Lang.GetMsg("msg_27", new string[] { }), Globals.Lang.GetMsg("msg_28", new string[] { }));
+                    MessageBox.Show(Globals.Lang.GetMsg("msg_27"), Globals.Lang.GetMsg("msg_28"));
                 }
             }
             else if (e.RowIndex >= 0)
@@ -830,7 +830,7 @@ namespace AlraLio
                 }
                 else
                 {
-                    MessageBox.Show(Globals.Lang.GetMsg("msg_50", new string[] { }), Globals.Lang.GetMsg("msg_51", new string[] { }));
+                    MessageBox.Show(Globals.Lang.GetMsg("msg_50"), Globals.Lang.GetMsg("msg_51"));
                 }
             }
         }
@@ -848,7 +848,7 @@ namespace AlraLio
             DocumentType docType = Globals.DbConnector.DbEntities.DocumentType.Where( dt => dt.DocumentTypeName == "MachineDoc").FirstOrDefault();
             if( docType == null)
             {
-                MessageBox.Show( Globals.Lang.GetMsg("msg_62", new string[] { "MachineDoc" }));
+                MessageBox.Show( Globals.Lang.GetMsg("msg_62", "MachineDoc"));
                 return;
             }
 
@@ -860,7 +860,7 @@ namespace AlraLio
                 .Select(h => h.d).FirstOrDefault();
             if( document == null)
             {
-                MessageBox.Show(this, Globals.Lang.GetMsg("msg_64", new string[] { }), Globals.Lang.GetMsg("msg_54", new string[] { }), MessageBoxButtons.OK, MessageBoxIcon.Warning);
+                MessageBox.Show(this, Globals.Lang.GetMsg("msg_64"), Globals.Lang.GetMsg("msg_54"), MessageBoxButtons.OK, MessageBoxIcon.Warning);
                 return;
             }
 
@@ -874,8 +874,8 @@ namespace AlraLio
                 {
                     string str = "[CtlDocumentList.Objectpreview] Error during Preview, Cannot access file :: " + fullpath;
                     Globals.LogSystem.WriteLog(str, true);
-                    str = Globals.Lang.GetMsg("msg_55a", new string[] { document.DocumentName }) + "\n\n" + Globals.Lang.GetMsg("msg_55b", new string[] { fullpath });
-                    MessageBox.Show(str, Globals.Lang.GetMsg("msg_54", new string[] { }), MessageBoxButtons.OK, MessageBoxIcon.Warning);
+                    str = Globals.Lang.GetMsg("msg_55a", document.DocumentName) + "\n\n" + Globals.Lang.GetMsg("msg_55b", fullpath);
+                    MessageBox.Show(str, Globals.Lang.GetMsg("msg_54"), MessageBoxButtons.OK, MessageBoxIcon.Warning);
                 }
             }
             catch (Exception exc)
@@ -883,8 +883,8 @@ namespace AlraLio
                 string strErr = exc.InnerException == null ? exc.Message : exc.InnerException.Message;
                 string str = "[CtlDocumentList.Objectpreview] Error during Preview " + strErr;
                 Globals.LogSystem.WriteLog(str, true);
-                str = Globals.Lang.GetMsg("msg_57a", new string[] { document.DocumentName }) + "\n\n" + Globals.Lang.GetMsg("msg_57b", new string[] { strErr });
-                MessageBox.Show(str, Globals.Lang.GetMsg("msg_56", new string[] { }), MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
+                str = Globals.Lang.GetMsg("msg_57a", document.DocumentName) + "\n\n" + Globals.Lang.GetMsg("msg_57b", strErr);
+                MessageBox.Show(str, Globals.Lang.GetMsg("msg_56"), MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
             }
         }
 
@@ -1360,7 +1360,7 @@ namespace AlraLio
             int country = 0;
             if (Globals.UserLogin.IsUserConnected)
             {
-                country = Globals.UserLogin.GetRightForFeatureWithPasswordConfirm("ComRight", Globals.Lang.GetMsg("lbPasswordConfirm", new string[] { }), message + "\r\n" + Globals.Lang.GetMsg("lbPasswordConfirm", new string[] { }));
+                country = Globals.UserLogin.GetRightForFeatureWithPasswordConfirm("ComRight", Globals.Lang.GetMsg("lbPasswordConfirm"), message + "\r\n" + Globals.Lang.GetMsg("lbPasswordConfirm"));
             }
 
             return country;
@@ -2178,7 +2178,7 @@ namespace AlraLio
                     path = Path.Combine(mainSrv.BinDir, docLang);
                     if( Directory.Exists(path) == false)
                     {
-                        MessageBox.Show(this, Globals.Lang.GetMsg("msg_61", new string[] { path }));
+                        MessageBox.Show(this, Globals.Lang.GetMsg("msg_61", path));
                         return;
                     }
                 }
@@ -2187,7 +2187,7 @@ namespace AlraLio
                     path = Globals.PluginParams.DocPathMultiServer;
                     if( string.IsNullOrWhiteSpace(path))
                     {
-                        MessageBox.Show(this, Globals.Lang.GetMsg("msg_65a", new string[] {}), Globals.Lang.GetMsg("msg_65b", new string[] { }));
+                        MessageBox.Show(this, Globals.Lang.GetMsg("msg_65a"), Globals.Lang.GetMsg("msg_65b"));
                         return;
                     }
                 }
@@ -3117,7 +3117,7 @@ namespace AlraLio
                     // Any unrecognised object, including null, is shown under the localized
                     // "lib_3" label.
                     default:
-                        result = Globals.Lang.GetMsg("lib_3", new string[] { });
+                        result = Globals.Lang.GetMsg("lib_3");
                         break;
                 }
                 return result;
