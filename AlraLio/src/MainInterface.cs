@@ -1357,13 +1357,13 @@ namespace AlraLio
         {
             // 0 when nobody is logged in. Otherwise the ComRight level confirmed by password
             // entry.
-            int country = 0;
+            int right = 0;
             if (Globals.UserLogin.IsUserConnected)
             {
-                country = Globals.UserLogin.GetRightForFeatureWithPasswordConfirm("ComRight", Globals.Lang.GetMsg("lbPasswordConfirm"), message + "\r\n" + Globals.Lang.GetMsg("lbPasswordConfirm"));
+                right = Globals.UserLogin.GetRightForFeatureWithPasswordConfirm("ComRight", Globals.Lang.GetMsg("lbPasswordConfirm"), message + "\r\n" + Globals.Lang.GetMsg("lbPasswordConfirm"));
             }
 
-            return country;
+            return right;
         }
 
         private void ChangeEtat()
