@@ -657,8 +657,7 @@ namespace AlraLio
         public static List<T_Type> GetDistinctNoteTypeByMainObject(object obj)
         {
             IEqualityComparer<T_Type> comparer = new NoteTypeComparer();
-            List<T_Type> res = GetNoteListByObject(obj).Select(note => note.T_Type).ToList().Distinct(comparer).ToList();
-            return res;
+            return GetNoteListByObject(obj).Select(note => note.T_Type).ToList().Distinct(comparer).ToList();
         }
 
         /// <summary>

@@ -165,8 +165,7 @@ namespace AlraLio
         {
             // Short-circuits, so only the first error is shown and label errors wait until the key
             // code passes.
-            bool bIsValid = IsValidKeyCode() && IsValidLabel();
-            return bIsValid;
+            return IsValidKeyCode() && IsValidLabel();
         }
 
         private bool IsValidKeyCode()

@@ -2088,8 +2088,7 @@ namespace AlraLio
 
         private string SerializeLogbook(Logbook logbook)
         {
-            string content = logbook.XmlWrite();
-            return content;
+            return logbook.XmlWrite();
         }
 
         private Logbook DeSerializeLogbook(string xmlText)
