@@ -195,8 +195,8 @@ namespace AlraLio
                         LineNum++;
                         decalage1 = 1;
                     }
-                    string[] Lines2 = notesLines[LineNum].Split(":".ToCharArray(), 2, StringSplitOptions.RemoveEmptyEntries);
-                    LblLabel7.Text = Lines2[0] + ":";
+                    string[] DataHeader = notesLines[LineNum].Split(":".ToCharArray(), 2, StringSplitOptions.RemoveEmptyEntries);
+                    LblLabel7.Text = DataHeader[0] + ":";
                     // The control number is i + 1 - decalage1, so coded rows always land on
                     // LblLabel8..15 and TxtCharacter8..15. Without the blank, i runs 7..14; with
                     // it, 8..15.
@@ -229,8 +229,8 @@ namespace AlraLio
                         decalage2 = 1;
                     }
 
-                    string[] Lines3 = notesLines[LineNum].Split(":".ToCharArray(), 2, StringSplitOptions.RemoveEmptyEntries);
-                    LblNotice.Text = Lines3[0] + ":";
+                    string[] NoticeHeader = notesLines[LineNum].Split(":".ToCharArray(), 2, StringSplitOptions.RemoveEmptyEntries);
+                    LblNotice.Text = NoticeHeader[0] + ":";
                     for (int i = LineNum + 1; i < notesLines.Length; i++)
                     {
                         // Lines are joined with NewLine and no break after the last, which
@@ -278,8 +278,8 @@ namespace AlraLio
                     }
 
                     // Notice
-                    string[] Lines3 = notesLines[9].Split(":".ToCharArray(), 2, StringSplitOptions.RemoveEmptyEntries);
-                    LblNotice.Text = Lines3[0] + ":";
+                    string[] NoticeHeader = notesLines[9].Split(":".ToCharArray(), 2, StringSplitOptions.RemoveEmptyEntries);
+                    LblNotice.Text = NoticeHeader[0] + ":";
                     for (int i = 10; i < notesLines.Length; i++)
                     {
                         TxtNotice.Text += notesLines[i] + ((i < notesLines.Length - 1) ? Environment.NewLine : string.Empty);
@@ -445,8 +445,8 @@ namespace AlraLio
                 // inside the notice survive.
                 if (TxtNotice.Text.Length > 0)
                 {
-                    List<string> Lines1 = TxtNotice.Text.Split(new string[] { Environment.NewLine }, StringSplitOptions.None).ToList<string>();
-                    result.AddRange(Lines1);
+                    List<string> NoticeLines = TxtNotice.Text.Split(new string[] { Environment.NewLine }, StringSplitOptions.None).ToList<string>();
+                    result.AddRange(NoticeLines);
                 }
             }
             else
@@ -462,8 +462,8 @@ namespace AlraLio
 
                 if (TxtNotice.Text.Length > 0)
                 {
-                    List<string> Lines1 = TxtNotice.Text.Split(new string[] { Environment.NewLine }, StringSplitOptions.None).ToList<string>();
-                    result.AddRange(Lines1);
+                    List<string> NoticeLines = TxtNotice.Text.Split(new string[] { Environment.NewLine }, StringSplitOptions.None).ToList<string>();
+                    result.AddRange(NoticeLines);
                 }
             }
 
