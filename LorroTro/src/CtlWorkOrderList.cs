@@ -245,7 +245,7 @@ namespace LorroTro
                 // is offered only for corrective orders and is enabled in states 0 and 1.
                 // MnuWorkOrderMove_Click checks the same rules again for each selected row.
                 MnuWorkOrderMove.Visible = wo.EnumMaintenanceType.Equals(MaintenanceType.Preventive);
-                MnuWorkOrderMove.Enabled = wo.State <= 2;
+                MnuWorkOrderMove.Enabled = wo.State <= (int)WorkOrderState.Assigned;
                 MnuWorkOrderReject.Visible = wo.EnumMaintenanceType.Equals(MaintenanceType.Corrective);
                 MnuWorkOrderReject.Enabled = (wo.State.Equals(0) || wo.State.Equals(1));
             }
@@ -303,7 +303,7 @@ namespace LorroTro
 
                         // Only an Open order (1) moves to Assigned (2). Orders in any other state
                         // keep their state but still get the new user and assignment date.
-                        if (entity.WorkOrderState.Equals(1) /*Open*/) entity.WorkOrderState = 2; /*Assigned*/ 
+                        if (entity.WorkOrderState.Equals((int)WorkOrderState.Open)) entity.WorkOrderState = (int)WorkOrderState.Assigned;
                         if (Globals.DbManager.ModifyObject(entity)) changed = true;
                     }
                 }
@@ -322,7 +322,7 @@ namespace LorroTro
                 {
                     if (w.Parent == null)
                     {
-                        if (w.EnumMaintenanceType.Equals(MaintenanceType.Preventive) && w.State <= 2)
+                        if (w.EnumMaintenanceType.Equals(MaintenanceType.Preventive) && w.State <= (int)WorkOrderState.Assigned)
                         {
                             var idWordOrder = w.ID;
                             // One date is asked for, pre-filled from the first eligible order. It
@@ -367,7 +367,7 @@ namespace LorroTro
                         var entity = Globals.MmsConnector.MmsEntities.WorkOrder.Where(wo => wo.WorkOrderID == workOrderId).FirstOrDefault();
                         // State 6 is the value shown only when "all work orders" is checked, so a
                         // rejected order disappears from the default view after the reload.
-                        entity.WorkOrderState = 6;
+                        entity.WorkOrderState = (int)WorkOrderState.Rejected;
                         var rightNow = DateTime.Now;
                         entity.CloseDate = rightNow;
                         // A rejected order gets an execution date when it had none, so it never
@@ -575,7 +575,7 @@ namespace LorroTro
                 // Rows are kept when their state is at or below this limit. By default the limit
                 // is 4, so states 5 and 6 stay hidden; checking "all" raises it to 6, and only
                 // then do rejected orders (state 6) appear.
-                var workOrderStateFilter = ChbAllWorkOrder.Checked ? 6 : 4;
+                var workOrderStateFilter = ChbAllWorkOrder.Checked ? (int)WorkOrderState.Rejected : (int)WorkOrderState.Suspended;
 
                 try
                 {
