@@ -614,9 +614,9 @@ namespace LorroTro
 
                     // Type values used here are 1 for preventive, 2 for predictive and 3 for
                     // corrective.
-                    if (!alarmVisible) hierarchicalWorkOrds = hierarchicalWorkOrds.Where(tn => (tn.IntMaintenanceType != 3 /* intMaintenance 3 = la correcte*/)).ToList();
-                    if (!predictiveVisible) hierarchicalWorkOrds = hierarchicalWorkOrds.Where(tn => (tn.IntMaintenanceType != 2)).ToList();
-                    if (!preventiveVisible) hierarchicalWorkOrds = hierarchicalWorkOrds.Where(tn => (tn.IntMaintenanceType != 1)).ToList();
+                    if (!alarmVisible) hierarchicalWorkOrds = hierarchicalWorkOrds.Where(tn => (tn.IntMaintenanceType != (int)MaintenanceType.Corrective)).ToList();
+                    if (!predictiveVisible) hierarchicalWorkOrds = hierarchicalWorkOrds.Where(tn => (tn.IntMaintenanceType != (int)MaintenanceType.Predictive)).ToList();
+                    if (!preventiveVisible) hierarchicalWorkOrds = hierarchicalWorkOrds.Where(tn => (tn.IntMaintenanceType != (int)MaintenanceType.Preventive)).ToList();
 
                     TlvWorkOrder.Roots = hierarchicalWorkOrds;
                     TlvWorkOrder.RefreshObjects(hierarchicalWorkOrds);
