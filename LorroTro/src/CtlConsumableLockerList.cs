@@ -222,18 +222,18 @@ namespace LorroTro
                     // A placement is identified by the full set of consumable, locker, depth,
                     // width and quantity, so all five are read from the selected row and passed to
                     // the delete.
-                    int idLekker = ((ModelConsumableLocker)OlvConsumableLocker.SelectedObject).LockerID;
+                    int idLocker = ((ModelConsumableLocker)OlvConsumableLocker.SelectedObject).LockerID;
                     int idDeep = ((ModelConsumableLocker)OlvConsumableLocker.SelectedObject).DeepPos;
                     int idWidth = ((ModelConsumableLocker)OlvConsumableLocker.SelectedObject).WidthPos;
                     int idQuantity = ((ModelConsumableLocker)OlvConsumableLocker.SelectedObject).QuantityPerUnit;
 
                     Globals.EntityManagerInterface.ConsumableGet(idConsumable, out consumable, out error);
-                    Globals.EntityManagerInterface.LockerGet(idLekker, out locker, out error);
+                    Globals.EntityManagerInterface.LockerGet(idLocker, out locker, out error);
 
                     // Button2 makes No the default, so pressing Enter does not delete.
                     if (DialogResult.Yes.Equals(MessageBox.Show(this, Globals.Lang.GetMsg("CtlConsumableLockerListDeleteItem", consumable.ConsumableName, locker.LockerName), Globals.Lang.GetMsg("question"), MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2)))
                     {
-                        if (Globals.EntityManagerInterface.LockerConsumableDelete(idConsumable, idLekker, idDeep, idWidth, idQuantity, out error))
+                        if (Globals.EntityManagerInterface.LockerConsumableDelete(idConsumable, idLocker, idDeep, idWidth, idQuantity, out error))
                         {
                             LoadData();
                             parent.UpdateNumber();

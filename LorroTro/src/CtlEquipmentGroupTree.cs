@@ -730,8 +730,8 @@ namespace LorroTro
                     savestate[i] = Convert.ToString(state[i]);
                 }
 
-                string paraniName = CONTROL_PARAM_NAME;
-                Globals.PluginParams.SetUserParam(paraniName, string.Join(",", savestate));
+                string paramName = CONTROL_PARAM_NAME;
+                Globals.PluginParams.SetUserParam(paramName, string.Join(",", savestate));
             }
             catch (Exception exc)
             {

@@ -100,12 +100,12 @@ namespace LorroTro
                 if (((HierarchicalMaintenanceMapTree)TlvMaintenanceMap.SelectedObject).Level.Equals(2))
                 {
                     int id = ((HierarchicalMaintenanceMapTree)TlvMaintenanceMap.SelectedObject).ID;
-                    MaintenanceOperation maintenaceOperation = (from item in Globals.MmsConnector.MmsEntities.MaintenanceOperation
+                    MaintenanceOperation maintenanceOperation = (from item in Globals.MmsConnector.MmsEntities.MaintenanceOperation
                                                                 where item.MaintenanceOperationID == id
                                                                 select item).FirstOrDefault();
                     List<brideRia.MaintenanceOperation_MaintenanceProcedure> mo_mps = (
                         from mo_mp in Globals.MmsConnector.MmsEntities.MaintenanceOperation_MaintenanceProcedure.Include("MaintenanceProcedure")
-                        where mo_mp.MaintenanceOperation.MaintenanceOperationID == maintenaceOperation.MaintenanceOperationID
+                        where mo_mp.MaintenanceOperation.MaintenanceOperationID == maintenanceOperation.MaintenanceOperationID
                         select mo_mp).ToList();
 
                     List<string> oListOfObjects;
@@ -116,9 +116,9 @@ namespace LorroTro
                         // When the operation is referenced elsewhere, only the link to the
                         // procedure shown as its parent is removed and the operation itself is
                         // kept. With no constraints and no link rows, none of the branches runs.
-                        if (Globals.HasDeleteConstraints(maintenaceOperation, out oListOfObjects, out oListOfRelatedEntityObjects))
+                        if (Globals.HasDeleteConstraints(maintenanceOperation, out oListOfObjects, out oListOfRelatedEntityObjects))
                         {
-                            if (DialogResult.Yes.Equals(MessageBox.Show(this, Globals.Lang.GetMsg("msg_74", maintenaceOperation.MaintenanceOperationName),
+                            if (DialogResult.Yes.Equals(MessageBox.Show(this, Globals.Lang.GetMsg("msg_74", maintenanceOperation.MaintenanceOperationName),
                                 Globals.Lang.GetMsg("question"), MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2)))
                             {
                                 // The parent row is the procedure this operation is shown under.
@@ -136,7 +136,7 @@ namespace LorroTro
                         {
                             // Operation shared by several procedures: only the link to this row's
                             // parent procedure is removed, and the operation stays for the others.
-                            if (DialogResult.Yes.Equals(MessageBox.Show(this, Globals.Lang.GetMsg("CtlMaintenanceMapTreeUnlinkMaOp", maintenaceOperation.MaintenanceOperationName),
+                            if (DialogResult.Yes.Equals(MessageBox.Show(this, Globals.Lang.GetMsg("CtlMaintenanceMapTreeUnlinkMaOp", maintenanceOperation.MaintenanceOperationName),
                                 Globals.Lang.GetMsg("question"), MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2)))
                             {
                                 int mpID = (((HierarchicalMaintenanceMapTree)TlvMaintenanceMap.SelectedObject).Parent).ID;
@@ -154,10 +154,10 @@ namespace LorroTro
                             // chain stops at the first refusal or failed delete, so the operation
                             // is kept if its link could not be removed. The tree reloads only when
                             // both deletes succeed.
-                            if (DialogResult.Yes.Equals(MessageBox.Show(this, Globals.Lang.GetMsg("CtlMaintenanceMapTreeDeleteMaOp", maintenaceOperation.MaintenanceOperationName),
+                            if (DialogResult.Yes.Equals(MessageBox.Show(this, Globals.Lang.GetMsg("CtlMaintenanceMapTreeDeleteMaOp", maintenanceOperation.MaintenanceOperationName),
                                 Globals.Lang.GetMsg("question"), MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2))
                                 && Globals.DbManager.DeleteObject(mo_mps[0])
-                                && Globals.DbManager.DeleteObject(maintenaceOperation))
+                                && Globals.DbManager.DeleteObject(maintenanceOperation))
                             {
                                 LoadData();
                             }

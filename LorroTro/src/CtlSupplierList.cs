@@ -285,8 +285,8 @@ namespace LorroTro
 			{
 				// The constant is already upper case, so this looks up the same key SaveState
 				// writes.
-				string paremeterName = CONTROL_PARAM_NAME.ToUpper();
-				string finalString = Globals.PluginParams.GetUserParam(paremeterName);
+				string paramName = CONTROL_PARAM_NAME.ToUpper();
+				string finalString = Globals.PluginParams.GetUserParam(paramName);
 
 				if (finalString != null)
 				{

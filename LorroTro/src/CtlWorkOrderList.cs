@@ -324,7 +324,7 @@ namespace LorroTro
                     {
                         if (w.EnumMaintenanceType.Equals(MaintenanceType.Preventive) && w.State <= (int)WorkOrderState.Assigned)
                         {
-                            var idWordOrder = w.ID;
+                            var workOrderId = w.ID;
                             // One date is asked for, pre-filled from the first eligible order. It
                             // is then applied to every selected preventive order in state 2 or
                             // lower; other orders are skipped without notice.
@@ -342,7 +342,7 @@ namespace LorroTro
                                 if (date < DateTime.Now) break;
                             }
 
-                            var entity = Globals.MmsConnector.MmsEntities.WorkOrder.Where(wo => wo.WorkOrderID == idWordOrder).FirstOrDefault();
+                            var entity = Globals.MmsConnector.MmsEntities.WorkOrder.Where(wo => wo.WorkOrderID == workOrderId).FirstOrDefault();
                             entity.ExecutionDate = date;
                             if (Globals.DbManager.ModifyObject(entity))
                             {
