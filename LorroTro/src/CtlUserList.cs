@@ -75,21 +75,21 @@ namespace LorroTro
                     brideRia.User actUser = Globals.MmsConnector.MmsEntities.User.Where(item => item.UserID == actUserID).FirstOrDefault();
 
                     //Check if user is associated with work order
-                    int actNbcountWAsscoatiedWO = Globals.MmsConnector.MmsEntities.WorkOrder.Where(wo => wo.User.UserID == actUserID).Count();
+                    int associatedWorkOrderCount = Globals.MmsConnector.MmsEntities.WorkOrder.Where(wo => wo.User.UserID == actUserID).Count();
                     // The user must not be referenced by any work order. The count goes into the
                     // warning, and nothing is deleted.
-                    if (actNbcountWAsscoatiedWO > 0)
+                    if (associatedWorkOrderCount > 0)
                     {
-                        MessageBox.Show(this, Globals.Lang.GetMsg("CtlUserListAsAssociatedWorkOrder", new String[] { actUser.UserLastName, actNbcountWAsscoatiedWO.ToString() }), Globals.Lang.GetMsg("warning"), MessageBoxButtons.OK, MessageBoxIcon.Warning);
+                        MessageBox.Show(this, Globals.Lang.GetMsg("CtlUserListAsAssociatedWorkOrder", new String[] { actUser.UserLastName, associatedWorkOrderCount.ToString() }), Globals.Lang.GetMsg("warning"), MessageBoxButtons.OK, MessageBoxIcon.Warning);
                         return;
                     }
                     //Check if user is associated with user role
-                    int actNbcountWAsscoatiedUserRole = Globals.MmsConnector.MmsEntities.User_UserRole.Where(wo => wo.User.UserID == actUserID).Count();
+                    int associatedUserRoleCount = Globals.MmsConnector.MmsEntities.User_UserRole.Where(wo => wo.User.UserID == actUserID).Count();
                     // Role links must be removed before the user can be deleted. This check only
                     // runs after the work order check has passed.
-                    if (actNbcountWAsscoatiedUserRole > 0)
+                    if (associatedUserRoleCount > 0)
                     {
-                        MessageBox.Show(this, Globals.Lang.GetMsg("CtlUserListAsAssociatedUserRole", new String[] { actUser.UserLastName, actNbcountWAsscoatiedUserRole.ToString() }), Globals.Lang.GetMsg("warning"), MessageBoxButtons.OK, MessageBoxIcon.Warning);
+                        MessageBox.Show(this, Globals.Lang.GetMsg("CtlUserListAsAssociatedUserRole", new String[] { actUser.UserLastName, associatedUserRoleCount.ToString() }), Globals.Lang.GetMsg("warning"), MessageBoxButtons.OK, MessageBoxIcon.Warning);
                         return;
                     }
 
