@@ -313,8 +313,7 @@ namespace LorroTro
                 {
                     ocParam[i] = Convert.ToString(myState[i]);
                 }
-                const string ctlCBCtrMdlState = CONTROL_PARAM_NAME;
-                Globals.PluginParams.SetUserParam(ctlCBCtrMdlState, string.Join(",", ocParam));
+                Globals.PluginParams.SetUserParam(CONTROL_PARAM_NAME, string.Join(",", ocParam));
             }
             catch (Exception ex)
             {
@@ -332,10 +331,9 @@ namespace LorroTro
         {
             try
             {
-                const string ctlCBCtrMdlState = CONTROL_PARAM_NAME;
                 // The key is already upper case, so this reads the same name that SaveState
                 // writes.
-                string defCulShowIc = ctlCBCtrMdlState.ToUpper(); ;
+                string defCulShowIc = CONTROL_PARAM_NAME.ToUpper();
                 string objCulShowIc = Globals.PluginParams.GetUserParam(defCulShowIc);
                 // Null means this user has no saved layout, and the designer's columns and order
                 // are kept.
