@@ -308,12 +308,12 @@ namespace LorroTro
                 // The layout is stored as comma-separated decimal bytes, so {3, 200, 0} is saved
                 // as "3,200,0".
                 int byteArrayLength = myState.Length;  // number of bytes in our byte array.
-                string[] ocParam = new string[byteArrayLength];
+                string[] stateParts = new string[byteArrayLength];
                 for (int i = 0; i < byteArrayLength; i++)
                 {
-                    ocParam[i] = Convert.ToString(myState[i]);
+                    stateParts[i] = Convert.ToString(myState[i]);
                 }
-                Globals.PluginParams.SetUserParam(CONTROL_PARAM_NAME, string.Join(",", ocParam));
+                Globals.PluginParams.SetUserParam(CONTROL_PARAM_NAME, string.Join(",", stateParts));
             }
             catch (Exception ex)
             {
@@ -333,21 +333,21 @@ namespace LorroTro
             {
                 // The key is already upper case, so this reads the same name that SaveState
                 // writes.
-                string defCulShowIc = CONTROL_PARAM_NAME.ToUpper();
-                string objCulShowIc = Globals.PluginParams.GetUserParam(defCulShowIc);
+                string paramName = CONTROL_PARAM_NAME.ToUpper();
+                string savedState = Globals.PluginParams.GetUserParam(paramName);
                 // Null means this user has no saved layout, and the designer's columns and order
                 // are kept.
-                if (objCulShowIc != null)
+                if (savedState != null)
                 {
-                    string[] ocParam = objCulShowIc.Split(',');
-                    int byteArrayLength = ocParam.Length;
+                    string[] stateParts = savedState.Split(',');
+                    int byteArrayLength = stateParts.Length;
                     byte[] myState = new byte[byteArrayLength];
                     for (int i = 0; i < byteArrayLength; i++)
                     {
                         // A non-numeric or out-of-range entry throws here before anything is
                         // applied, so the catch below logs it and the current layout stays as it
                         // is.
-                        myState[i] = byte.Parse(ocParam[i]);
+                        myState[i] = byte.Parse(stateParts[i]);
                     }
                     OlvUserRole.RestoreState(myState);
                     // Rebuilding the columns is needed for the restored visibility and order to
