@@ -82,7 +82,7 @@ namespace LorroTro
                     foreach (TreeType _Item in Enum.GetValues(typeof(TreeType)).Cast<TreeType>())
                     {
                         // Each label's message key is "TreeType" followed by the enum member name.
-                        dTreeNodeType.Add((int)_Item, Globals.Lang.GetMsg(String.Format("TreeType{0}", Enum.GetName(typeof(TreeType), _Item)), new string[] { }));
+                        dTreeNodeType.Add((int)_Item, Globals.Lang.GetMsg(String.Format("TreeType{0}", Enum.GetName(typeof(TreeType), _Item))));
                     }
                 }
 

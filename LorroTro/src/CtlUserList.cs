@@ -80,7 +80,7 @@ namespace LorroTro
                     // warning, and nothing is deleted.
                     if (associatedWorkOrderCount > 0)
                     {
-                        MessageBox.Show(this, Globals.Lang.GetMsg("CtlUserListAsAssociatedWorkOrder", new String[] { actUser.UserLastName, associatedWorkOrderCount.ToString() }), Globals.Lang.GetMsg("warning"), MessageBoxButtons.OK, MessageBoxIcon.Warning);
+                        MessageBox.Show(this, Globals.Lang.GetMsg("CtlUserListAsAssociatedWorkOrder", actUser.UserLastName, associatedWorkOrderCount.ToString()), Globals.Lang.GetMsg("warning"), MessageBoxButtons.OK, MessageBoxIcon.Warning);
                         return;
                     }
                     //Check if user is associated with user role
@@ -89,12 +89,12 @@ namespace LorroTro
                     // runs after the work order check has passed.
                     if (associatedUserRoleCount > 0)
                     {
-                        MessageBox.Show(this, Globals.Lang.GetMsg("CtlUserListAsAssociatedUserRole", new String[] { actUser.UserLastName, associatedUserRoleCount.ToString() }), Globals.Lang.GetMsg("warning"), MessageBoxButtons.OK, MessageBoxIcon.Warning);
+                        MessageBox.Show(this, Globals.Lang.GetMsg("CtlUserListAsAssociatedUserRole", actUser.UserLastName, associatedUserRoleCount.ToString()), Globals.Lang.GetMsg("warning"), MessageBoxButtons.OK, MessageBoxIcon.Warning);
                         return;
                     }
 
                     // The default button is No, so pressing Enter does not delete the user.
-                    if (DialogResult.Yes.Equals(MessageBox.Show(this, Globals.Lang.GetMsg("CtlUserListDeleteItem", new String[] { actUser.UserFirstName, actUser.UserLastName }), Globals.Lang.GetMsg("question"), MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2)))
+                    if (DialogResult.Yes.Equals(MessageBox.Show(this, Globals.Lang.GetMsg("CtlUserListDeleteItem", actUser.UserFirstName, actUser.UserLastName), Globals.Lang.GetMsg("question"), MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2)))
                     {
                         // The list is reloaded only when DeleteObject reports success.
                         if (Globals.DbManager.DeleteObject(actUser))
