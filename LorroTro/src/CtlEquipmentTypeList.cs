@@ -101,16 +101,16 @@ namespace LorroTro
             {
                 if (this.OlvEquipmentType.SelectedObject != null)
                 {
-                    int idetd = ((ModelEquipmentType)this.OlvEquipmentType.SelectedObject).EquipmentTypeID;
+                    int equipmentTypeId = ((ModelEquipmentType)this.OlvEquipmentType.SelectedObject).EquipmentTypeID;
                     // The selected row is only a projection, so the entity is fetched again by ID
                     // before DeleteObject gets it.
-                    EquipmentType actetd = Globals.MmsConnector.MmsEntities.EquipmentType.Where(item => (int)item.EquipmentTypeID == idetd).FirstOrDefault();
+                    EquipmentType actEquipmentType = Globals.MmsConnector.MmsEntities.EquipmentType.Where(item => (int)item.EquipmentTypeID == equipmentTypeId).FirstOrDefault();
                     // MessageBoxDefaultButton.Button2 makes "No" the default, so pressing Enter
                     // does not delete.
-                    DialogResult dr = MessageBox.Show(this, Globals.Lang.GetMsg("CtlEquipmentTypeListDeleteItem", actetd.EquipmentTypeName), Globals.Lang.GetMsg("question"), MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2);
+                    DialogResult dr = MessageBox.Show(this, Globals.Lang.GetMsg("CtlEquipmentTypeListDeleteItem", actEquipmentType.EquipmentTypeName), Globals.Lang.GetMsg("question"), MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2);
                     // The list reloads only when the user confirms and DeleteObject reports
                     // success.
-                    if (DialogResult.Yes.Equals(dr) && Globals.DbManager.DeleteObject(actetd))
+                    if (DialogResult.Yes.Equals(dr) && Globals.DbManager.DeleteObject(actEquipmentType))
                     {
                         this.LoadData();
                     }
@@ -150,12 +150,12 @@ namespace LorroTro
         {
             if (this.OlvEquipmentType.SelectedObject != null)
             {
-                int idetd = ((ModelEquipmentType)this.OlvEquipmentType.SelectedObject).EquipmentTypeID;
+                int equipmentTypeId = ((ModelEquipmentType)this.OlvEquipmentType.SelectedObject).EquipmentTypeID;
                 // The dialog receives the entity from the context rather than the list's copy, so
                 // its changes apply to the stored record.
-                EquipmentType actetd = Globals.MmsConnector.MmsEntities.EquipmentType.Where(item => (int)item.EquipmentTypeID == idetd).FirstOrDefault();
+                EquipmentType actEquipmentType = Globals.MmsConnector.MmsEntities.EquipmentType.Where(item => (int)item.EquipmentTypeID == equipmentTypeId).FirstOrDefault();
                 FormEquipmentTypeDetail fed = new FormEquipmentTypeDetail();
-                fed.ActEquipmentType = actetd;
+                fed.ActEquipmentType = actEquipmentType;
                 if (DialogResult.OK.Equals(fed.ShowDialog(this)))
                 {
                     // refresh the list after modifying an equipment type
