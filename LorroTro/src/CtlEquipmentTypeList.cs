@@ -104,7 +104,7 @@ namespace LorroTro
                     int equipmentTypeId = ((ModelEquipmentType)this.OlvEquipmentType.SelectedObject).EquipmentTypeID;
                     // The selected row is only a projection, so the entity is fetched again by ID
                     // before DeleteObject gets it.
-                    EquipmentType actEquipmentType = Globals.MmsConnector.MmsEntities.EquipmentType.Where(item => (int)item.EquipmentTypeID == equipmentTypeId).FirstOrDefault();
+                    EquipmentType actEquipmentType = Globals.MmsConnector.MmsEntities.EquipmentType.Where(item => item.EquipmentTypeID == equipmentTypeId).FirstOrDefault();
                     // MessageBoxDefaultButton.Button2 makes "No" the default, so pressing Enter
                     // does not delete.
                     DialogResult dr = MessageBox.Show(this, Globals.Lang.GetMsg("CtlEquipmentTypeListDeleteItem", actEquipmentType.EquipmentTypeName), Globals.Lang.GetMsg("question"), MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2);
@@ -153,7 +153,7 @@ namespace LorroTro
                 int equipmentTypeId = ((ModelEquipmentType)this.OlvEquipmentType.SelectedObject).EquipmentTypeID;
                 // The dialog receives the entity from the context rather than the list's copy, so
                 // its changes apply to the stored record.
-                EquipmentType actEquipmentType = Globals.MmsConnector.MmsEntities.EquipmentType.Where(item => (int)item.EquipmentTypeID == equipmentTypeId).FirstOrDefault();
+                EquipmentType actEquipmentType = Globals.MmsConnector.MmsEntities.EquipmentType.Where(item => item.EquipmentTypeID == equipmentTypeId).FirstOrDefault();
                 FormEquipmentTypeDetail fed = new FormEquipmentTypeDetail();
                 fed.ActEquipmentType = actEquipmentType;
                 if (DialogResult.OK.Equals(fed.ShowDialog(this)))
