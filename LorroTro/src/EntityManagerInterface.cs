@@ -1816,7 +1816,7 @@ namespace LorroTro
                 using (DRADENOR_Entities entities = Globals.GetDradeNorEntities())
                 {
                     // Only nodes with TreeType 1 are listed.
-                    var query = from tni in entities.TreeNodeItem.Where(tni=>tni.TreeType==1)
+                    var query = from tni in entities.TreeNodeItem.Where(tni=>tni.TreeType==(int)Enumerations.TreeType.Location)
                                 select tni;
 
                     List<TreeNodeItem> tmplist = query.ToList();
