@@ -390,7 +390,7 @@ namespace LorroTro
                 // preview, so both receive exactly the same tag.
                 SqlDateTime generationTag = new SqlDateTime(DateTime.Now);
                 Globals.DbManager.GenerateWorkOrders(beginDate, endDate, generationTag.Value, ((HierarchicalMaintenanceMapTree)TlvMaintenanceMap.SelectedObject).ID);
-                new FormCalendarPreview() { BeginDate = beginDate, EndDate = endDate, EquipmentID = 0, ActMaintenanceType=1, 
+                new FormCalendarPreview() { BeginDate = beginDate, EndDate = endDate, EquipmentID = 0, ActMaintenanceType=(int)Enumerations.MaintenanceType.Preventive, 
                     GenerationTag = generationTag.Value, MaintenanceMapName =  ((HierarchicalMaintenanceMapTree)TlvMaintenanceMap.SelectedObject).Name }.Show(this);
             }
         }
