@@ -513,7 +513,7 @@ namespace LorroTro
                     var duration = ((HierarchicalWorkOrder)TlvWorkOrder.SelectedObject).Duration;
                     var timeUsed = ((HierarchicalWorkOrder)TlvWorkOrder.SelectedObject).TimeUsed;
                     var needExtern = ((HierarchicalWorkOrder)TlvWorkOrder.SelectedObject).NeedExtern;
-                    var id2 = ((HierarchicalWorkOrder)TlvWorkOrder.SelectedObject).AssignedUser != null ? ((HierarchicalWorkOrder)TlvWorkOrder.SelectedObject).AssignedUser.UserID : 0;
+                    var assignedUserId = ((HierarchicalWorkOrder)TlvWorkOrder.SelectedObject).AssignedUser != null ? ((HierarchicalWorkOrder)TlvWorkOrder.SelectedObject).AssignedUser.UserID : 0;
                     var assignedTo = ((HierarchicalWorkOrder)TlvWorkOrder.SelectedObject).AssignedTo;
                 }
             }
