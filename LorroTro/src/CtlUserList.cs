@@ -279,7 +279,7 @@ namespace LorroTro
             try
             {
                 //PHONE
-                var phoneType = 1;
+                var phoneType = (int)Enumerations.PhoneTypeValue.Mobile;
                 // Only phones linked to the User table with this phone type are read. Comparing
                 // against a local variable lets Entity Framework send it as a query parameter.
                 var actPhoneList = Globals.MmsConnector.MmsEntities.Phone.Where(phone => phone.TableName == "User" && phone.PhoneType == phoneType).Select(phone => new TmpPhone { PhoneID = phone.PhoneID, Number = phone.Number, TableLinkID = phone.TableLinkID }).ToList();
