@@ -249,7 +249,7 @@ namespace LorroTro
                                 {
                                     EquipmentName = keyPair.Value.Name,
                                     EquipmentType = eType,
-                                    EquipmentState = 0,
+                                    EquipmentState = (int)EquipmentState.Active,
                                     Description = keyPair.Value.DncDescription,
                                     Model = keyPair.Value.DncDescription.Substring(0, len),
                                     Criticality = 0,
