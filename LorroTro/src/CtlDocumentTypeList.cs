@@ -235,8 +235,8 @@ namespace LorroTro
                 {
                     strings[i] = Convert.ToString(state[i]);
                 }
-                string PARAM_NAME = CONTROL_PARAM_NAME;
-                Globals.PluginParams.SetUserParam(PARAM_NAME, String.Join(",", strings));
+                string paramName = CONTROL_PARAM_NAME;
+                Globals.PluginParams.SetUserParam(paramName, String.Join(",", strings));
 
             }
             catch (Exception ex)
@@ -250,12 +250,12 @@ namespace LorroTro
         {
             try
             {
-                string PARAM_NAME;
+                string paramName;
 
                 // The constant is already upper case, so this reads the same key that SaveState
                 // writes.
-                PARAM_NAME = CONTROL_PARAM_NAME.ToUpper();
-                var savedView = Globals.PluginParams.GetUserParam(PARAM_NAME);
+                paramName = CONTROL_PARAM_NAME.ToUpper();
+                var savedView = Globals.PluginParams.GetUserParam(paramName);
                 if (savedView != null)
                 {
                     // Reverses the format written by SaveState. A token that is not a number from
