@@ -801,8 +801,8 @@ namespace syreTix
                 try { File.OpenRead(path + @"\IdentLine" + extdnc).Dispose(); return true; }
                 catch { return false; }
             }
-            var writeAllow = false;
-            var writeDeny = false;
+            var readAllow = false;
+            var readDeny = false;
             try
             {
                 var accessControlList = System.IO.Directory.GetAccessControl(path);
@@ -820,17 +820,17 @@ namespace syreTix
                         continue;
 
                     if (rule.AccessControlType == AccessControlType.Allow)
-                        writeAllow = true;
+                        readAllow = true;
 
                     else if (rule.AccessControlType == AccessControlType.Deny)
-                        writeDeny = true;
+                        readDeny = true;
                 }
                 // Si il y a le droit de lire, on peu ouvrir un fichier du répertoire
                 // sinon une exception sera déclenché dans le try de la fonction HasReadPermissionOnDir
-                if (writeAllow)
+                if (readAllow)
                     File.OpenRead(path + @"\IdentLine" + extdnc).Close();
                 
-                return writeAllow && !writeDeny;
+                return readAllow && !readDeny;
             }
             catch
             {
