@@ -701,10 +701,6 @@ namespace syreTix
         #region GetForeColorFromBackColor
         public static System.Drawing.Color GetForeColorFromBackColor(System.Drawing.Color backColor)
         {
-            int nb_Rouge = backColor.R;
-            int nb_Vert = backColor.G;
-            int nb_Bleu = backColor.B;
-
             // Pure red, green or blue also get black text even though their sum is below 350. For
             // example, (255,0,0) has a sum of 255 but still gives black.
             bool isRouge = (backColor.R > 250 && backColor.G < 5 && backColor.B < 5);
