@@ -381,7 +381,6 @@ namespace syreTix
 
         public void SqlSelect(string aRequest, DbConnection aConnection, ref DataSet aDataSet, string[] ParamNames, DbType[] DbTypes, object[] Values)
         {
-            DataSet localDataSet = new DataSet();
             try
             {
                 this.CommandParamSelect(aRequest, aConnection, ref aDataSet, ParamNames, DbTypes, Values);
@@ -394,7 +393,6 @@ namespace syreTix
 
         public void SqlSelect(string aRequest, ref DataSet aDataSet, string[] ParamNames, DbType[] DbTypes, object[] Values)
         {
-            DataSet localDataSet = new DataSet();
             try
             {
                 this.CommandParamSelect(aRequest, ref aDataSet, ParamNames, DbTypes, Values);
