@@ -395,7 +395,7 @@ namespace syreTix
                 case EditItem.ItemType.ValInt64:
                     return "\n\n" + fMinCaption + ": " + Item.MinInt64.ToString() + ": " + fMaxCaption + " " + Item.MaxInt64.ToString();
                 case EditItem.ItemType.ValDouble:
-                    return "\n\n" + fMinCaption + ": " + ((Double)Item.MinDouble).ToString("R") + " " + fMaxCaption + ": " + ((Double)Item.MaxDouble).ToString("R");
+                    return "\n\n" + fMinCaption + ": " + Item.MinDouble.ToString("R") + " " + fMaxCaption + ": " + Item.MaxDouble.ToString("R");
                 case EditItem.ItemType.ValBool:
                     return "";
                 default:
