@@ -792,7 +792,7 @@ namespace syreTix
                             textBox.Text = Item.Value.ToString();
                             break;
                         case EditItem.ItemType.ValDouble:
-                            textBox.Text = textBox.Text = ((Double)Item.Value).ToString("R");
+                            textBox.Text = ((Double)Item.Value).ToString("R");
                             break;
                         case EditItem.ItemType.ValBool:
                             checkBox.Checked = (bool)Item.Value;
@@ -857,7 +857,7 @@ namespace syreTix
                             textBox.Text = Item.Value.ToString();
                             break;
                         case EditItem.ItemType.ValDouble:
-                            textBox.Text = textBox.Text = ((Double)Item.Value).ToString("R");
+                            textBox.Text = ((Double)Item.Value).ToString("R");
                             break;
                         case EditItem.ItemType.ValBool:
                             checkBox.Checked = (bool)Item.Value;
