@@ -296,8 +296,7 @@ namespace syreTix
 				fParamsList[index] = aParam;
 			else
 			{
-				Param param = aParam;
-				fParamsList.Add(param);
+				fParamsList.Add(aParam);
 			} 
 			SaveToFile();
 		}
