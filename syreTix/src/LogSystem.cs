@@ -131,10 +131,9 @@ namespace syreTix
 
 		public bool WriteLog(string aString, string aIP, int aPort)
 		{
-			string lString = aString;
 			try
 			{
-				return SClientUDP.SendString(lString, aIP, aPort);
+				return SClientUDP.SendString(aString, aIP, aPort);
 			}
 			catch { return false; }
 		}
