@@ -25,7 +25,7 @@ namespace syreTix {
          DEFAULT_EXTENSION = ".xlsx";
 
          CONVERSION_EXTENSION.Add(".xltm", ".xlsm");
-         CONVERSION_EXTENSION.Add(".xlst", ".xlsx");
+         CONVERSION_EXTENSION.Add(".xltx", ".xlsx");
       }
 
       public ExportExcel(XlsTemplate xlsTemplate, Action<ExcelInfo> saveFile, SystemLog systemLog) {
