@@ -156,10 +156,10 @@ namespace syreTix
                 throw new System.Exception("EditItem Constructor needs Value not to be null.");
             if (ValueChoices == null)
                 throw new System.Exception("EditItem Constructor needs ValueChoices not to be null.");
-            bool fValueFound = false;
+            bool valueFound = false;
             for (int i = 0; i < ValueChoices.Length; i++)
-                if (ValueChoices[i] == Value) fValueFound = true;
-            if (!fValueFound) throw new System.Exception("EditItem Constructor, ValueChoices needs to contain Value '" + Value + "'");
+                if (ValueChoices[i] == Value) valueFound = true;
+            if (!valueFound) throw new System.Exception("EditItem Constructor, ValueChoices needs to contain Value '" + Value + "'");
 
             fType = ItemType.ValStringChoice;
             fCaption = Caption;
