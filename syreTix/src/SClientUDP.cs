@@ -32,7 +32,7 @@ namespace syreTix
 
         #endregion
 
-        #region fDataSent
+        #region DataSent
         public static event DataSentHandler DataSent;
 
         #endregion
