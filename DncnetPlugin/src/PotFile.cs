@@ -612,7 +612,7 @@ namespace DncnetPlugin
 		/// </summary>
 		public bool UnLock(out string errMsg)
 		{
-			string text = string.Empty;
+			string lockFilePath = string.Empty;
 			errMsg = string.Empty;
 			if (!fileInfo.IsReadOnly)
 			{
@@ -622,13 +622,13 @@ namespace DncnetPlugin
 					{
 						if (File.Exists(fPotVerrouFilePath))
 						{
-							text = fPotVerrouFilePath;
+							lockFilePath = fPotVerrouFilePath;
 						}
 						if (File.Exists(fTempVerrouFilePath))
 						{
-							text = fTempVerrouFilePath;
+							lockFilePath = fTempVerrouFilePath;
 						}
-						if (string.IsNullOrEmpty(text) || fDncPot.Serveur.DeleteFile(text, out errMsg))
+						if (string.IsNullOrEmpty(lockFilePath) || fDncPot.Serveur.DeleteFile(lockFilePath, out errMsg))
 						{
 							fLocked = File.Exists(fPotVerrouFilePath);
 							return true;
@@ -659,8 +659,8 @@ namespace DncnetPlugin
 			{
 				try
 				{
-					string text = GetTemporaryFile(fDncPot.Serveur.TempDir);
-					if (InternalLockFile(text, null, out errMsg))
+					string tempFilePath = GetTemporaryFile(fDncPot.Serveur.TempDir);
+					if (InternalLockFile(tempFilePath, null, out errMsg))
 					{
 						return true;
 					}
@@ -683,9 +683,9 @@ namespace DncnetPlugin
 			{
 				try
 				{
-					string text = GetTemporaryFile(fDncPot.Serveur.TempDir);
-					string text2 = reason.Format();
-					if (InternalLockFile(text, text2, out errMsg))
+					string tempFilePath = GetTemporaryFile(fDncPot.Serveur.TempDir);
+					string reasonText = reason.Format();
+					if (InternalLockFile(tempFilePath, reasonText, out errMsg))
 					{
 						return true;
 					}
@@ -701,9 +701,9 @@ namespace DncnetPlugin
 			return false;
 		}
 
-		private bool InternalLockFile(string filePath, string text, out string errMsg)
+		private bool InternalLockFile(string filePath, string content, out string errMsg)
 		{
-			CreateFileAndSaveContent(filePath, text);
+			CreateFileAndSaveContent(filePath, content);
 			if (fDncPot.Serveur.MoveFile(filePath, fPotVerrouFilePath, out errMsg))
 			{
 				return true;
@@ -764,11 +764,11 @@ namespace DncnetPlugin
 			}
 			if (string.IsNullOrEmpty(errMsg))
 			{
-				string text = fDncPot.DataDir + "\\" + fDncPot.Name + "\\LOG\\" + fDncPot.Name + "-" + fAbsoluteFileName + ".log";
-				if (File.Exists(text))
+				string logFilePath = fDncPot.DataDir + "\\" + fDncPot.Name + "\\LOG\\" + fDncPot.Name + "-" + fAbsoluteFileName + ".log";
+				if (File.Exists(logFilePath))
 				{
 					// Any error here is overwritten by the TrashFile result on the next line.
-					fDncPot.Serveur.DeleteFile(text, out errMsg);
+					fDncPot.Serveur.DeleteFile(logFilePath, out errMsg);
 				}
 				return fDncPot.Serveur.TrashFile(fFilePath, now, out errMsg);
 			}
@@ -838,20 +838,20 @@ namespace DncnetPlugin
 		public void GetImgFiles()
 		{
 			ImgFile imgFile;
-			string text = fDncPot.DncPath;
+			string folderPath = fDncPot.DncPath;
 			if (IsInSubPool)
 			{
-				text = Path.Combine(text, fSubFolder);
+				folderPath = Path.Combine(folderPath, fSubFolder);
 			}
 			string dncImgPath;
 			HashSet<string> poolImgNames = new HashSet<string>();
-			if (Directory.Exists(text))
+			if (Directory.Exists(folderPath))
 			{
 				try
 				{
 					// The "*.img" pattern has no separator, so program "12" also collects
 					// "123.img".
-					IEnumerable<syreTix.FileData> enumerable = syreTix.FastDirectoryEnumerator.EnumerateFiles(text, fFileNameWithoutExt + "*.img");
+					IEnumerable<syreTix.FileData> enumerable = syreTix.FastDirectoryEnumerator.EnumerateFiles(folderPath, fFileNameWithoutExt + "*.img");
 					foreach (syreTix.FileData item in enumerable)
 					{
 						poolImgNames.Add(item.Name);
@@ -933,10 +933,10 @@ namespace DncnetPlugin
 			{
 				// A ".tls" file next to the program is removed along with the note; its deletion
 				// result is overwritten.
-				string text = FilePath.Replace(fDncPot.Serveur.ExtDnc, string.Empty) + ".tls";
-				if (File.Exists(text))
+				string tlsFilePath = FilePath.Replace(fDncPot.Serveur.ExtDnc, string.Empty) + ".tls";
+				if (File.Exists(tlsFilePath))
 				{
-					fDncPot.Serveur.DeleteFile(text, out errMsg);
+					fDncPot.Serveur.DeleteFile(tlsFilePath, out errMsg);
 				}
 				return fDncPot.Serveur.DeleteFile(fNoteFilePath, out errMsg);
 			}
@@ -958,16 +958,16 @@ namespace DncnetPlugin
 		{
 			if (fDisplayable)
 			{
-				string text;
+				string historicLogPath;
 				if (IsInSubPool)
 				{
-					text = Path.Combine(fDncPot.DncPath, fSubFolder, "LOG", FileNameWithoutExt + fDncPot.Serveur.ExtHistoric);
+					historicLogPath = Path.Combine(fDncPot.DncPath, fSubFolder, "LOG", FileNameWithoutExt + fDncPot.Serveur.ExtHistoric);
 				}
 				else
 				{
-					text = Path.Combine(fDncPot.DncLogPath, FileNameWithoutExt) + fDncPot.Serveur.ExtHistoric;
+					historicLogPath = Path.Combine(fDncPot.DncLogPath, FileNameWithoutExt) + fDncPot.Serveur.ExtHistoric;
 				}
-				fHistoricLogFile = new HistoricLogFile(text);
+				fHistoricLogFile = new HistoricLogFile(historicLogPath);
 			}
 			else
 			{
