@@ -53,9 +53,9 @@ namespace DncnetPlugin
         /// </summary>
         private void btnEdit_Click(object sender, EventArgs e) 
         {
-            int num = this.GetCurrentIndex();
+            int currentIndex = this.GetCurrentIndex();
             this.Edit();
-            this.LoadData(num);
+            this.LoadData(currentIndex);
         }
 
         private void btnClose_Click(object sender, EventArgs e)
@@ -81,17 +81,17 @@ namespace DncnetPlugin
                 {
                     // Deletion stops at the first failure. Files deleted before that stay deleted
                     // and logged, and the list is still reloaded.
-                    foreach (ErrFile file2 in selectedFiles)
+                    foreach (ErrFile file in selectedFiles)
                     {
-                        if (!file2.Delete(out errMsg))
+                        if (!file.Delete(out errMsg))
                         {
-                            MessageBox.Show(Globals.Lang.GetMsg("msg_21", file2.FileName, errMsg), Globals.Lang.GetMsg("warning"), MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
+                            MessageBox.Show(Globals.Lang.GetMsg("msg_21", file.FileName, errMsg), Globals.Lang.GetMsg("warning"), MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
                             break;
                         }
                         // A user name is logged only for Person or Administrator logins; otherwise
                         // an empty name is logged.
                         string loggedUserName = (Globals.UserLogin.ICAMUsers == UserType.TRUE || Globals.UserLogin.ICAMUsers == UserType.AD) ? Globals.UserLogin.LoggedUserName : string.Empty;
-                        this.owner.MsgLog(loggedUserName, "S", 16, file2.FileNameWithoutExt, Globals.Lang.GetMsg("msg_13"));
+                        this.owner.MsgLog(loggedUserName, "S", 16, file.FileNameWithoutExt, Globals.Lang.GetMsg("msg_13"));
                     }
                     this.LoadData(currentIndex);
                 }
