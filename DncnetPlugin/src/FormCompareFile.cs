@@ -69,8 +69,8 @@ namespace DncnetPlugin
             else if (entry is DncPotCommun)
             {
                 sourceServeur = (entry as DncPotCommun).Serveur;
-                Serveur serveur2 = new Serveur(sourceServeur);
-                dncPotByName = serveur2.GetDncPotByName((entry as DncPotCommun).Name);
+                Serveur serveur = new Serveur(sourceServeur);
+                dncPotByName = serveur.GetDncPotByName((entry as DncPotCommun).Name);
             }
             // This stays null when the name resolves to no DncPot.
             this.selectedPot = dncPotByName;
@@ -335,9 +335,9 @@ namespace DncnetPlugin
             this.cboServer.Text = string.Empty;
             this.cboServer.Items.Clear();
             this.cboServer.DisplayMember = "Name";
-            foreach (MainServeur serveur2 in list)
+            foreach (MainServeur serveur in list)
             {
-                this.cboServer.Items.Add(serveur2);
+                this.cboServer.Items.Add(serveur);
             }
             foreach (object item in this.cboServer.Items)
             {
