@@ -657,15 +657,15 @@ namespace DncnetPlugin
         // but is rejected here.
         if (rbInProg.Checked)
         {
-            string str = tbxScanMaxLines.Text.Trim();
-            if (str.Length == 0)
+            string maxLinesText = tbxScanMaxLines.Text.Trim();
+            if (maxLinesText.Length == 0)
                 tbxScanMaxLines.Text = "0";
             else
             {
-                int int32;
-                if (int.TryParse(str, out int32))
+                int maxLines;
+                if (int.TryParse(maxLinesText, out maxLines))
                 {
-                    if (int32 < 0)
+                    if (maxLines < 0)
                     {
                         errProvider.SetError(tbxScanMaxLines, Globals.Lang.GetMsg("msg_137_NotAcceptNegatifInteger"));
                         validInput = false;
