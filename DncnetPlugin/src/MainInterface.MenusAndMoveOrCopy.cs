@@ -815,8 +815,8 @@ namespace DncnetPlugin
                     }
                     else
                     {
-                        string a = currentServer != null ? currentServer.BinDir : "NULL";
-                        MessageBox.Show(this, Globals.Lang.GetMsg("msg_31", a + "\\EditPar.exe "),
+                        string binDir = currentServer != null ? currentServer.BinDir : "NULL";
+                        MessageBox.Show(this, Globals.Lang.GetMsg("msg_31", binDir + "\\EditPar.exe "),
                             Globals.Lang.GetMsg("warning"), MessageBoxButtons.OK, MessageBoxIcon.Warning);
                     }
                 }
