@@ -39,9 +39,6 @@ namespace DncnetPlugin
                 
                 // Affichage de la vue dnc
                 List<PotFile> selectedFiles = GetSelectedFiles(false);
-                string s = string.Empty;
-                foreach (PotFile p in selectedFiles)
-                    s += Environment.NewLine + p.FileName;
 
                 bool result = false;
 
