@@ -851,13 +851,13 @@ namespace DncnetPlugin
 				{
 					// The "*.img" pattern has no separator, so program "12" also collects
 					// "123.img".
-					IEnumerable<syreTix.FileData> enumerable = syreTix.FastDirectoryEnumerator.EnumerateFiles(folderPath, fFileNameWithoutExt + "*.img");
-					foreach (syreTix.FileData item in enumerable)
+					IEnumerable<syreTix.FileData> poolImgFiles = syreTix.FastDirectoryEnumerator.EnumerateFiles(folderPath, fFileNameWithoutExt + "*.img");
+					foreach (syreTix.FileData poolImgFile in poolImgFiles)
 					{
-						poolImgNames.Add(item.Name);
-						if (!fImgFiles.ContainsKey(item.Name))
+						poolImgNames.Add(poolImgFile.Name);
+						if (!fImgFiles.ContainsKey(poolImgFile.Name))
 						{
-							imgFile = new ImgFile(this, item.Path);
+							imgFile = new ImgFile(this, poolImgFile.Path);
 							fImgFiles.Add(imgFile.FileName, imgFile);
 						}
 					}
@@ -877,34 +877,34 @@ namespace DncnetPlugin
 				{
 					// The list starts as all known keys; each image found again is removed from
 					// it, and the keys left over are stale and dropped from the dictionary.
-					List<string> list = (from fImgFile in fImgFiles
+					List<string> unseenKeys = (from fImgFile in fImgFiles
 					where !poolImgNames.Contains(fImgFile.Key)
 					select fImgFile.Key).ToList();
-					IEnumerable<syreTix.FileData> enumerable = syreTix.FastDirectoryEnumerator.EnumerateFiles(dncImgPath, fFileNameWithoutExt + "_*", Globals.PluginParams.ImgExtensions);
-					foreach (syreTix.FileData item2 in enumerable)
+					IEnumerable<syreTix.FileData> imgDirFiles = syreTix.FastDirectoryEnumerator.EnumerateFiles(dncImgPath, fFileNameWithoutExt + "_*", Globals.PluginParams.ImgExtensions);
+					foreach (syreTix.FileData imgDirFile in imgDirFiles)
 					{
-						if (!fImgFiles.ContainsKey(item2.Name))
+						if (!fImgFiles.ContainsKey(imgDirFile.Name))
 						{
-							imgFile = new ImgFile(this, item2.Path);
+							imgFile = new ImgFile(this, imgDirFile.Path);
 							fImgFiles.Add(imgFile.FileName, imgFile);
 						}
 						else
 						{
-							int num = 0;
-							foreach (string item3 in list)
+							int unseenIndex = 0;
+							foreach (string unseenKey in unseenKeys)
 							{
-								if (item3.Equals(item2.Name))
+								if (unseenKey.Equals(imgDirFile.Name))
 								{
 									break;
 								}
-								num++;
+								unseenIndex++;
 							}
-							list.RemoveAt(num);
+							unseenKeys.RemoveAt(unseenIndex);
 						}
 					}
-					foreach (string item4 in list)
+					foreach (string unseenKey in unseenKeys)
 					{
-						fImgFiles.Remove(item4);
+						fImgFiles.Remove(unseenKey);
 					}
 				}
 				catch
