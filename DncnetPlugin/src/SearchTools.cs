@@ -25,45 +25,45 @@ namespace DncnetPlugin
 		public static bool FindInIdent(string filePath, string potName, string searchedString, System.Threading.CancellationToken cancelToken, int lnfrn, int lnmaxa, string startComm, string endComm, bool wholeWord, bool caseSensitive)
 		{
 			bool result = false;
-			int num = 1;
-			string text = "";
+			int lineCount = 1;
+			string line = "";
 			StringComparison stringComparison = caseSensitive ? StringComparison.CurrentCulture : StringComparison.CurrentCultureIgnoreCase;
 			try
 			{
 				using (StreamReader streamReader = new StreamReader(filePath, Encoding.Default))
 				{
-					num = 0;
+					lineCount = 0;
 					if (lnfrn > 0)
 					{
-						for (; num < lnfrn && !streamReader.EndOfStream; num++)
+						for (; lineCount < lnfrn && !streamReader.EndOfStream; lineCount++)
 						{
 							cancelToken.ThrowIfCancellationRequested();
-							text = streamReader.ReadLine();
+							line = streamReader.ReadLine();
 						}
 						if (wholeWord)
 						{
-							result = text.Equals(startComm + potName + "-" + searchedString + endComm, stringComparison);
+							result = line.Equals(startComm + potName + "-" + searchedString + endComm, stringComparison);
 						}
 						else
 						{
-							result = text.IndexOf(searchedString, stringComparison) != -1;
+							result = line.IndexOf(searchedString, stringComparison) != -1;
 						}
 					}
 					else
 					{
-						while (num <= lnmaxa && !streamReader.EndOfStream && !result)
+						while (lineCount <= lnmaxa && !streamReader.EndOfStream && !result)
 						{
 							cancelToken.ThrowIfCancellationRequested();
-							text = streamReader.ReadLine();
+							line = streamReader.ReadLine();
 							if (wholeWord)
 							{
-								result = text.Equals(startComm + potName + "-" + searchedString + endComm, stringComparison);
+								result = line.Equals(startComm + potName + "-" + searchedString + endComm, stringComparison);
 							}
 							else
 							{
-								result = (text.IndexOf(potName + "-", stringComparison) != -1 && text.IndexOf(searchedString, stringComparison) != -1);
+								result = (line.IndexOf(potName + "-", stringComparison) != -1 && line.IndexOf(searchedString, stringComparison) != -1);
 							}
-							num++;
+							lineCount++;
 						}
 					}
 				}
@@ -108,17 +108,17 @@ namespace DncnetPlugin
 				using (StreamReader streamReader = new StreamReader(filePath, Encoding.Default))
 				{
 					result = false;
-					string text;
-					while ((text = streamReader.ReadLine()) != null && !result)
+					string line;
+					while ((line = streamReader.ReadLine()) != null && !result)
 					{
 						cancelToken.ThrowIfCancellationRequested();
 						if (wholeWord)
 						{
-							result = IndexOfWholeWord(searchedString, text, 0, stringComparison) > -1;
+							result = IndexOfWholeWord(searchedString, line, 0, stringComparison) > -1;
 						}
 						else
 						{
-							result = text.IndexOf(searchedString, stringComparison) > -1;
+							result = line.IndexOf(searchedString, stringComparison) > -1;
 						}
 						// A limit of 0 or less means no limit; a limit of 3 tests lines 1 to 3.
 						if (scanMaxLines > 0)
