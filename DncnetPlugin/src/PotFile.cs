@@ -734,32 +734,32 @@ namespace DncnetPlugin
 			DeleteNoteFile(out errMsg);
 			foreach (KeyValuePair<string, ImgFile> fImgFile in fImgFiles)
 			{
-				if (!fDncPot.Serveur.DeleteFile(fImgFile.Value.FilePath, out string fErrMess))
+				if (!fDncPot.Serveur.DeleteFile(fImgFile.Value.FilePath, out string imgErrMsg))
 				{
-					errMsg = errMsg + fErrMess + Environment.NewLine;
+					errMsg = errMsg + imgErrMsg + Environment.NewLine;
 				}
 			}
-			string item = string.Empty;
+			string tbDecoFileName = string.Empty;
 			string newFileName = string.Empty;
 			if (MainInterface.GetTbDecoExtensionAssociation(this.DncPot, out string extension, out string association))
 			{
 				// The decoration document is kept in the trash with a timestamp: pool P1, file
 				// 0042, ext ".pdf" gives "P1-0042_0042_20240101_120000.pdf".
-				item = $"{fDncPot.Name}-{fAbsoluteFileName}_{fAbsoluteFileName}{extension}";
+				tbDecoFileName = $"{fDncPot.Name}-{fAbsoluteFileName}_{fAbsoluteFileName}{extension}";
 				newFileName = $"{fDncPot.Name}-{fAbsoluteFileName}_{fAbsoluteFileName}{now.ToString("_yyyyMMdd_HHmmss")}{extension}";
 			}
 			foreach (KeyValuePair<string, DocFile> fDocFile in fDocFiles)
 			{
-				if (!string.IsNullOrEmpty(item) && fDocFile.Value.FileName.Equals(item))
+				if (!string.IsNullOrEmpty(tbDecoFileName) && fDocFile.Value.FileName.Equals(tbDecoFileName))
 				{
-					if (!fDncPot.Serveur.MoveFile(fDocFile.Value.FilePath, $"{fDncPot.Serveur.TrashDir}\\{newFileName}", out string fErrMess2))
+					if (!fDncPot.Serveur.MoveFile(fDocFile.Value.FilePath, $"{fDncPot.Serveur.TrashDir}\\{newFileName}", out string moveErrMsg))
 					{
-						errMsg = errMsg + fErrMess2 + Environment.NewLine;
+						errMsg = errMsg + moveErrMsg + Environment.NewLine;
 					}
 				}
-				else if (!fDncPot.Serveur.DeleteFile(fDocFile.Value.FilePath, out string fErrMess3))
+				else if (!fDncPot.Serveur.DeleteFile(fDocFile.Value.FilePath, out string docErrMsg))
 				{
-					errMsg = errMsg + fErrMess3 + Environment.NewLine;
+					errMsg = errMsg + docErrMsg + Environment.NewLine;
 				}
 			}
 			if (string.IsNullOrEmpty(errMsg))
