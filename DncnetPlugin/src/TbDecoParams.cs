@@ -75,12 +75,12 @@ namespace DncnetPlugin
                 // is skipped. A repeated first part keeps the later entry.
                 for (int index = 0; index < 100; ++index)
                 {
-                    string empty = string.Empty;
-                    if (!init.TryGetParamValue(string.Format("TBDECOICAMNETMACHINEIDS{0:00}", index), out empty))
+                    string machineIdsEntry = string.Empty;
+                    if (!init.TryGetParamValue(string.Format("TBDECOICAMNETMACHINEIDS{0:00}", index), out machineIdsEntry))
                         break;
-                    string[] strArray = empty.Split(',');
-                    if (strArray.Length == 2)
-                        this.tbDecoIcamnetMachineIds[strArray[0].Trim()] = strArray[1].Trim();
+                    string[] machineIds = machineIdsEntry.Split(',');
+                    if (machineIds.Length == 2)
+                        this.tbDecoIcamnetMachineIds[machineIds[0].Trim()] = machineIds[1].Trim();
                 }
             }
         }
