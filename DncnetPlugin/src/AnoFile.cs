@@ -94,7 +94,7 @@ namespace DncnetPlugin {
 			bool   result;
 			string destFileName;
 			int    insertLine;
-			string localignal = fDncPot.StartComm + anoFileName + fDncPot.EndComm;
+			string identLine = fDncPot.StartComm + anoFileName + fDncPot.EndComm;
 			string tmpFile    = fDncPot.Serveur.TempDir + "\\" + anoFileName;
 			destFileName      = fDncPot.Serveur.InputDir + "\\" + anoFileName;
 			try {
@@ -114,7 +114,7 @@ namespace DncnetPlugin {
 				// Le fichier local commence à la première ligne : 0
 				insertLine = fDncPot.Lnfrn == 0 ? 0 : fDncPot.Lnfrn - 1;
 				// The inserted line is the new file name wrapped in the pot's comment delimiters.
-				anonymeData.Insert(insertLine, localignal);
+				anonymeData.Insert(insertLine, identLine);
 				if(this.fileInfo.Length > 5000000L) {
 					using(StreamWriter writer = new StreamWriter(tmpFile, false, Encoding.Default)) {
 						foreach(string line in anonymeData) {
