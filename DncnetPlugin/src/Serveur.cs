@@ -263,9 +263,9 @@ namespace DncnetPlugin
                 var tabMsg = s.Split(':');
                 if (tabMsg.Length >= 4 && UdpTransfertMessageReceived != null)
                 {
-                    int itab2;
-                    if (int.TryParse(tabMsg[3], out itab2))
-                        UdpTransfertMessageReceived.Invoke(this, tabMsg[0], tabMsg[1], tabMsg[2], itab2);
+                    int transfertValue;
+                    if (int.TryParse(tabMsg[3], out transfertValue))
+                        UdpTransfertMessageReceived.Invoke(this, tabMsg[0], tabMsg[1], tabMsg[2], transfertValue);
                 }
             }
         }
