@@ -100,16 +100,16 @@ namespace DncnetPlugin
                 // Same pattern as the date suffix in trash file names, so the companion text
                 // file's trash path can be rebuilt.
                 string trashFileDate = currentTrashFile.TrashDate.ToString("_yyyyMMdd_HHmmss");
-                string textFilePath;
+                string tbDecoSrcExt;
                 string errorMsg;
-                if (MainInterface.GetTbDecoExtensionAssociation(dncPot, out textFilePath, out errorMsg))
+                if (MainInterface.GetTbDecoExtensionAssociation(dncPot, out tbDecoSrcExt, out errorMsg))
                 {
                     // The pot prefix is stripped and the rest repeated around an underscore, then
                     // the associated extension is appended. Pattern: "{pot}-{rest}_{rest}{ext}".
-                    string textFilename = $"{dncPot.Name}-{currentTrashFile.FileNameWithoutDate.Replace(dncPot.Name + "-", "")}_{currentTrashFile.FileNameWithoutDate.Replace(dncPot.Name + "-", "")}{textFilePath}";
+                    string textFilename = $"{dncPot.Name}-{currentTrashFile.FileNameWithoutDate.Replace(dncPot.Name + "-", "")}_{currentTrashFile.FileNameWithoutDate.Replace(dncPot.Name + "-", "")}{tbDecoSrcExt}";
                     // The trash name is the same with the trash date suffix before the extension:
                     // "{pot}-{rest}_{rest}_yyyyMMdd_HHmmss{ext}".
-                    string textTrashFilename = $"{dncPot.Name}-{currentTrashFile.FileNameWithoutDate.Replace(dncPot.Name + "-", "")}_{currentTrashFile.FileNameWithoutDate.Replace(dncPot.Name + "-", "")}{trashFileDate}{textFilePath}";
+                    string textTrashFilename = $"{dncPot.Name}-{currentTrashFile.FileNameWithoutDate.Replace(dncPot.Name + "-", "")}_{currentTrashFile.FileNameWithoutDate.Replace(dncPot.Name + "-", "")}{trashFileDate}{tbDecoSrcExt}";
                     string textTrashFilePath = $"{serveur.TrashDir}\\{textTrashFilename}";
 
                     // The companion is restored only if it exists in the trash; its trash copy is
@@ -174,13 +174,13 @@ namespace DncnetPlugin
                                 MessageBoxButtons.OK, MessageBoxIcon.Warning);
                         else
                         {
-                                string textFilePath;
+                                string tbDecoSrcExt;
                                 string errorMsg;
                                 string trashFileDate = trashFile.TrashDate.ToString("_yyyyMMdd_HHmmss");
-                            if (MainInterface.GetTbDecoExtensionAssociation(dncPot, out textFilePath, out errorMsg))
+                            if (MainInterface.GetTbDecoExtensionAssociation(dncPot, out tbDecoSrcExt, out errorMsg))
                             {
                                
-                                string textTrashFilename = $"{dncPot.Name}-{trashFile.FileNameWithoutDate.Replace(dncPot.Name + "-", "")}_{trashFile.FileNameWithoutDate.Replace(dncPot.Name + "-", "")}{trashFileDate}{textFilePath}";
+                                string textTrashFilename = $"{dncPot.Name}-{trashFile.FileNameWithoutDate.Replace(dncPot.Name + "-", "")}_{trashFile.FileNameWithoutDate.Replace(dncPot.Name + "-", "")}{trashFileDate}{tbDecoSrcExt}";
                                 string textTrashFilePath = $"{serveur.TrashDir}\\{textTrashFilename}";
                                 
                                     if (File.Exists(textTrashFilePath))
