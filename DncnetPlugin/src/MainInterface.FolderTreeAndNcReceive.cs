@@ -563,17 +563,17 @@ namespace DncnetPlugin
         /// <param name="e">Paramètres associés</param>
         private void trvDirTree_DragDrop(object sender, DragEventArgs e)
         {
-            var nod2 = trvDirTree.GetNodeAt(trvDirTree.PointToClient(new Point(e.X, e.Y)));
-            if (nod2 != null)
+            var targetNode = trvDirTree.GetNodeAt(trvDirTree.PointToClient(new Point(e.X, e.Y)));
+            if (targetNode != null)
             {
-                var objectPath = (string)nod2.Tag;
+                var objectPath = (string)targetNode.Tag;
                 // Rights for archive folders are checked against the root pot, for other folders
                 // against the pot itself.
                 var rightTag = currentPot.IsArchiveDir ? currentPot.RootName : currentPot.Name;
 
                 // Dropping needs a node with a path and a different pot than the current one;
                 // otherwise msg_93 is shown.
-                if (!string.IsNullOrEmpty(objectPath) && !currentPot.Name.Equals(nod2.Text))
+                if (!string.IsNullOrEmpty(objectPath) && !currentPot.Name.Equals(targetNode.Text))
                 {
                     // Moving or copying requires right level 2 or more.
                     if (Globals.Mdp.GetRightLevel(brideRia.Enumerations.RightType.Dnc, currentPot.Serveur.Id, rightTag, true) >= 2)
@@ -589,7 +589,7 @@ namespace DncnetPlugin
 
                         using (FormMoveOrCopy dlgConfirm = new FormMoveOrCopy())
                         {
-                            if (dlgConfirm.Show(this, Globals.Lang.GetMsg("msg_32", filesNames, nod2.Text), Globals.Lang.GetMsg("msg_94"), Globals.Lang.GetMsg("btnMove"), Globals.Lang.GetMsg("btnCopy"), Globals.Lang.GetMsg("btnCancel"), Globals.PluginParams.PotToArchiveFileCopy).Equals(DialogResult.OK))
+                            if (dlgConfirm.Show(this, Globals.Lang.GetMsg("msg_32", filesNames, targetNode.Text), Globals.Lang.GetMsg("msg_94"), Globals.Lang.GetMsg("btnMove"), Globals.Lang.GetMsg("btnCopy"), Globals.Lang.GetMsg("btnCancel"), Globals.PluginParams.PotToArchiveFileCopy).Equals(DialogResult.OK))
                             {
                                 // The move/copy choice is saved only when it changed, and it
                                 // becomes the default next time.
@@ -618,7 +618,7 @@ namespace DncnetPlugin
                                     }
                                     if (string.IsNullOrEmpty(msg))
                                     {
-                                        if (FileMoveOrCopy(iso, objectPath, nod2.Text, Globals.PluginParams.PotToArchiveFileCopy, rightTag))
+                                        if (FileMoveOrCopy(iso, objectPath, targetNode.Text, Globals.PluginParams.PotToArchiveFileCopy, rightTag))
                                         {
                                             actionIsDone = true;
                                         }
