@@ -57,8 +57,8 @@ namespace GarbeNex
                 {
                     // File name example: a range from 2024-01-05 08:00 to 2024-01-06 08:00 gives
                     // iCAMnetLogExport_20240105_080000_20240106_080000.xlsx.
-                    string filePath = string.Format("iCAMnetLogExport_{0}_{1}", dateFrom.ToString("yyyyMMdd_HHmmss"), dateTo.ToString("yyyyMMdd_HHmmss"));
-                    var OsheetTemplet = p.Workbook.Worksheets["MCJLOGEXPORT"];
+                    string fileName = string.Format("iCAMnetLogExport_{0}_{1}", dateFrom.ToString("yyyyMMdd_HHmmss"), dateTo.ToString("yyyyMMdd_HHmmss"));
+                    var worksheet = p.Workbook.Worksheets["MCJLOGEXPORT"];
 
                     int rowIndex = 1;
                     int colIndex = 1;
@@ -71,16 +71,16 @@ namespace GarbeNex
                         // from 0, hence colIndex - 1.
                         for (; colIndex <= dr.ItemArray.Length; colIndex++)
                         {
-                            OsheetTemplet.Cells[rowIndex, colIndex].Value = dr[colIndex - 1];
+                            worksheet.Cells[rowIndex, colIndex].Value = dr[colIndex - 1];
                         }
                         rowIndex++;
                     }
                     // The template stream is only read; the filled workbook goes to a new file, so
                     // the template is left unchanged.
-                    byte[] tete = p.GetAsByteArray();
-                    string path1 = $"{saveDirectoryPath}\\{filePath}.xlsx";
-                    File.WriteAllBytes(path1, tete);
-                    syreTix.Utils.Shell(path1, string.Empty);
+                    byte[] workbookBytes = p.GetAsByteArray();
+                    string exportPath = $"{saveDirectoryPath}\\{fileName}.xlsx";
+                    File.WriteAllBytes(exportPath, workbookBytes);
+                    syreTix.Utils.Shell(exportPath, string.Empty);
                 }
             }
             catch (Exception ex)
