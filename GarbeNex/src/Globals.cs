@@ -510,31 +510,31 @@ namespace GarbeNex
         internal static bool CreateDirectoryFromServer(string path, out string errMsg)
         {
             errMsg = string.Empty;
-            List<string> paylaod = new List<string>();
-            paylaod.Add(path);
+            List<string> payload = new List<string>();
+            payload.Add(path);
             // Server commands are built as the command name followed by arguments, each joined
             // with "%\t".
-            return SrvComm.SendCommand(DbName.Mde, "%CLIENTCOMMAND", "MKDIR%\t" + string.Join("%\t", paylaod), out errMsg);
+            return SrvComm.SendCommand(DbName.Mde, "%CLIENTCOMMAND", "MKDIR%\t" + string.Join("%\t", payload), out errMsg);
         }
 
         internal static bool RemoveDirectoryFromServer(string path, bool recursive, out string errMsg)
         {
             errMsg = string.Empty;
-            List<string> paylaod = new List<string>();
+            List<string> payload = new List<string>();
             // "/S" removes subfolders as well. "/Q" is always added so no confirmation is asked.
-            if (recursive) paylaod.Add("/S");
-            paylaod.Add("/Q");
-            paylaod.Add(path);
-            return SrvComm.SendCommand(DbName.Mde, "%CLIENTCOMMAND", "RMDIR%\t" + string.Join("%\t", paylaod), out errMsg);
+            if (recursive) payload.Add("/S");
+            payload.Add("/Q");
+            payload.Add(path);
+            return SrvComm.SendCommand(DbName.Mde, "%CLIENTCOMMAND", "RMDIR%\t" + string.Join("%\t", payload), out errMsg);
         }
 
         internal static bool RenameDirectoryFromServer(string path, string newName, out string errMsg)
         {
             errMsg = string.Empty;
-            List<string> paylaod = new List<string>();
-            paylaod.Add(path);
-            paylaod.Add(newName);
-            return SrvComm.SendCommand(DbName.Mde, "%CLIENTCOMMAND", "RENAME%\t" + string.Join("%\t", paylaod), out errMsg);
+            List<string> payload = new List<string>();
+            payload.Add(path);
+            payload.Add(newName);
+            return SrvComm.SendCommand(DbName.Mde, "%CLIENTCOMMAND", "RENAME%\t" + string.Join("%\t", payload), out errMsg);
         }
 
         /// <summary>
