@@ -358,12 +358,12 @@ namespace GarbeNex
                 fTrsCategories.Add(new TrsCategory(false, code, 0, text, server.SrvParams.ListColorCodes[code == 100 ? 12 : code], categoryType));
 
                 // Sous état
-                var categoryLenth = category.Length % 2 == 0;
+                var categoryLengthIsEven = category.Length % 2 == 0;
                 if (category.Length > 1)
                 {
                     // With an even count the last item is a label, so it is left out of the pair
                     // loop.
-                    var n = categoryLenth ? category.Length - 1 : category.Length;
+                    var n = categoryLengthIsEven ? category.Length - 1 : category.Length;
                     for (int i = 1; i < n; i += 2)
                     {
                         //  Type
