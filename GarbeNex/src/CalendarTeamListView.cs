@@ -48,7 +48,7 @@ namespace GarbeNex
         TimeSpan fBeginTime = new TimeSpan(5, 0, 0);
         DateTime fBeginDate = DateTime.MinValue;
         int fNumberDays = 1;
-        List<String> CanlendarNames = new List<String>();
+        List<String> fCalendarNames = new List<String>();
         int fNumberTeamsAsTable = 3;
         int fEquipeMin = -1;//can be change to 0 see property EquipeMin 
         int fEquipeMax = 3; /// see property EquipeMax 
@@ -138,7 +138,7 @@ namespace GarbeNex
             for (i = 0; i < Items.Count; i++)
             {
                 // Rows are laid out day-major: each day has NumberCalendarNames consecutive rows,
-                // one per calendar, in the same order as CanlendarNames.
+                // one per calendar, in the same order as fCalendarNames.
                 calendarNameIndex = i % NumberCalendarNames;
                 ListViewItem item = getItemForRow(i);
                 if (item != null)
@@ -240,19 +240,19 @@ namespace GarbeNex
 
         internal void setCalendarNames(string[] calNames)
         {
-            CanlendarNames.Clear();
+            fCalendarNames.Clear();
             for (int i = 0; i < calNames.Length; i++)
             {
-                CanlendarNames.Add(calNames[i]);
+                fCalendarNames.Add(calNames[i]);
             }
             updateView();
         }
 
         internal string[] getCalendarNames()
         {
-            if (CanlendarNames != null && CanlendarNames.Count > 0)
+            if (fCalendarNames != null && fCalendarNames.Count > 0)
             {
-                return CanlendarNames.ToArray();
+                return fCalendarNames.ToArray();
             }
             else
             {
@@ -267,7 +267,7 @@ namespace GarbeNex
                 int count = 0;
                 try
                 {
-                    count = CanlendarNames.Count;
+                    count = fCalendarNames.Count;
                 }
                 catch { }
                 if (count < 1)
@@ -281,9 +281,9 @@ namespace GarbeNex
         internal string getCalendarNameAtRow(int rowIndex)
         {
             string name = "";
-            if (CanlendarNames.Count > (rowIndex % NumberCalendarNames))
+            if (fCalendarNames.Count > (rowIndex % NumberCalendarNames))
             {
-                name = CanlendarNames[(rowIndex % NumberCalendarNames)];
+                name = fCalendarNames[(rowIndex % NumberCalendarNames)];
             }
             return name;
         }
@@ -1434,16 +1434,16 @@ namespace GarbeNex
                 recDefList = new List<CalendarTeamRecDef>();
                 for (int i = 0; i < NumberDays; i++)
                 {
-                    DateTime thisdDateBegin = DateTime.MinValue;
-                    DateTime thisdDateEnd = DateTime.MinValue;
+                    DateTime thisDateBegin = DateTime.MinValue;
+                    DateTime thisDateEnd = DateTime.MinValue;
                     int itemIndex = i * NumberCalendarNames + index;
                     if (itemIndex >= 0 && itemIndex < Items.Count)
                     {
-                        List<CalendarTeamRecDef> recDefListOneDay = getCalendarTeamRecDefListOneDay((i * NumberCalendarNames + index), out thisdDateBegin, out thisdDateEnd);
+                        List<CalendarTeamRecDef> recDefListOneDay = getCalendarTeamRecDefListOneDay((i * NumberCalendarNames + index), out thisDateBegin, out thisDateEnd);
                         // Each day's stored span must match its position in the requested range.
                         // Otherwise the whole result is reported as failed, although recDefList
                         // still holds the days gathered so far.
-                        if (thisdDateBegin.Equals(DateBegin.AddDays(i)) && thisdDateEnd.Equals(DateEnd.AddDays(-NumberDays + i + 1)))
+                        if (thisDateBegin.Equals(DateBegin.AddDays(i)) && thisDateEnd.Equals(DateEnd.AddDays(-NumberDays + i + 1)))
                         {
                             foreach (CalendarTeamRecDef recDef in recDefListOneDay)
                             {
@@ -1729,9 +1729,9 @@ namespace GarbeNex
                 string[] CalendarNames = getCalendarNames();
                 Dictionary<string, List<List<CalendarTeamRecDef>>> recDefListsSomeDaysFromDB = new Dictionary<string, List<List<CalendarTeamRecDef>>>();
                 DateTime DateBegin = BeginDate.Add(BeginTime);
-                for(int calNampesIndex=0;calNampesIndex < CalendarNames.Length;calNampesIndex++)
+                for(int calNamesIndex=0;calNamesIndex < CalendarNames.Length;calNamesIndex++)
                 {
-                    recDefListsSomeDaysFromDB.Add(CalendarNames[calNampesIndex], CalendarTeamRecDef.getCalendarTeamRecDefListsSomeDaysFromDB(CalendarNames[calNampesIndex], DateBegin, NumberDays));
+                    recDefListsSomeDaysFromDB.Add(CalendarNames[calNamesIndex], CalendarTeamRecDef.getCalendarTeamRecDefListsSomeDaysFromDB(CalendarNames[calNamesIndex], DateBegin, NumberDays));
                 }
 
 
@@ -1764,17 +1764,17 @@ namespace GarbeNex
                     //an error occurs, set all as empty
                     for (int r = 0; r < Items.Count; r++)
                     {
-                        DateTime altDateBeginOneDlayRowFromDB = getBeginDateTimeForRow(r);
+                        DateTime altDateBeginOneDayRowFromDB = getBeginDateTimeForRow(r);
 
-                        List<CalendarTeamRecDef> recDefleListOneDayPart = new List<CalendarTeamRecDef>();
+                        List<CalendarTeamRecDef> recDefListOneDayPart = new List<CalendarTeamRecDef>();
                         CalendarTeamRecDef recDefTeamNrNever = new CalendarTeamRecDef();
-                        recDefTeamNrNever.DateBegin = altDateBeginOneDlayRowFromDB;
-                        recDefTeamNrNever.DateEnd = altDateBeginOneDlayRowFromDB.AddDays(1);
+                        recDefTeamNrNever.DateBegin = altDateBeginOneDayRowFromDB;
+                        recDefTeamNrNever.DateEnd = altDateBeginOneDayRowFromDB.AddDays(1);
                         recDefTeamNrNever.TeamNr = -1;
-                        recDefleListOneDayPart.Add(recDefTeamNrNever);
+                        recDefListOneDayPart.Add(recDefTeamNrNever);
 
                         bool doSetValuesToEditPartOfListView = true;
-                        if (!setCalendarTeamRecDefListOneDay(r, recDefleListOneDayPart, altDateBeginOneDlayRowFromDB, altDateBeginOneDlayRowFromDB.AddDays(1), doSetValuesToEditPartOfListView))
+                        if (!setCalendarTeamRecDefListOneDay(r, recDefListOneDayPart, altDateBeginOneDayRowFromDB, altDateBeginOneDayRowFromDB.AddDays(1), doSetValuesToEditPartOfListView))
                         {
                             ret = false;
                             MessageBox.Show("GarbeNex.CalendarTeamListView.loadFromDB problem 1 setting team -1 data." + Environment.NewLine + "detail: method setCalendarTeamRecDefListOneDay failed with these parameters" + Environment.NewLine + "Please printscreen this message and contact prileVel");
@@ -1796,19 +1796,19 @@ namespace GarbeNex
                     int calIndex = 0;
                     foreach (KeyValuePair<string, List<List<CalendarTeamRecDef>>> calNameRecDefListLists in recDefListsSomeDaysFromDB)
                     {
-                        DateTime altDateBeginOneDlay = DateBegin;
+                        DateTime altDateBeginOneDay = DateBegin;
                         int daysListsIndex = 0;
                         foreach (List<CalendarTeamRecDef> recDefListOneDay in calNameRecDefListLists.Value)
                         {
                             bool doSetValuesToEditPartOfListView = true;
                             // Row index = day × number of calendars + calendar index, following
                             // the day-major row layout.
-                            if (!setCalendarTeamRecDefListOneDay((daysListsIndex * recDefListsSomeDaysFromDB.Count) + calIndex, recDefListOneDay, altDateBeginOneDlay, altDateBeginOneDlay.AddDays(1), doSetValuesToEditPartOfListView))
+                            if (!setCalendarTeamRecDefListOneDay((daysListsIndex * recDefListsSomeDaysFromDB.Count) + calIndex, recDefListOneDay, altDateBeginOneDay, altDateBeginOneDay.AddDays(1), doSetValuesToEditPartOfListView))
                             {
                                 ret = false;
                                 MessageBox.Show("GarbeNex.CalendarTeamListView.loadFromDB problem 2 setting data." + Environment.NewLine + "detail: method setCalendarTeamRecDefListOneDay failed with these parameters" + Environment.NewLine + "Please printscreen this message and contact prileVel");
                             }
-                            altDateBeginOneDlay = altDateBeginOneDlay.AddDays(1);
+                            altDateBeginOneDay = altDateBeginOneDay.AddDays(1);
                             daysListsIndex++;
                         }
                         calIndex++;
