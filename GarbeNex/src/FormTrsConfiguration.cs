@@ -213,10 +213,10 @@ namespace GarbeNex
 
             lineConfigurations.Add(objectiveLow);
 
-            string bonusNightProdLIne = string.Format("{0}={1}", TrsConfiguration.BONUSNIGHTPROD,
+            string bonusNightProdLine = string.Format("{0}={1}", TrsConfiguration.BONUSNIGHTPROD,
                 CboBonusNightProd.Checked);
 
-            lineConfigurations.Add(bonusNightProdLIne);
+            lineConfigurations.Add(bonusNightProdLine);
 
             string nightTrsLine = string.Format("{0}={1}", TrsConfiguration.NIGHTTRS,
                 CboNightTrs.Checked);
