@@ -205,7 +205,7 @@ namespace GarbeNex
                         {
                             atag.recDefBegin = valueDate;
                             atag.recDefEnd = valueDate.AddDays(1);
-                            CalendarTeamRecDef.doShifTimeInRecDefList(atag.recDefList, shiftDuration);
+                            CalendarTeamRecDef.doShiftTimeInRecDefList(atag.recDefList, shiftDuration);
                         }
                         else
                         {

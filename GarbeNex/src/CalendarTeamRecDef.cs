@@ -156,7 +156,7 @@ namespace GarbeNex
         /// Shifts the records in place, so every holder of these objects sees the change; use
         /// cloneAndShiftRecDefList to keep the original untouched.
         /// </summary>
-        internal static void doShifTimeInRecDefList(List<CalendarTeamRecDef> list, TimeSpan shiftTimeSpan)
+        internal static void doShiftTimeInRecDefList(List<CalendarTeamRecDef> list, TimeSpan shiftTimeSpan)
         {
             if (list != null)
             {
