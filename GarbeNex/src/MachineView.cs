@@ -63,7 +63,7 @@ namespace GarbeNex
                 // Stores the centre and derives the box's top edge from the current height, so
                 // changing Height afterwards leaves TopC stale until it is set again. Example:
                 // TopC 100 with Height 40 gives Top 80.
-                pictBox.Top = System.Convert.ToInt32(fTopC - (pictBox.Height / 2));
+                pictBox.Top = fTopC - (pictBox.Height / 2);
             }
         }
         public int LeftC
@@ -73,7 +73,7 @@ namespace GarbeNex
             {
                 fLeftC = value;
                 // Same centre rule horizontally: LeftC 200 with Width 60 gives Left 170.
-                pictBox.Left = System.Convert.ToInt32(fLeftC - (pictBox.Width / 2));
+                pictBox.Left = fLeftC - (pictBox.Width / 2);
             }
         }
 
