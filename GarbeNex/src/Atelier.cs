@@ -195,12 +195,12 @@ namespace GarbeNex
                 }
                 if (!result)
                 {
-                    MessageBox.Show(this, Globals.Lang.GetMsg("msg_24", new string[] { string.Format("{0} =>{1}", oldName, newName), msg }), Globals.Lang.GetMsg("error", new string[0]), MessageBoxButtons.OK, MessageBoxIcon.Hand);
+                    MessageBox.Show(this, Globals.Lang.GetMsg("msg_24", string.Format("{0} =>{1}", oldName, newName), msg), Globals.Lang.GetMsg("error"), MessageBoxButtons.OK, MessageBoxIcon.Hand);
                 }
             }
             catch (Exception ex)
             {
-                MessageBox.Show(this, ex.Message, Globals.Lang.GetMsg("error", new string[0]), MessageBoxButtons.OK, MessageBoxIcon.Hand);
+                MessageBox.Show(this, ex.Message, Globals.Lang.GetMsg("error"), MessageBoxButtons.OK, MessageBoxIcon.Hand);
             }
       
     }
@@ -470,8 +470,8 @@ namespace GarbeNex
       DialogResult resDlg = fNbPceAvProd.ShowDialog();
       if (resDlg.Equals(DialogResult.OK))
       {
-        string msg = string.Format(Globals.Lang.GetMsg("msg_34", new string[0]));
-        MessageBox.Show(this, msg, Globals.Lang.GetMsg("FormNbPceAvProd", new string[0]), MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
+        string msg = string.Format(Globals.Lang.GetMsg("msg_34"));
+        MessageBox.Show(this, msg, Globals.Lang.GetMsg("FormNbPceAvProd"), MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
         // After a successful save the status log is fetched again so the counters on screen match
         // the new values.
         fCurrentMachine.GetStatusLog();
@@ -480,8 +480,8 @@ namespace GarbeNex
       {
         if (resDlg.Equals(DialogResult.Abort))
         {
-          string msg = string.Format(Globals.Lang.GetMsg("msg_35", new string[0]), fNbPceAvProd.ErrMsg);
-          MessageBox.Show(this, msg, Globals.Lang.GetMsg("FormNbPceAvProd", new string[0]), MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
+          string msg = string.Format(Globals.Lang.GetMsg("msg_35"), fNbPceAvProd.ErrMsg);
+          MessageBox.Show(this, msg, Globals.Lang.GetMsg("FormNbPceAvProd"), MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
         }
       }
     }
@@ -512,9 +512,9 @@ namespace GarbeNex
         // Production orders require rights of 2 or more and a program installed specifically for
         // this machine, while SapCall() can also run the shared default program.
         mnuOF.Enabled = fCurrentMachine.MainMachine.IsMde && machSecurity >= 2 && File.Exists(execPath);
-        mnuOF.Text = Globals.Lang.GetMsg("AtelierMnuOf", new string[0]);
+        mnuOF.Text = Globals.Lang.GetMsg("AtelierMnuOf");
         mnuOFOuvert.Enabled = fCurrentMachine.MainMachine.IsMde && !(machSecurity < 1);
-        mnuOFOuvert.Text = Globals.Lang.GetMsg("AtelierMnuOfOuvert", new string[0]);
+        mnuOFOuvert.Text = Globals.Lang.GetMsg("AtelierMnuOfOuvert");
         
         string smsFilePath = string.Format(@"{0}\{1}\{1}-SMS.dnc", fCurrentMachine.Server.SrvParams.DataDir, fCurrentMachine.MainMachine.Name);
         // The SMS entry is shown only when the machine's SMS file exists.
@@ -528,7 +528,7 @@ namespace GarbeNex
           {
             
             mnuSmsMode.CheckState = CheckState.Checked;
-            mnuSmsMode.Text = string.Format("{0}: {1} => {2}", Globals.Lang.GetMsg("AtelierMnuSmsAlarm", new string[0]), Globals.Lang.GetMsg("FormSmsModeLblSmsModeOn", new string[0]), sParams.Destination); 
+            mnuSmsMode.Text = string.Format("{0}: {1} => {2}", Globals.Lang.GetMsg("AtelierMnuSmsAlarm"), Globals.Lang.GetMsg("FormSmsModeLblSmsModeOn"), sParams.Destination); 
           }
           else if (sParams.SmsMode.Equals(SmsParameters.ActivationType.TimeBetweenStartEndSchedule))
           {
@@ -537,12 +537,12 @@ namespace GarbeNex
             string tStart = string.Format("{0:HH:mm:ss}", sParams.SmsStartTime.AddSeconds(-sParams.SmsStartTime.Second));
             string tEnd = string.Format("{0:HH:mm:ss}", sParams.SmsEndTime.AddSeconds(-sParams.SmsEndTime.Second));
             mnuSmsMode.CheckState = CheckState.Checked;
-            mnuSmsMode.Text = string.Format("{0}: {1}-{2} => {3}", Globals.Lang.GetMsg("AtelierMnuSmsAlarm", new string[0]), tStart, tEnd, sParams.Destination); 
+            mnuSmsMode.Text = string.Format("{0}: {1}-{2} => {3}", Globals.Lang.GetMsg("AtelierMnuSmsAlarm"), tStart, tEnd, sParams.Destination); 
           }
           else
           {
             mnuSmsMode.CheckState = CheckState.Unchecked;
-            mnuSmsMode.Text = string.Format("{0}: {1}", Globals.Lang.GetMsg("AtelierMnuSmsAlarm", new string[0]), Globals.Lang.GetMsg("FormSmsModeLblSmsModeOff", new string[0])); 
+            mnuSmsMode.Text = string.Format("{0}: {1}", Globals.Lang.GetMsg("AtelierMnuSmsAlarm"), Globals.Lang.GetMsg("FormSmsModeLblSmsModeOff")); 
           }
         }
       }
@@ -559,8 +559,8 @@ namespace GarbeNex
       mnuMachineParameter.Visible = (machSecurity >= 3);
       if (machSecurity >= 3)
       {
-        mnuMachineParameter.Text = Globals.Lang.GetMsg("mnuMachineParameter", new string[0]);
-        mnuMachineParameterCptPce.Text = Globals.Lang.GetMsg("mnuMachineParameterCptPce", new string[0]);
+        mnuMachineParameter.Text = Globals.Lang.GetMsg("mnuMachineParameter");
+        mnuMachineParameterCptPce.Text = Globals.Lang.GetMsg("mnuMachineParameterCptPce");
       }
     }
     
@@ -626,7 +626,7 @@ namespace GarbeNex
         }
         else
         {
-          MessageBox.Show(this, Globals.Lang.GetMsg("msg_45", new string[] { Convert.ToString(version) }), Globals.Lang.GetMsg("warning", new string[0]), MessageBoxButtons.OK, MessageBoxIcon.Warning);
+          MessageBox.Show(this, Globals.Lang.GetMsg("msg_45", Convert.ToString(version)), Globals.Lang.GetMsg("warning"), MessageBoxButtons.OK, MessageBoxIcon.Warning);
         }
       }
     }
@@ -658,7 +658,7 @@ namespace GarbeNex
         }
         else
         {
-          MessageBox.Show(this, Globals.Lang.GetMsg("msg_45", new string[] { sapExeFile }), Globals.Lang.GetMsg("warning", new string[0]), MessageBoxButtons.OK, MessageBoxIcon.Warning);
+          MessageBox.Show(this, Globals.Lang.GetMsg("msg_45", sapExeFile), Globals.Lang.GetMsg("warning"), MessageBoxButtons.OK, MessageBoxIcon.Warning);
         }
       }
     }

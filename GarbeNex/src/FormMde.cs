@@ -77,16 +77,16 @@ namespace GarbeNex
             if (sender is MachineView)
             {
                 machine = sender as MachineView;
-                Text = Globals.Lang.GetMsg("FormMde", new string[0]) + " - " + machine.DncDescription;
+                Text = Globals.Lang.GetMsg("FormMde") + " - " + machine.DncDescription;
             }
             else if (sender is MachineList)
             {
                 machine = sender as MachineList;
-                Text = Globals.Lang.GetMsg("FormMde", new string[0]) + " - " + machine.DncDescription;
+                Text = Globals.Lang.GetMsg("FormMde") + " - " + machine.DncDescription;
             }
             else
             {
-                Text = Globals.Lang.GetMsg("FormMde", new string[0]);
+                Text = Globals.Lang.GetMsg("FormMde");
             }
             mdeDesigner.MainObject = sender;
             dtpEndDate.Value = aDate;

@@ -293,31 +293,31 @@ namespace GarbeNex
         /// </summary>
         private void Translate()
         {
-            Text = Globals.Lang.GetMsg("FormSmsModeTitle", new string[0]);
+            Text = Globals.Lang.GetMsg("FormSmsModeTitle");
 
-            LblSmsDestination.Text = Globals.Lang.GetMsg("FormSmsModeLblSmsDestination", new string[0]);
-            LblSmsDestinationHelp.Text = Globals.Lang.GetMsg("FormSmsModeLblSmsDestinationHelp", new string[0]);
-            GrpDestination.Text = Globals.Lang.GetMsg("FormSmsModeGrpDestination", new string[0]);
+            LblSmsDestination.Text = Globals.Lang.GetMsg("FormSmsModeLblSmsDestination");
+            LblSmsDestinationHelp.Text = Globals.Lang.GetMsg("FormSmsModeLblSmsDestinationHelp");
+            GrpDestination.Text = Globals.Lang.GetMsg("FormSmsModeGrpDestination");
 
-            ChkSmsSunday.Text = Globals.Lang.GetMsg("FormSmsModeChkSmsSunday", new string[0]);
-            ChkSmsSaturday.Text = Globals.Lang.GetMsg("FormSmsModeChkSmsSaturday", new string[0]);
-            ChkSmsFriday.Text = Globals.Lang.GetMsg("FormSmsModeChkSmsFriday", new string[0]);
-            ChkSmsThursday.Text = Globals.Lang.GetMsg("FormSmsModeChkSmsThursday", new string[0]);
-            ChkSmsWednesday.Text = Globals.Lang.GetMsg("FormSmsModeChkSmsWednesday", new string[0]);
-            ChkSmsTuesday.Text = Globals.Lang.GetMsg("FormSmsModeChkSmsTuesday", new string[0]);
-            ChkSmsMonday.Text = Globals.Lang.GetMsg("FormSmsModeChkSmsMonday", new string[0]);
+            ChkSmsSunday.Text = Globals.Lang.GetMsg("FormSmsModeChkSmsSunday");
+            ChkSmsSaturday.Text = Globals.Lang.GetMsg("FormSmsModeChkSmsSaturday");
+            ChkSmsFriday.Text = Globals.Lang.GetMsg("FormSmsModeChkSmsFriday");
+            ChkSmsThursday.Text = Globals.Lang.GetMsg("FormSmsModeChkSmsThursday");
+            ChkSmsWednesday.Text = Globals.Lang.GetMsg("FormSmsModeChkSmsWednesday");
+            ChkSmsTuesday.Text = Globals.Lang.GetMsg("FormSmsModeChkSmsTuesday");
+            ChkSmsMonday.Text = Globals.Lang.GetMsg("FormSmsModeChkSmsMonday");
 
-            GrpSmsHolidays.Text = Globals.Lang.GetMsg("FormSmsModeGrpSmsHolidays", new string[0]);
-            LblSmsFrom.Text = Globals.Lang.GetMsg("FormSmsModeLblSmsFrom", new string[0]);
-            LblSmsTo.Text = Globals.Lang.GetMsg("FormSmsModeLblSmsTo", new string[0]);
-            GrpSmsTimes.Text = Globals.Lang.GetMsg("FormSmsModeGrpSmsTimes", new string[0]);
+            GrpSmsHolidays.Text = Globals.Lang.GetMsg("FormSmsModeGrpSmsHolidays");
+            LblSmsFrom.Text = Globals.Lang.GetMsg("FormSmsModeLblSmsFrom");
+            LblSmsTo.Text = Globals.Lang.GetMsg("FormSmsModeLblSmsTo");
+            GrpSmsTimes.Text = Globals.Lang.GetMsg("FormSmsModeGrpSmsTimes");
 
-            LblSmsModeWindows.Text = Globals.Lang.GetMsg("FormSmsModeLblSmsModeWindows", new string[0]);
-            LblSmsModeOff.Text = Globals.Lang.GetMsg("FormSmsModeLblSmsModeOff", new string[0]);
-            LblSmsModeOn.Text = Globals.Lang.GetMsg("FormSmsModeLblSmsModeOn", new string[0]);
-            GrpSmsMode.Text = Globals.Lang.GetMsg("FormSmsModeGrpSmsMode", new string[0]);
+            LblSmsModeWindows.Text = Globals.Lang.GetMsg("FormSmsModeLblSmsModeWindows");
+            LblSmsModeOff.Text = Globals.Lang.GetMsg("FormSmsModeLblSmsModeOff");
+            LblSmsModeOn.Text = Globals.Lang.GetMsg("FormSmsModeLblSmsModeOn");
+            GrpSmsMode.Text = Globals.Lang.GetMsg("FormSmsModeGrpSmsMode");
 
-            BtnOk.Text = Globals.Lang.GetMsg("btnOk", new string[0]);
+            BtnOk.Text = Globals.Lang.GetMsg("btnOk");
         }
 
         /// <summary>
@@ -369,8 +369,8 @@ namespace GarbeNex
                     }
                     else
                     {
-                        MessageBox.Show(Globals.Lang.GetMsg("FormSmsModeDestinationError", new string[0]),
-                                  Globals.Lang.GetMsg("FormSmsModeTitle", new string[0]),
+                        MessageBox.Show(Globals.Lang.GetMsg("FormSmsModeDestinationError"),
+                                  Globals.Lang.GetMsg("FormSmsModeTitle"),
                                   MessageBoxButtons.OK, MessageBoxIcon.Warning);
                         
                         // Clearing DialogResult keeps the dialog open, because BtnOk's own
@@ -451,7 +451,7 @@ namespace GarbeNex
                 // answer.
                 if (TrbSmsMode.Value.Equals(1) || bSendMessage)
                 {
-                    if (DialogResult.Yes.Equals(MessageBox.Show(Globals.Lang.GetMsg("FormSmsModeTestQuestion", new string[0]), Globals.Lang.GetMsg("FormSmsModeTestTitle", new string[0]),
+                    if (DialogResult.Yes.Equals(MessageBox.Show(Globals.Lang.GetMsg("FormSmsModeTestQuestion"), Globals.Lang.GetMsg("FormSmsModeTestTitle"),
                                                                 MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2)))
                     {
                         // Each field is followed by "%\t" and the last one by "%\n". ServerPort is

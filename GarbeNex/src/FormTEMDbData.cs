@@ -31,10 +31,7 @@ namespace GarbeNex
 			if (currentGraphElement is HeaderLabel)
 			{
 				HeaderLabel headerLabel = currentGraphElement as HeaderLabel;
-				this.Text = Globals.Lang.GetMsg("FormTEMDbData", new string[]
-				{
-					headerLabel.Machine.DncDescription
-				});
+				this.Text = Globals.Lang.GetMsg("FormTEMDbData", headerLabel.Machine.DncDescription);
 				DateTime dateBeginTime;
 				DateTime dayBeginTime = server.SrvParams.GetDateBeginTime(headerLabel.Date);
 				// With two days on in a non-single view, the range starts one day earlier but

@@ -146,7 +146,7 @@ namespace GarbeNex
 
             // Create log classes
             this.TotalLogs = new SeriesLogsMde("TOTAL", this.serveur.SrvParams.EtatsTxt, graphCauseDetails);
-            this.DetailLogs1 = new ColumnsLogsMde(Globals.Lang.GetMsg("code_machine_name", new string[0]), this.serveur.SrvParams.EtatsTxt, graphCauseDetails);
+            this.DetailLogs1 = new ColumnsLogsMde(Globals.Lang.GetMsg("code_machine_name"), this.serveur.SrvParams.EtatsTxt, graphCauseDetails);
 
             // Get data
             DataSet dataSet = Globals.DbManager.GetDataGraphMde(machines, startDate, stopDate, this.dbTablePrefix, false);
@@ -955,8 +955,8 @@ namespace GarbeNex
                 this.chColMachine.Visible = false;
                 this.chPieDOAPLossDetail.Visible = true;
                 this.chPieDOAILossDetail.Visible = true;
-                UpdateChartLossDetail(this.chPieDOAPLossDetail, Globals.Lang.GetMsg("FormGraphsMdeDOAPLossDetail", new string[0]), doApLossDetailDict);
-                UpdateChartLossDetail(this.chPieDOAILossDetail, Globals.Lang.GetMsg("FormGraphsMdeDOAILossDetail", new string[0]), doAiLossDetailDict);
+                UpdateChartLossDetail(this.chPieDOAPLossDetail, Globals.Lang.GetMsg("FormGraphsMdeDOAPLossDetail"), doApLossDetailDict);
+                UpdateChartLossDetail(this.chPieDOAILossDetail, Globals.Lang.GetMsg("FormGraphsMdeDOAILossDetail"), doAiLossDetailDict);
             }
             else
             {
@@ -1000,7 +1000,7 @@ namespace GarbeNex
             // non-zero only for Tf, where it splits the losses into DOAP and DOAI.
             foreach (Enumerations.TrsGraphBarType item in Enum.GetValues(typeof(Enumerations.TrsGraphBarType)))
             {
-                string legendItem = Globals.Lang.GetMsg(string.Format("TrsGraphBarType{0}", item.ToString()), new string[0]);
+                string legendItem = Globals.Lang.GetMsg(string.Format("TrsGraphBarType{0}", item.ToString()));
                 serie1.Points.AddXY(legendItem, GetGraphBarValue(serie1.Name, item, trsGarbagePerCentValue));
                 serie2.Points.AddXY(legendItem, GetGraphBarValue(serie2.Name, item, trsGarbagePerCentValue));
                 if (item.Equals(Enumerations.TrsGraphBarType.Tf))
@@ -1149,7 +1149,7 @@ namespace GarbeNex
 		{
 			chart.Titles.Clear();
 			Title ChartTitle = new Title { Name = "ChartMachine" };
-			ChartTitle.Text = Globals.Lang.GetMsg("GraphDataMdeChColMachineTitle", new string[0]);
+			ChartTitle.Text = Globals.Lang.GetMsg("GraphDataMdeChColMachineTitle");
 			ChartTitle.Font = new Font("Arial", 10, FontStyle.Bold);
 			chart.Titles.Add(ChartTitle);
 
@@ -1213,7 +1213,7 @@ namespace GarbeNex
             chart.Titles.Clear();
             // TRS detail
             Title TrsChartTitle = new Title { Name = "ChartTrsMachine" };
-            TrsChartTitle.Text = Globals.Lang.GetMsg("GraphDataMdeChColTRSMachineTitle", new string[0]);
+            TrsChartTitle.Text = Globals.Lang.GetMsg("GraphDataMdeChColTRSMachineTitle");
             TrsChartTitle.Font = new Font("Arial", 10, FontStyle.Bold);
             chart.Titles.Add(TrsChartTitle);
 
@@ -1280,7 +1280,7 @@ namespace GarbeNex
             chart.Titles.Clear();
             // TRS detail
             Title WeekChartTitle = new Title { Name = "ChartWeeks" };
-            WeekChartTitle.Text = Globals.Lang.GetMsg("GraphDataMdeChartWeeksTitle", new string[0]);
+            WeekChartTitle.Text = Globals.Lang.GetMsg("GraphDataMdeChartWeeksTitle");
             WeekChartTitle.Font = new Font("Arial", 10, FontStyle.Bold);
             chart.Titles.Add(WeekChartTitle);
 

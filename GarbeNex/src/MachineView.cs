@@ -266,7 +266,7 @@ namespace GarbeNex
             string errMsg = SetParamValueDict(paramVal);
             if (!string.IsNullOrEmpty(errMsg))
             {
-                MessageBox.Show(Globals.Lang.GetMsg("msg_40", new string[] { atelierDir + "\\" + Name + ".ini", errMsg }),
+                MessageBox.Show(Globals.Lang.GetMsg("msg_40", atelierDir + "\\" + Name + ".ini", errMsg),
                     Globals.Lang.GetMsg("error"), MessageBoxButtons.OK, MessageBoxIcon.Hand);
                 GetInitPosition();
             }
