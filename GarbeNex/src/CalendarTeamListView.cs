@@ -463,7 +463,7 @@ namespace GarbeNex
             // Paste follows the same rule as editing: the control must be editable, and either the
             // calendar name ends with "Template" or the row starts no earlier than the smallest
             // changeable date.
-            bool canPasteToThisRow = Editable && ((getCalendarNameAtRow(rowIndex).EndsWith("Template", StringComparison.CurrentCultureIgnoreCase)) ||
+            bool canPasteToThisRow = Editable && ((getCalendarNameAtRow(rowIndex).EndsWith(CalendarTeamRecDef.CALENDAR_TEMPLATE_SUFFIX, StringComparison.CurrentCultureIgnoreCase)) ||
                                                   (!(DateBegin.CompareTo(CalendarTeamRecDef.getSmallestDateChangePossible(BeginTime)) < 0)));
 
             contextMenuStrip1.Items.Clear();
@@ -517,7 +517,7 @@ namespace GarbeNex
                         if (copiedRecDefList != null)
                         {
                             DateTime DateBegin = getBeginDateTimeForRow(contextMenuRowIndex);
-                            if (getCalendarNameAtRow(contextMenuRowIndex).EndsWith("Template", StringComparison.CurrentCultureIgnoreCase) || DateBegin.CompareTo(CalendarTeamRecDef.getSmallestDateChangePossible(BeginTime)) >= 0)
+                            if (getCalendarNameAtRow(contextMenuRowIndex).EndsWith(CalendarTeamRecDef.CALENDAR_TEMPLATE_SUFFIX, StringComparison.CurrentCultureIgnoreCase) || DateBegin.CompareTo(CalendarTeamRecDef.getSmallestDateChangePossible(BeginTime)) >= 0)
                             {
                                 DateTime DateEnd = DateBegin.AddDays(1);
                                 // The copied records are moved by the distance between the two day
@@ -591,7 +591,7 @@ namespace GarbeNex
         {
             // Same edit rule as for paste: template calendars can always be edited, and other
             // calendars only from the smallest changeable date on.
-            if ((Editable) && ((getCalendarNameAtRow(itm.Index).EndsWith("Template", StringComparison.CurrentCultureIgnoreCase))
+            if ((Editable) && ((getCalendarNameAtRow(itm.Index).EndsWith(CalendarTeamRecDef.CALENDAR_TEMPLATE_SUFFIX, StringComparison.CurrentCultureIgnoreCase))
              || !(getBeginDateTimeForRow(itm.Index).CompareTo(CalendarTeamRecDef.getSmallestDateChangePossible(BeginTime)) < 0)))
             {
                 if (cb == null)
@@ -1019,7 +1019,7 @@ namespace GarbeNex
         private Color getItemBackColor(int rowIndex, DayOfWeek weekDay)
         {
             Color color;
-            if (getCalendarNameAtRow(rowIndex).EndsWith("Template"))
+            if (getCalendarNameAtRow(rowIndex).EndsWith(CalendarTeamRecDef.CALENDAR_TEMPLATE_SUFFIX))
             {
                 color = this.BackColor;
             }

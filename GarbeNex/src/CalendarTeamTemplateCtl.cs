@@ -194,17 +194,17 @@ namespace GarbeNex
             string newTemplateName = "";
             // The limit leaves room for the "Template" suffix appended below. Example:
             // CalendarGroupeMaxChar 20 allows 12 typed characters.
-            newTemplateName = InputBox.getInputBox(Globals.Lang.GetMsg("CalendarTemplateNameToAdd") + (Globals.DbManager.CalendarGroupeMaxChar - "Template".Length).ToString(),
+            newTemplateName = InputBox.getInputBox(Globals.Lang.GetMsg("CalendarTemplateNameToAdd") + (Globals.DbManager.CalendarGroupeMaxChar - CalendarTeamRecDef.CALENDAR_TEMPLATE_SUFFIX.Length).ToString(),
                                                    Globals.Lang.GetMsg("CalendarTemplateAdd"), 
                                                    newTemplateName,
                                                    Globals.Lang.GetMsg("btnOk"),
                                                    Globals.Lang.GetMsg("btnCancel"),
                                                    getParentForm());
             // Too long a name is truncated and offered again, until it fits or comes back empty.
-            while (newTemplateName.Length > Globals.DbManager.CalendarGroupeMaxChar - "Template".Length)
+            while (newTemplateName.Length > Globals.DbManager.CalendarGroupeMaxChar - CalendarTeamRecDef.CALENDAR_TEMPLATE_SUFFIX.Length)
             {
-                newTemplateName = newTemplateName.Substring(0, Globals.DbManager.CalendarGroupeMaxChar - "Template".Length);
-                newTemplateName = InputBox.getInputBox(Globals.Lang.GetMsg("CalendarTemplateNameToAdd") + (Globals.DbManager.CalendarGroupeMaxChar - "Template".Length).ToString(),
+                newTemplateName = newTemplateName.Substring(0, Globals.DbManager.CalendarGroupeMaxChar - CalendarTeamRecDef.CALENDAR_TEMPLATE_SUFFIX.Length);
+                newTemplateName = InputBox.getInputBox(Globals.Lang.GetMsg("CalendarTemplateNameToAdd") + (Globals.DbManager.CalendarGroupeMaxChar - CalendarTeamRecDef.CALENDAR_TEMPLATE_SUFFIX.Length).ToString(),
                                                    Globals.Lang.GetMsg("CalendarTemplateAdd"),
                                                    newTemplateName,
                                                    Globals.Lang.GetMsg("btnOk"),
@@ -214,7 +214,7 @@ namespace GarbeNex
             // An empty name adds nothing.
             if (newTemplateName.Length > 0)
             {
-                newTemplateName += "Template";
+                newTemplateName += CalendarTeamRecDef.CALENDAR_TEMPLATE_SUFFIX;
                 bool exists = false;
                 // The duplicate check ignores case. An existing name is selected rather than added
                 // again. The new name is only added to the combo here, and selecting it loads the
