@@ -333,17 +333,17 @@ namespace GarbeNex
                         #endregion
 
                         #region [ Add data to TRS machine dictionary ]
-                        double tcg = Convert.ToDouble(dataSet.Tables[0].Rows[i]["TCMDURATION"]);
+                        double tcmDuration = Convert.ToDouble(dataSet.Tables[0].Rows[i]["TCMDURATION"]);
 
-                        int P = Convert.ToInt32(dataSet.Tables[0].Rows[i]["GOODPCE"]);
-                        int PR = Convert.ToInt32(dataSet.Tables[0].Rows[i]["BADPCE"]);
+                        int goodPce = Convert.ToInt32(dataSet.Tables[0].Rows[i]["GOODPCE"]);
+                        int badPce = Convert.ToInt32(dataSet.Tables[0].Rows[i]["BADPCE"]);
 
-                        double tih = Convert.ToDouble(dataSet.Tables[0].Rows[i]["TCGDURATION"]);
-                        double tcgh = Convert.ToDouble(dataSet.Tables[0].Rows[i]["NIGHTTCMDURATION"]);                    
-                        double tihnh = Convert.ToDouble(dataSet.Tables[0].Rows[i]["NIGHTTCGDURATION"]);
+                        double tcgDuration = Convert.ToDouble(dataSet.Tables[0].Rows[i]["TCGDURATION"]);
+                        double tcmNightDuration = Convert.ToDouble(dataSet.Tables[0].Rows[i]["NIGHTTCMDURATION"]);                    
+                        double tcgNightDuration = Convert.ToDouble(dataSet.Tables[0].Rows[i]["NIGHTTCGDURATION"]);
                         
                         // Calculate TN, TF & TNQ.
-                        this.GetBaseStateTimes(trsMdeLog.T1, trsMdeLog.T51, trsConfiguration, trsConfiguration.BonusNightProd || trsConfiguration.NightTrs, tcg, tih, tcgh, tihnh, PR, P, out tn, out tnq, out tf);
+                        this.GetBaseStateTimes(trsMdeLog.T1, trsMdeLog.T51, trsConfiguration, trsConfiguration.BonusNightProd || trsConfiguration.NightTrs, tcmDuration, tcgDuration, tcmNightDuration, tcgNightDuration, badPce, goodPce, out tn, out tnq, out tf);
                         // Add calc values
                         this.tnTimeMachineDict[selMachine] += tn;
                         this.tnqTimeMachineDict[selMachine] += tnq;
@@ -606,17 +606,17 @@ namespace GarbeNex
 
                     #region [ Add data to TRS week dictionary ]
 
-                    double tcg = Convert.ToDouble(dataSet.Tables[0].Rows[i]["TCMDURATION"]);
+                    double tcmDuration = Convert.ToDouble(dataSet.Tables[0].Rows[i]["TCMDURATION"]);
 
-                    int P = Convert.ToInt32(dataSet.Tables[0].Rows[i]["GOODPCE"]);
-                    int PR = Convert.ToInt32(dataSet.Tables[0].Rows[i]["BADPCE"]);
+                    int goodPce = Convert.ToInt32(dataSet.Tables[0].Rows[i]["GOODPCE"]);
+                    int badPce = Convert.ToInt32(dataSet.Tables[0].Rows[i]["BADPCE"]);
 
-                    double tih = Convert.ToDouble(dataSet.Tables[0].Rows[i]["TCGDURATION"]);
-                    double tcgh = Convert.ToDouble(dataSet.Tables[0].Rows[i]["NIGHTTCMDURATION"]);
-                    double tihnh = Convert.ToDouble(dataSet.Tables[0].Rows[i]["NIGHTTCGDURATION"]);
+                    double tcgDuration = Convert.ToDouble(dataSet.Tables[0].Rows[i]["TCGDURATION"]);
+                    double tcmNightDuration = Convert.ToDouble(dataSet.Tables[0].Rows[i]["NIGHTTCMDURATION"]);
+                    double tcgNightDuration = Convert.ToDouble(dataSet.Tables[0].Rows[i]["NIGHTTCGDURATION"]);
 
                     // Calculate TN, TF & TNQ.
-                    this.GetBaseStateTimes(t1, t51, trsConfiguration, trsConfiguration.BonusNightProd, tcg, tih, tcgh, tihnh, PR, P, out tn, out tnq, out tf);
+                    this.GetBaseStateTimes(t1, t51, trsConfiguration, trsConfiguration.BonusNightProd, tcmDuration, tcgDuration, tcmNightDuration, tcgNightDuration, badPce, goodPce, out tn, out tnq, out tf);
                     // Add calc values
                     this.tnTimeWeekDict[selWeek] += tn;
                     this.tnqTimeWeekDict[selWeek] += tnq;
@@ -727,7 +727,7 @@ namespace GarbeNex
         /// <summary>
         /// Outputs: tf is manufacturing time; tn is normalised time; tnq is non-quality time.
         /// </summary>
-        private void GetBaseStateTimes(double t1, double t51, TrsConfiguration trsConfig, bool bonusNightProd, double tcmDuration, double tcgDuration, double tcmNightDuration, double tcgNichtDuration, int badPce, int goodPce, out double tn, out double tnq, out double tf)
+        private void GetBaseStateTimes(double t1, double t51, TrsConfiguration trsConfig, bool bonusNightProd, double tcmDuration, double tcgDuration, double tcmNightDuration, double tcgNightDuration, int badPce, int goodPce, out double tn, out double tnq, out double tf)
         {
             // Without counting, production time stands in for both tf and tn, and there is no
             // quality loss.
@@ -754,11 +754,11 @@ namespace GarbeNex
                 {
                     // The TCG durations are used only when one of them is non-zero; otherwise the
                     // TCM durations are used.
-                    if (tcgDuration != 0 || tcgNichtDuration != 0)
+                    if (tcgDuration != 0 || tcgNightDuration != 0)
                     {
                         tn = tcgDuration;
                         if (bonusNightProd)
-                            tn = tn + tcgNichtDuration;
+                            tn = tn + tcgNightDuration;
                     }
                     else
                     {
