@@ -53,10 +53,10 @@ namespace GarbeNex
         /// <param name="trsConfigurationFilePath"></param>
         /// <param name="fileContent"></param>
         /// <param name="serverBinDir"></param>
-        /// <param name="servertDataDir"></param>
+        /// <param name="serverDataDir"></param>
         /// <param name="isPersonalTemplate"></param>
         /// <returns></returns>
-        public static bool WriteFileFromServer(string trsConfigurationFilePath, string fileContent, string serverBinDir, string servertDataDir, bool isPersonalTemplate, out string messageError)
+        public static bool WriteFileFromServer(string trsConfigurationFilePath, string fileContent, string serverBinDir, string serverDataDir, bool isPersonalTemplate, out string messageError)
         {
             // The method returns false with the exception message instead of throwing.
             var fileTransfered = false;
@@ -76,11 +76,11 @@ namespace GarbeNex
                     string dllHistoricalPath;
                     if (isPersonalTemplate)
                     {
-                        dllHistoricalPath = string.Format(@"{0}\{1}_{2}", new FileInfo(servertDataDir + "\\Dncnet_Temp\\").DirectoryName, Path.GetFileName(trsConfigurationFilePath), fileTimestampPart);
+                        dllHistoricalPath = string.Format(@"{0}\{1}_{2}", new FileInfo(serverDataDir + "\\Dncnet_Temp\\").DirectoryName, Path.GetFileName(trsConfigurationFilePath), fileTimestampPart);
                     }
                     else
                     {
-                        dllHistoricalPath = string.Format(@"{0}\{1}_{2}.ini", new FileInfo(servertDataDir + "\\Dncnet_Temp\\").DirectoryName, Path.GetFileNameWithoutExtension(trsConfigurationFilePath), fileTimestampPart);
+                        dllHistoricalPath = string.Format(@"{0}\{1}_{2}.ini", new FileInfo(serverDataDir + "\\Dncnet_Temp\\").DirectoryName, Path.GetFileNameWithoutExtension(trsConfigurationFilePath), fileTimestampPart);
                     }
 
                     // File.Copy throws if a backup with the same timestamp exists, which aborts
@@ -93,7 +93,7 @@ namespace GarbeNex
                 var trsFileName = Path.GetFileName(trsConfigurationFilePath);
                 // The new content is written to a local temporary file, transferred over the
                 // target, and then the temporary file is deleted.
-                var localTrsFilePath = servertDataDir + "\\Dncnet_Temp\\" + trsFileName;
+                var localTrsFilePath = serverDataDir + "\\Dncnet_Temp\\" + trsFileName;
                 var trsConfigurationFile = new StreamWriter(localTrsFilePath);
                 trsConfigurationFile.Write(fileContent);
                 trsConfigurationFile.Close();
