@@ -62,15 +62,15 @@ namespace GarbeNex
           // The value must contain '>'. The text from it onward is kept, '>' included, so "x>5"
           // shows ">5".
           int ind = row.Field<string>(row.Table.Columns["THEDATE"].ColumnName).IndexOf(">");
-          string dateNew = row.Field<string>(row.Table.Columns["THEDATE"].ColumnName).Substring(ind);
-          string modif = Globals.Lang.GetMsg("FormLogHistoryInsertion") + dateNew;
+          string newValue = row.Field<string>(row.Table.Columns["THEDATE"].ColumnName).Substring(ind);
+          string modif = Globals.Lang.GetMsg("FormLogHistoryInsertion") + newValue;
           dt.Rows.Add(
             new object[] { string.Empty, null, dbFieldName, modif });
 
           dbFieldName = Globals.Lang.GetMsg("code_" + row.Table.Columns["OPERATION_CODE"].ColumnName);
           ind = row.Field<string>(row.Table.Columns["OPERATION_CODE"].ColumnName).IndexOf(">");
-          dateNew = row.Field<string>(row.Table.Columns["OPERATION_CODE"].ColumnName).Substring(ind);
-          modif = Globals.Lang.GetMsg("FormLogHistoryInsertion") + dateNew;
+          newValue = row.Field<string>(row.Table.Columns["OPERATION_CODE"].ColumnName).Substring(ind);
+          modif = Globals.Lang.GetMsg("FormLogHistoryInsertion") + newValue;
           dt.Rows.Add(
             new object[] { string.Empty, null, dbFieldName, modif });
 
@@ -78,8 +78,8 @@ namespace GarbeNex
           // An empty or null cause gives index 0 and is shown as "> 0". A '>' in first position
           // also gives 0 and shows "> 0".
           ind = string.IsNullOrEmpty(row.Field<string>(row.Table.Columns["CAUSE_OF_BAD_PIECES"].ColumnName)) ? 0 : row.Field<string>(row.Table.Columns["CAUSE_OF_BAD_PIECES"].ColumnName).IndexOf(">");
-          dateNew = ind == 0 ? "> 0" : row.Field<string>(row.Table.Columns["CAUSE_OF_BAD_PIECES"].ColumnName).Substring(ind);
-          modif = Globals.Lang.GetMsg("FormLogHistoryInsertion") + dateNew;
+          newValue = ind == 0 ? "> 0" : row.Field<string>(row.Table.Columns["CAUSE_OF_BAD_PIECES"].ColumnName).Substring(ind);
+          modif = Globals.Lang.GetMsg("FormLogHistoryInsertion") + newValue;
           dt.Rows.Add(
             new object[] { string.Empty, null, dbFieldName, modif });
         }
