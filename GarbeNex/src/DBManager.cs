@@ -1771,7 +1771,7 @@ namespace GarbeNex
         {
             get
             {
-                List<string> lis = new List<string>();
+                List<string> templateNames = new List<string>();
                 DataSet ds = null;
                 // Template calendars are recognised only by a group name ending in "Template".
                 string req = "select [GROUPE] from [MDE_CALENDAR] WHERE GROUPE LIKE '%Template' GROUP BY GROUPE order by GROUPE";
@@ -1787,12 +1787,12 @@ namespace GarbeNex
                     {
                         foreach (DataRow row in ds.Tables[0].Rows)
                         {
-                            lis.Add(row["GROUPE"].ToString());
+                            templateNames.Add(row["GROUPE"].ToString());
                         }
                     }
                     catch { }
                 }
-                return lis;
+                return templateNames;
             }
         }
         internal bool deleteCalendar(string GroupName, int serverId)
@@ -1943,7 +1943,7 @@ namespace GarbeNex
 
         internal List<DateTime> getCalendarTemplatePublicHoliDayListForYear(int year)
         {
-            List<DateTime> hds = new List<DateTime>();
+            List<DateTime> holidays = new List<DateTime>();
             DataSet ds = null;
 
             DateTime dateYearBegin = new DateTime(year, 1, 1);
@@ -1963,13 +1963,13 @@ namespace GarbeNex
                 {
                     foreach (DataRow row in ds.Tables[0].Rows)
                     {
-                        hds.Add((DateTime)row["THEDATE"]);
+                        holidays.Add((DateTime)row["THEDATE"]);
                     }
                 }
                 catch { }
             }
 
-            return hds;
+            return holidays;
         }
 
         // PANIERPLEIN
