@@ -460,8 +460,8 @@ namespace GarbeNex
         {
             base.OnKeyPress(e);
 
-            // 27 is Escape. KeyPreview lets the form see it even while a child control has focus.
-            if (e.KeyChar == 27)
+            // KeyPreview lets the form see Escape even while a child control has focus.
+            if (e.KeyChar == (char)Keys.Escape)
             {
                 // Hides rather than closes, so the same instance, its snapshot and its filter
                 // marks are reused on the next ShowDialog.

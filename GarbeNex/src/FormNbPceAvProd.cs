@@ -92,9 +92,9 @@ namespace GarbeNex
         nonNumberEntered = false;
         this.DialogResult = SaveData() ? DialogResult.OK : DialogResult.Cancel;
       }
-      else if ((e.KeyValue >= 96) && (e.KeyValue <= 105))
+      else if ((e.KeyValue >= (int)Keys.NumPad0) && (e.KeyValue <= (int)Keys.NumPad9))
         nonNumberEntered = false;
-      else if ((e.KeyValue >= 48) && (e.KeyValue <= 57))
+      else if ((e.KeyValue >= (int)Keys.D0) && (e.KeyValue <= (int)Keys.D9))
         nonNumberEntered = false;
       else if (e.KeyCode == Keys.Back)
         nonNumberEntered = false;
