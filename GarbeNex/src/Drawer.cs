@@ -160,9 +160,7 @@ namespace GarbeNex
 		public int GetHeight()
 		{
 			// The extra 30 units of scaled height leave room below the last row.
-			int height = (int)Math.Round(layoutY2 + 30 * heightRatio);
-
-			return height;
+			return (int)Math.Round(layoutY2 + 30 * heightRatio);
 		}
 
 		#region Dessins

@@ -35,9 +35,7 @@ namespace GarbeNex
                     long hours = intSeconds / 3600;
                     long minutes = intSeconds % 3600 / 60;
                     long seconds = (intSeconds % 3600) % 60;
-                    var resultConverted = string.Format("{0:00}:{1:00}:{2:00}.{3:00}", hours, minutes, seconds, holding);
-
-                    return resultConverted;
+                    return string.Format("{0:00}:{1:00}:{2:00}.{3:00}", hours, minutes, seconds, holding);
                 }
             }
             catch (Exception)
