@@ -177,7 +177,6 @@ namespace GarbeNex
             
             DataRow prevRow = null;
             DataRow curRow = null;
-            DataRow nextRow = null;
             // An empty inEquipes gives an empty list, so no duration passes the team filter.
             List<int> listEquipesInt = inEquipes.Split(",".ToCharArray(), StringSplitOptions.RemoveEmptyEntries).Select(equipeNr => int.Parse(equipeNr)).ToList();
             double duration;

@@ -97,7 +97,6 @@ namespace GarbeNex
             if (Math.Max(this.currentMachine.MainMachine.MdeRightLevel, Globals.Mdp.MdeLevel) > 0 && sender is TEMButton)
             {
                 bool machineAlarm;
-                bool displayMode;
                 int actualState;
                 string messageToPrint;
                 string labelMde;
