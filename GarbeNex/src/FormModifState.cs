@@ -315,7 +315,7 @@ namespace GarbeNex
             //durée des logs
             if (x == 0)
             {
-                DateTime dateSep = this.periodLog.DateStart.AddSeconds(System.Math.Round((double)this.lPart1.Width * this.timeSplitRatio));
+                DateTime dateSep = this.periodLog.DateStart.AddSeconds(System.Math.Round(this.lPart1.Width * this.timeSplitRatio));
                 this.lPart1.Text = ((dateSep - this.periodLog.DateStart).TotalMinutes).ToString("0.00 min");
                 this.lPart2.Text = ((this.periodLog.DateStop - dateSep).TotalMinutes).ToString("0.00 min");
             }
@@ -326,7 +326,7 @@ namespace GarbeNex
             }
             // The split offset in seconds comes from the width of part 1 and the seconds per
             // pixel. secPart1 is the value used when splitting into two logs.
-            this.secPart1 = (int)System.Math.Round((double)this.lPart1.Width * this.timeSplitRatio);
+            this.secPart1 = (int)System.Math.Round(this.lPart1.Width * this.timeSplitRatio);
             // The picker is not overwritten while the user is typing a time into it.
             if (!this.dateSepPickerChange)
             {

@@ -160,7 +160,7 @@ namespace GarbeNex
             {
                 if (Globals.PluginParams.CheckedEquipes[e])
                 {
-                    inEquipes += ((int)e - 1).ToString() + ",";
+                    inEquipes += (e - 1).ToString() + ",";
                 }
             }
             inEquipes = inEquipes.TrimEnd(',');

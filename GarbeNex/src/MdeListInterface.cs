@@ -77,17 +77,17 @@ namespace GarbeNex
             // resolve to no server, so the strip is cleared.
             if ((node.Tag is MainServeur) && listServeurs.ContainsKey(((MainServeur)node.Tag).Name))
             {
-                mdeServer = (Server)listServeurs[((MainServeur)node.Tag).Name];
+                mdeServer = listServeurs[((MainServeur)node.Tag).Name];
             }
             else if (groupeNode != null)
             {
                 if ((groupeNode.Tag is DncGroupe) && listServeurs.ContainsKey(((DncGroupe)groupeNode.Tag).Serveur.Name))
                 {
-                    mdeServer = (Server)listServeurs[((DncGroupe)groupeNode.Tag).Serveur.Name];
+                    mdeServer = listServeurs[((DncGroupe)groupeNode.Tag).Serveur.Name];
                 }
                 else if ((groupeNode.Tag is DncPotCommun) && listServeurs.ContainsKey(((DncPotCommun)groupeNode.Tag).Serveur.Name))
                 {
-                    mdeServer = (Server)listServeurs[((DncPotCommun)groupeNode.Tag).Serveur.Name];
+                    mdeServer = listServeurs[((DncPotCommun)groupeNode.Tag).Serveur.Name];
                 }
             }
 

@@ -266,7 +266,7 @@ namespace GarbeNex
                 }
 
                 // Activation des boutons TEM seulement si la machine est sélectionnée
-                flpTemButtons.Enabled = ((MainObject)currentMachine.MainMachine).MdeRightLevel > 0;
+                flpTemButtons.Enabled = currentMachine.MainMachine.MdeRightLevel > 0;
 
                 // Selectionne le bouton de l'état courant
                 SelectButton(currentMachine.State, currentMachine.Cause);
@@ -413,7 +413,7 @@ namespace GarbeNex
                 currentMachine.StateChanged += new Machine.StateChangedHandler(currentMachine_StateChanged);
 
                 // Activation des boutons TEM seulement si la machine est sélectionnée
-                flpTemButtons.Enabled = ((MainObject)currentMachine.MainMachine).MdeRightLevel > 0;
+                flpTemButtons.Enabled = currentMachine.MainMachine.MdeRightLevel > 0;
 
                 // Démarre le timer du désenclenchement des boutons
                 timerShowButtons.Stop();
@@ -566,7 +566,7 @@ namespace GarbeNex
             // A button click is accepted when either the machine's MDE right level or the global
             // MDE level is above 0. For example, machine 0 and global 2 gives Math.Max = 2, so the
             // click goes through.
-            if (Math.Max(((MainObject)currentMachine.MainMachine).MdeRightLevel, Globals.Mdp.MdeLevel) > 0)
+            if (Math.Max(currentMachine.MainMachine.MdeRightLevel, Globals.Mdp.MdeLevel) > 0)
             {
                 timerShowButtons.Stop();
                 timerShowButtons.Start();
