@@ -195,11 +195,10 @@ namespace GarbeNex
                     }
 
                 }
-                catch (Exception ex)
+                catch (Exception)
                 {
                     // Errors while reading are swallowed, so the object keeps whatever was loaded
                     // before the failure.
-                    var m = ex.Message;
                 }
             }
         }
