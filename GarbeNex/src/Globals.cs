@@ -204,7 +204,7 @@ namespace GarbeNex
         /// </summary>
         internal static bool temButton_Click(IWin32Window iWin32Windows, Server server, Machine machine, bool btnChecked, int codeT, int codeTOff, TEMButton btn, out bool isExecutable, out string titleState, out string titleCause)
         {
-            MenuCode Menu = null;
+            MenuCode menuCode = null;
             string errmsg = "";
             currentMachine = machine;
             int actualCode;
@@ -320,10 +320,10 @@ namespace GarbeNex
                         string strmotif = "";
                         string restxt = "";
 
-                        Menu = MenuCode.GetMenuCode(server, actualCode, false, out errmsg);
-                        if (Menu.Count > 0)
+                        menuCode = MenuCode.GetMenuCode(server, actualCode, false, out errmsg);
+                        if (menuCode.Count > 0)
                         {
-                            subMenu = new FormSubMenus().ShowDialog(machine.State, machine.Cause, actualCode, Menu, out strmotif);
+                            subMenu = new FormSubMenus().ShowDialog(machine.State, machine.Cause, actualCode, menuCode, out strmotif);
 
                             // The dialog result packs two levels into one number, the top level in
                             // the hundreds and the sub-entry in the last two digits. For example,
@@ -351,7 +351,7 @@ namespace GarbeNex
                         // holds: the code has no submenu, a submenu entry was chosen (subMenu >
                         // 0), or a free-text reason was typed. Cancelling the submenu leaves all
                         // of these false, so the toggle is undone instead.
-                        if (actualCode > 0 && (Menu == null || Menu.Count == 0 || subMenu > 0 || !string.IsNullOrEmpty(strmotif)))
+                        if (actualCode > 0 && (menuCode == null || menuCode.Count == 0 || subMenu > 0 || !string.IsNullOrEmpty(strmotif)))
                         {
                             // Reloads the status log so the current-code check and the article
                             // reflect the latest state. If the machine is already in this code,
