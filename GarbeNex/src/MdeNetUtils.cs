@@ -71,20 +71,20 @@ namespace GarbeNex
                     // The existing file is copied into a timestamped backup, which is then moved
                     // into MDENET_INI. Personal templates keep their full name before the
                     // timestamp, while other files get ".ini" added after it.
-                    string dllHistoricalPath;
+                    string backupPath;
                     if (isPersonalTemplate)
                     {
-                        dllHistoricalPath = string.Format(@"{0}\{1}_{2}", new FileInfo(serverDataDir + "\\Dncnet_Temp\\").DirectoryName, Path.GetFileName(trsConfigurationFilePath), fileTimestampPart);
+                        backupPath = string.Format(@"{0}\{1}_{2}", new FileInfo(serverDataDir + "\\Dncnet_Temp\\").DirectoryName, Path.GetFileName(trsConfigurationFilePath), fileTimestampPart);
                     }
                     else
                     {
-                        dllHistoricalPath = string.Format(@"{0}\{1}_{2}.ini", new FileInfo(serverDataDir + "\\Dncnet_Temp\\").DirectoryName, Path.GetFileNameWithoutExtension(trsConfigurationFilePath), fileTimestampPart);
+                        backupPath = string.Format(@"{0}\{1}_{2}.ini", new FileInfo(serverDataDir + "\\Dncnet_Temp\\").DirectoryName, Path.GetFileNameWithoutExtension(trsConfigurationFilePath), fileTimestampPart);
                     }
 
                     // File.Copy throws if a backup with the same timestamp exists, which aborts
                     // the write.
-                    File.Copy(trsConfigurationFilePath, dllHistoricalPath);
-                    FileHelper.Move(dllHistoricalPath, string.Format(@"{0}\MDENET_INI\{1}", serverBinDir, Path.GetFileName(dllHistoricalPath)));
+                    File.Copy(trsConfigurationFilePath, backupPath);
+                    FileHelper.Move(backupPath, string.Format(@"{0}\MDENET_INI\{1}", serverBinDir, Path.GetFileName(backupPath)));
                 }
 
                 // Create the trs configuration file for the current machine
