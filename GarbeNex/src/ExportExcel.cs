@@ -42,7 +42,7 @@ namespace GarbeNex
 
 			DataRowCollection rows;
 			Excel.Application xl = null;
-			Excel.Workbook worksheets;
+			Excel.Workbook workbook;
 			Excel.Worksheet woOld = null;
 			Excel.Worksheet woOverview = null;
 
@@ -57,9 +57,9 @@ namespace GarbeNex
 				xl.DisplayAlerts = false;
 				xl.ScreenUpdating = false;
 
-				worksheets = (Excel.Workbook)xl.Workbooks.Add(xlsTemplate.XlsFile);
+				workbook = (Excel.Workbook)xl.Workbooks.Add(xlsTemplate.XlsFile);
 
-				woOverview = (Excel.Worksheet)worksheets.Worksheets[xlsTemplate.OverviewWorksheetNr];
+				woOverview = (Excel.Worksheet)workbook.Worksheets[xlsTemplate.OverviewWorksheetNr];
 				woOld = woOverview;
 
 				rows = dataSet.Tables[0].Rows;
@@ -80,7 +80,7 @@ namespace GarbeNex
 
 						actRow = 3;
 						// Each new sheet is added after the previous one, keeping machine order.
-						woOld = (Excel.Worksheet)worksheets.Worksheets.Add(Type.Missing, woOld, 1, Excel.XlSheetType.xlWorksheet);
+						woOld = (Excel.Worksheet)workbook.Worksheets.Add(Type.Missing, woOld, 1, Excel.XlSheetType.xlWorksheet);
 						woOld.Name = (string)row["machine_name"];
 
 						i = 1;
