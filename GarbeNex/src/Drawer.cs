@@ -160,7 +160,7 @@ namespace GarbeNex
 		public int GetHeight()
 		{
 			// The extra 30 units of scaled height leave room below the last row.
-			return (int)Math.Round(layoutY2 + 30 * heightRatio);
+			return (int)Math.Round(layoutY2 + Globals.BOTTOMMARGIN * heightRatio);
 		}
 
 		#region Dessins
@@ -518,7 +518,7 @@ namespace GarbeNex
 			dataSeconds = 90000;
 
 			// Without lines, 14 empty rows are drawn.
-			linesToDraw = 14;
+			linesToDraw = Globals.STDRLINES;
 			if (listLogLines.Count > 0)
 			{
 				linesToDraw = listLogLines.Count;
@@ -535,21 +535,21 @@ namespace GarbeNex
 
 			if (zoomOn)
 			{
-				heightRatio = designer.Height / ((linesToDraw * deltaY) + (50) + 30);
-				widthRatio = designer.Width / 1024f;
+				heightRatio = designer.Height / ((linesToDraw * deltaY) + (Globals.TOPMARGIN) + Globals.BOTTOMMARGIN);
+				widthRatio = designer.Width / (float)Globals.STDRWIDTH;
 			}
 			else
 			{
-				heightRatio = designer.Parent.Height / 600f;
-				widthRatio = designer.Parent.Width / 1024f;
+				heightRatio = designer.Parent.Height / (float)Globals.STDRHEIGHT;
+				widthRatio = designer.Parent.Width / (float)Globals.STDRWIDTH;
 			}
 
 			deltaY = deltaY * heightRatio;
 
-			layoutX1 = 80 * widthRatio;
-			int pr = temResolutionForFewMachines ? 2 : 20;
+			layoutX1 = Globals.LEFTMARGIN * widthRatio;
+			int pr = temResolutionForFewMachines ? 2 : Globals.RIGHTMARGIN;
 			layoutX2 = designer.Width - (pr * widthRatio);
-			layoutY1 = 50 * heightRatio;
+			layoutY1 = Globals.TOPMARGIN * heightRatio;
 			layoutY2 = layoutY1 + (linesToDraw * deltaY);
 
 			dataWidth = layoutX2 - layoutX1;
