@@ -376,15 +376,15 @@ namespace GarbeNex
                                     foreach (var result in resultCodeList)
                                     {
                                         // Find code in active category list
-                                        foreach (TrsCategory findedCategory in trsConfiguration.TrsCategories)
+                                        foreach (TrsCategory trsCategory in trsConfiguration.TrsCategories)
                                         {
-                                            var findedCategoryState = findedCategory.Code;
-                                            if (findedCategoryState.Equals(checkedStateCode))
+                                            var categoryValue = trsCategory.Code;
+                                            if (categoryValue.Equals(checkedStateCode))
                                             {
-                                                findedCategoryState = findedCategory.Cause;
-                                                if (findedCategoryState.Equals(result.Value))
+                                                categoryValue = trsCategory.Cause;
+                                                if (categoryValue.Equals(result.Value))
                                                 {
-                                                    if (findedCategory.IsSubState)
+                                                    if (trsCategory.IsSubState)
                                                         codeDetailTime += GetTimeCodeCause(dataSet.Tables[0].Rows[i], result.Key);
                                                 }
                                             }
@@ -646,13 +646,13 @@ namespace GarbeNex
                                 foreach (var result in resultCodeList)
                                 {
                                     // Find code in active category list
-                                    foreach (TrsCategory findedCategory in trsConfiguration.TrsCategories)
+                                    foreach (TrsCategory trsCategory in trsConfiguration.TrsCategories)
                                     {
-                                        if (findedCategory.Code.Equals(checkedStateCode))
+                                        if (trsCategory.Code.Equals(checkedStateCode))
                                         {
-                                            if (findedCategory.Cause.Equals(result.Value))
+                                            if (trsCategory.Cause.Equals(result.Value))
                                             {
-                                                if (findedCategory.IsSubState)
+                                                if (trsCategory.IsSubState)
                                                     codeDetailTime += GetTimeCodeCause(dataSet.Tables[0].Rows[i], result.Key);
                                             }
                                         }
