@@ -132,7 +132,10 @@ namespace syreTix
             if ((client == null) && (fAdrIP != "") && (fPort != 0))
             {
                 client = new UdpClient();
-                client.Connect(fAdrIP, fPort);
+                if (!Connect(fAdrIP, fPort))
+                {
+                    return (false);
+                }
                 stringToSend = StringPrefix + aString;
                 // Encoding.Default is the machine's ANSI code page, so the bytes sent depend on
                 // the system locale.
@@ -239,6 +242,30 @@ namespace syreTix
         #endregion
 
         #region Private methods
+
+        #region Connect
+
+        /// <summary>
+        /// Connect the new client; on an unknown host or an out-of-range port, close and drop it so
+        /// later sends are not blocked.
+        /// </summary>
+        /// <returns>sucess status</returns>
+        private static bool Connect(string aIP, int aPort)
+        {
+            try
+            {
+                client.Connect(aIP, aPort);
+                return (true);
+            }
+            catch
+            {
+                client.Close();
+                client = null;
+                return (false);
+            }
+        }
+
+        #endregion
 
         #region Send_complete callback
 

@@ -226,6 +226,19 @@ namespace syreTix.Tests
         }
 
         [Fact]
+        public void SClientUdp_RefusesAnUnreachableAddress_AndStillSendsAfterwards()
+        {
+            SClientUDP.AdrIP = "no.such.host.invalid";
+            SClientUDP.Port = FreePort();
+            try
+            {
+                Assert.False(SClientUDP.SendString("lost"));
+                Assert.True(SClientUDP.SendString("sent", "127.0.0.1", SClientUDP.Port));
+            }
+            finally { SClientUDP.AdrIP = ""; SClientUDP.Port = 0; }
+        }
+
+        [Fact]
         public void ServerUdp_ReceivesADatagram_AndClientTcpReportsARefusedConnection()
         {
             int port = FreePort();
