@@ -207,7 +207,10 @@ namespace syreTix
             {
                 fSendCompleted = false;
                 client = new UdpClient();
-                client.Connect(fAdrIP, fPort);
+                if (!Connect(fAdrIP, fPort))
+                {
+                    return (false);
+                }
                 client.BeginSend(bytes, bytes.Length, Send_complete, client);
                 return (true);
             }

@@ -233,6 +233,7 @@ namespace syreTix.Tests
             try
             {
                 Assert.False(SClientUDP.SendString("lost"));
+                Assert.False(SClientUDP.SendString(new byte[] { 1 }));
                 Assert.True(SClientUDP.SendString("sent", "127.0.0.1", SClientUDP.Port));
             }
             finally { SClientUDP.AdrIP = ""; SClientUDP.Port = 0; }
