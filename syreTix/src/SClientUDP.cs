@@ -232,7 +232,10 @@ namespace syreTix
             {
                 fSendCompleted = false;
                 client = new UdpClient();
-                client.Connect(aIP, aPort);
+                if (!Connect(aIP, aPort))
+                {
+                    return (false);
+                }
                 client.BeginSend(bytes, bytes.Length, Send_complete, client);
                 return (true);
             }

@@ -234,6 +234,7 @@ namespace syreTix.Tests
             {
                 Assert.False(SClientUDP.SendString("lost"));
                 Assert.False(SClientUDP.SendString(new byte[] { 1 }));
+                Assert.False(SClientUDP.SendString(new byte[] { 1 }, "127.0.0.1", 70000));
                 Assert.True(SClientUDP.SendString("sent", "127.0.0.1", SClientUDP.Port));
             }
             finally { SClientUDP.AdrIP = ""; SClientUDP.Port = 0; }
