@@ -6,6 +6,7 @@ using System.ComponentModel;
 using System.Drawing;
 using System.Windows.Forms;
 using System.Linq;
+using syreTix;
 
 #endregion
 
@@ -127,16 +128,17 @@ namespace LorroTro
                 try
                 {
                     // An empty box or a value above Int32.MaxValue makes Parse throw. The catch
-                    // below then skips the save with no message.
+                    // below then shows the error and keeps the dialog open.
                     unitInOrder = Int32.Parse(TxtUnitInOrder.Text);
                     Globals.EntityManagerInterface.SupplierConsumableModify(ActConsumable.ConsumableID,
                     ActSupplier.SupplierID, ActSupplier.SupplierID, ActSupplierConsumable.ReferenceConsumable,
                     ActSupplierConsumable.UnitPrice.GetValueOrDefault(), unitInOrder, ActSupplierConsumable.QuantityPerUnit.GetValueOrDefault(), out query);
 
                 }
-                catch
+                catch (Exception exc)
                 {
-
+                    ExceptionDialog.Show(this, exc);
+                    DialogResult = DialogResult.None;
                 }
             }
         }
@@ -145,13 +147,14 @@ namespace LorroTro
         #region EventHandlers
 
         /// <summary>
-        /// The dialog closes whether or not ObjectAdd saved anything.
+        /// The dialog closes unless ObjectAdd failed on the quantity.
         /// </summary>
         private void BtnOk_Click(object sender, EventArgs e)
         {
             ObjectAdd();
 
-            Close();
+            if (DialogResult != DialogResult.None)
+                Close();
         }
 
         /// <summary>

@@ -526,5 +526,29 @@ namespace LorroTro.Tests
             Assert.True(Menu(list, item));
             return told;
         }
+
+        /// <summary>Consumables to order: an emptied or overlarge quantity in the order dialog is reported and the dialog stays
+        /// open; 5 then is stored.</summary>
+        [Fact]
+        public void OrderQuantityNotANumberIsReportedAndKeepsTheDialog()
+        {
+            f.Tab("TbpConsumables");
+            PlantFixture.Call(f.Find<CtlConsumableList>("CtlConsumableList1"), "MnuConsumableListToOrder_Click", null, EventArgs.Empty);
+            var orders = Application.OpenForms.OfType<FormShowConsumableOrder>().Last();
+            orders.SelectedConsumableID = 2;
+            PlantFixture.Call(orders, "MnuConsumableOrderAddOrder_Click", null, EventArgs.Empty);
+            var form = Application.OpenForms.OfType<FormConsumableAddOrderDetail>().Last();
+            foreach (string quantity in new[] { "", "99999999999", "5" })
+            {
+                string told = null;
+                form.Controls.Find("TxtUnitInOrder", true)[0].Text = quantity;
+                if (quantity != "5") PlantFixture.OnDialog(error => { told = error.Text; error.DialogResult = DialogResult.OK; });
+                ((Button)form.Controls.Find("BtnOk", true)[0]).PerformClick();
+                Assert.Equal(quantity != "5", told != null && !form.IsDisposed);
+            }
+            Assert.True(form.IsDisposed);
+            Assert.Equal(5, Int("SELECT UnitInOrders FROM Supplier_Consumable WHERE ConsumableID = 2"));
+            orders.Close();
+        }
     }
 }
