@@ -268,6 +268,19 @@ Public Class EditorTests
     End Sub
 
     <Fact>
+    Public Sub SavingAFileWithAByteOrderMarkKeepsItsEncoding()
+        For Each enc As System.Text.Encoding In {System.Text.Encoding.Unicode, System.Text.Encoding.UTF8}
+            Dim f As String = Path.Combine(tempDir(), "u.nc")
+            File.WriteAllText(f, "O1 (ΩΔ 中)" & vbCrLf & "G1 X1" & vbCrLf, enc)
+            Dim bytes() As Byte = File.ReadAllBytes(f)
+            Dim main As frmMain = openEditor(f, "-DncNetCall", "true")
+            main.mnuFileSave.PerformClick()
+            Assert.Equal(bytes, File.ReadAllBytes(f))
+            main.Dispose()
+        Next
+    End Sub
+
+    <Fact>
     Public Sub GotoLineLandsOnTheLineAsked()
         Dim main As frmMain = openEditor(sampleCopy(tempDir()), "-DncNetCall", "true")
         withDialogs(Sub(d)

@@ -30,15 +30,19 @@ Public Class RichTextBoxDnc
             Next
         End Set
     End Property
+    Private fileEncoding As System.Text.Encoding = System.Text.Encoding.Default
     ''' <summary>
-    ''' Encoding.Default, the system ANSI code page, is used for both load and save, so a file is
-    ''' written back in the code page it was read with.
+    ''' A file is read in the encoding its byte order mark names, else in Encoding.Default (the
+    ''' system ANSI code page), and is written back in the encoding it was read with.
     ''' </summary>
     Public Sub loadFile(ByVal fileName As String)
-        Me.Text = File.ReadAllText(fileName, System.Text.Encoding.Default)
+        Using reader As New StreamReader(fileName, System.Text.Encoding.Default, True)
+            Me.Text = reader.ReadToEnd()
+            fileEncoding = reader.CurrentEncoding
+        End Using
     End Sub
     Public Sub saveFile(ByVal fileName As String)
-        File.WriteAllText(fileName, Me.Text, System.Text.Encoding.Default)
+        File.WriteAllText(fileName, Me.Text, fileEncoding)
     End Sub
     Public Sub print(ByVal docName As String)
     End Sub
