@@ -390,11 +390,11 @@ namespace TmsnetPlugin {
             @" ,[DataTool20] AS DataTool20" + Environment.NewLine +
             @" FROM [TMSSettings_History]";
 
-            using (SqlConnection connection = new SqlConnection(connectionString)) {
+            using (SqlConnection connection = objSqlConnection) {
                 SqlDataAdapter adapter = new SqlDataAdapter();
                 adapter.SelectCommand = new SqlCommand(query, connection);
-                // Fill opens the connection if it is closed and closes it again afterwards. The
-                // returned DataSet stays usable after the using block disposes the connection.
+                // Fill uses the connection opened above, and the using block disposes it. The
+                // returned DataSet stays usable afterwards.
                 adapter.Fill(ds);
                 return ds;
             }

@@ -189,6 +189,23 @@ namespace TmsnetPlugin.Tests
             Assert.Contains(File.ReadAllLines(csv), l => l.EndsWith(";M02;;007;K-0001;1001;op2;chef"));
         }
 
+        /// <summary>Repeated searches on history keep no more connections to the database open than one.</summary>
+        [Fact]
+        public void RepeatedSearchesOnHistoryLeaveNoConnectionOpen()
+        {
+            Func<int> connections = () => File.ReadAllLines("/proc/net/tcp").Select(l => l.Split(new[] { ' ' }, StringSplitOptions.RemoveEmptyEntries))
+                .Count(f => f[2].EndsWith(":" + plant.SqlPort.ToString("X4")) && f[3] == "01");
+            plant.Find<Button>("btnSearch").PerformClick();
+            Form form = Application.OpenForms.Cast<Form>().Last();
+            var search = (Button)form.Controls.Find("btnSearch", true)[0];
+            search.PerformClick();
+            int open = connections();
+            for (int i = 0; i < 5; i++)
+                search.PerformClick();
+            form.Close();
+            Assert.InRange(connections(), 1, open + 1);
+        }
+
         /// <summary>User > Login (ICAMUSERS=TRUE, TmsRight 3) in the host's modal dialog lists the selected machine's failures.</summary>
         [Fact]
         public void LoginListsTheFailures()
