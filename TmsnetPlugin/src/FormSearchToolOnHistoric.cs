@@ -317,8 +317,8 @@ namespace TmsnetPlugin {
 
 
         /// <summary>
-        /// Returns every row of TMSSettings_History as the first table of the DataSet. The query
-        /// itself applies no date or article condition.
+        /// Returns the rows of TMSSettings_History requested within the date interval, with each
+        /// article part that is filled in matched by LIKE, as the first table of the DataSet.
         /// </summary>
         internal DataSet GetTools() {
             string connectionString = ((System.Data.EntityClient.EntityConnection)Globals.DbConnector.DbEntities.Connection).StoreConnection.ConnectionString;
@@ -388,11 +388,22 @@ namespace TmsnetPlugin {
             @" ,[DataTool18] AS DataTool18" + Environment.NewLine +
             @" ,[DataTool19] AS DataTool19" + Environment.NewLine +
             @" ,[DataTool20] AS DataTool20" + Environment.NewLine +
-            @" FROM [TMSSettings_History]";
+            @" FROM [TMSSettings_History]" + Environment.NewLine +
+            @" WHERE [RequestDate] >= @dateBegin AND [RequestDate] <= @dateEnd";
 
             using (SqlConnection connection = objSqlConnection) {
                 SqlDataAdapter adapter = new SqlDataAdapter();
                 adapter.SelectCommand = new SqlCommand(query, connection);
+                adapter.SelectCommand.Parameters.AddWithValue("@dateBegin", this.dtpDateBegin.Value);
+                adapter.SelectCommand.Parameters.AddWithValue("@dateEnd", this.dtpDateEnd.Value);
+                // An empty article part box adds no condition.
+                for (int i = 1; i <= 10; ++i) {
+                    string articlePart = this.gbArticlePart.Controls["tblbArticlePart" + i].Text;
+                    if (articlePart.Length > 0) {
+                        adapter.SelectCommand.CommandText += " AND [ArticlePart" + i.ToString("00") + "] LIKE @articlePart" + i;
+                        adapter.SelectCommand.Parameters.AddWithValue("@articlePart" + i, articlePart);
+                    }
+                }
                 // Fill uses the connection opened above, and the using block disposes it. The
                 // returned DataSet stays usable afterwards.
                 adapter.Fill(ds);

@@ -165,7 +165,7 @@ namespace TmsnetPlugin.Tests
             Assert.Equal(0, plant.Scalar("SELECT COUNT(*) FROM TMSLiveTool WHERE DataTool02 = @p0", "0001"));
         }
 
-        /// <summary>Search on history lists every history row and exports them as CSV.</summary>
+        /// <summary>Search on history from 2000 on lists every history row and exports them as CSV.</summary>
         [Fact]
         public void SearchOnHistoryListsAndExports()
         {
@@ -173,6 +173,7 @@ namespace TmsnetPlugin.Tests
             Assert.True(search.Visible);
             search.PerformClick();
             Form form = Application.OpenForms.Cast<Form>().Last();
+            ((DateTimePicker)form.Controls.Find("dtpDateBegin", true)[0]).Value = new DateTime(2000, 1, 1);
             ((Button)form.Controls.Find("btnSearch", true)[0]).PerformClick();
             var list = (BrightIdeasSoftware.ObjectListView)form.Controls.Find("olvProductionDate", true)[0];
             Assert.Equal(plant.Scalar("SELECT COUNT(*) FROM TMSSettings_History"), list.Items.Count);
@@ -187,6 +188,24 @@ namespace TmsnetPlugin.Tests
             form.Close();
             Assert.Equal(list.Items.Count + 1, File.ReadAllLines(csv).Length);
             Assert.Contains(File.ReadAllLines(csv), l => l.EndsWith(";M02;;007;K-0001;1001;op2;chef"));
+        }
+
+        /// <summary>Search on history lists the rows requested within the date interval that match the article part filled in.</summary>
+        [Fact]
+        public void SearchOnHistoryKeepsToTheDatesAndTheArticle()
+        {
+            plant.Scalar("UPDATE TMSSettings_History SET ArticlePart01 = @p0 WHERE MachineName = 'M02' AND ToolNr = '012'", "ART-1");
+            plant.Find<Button>("btnSearch").PerformClick();
+            Form form = Application.OpenForms.Cast<Form>().Last();
+            var search = (Button)form.Controls.Find("btnSearch", true)[0];
+            var list = (BrightIdeasSoftware.ObjectListView)form.Controls.Find("olvProductionDate", true)[0];
+            search.PerformClick();
+            Assert.Equal(plant.Scalar("SELECT COUNT(*) FROM TMSSettings_History WHERE RequestDate >= @p0", DateTime.Today.AddMonths(-1)), list.Items.Count);
+            form.Controls.Find("tblbArticlePart1", true)[0].Text = "ART-1";
+            search.PerformClick();
+            string[] article = list.Items.Cast<ListViewItem>().Select(i => i.SubItems[2].Text).ToArray();
+            form.Close();
+            Assert.Equal(new[] { "ART-1" }, article);
         }
 
         /// <summary>Repeated searches on history keep no more connections to the database open than one.</summary>
