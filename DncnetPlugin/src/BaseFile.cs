@@ -89,8 +89,24 @@ namespace DncnetPlugin {
 				if (fIsZipCompressed) {
 					bool firstLine = true;
 					StringBuilder zipText = new StringBuilder();
-					// Gzip data is also detected as compressed here, but it is opened with the zip
-					// reader.
+					// Gzip data holds a single entry, opened with the gzip reader: its name comes from the
+					// gzip header, its date from the header's time (seconds since 1970 UTC), its size from
+					// reading it through.
+					using (FileStream fs = new FileStream(fFilePath, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)) {
+						byte[] leadBytes = new byte[8];
+						fs.Read(leadBytes, 0, 8);
+						fs.Seek(0, SeekOrigin.Begin);
+						if (this.IsGZipCompressedData(leadBytes)) {
+							using (Ionic.Zlib.GZipStream gzip = new Ionic.Zlib.GZipStream(fs, Ionic.Zlib.CompressionMode.Decompress)) {
+								gzip.CopyTo(Stream.Null);
+								zipText.Append(string.Format("{0}: {1}{2}", Globals.Lang.GetMsg("Zipfile"), Path.GetFileName(fFilePath), Environment.NewLine));
+								zipText.Append(string.Format("\n{1,-22} {2,8}  {0}{3}", Globals.Lang.GetMsg("Filename"), Globals.Lang.GetMsg("Modified"), Globals.Lang.GetMsg("Size"), Environment.NewLine));
+								zipText.Append(string.Format("{0}{1}", new string('-', 60), Environment.NewLine));
+								zipText.Append(string.Format("{1,-22} {2,8}  {0}{3}", gzip.FileName, new DateTime(1970, 1, 1, 0, 0, 0, DateTimeKind.Utc).AddSeconds(BitConverter.ToUInt32(leadBytes, 4)).ToLocalTime().ToString("yyyy-MM-dd HH:mm:ss"), gzip.TotalOut, Environment.NewLine));
+							}
+							return zipText.ToString();
+						}
+					}
 					using (ZipFile zip = ZipFile.Read(fFilePath)) {
 						zipText.Append(string.Format("{0}: {1}{2}", Globals.Lang.GetMsg("Zipfile"), Path.GetFileName(zip.Name), Environment.NewLine));
 						// On total les fichiers...

@@ -353,6 +353,19 @@ namespace DncnetPlugin.Tests
             Assert.Contains("M01-PART5", Listed());
         }
     
+        /// <summary>A gzip-compressed program is shown as the listing of its entry: the name, date and size its header and data hold.</summary>
+        [Fact]
+        public void AGzipProgramIsShownAsTheListingOfItsEntry()
+        {
+            var time = new System.DateTime(2025, 12, 1, 10, 15, 0, System.DateTimeKind.Utc);
+            using (var file = File.Create(f.Path2("M01", "M01-GZ.dnc")))
+            using (var gz = new Ionic.Zlib.GZipStream(file, Ionic.Zlib.CompressionMode.Compress) { FileName = "PART.ISO", LastModified = time })
+                gz.Write(System.Text.Encoding.ASCII.GetBytes("%\r\nG0X1\r\n%\r\n"), 0, 12);
+            f.Pm.MainEventOccurs(syreTix.VIcamNetPlugin.REFRESH_F5);
+            Select("M01-GZ");
+            Assert.Matches(time.ToLocalTime().ToString("yyyy-MM-dd HH:mm:ss") + @"\s+12  PART\.ISO", f.Find<RichTextBox>("rtbFile").Text);
+        }
+
         /// <summary>Duplicate takes the note, images and documents along under the new name.</summary>
         [Fact]
         public void DuplicateCopiesTheProgramWithItsNoteImagesAndDocuments()
