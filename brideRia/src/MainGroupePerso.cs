@@ -87,23 +87,18 @@ namespace brideRia
         {
             get
             {
-                // On the first read the list is returned empty without being filled from
-                // MachineList; only later reads rebuild it.
                 if (fMachines == null)
                 {
                     fMachines = new ListMachines();
                 }
-                else
+                // Each read clears and refills the same instance, so any list a caller kept from
+                // an earlier read changes under it.
+                fMachines.Clear();
+                foreach (MainMachine aMachine in MachineList)
                 {
-                    // Each read after the first clears and refills the same instance, so any list
-                    // a caller kept from an earlier read changes under it.
-                    fMachines.Clear();
-                    foreach (MainMachine aMachine in MachineList)
-                    {
-                        // Keyed by MachineID, so two entries in MachineList with the same ID would
-                        // collide in Add.
-                        fMachines.Add(aMachine.MachineID, aMachine);
-                    }
+                    // Keyed by MachineID, so two entries in MachineList with the same ID would
+                    // collide in Add.
+                    fMachines.Add(aMachine.MachineID, aMachine);
                 }
                 return fMachines;
             }

@@ -292,6 +292,13 @@ namespace brideRia.Tests
             Assert.Equal(1, Convert.ToInt32(plant.Scalar("SELECT IDGroupePerso FROM T_Machine WHERE Name = 'M01'")));
         }
 
+        /// <summary>A personal group's node, read as a pool of machines as the plugins read it, holds its machines from the first read.</summary>
+        [Fact]
+        public void PersonalGroupPoolHoldsItsMachines()
+        {
+            Assert.Contains("M02", ((IPoolMachines)Node("tvPerso", "M02").Parent.Tag).Machines.Values.Select(m => m.Name));
+        }
+
         /// <summary>
         /// A file dropped on the DNCNet label with a NET1 machine selected lands in its NET folder.
         /// </summary>
