@@ -1395,7 +1395,7 @@ namespace brideRia
 			// Rebuilds the shared list from the settings file and discards any layout loaded
 			// earlier.
 			ReadFromDncnetIni();
-			AvailableMachines();
+			LoadAvailableMachines();
 		}
 
 		private void AvailableMachines()
