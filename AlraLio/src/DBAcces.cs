@@ -329,30 +329,30 @@ namespace AlraLio
             switch (GetTypeOfDBObj(obj))
             {
                 case DBType.entreprise:
-                    T_Entreprise entr = obj as T_Entreprise;
+                    int entrepriseID = (obj as MainEntreprise).EntrepriseID;
                     listeNotes = Globals.DbConnector.DbEntities.T_Note.Include("T_Entreprise").Where(note => note.T_Entreprise != null).ToList();
-                    listeNotes = listeNotes.Where(note => note.T_Entreprise.ID == entr.ID).ToList();
+                    listeNotes = listeNotes.Where(note => note.T_Entreprise.ID == entrepriseID).ToList();
                     break;
                 case DBType.serveur:
-                    T_Serveur srv = obj as T_Serveur;
+                    int serveurID = (obj as MainServeur).ServeurID;
                     listeNotes = Globals.DbConnector.DbEntities.T_Note.Include("T_Serveur").Where(note => note.T_Serveur != null).ToList();
-                    listeNotes = listeNotes.Where(note => note.T_Serveur.ID == srv.ID).ToList();
+                    listeNotes = listeNotes.Where(note => note.T_Serveur.ID == serveurID).ToList();
                     break;
                 case DBType.atelier:
-                    T_Atelier atl = obj as T_Atelier;
+                    int atelierID = (obj as MainAtelier).AtelierID;
                     listeNotes = Globals.DbConnector.DbEntities.T_Note.Include("T_Atelier").Where(note => note.T_Atelier != null).ToList();
-                    listeNotes = listeNotes.Where(note => note.T_Atelier.ID == atl.ID).ToList();
+                    listeNotes = listeNotes.Where(note => note.T_Atelier.ID == atelierID).ToList();
                     break;
                 case DBType.groupePerso:
-                    T_GroupePerso gpP = obj as T_GroupePerso;
+                    int grpPersoID = (obj as MainGroupePerso).GroupePersoID;
                     listeNotes = Globals.DbConnector.DbEntities.T_Note.Include("T_GroupePerso").Where(note => note.T_GroupePerso != null).ToList();
-                    listeNotes = listeNotes.Where(note => note.T_GroupePerso.ID == gpP.ID).ToList();
+                    listeNotes = listeNotes.Where(note => note.T_GroupePerso.ID == grpPersoID).ToList();
 
                     break;
                 case DBType.machine:
-                    T_Machine mch = obj as T_Machine;
+                    int machineID = (obj as MainMachine).MachineID;
                     listeNotes = Globals.DbConnector.DbEntities.T_Note.Include("T_Machine").Where(note => note.T_Machine != null).ToList();
-                    listeNotes = listeNotes.Where(note => note.T_Machine.ID == mch.ID).ToList();
+                    listeNotes = listeNotes.Where(note => note.T_Machine.ID == machineID).ToList();
 
                     break;
 

@@ -403,5 +403,16 @@ namespace AlraLio.Tests
             Assert.Equal("*.pdf", plant.Scalar("SELECT Filter FROM DocumentType WHERE DocumentTypeName = 'Plan'"));
             Assert.Equal(1, Convert.ToInt32(plant.Scalar("SELECT COUNT(*) FROM DocumentType WHERE DocumentTypeName = 'Texte'")));
         }
+
+        /// <summary>
+        /// The notes of a plant object: machine M01 lists its own notes, the server (no notes of its own) none.
+        /// </summary>
+        [Fact]
+        public void NotesOfAPlantObjectAreListed()
+        {
+            Assert.Contains(DBAcces.GetListeNotesObj(plant.Machine("M01")), n => n.Titre == "Graissage M01");
+            Assert.DoesNotContain(DBAcces.GetListeNotesObj(plant.Machine("M01")), n => n.Titre == "Ancienne note M02");
+            Assert.Empty(DBAcces.GetListeNotesObj(plant.Server));
+        }
     }
 }
