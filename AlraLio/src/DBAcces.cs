@@ -385,7 +385,7 @@ namespace AlraLio
         /// <returns>Liste des notes qui n'ont pas de destinataire</returns>
         public static List<T_Note> GetListeNotesSansDestinataire()
         {
-            return Globals.DbConnector.DbEntities.T_Note.Include("Note_Destinataire").Where(note => note.Note_Destinataire == null).ToList();
+            return Globals.DbConnector.DbEntities.T_Note.Include("Note_Destinataire").Where(note => !note.Note_Destinataire.Any()).ToList();
         }
 
         /// <summary>

@@ -414,5 +414,17 @@ namespace AlraLio.Tests
             Assert.DoesNotContain(DBAcces.GetListeNotesObj(plant.Machine("M01")), n => n.Titre == "Ancienne note M02");
             Assert.Empty(DBAcces.GetListeNotesObj(plant.Server));
         }
+
+        /// <summary>
+        /// The notes without recipients (those a purge with "sans destinataire" removes): "Journal M01" is one,
+        /// "Graissage M01" (for bob) is not.
+        /// </summary>
+        [Fact]
+        public void NotesWithoutRecipientsAreFound()
+        {
+            var titles = DBAcces.GetListeNotesSansDestinataire().Select(n => n.Titre).ToList();
+            Assert.Contains("Journal M01", titles);
+            Assert.DoesNotContain("Graissage M01", titles);
+        }
     }
 }
