@@ -571,6 +571,7 @@ namespace AlraLio
                 _notes.AddRange(GetListeNotesSansCreateur());
             }
 
+            _notes = _notes.Distinct().ToList();    // Une note peut figurer dans plusieurs de ces listes
             nbrNotesSuppr = 0;
 
             while (nbrNotesSuppr < _notes.Count & retVal == true)

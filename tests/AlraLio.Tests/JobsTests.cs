@@ -426,5 +426,35 @@ namespace AlraLio.Tests
             Assert.Contains("Journal M01", titles);
             Assert.DoesNotContain("Graissage M01", titles);
         }
+
+        /// <summary>
+        /// Purge > global with "sans destinataire" (the other notes given a recipient for the while): a 2019 note
+        /// with no recipient, both old and without recipient, and a 2026 one with none go, and no error is shown.
+        /// </summary>
+        [Fact]
+        public void PurgeWithoutRecipientsRemovesEachNoteOnce()
+        {
+            foreach (string date in new[] { "2019-01-01", "2026-01-08" })
+                plant.Scalar("INSERT INTO T_Note (Titre, Note, DateCreation, TypeAlarme, NivImportance, TypeEnvoi, IsSend, IsAll, IDType, IDCreateur, IDMachine) VALUES (@p0, N'', @p1, 0, 1, 0, 0, 1, 5, 2, 2)", "Purge " + date, date);
+            plant.Scalar("INSERT INTO Note_Destinataire (IDNote, IDDestinataire, Team, Comment) SELECT ID, 1, N'', N'Purge' FROM T_Note WHERE Titre NOT LIKE 'Purge %' AND ID NOT IN (SELECT IDNote FROM Note_Destinataire)");
+            var boxes = new List<string>();
+            Action<Form> close = null;
+            close = box =>
+            {
+                boxes.Add(box.Text);
+                if (box.Text == "Error") PlantFixture.OnDialog(close);
+                else plant.Scalar("DELETE FROM Note_Destinataire WHERE Comment = N'Purge'");
+                box.Close();
+            };
+            PlantFixture.OnDialog(purge =>
+            {
+                ((CheckBox)purge.Controls.Find("cbSansDest", true)[0]).Checked = true;
+                PlantFixture.OnDialog(close);
+                PlantFixture.Call(purge, "BtnPurge_Click", purge, EventArgs.Empty);
+            });
+            PlantFixture.Call(plant.Plugin.Instance.MainUserControl, "MiPurgeGlobale_Click", plant.Plugin.Instance.MainUserControl, EventArgs.Empty);
+            Assert.DoesNotContain("Error", boxes);
+            Assert.Equal(0, Convert.ToInt32(plant.Scalar("SELECT COUNT(*) FROM T_Note WHERE Titre LIKE 'Purge %'")));
+        }
     }
 }
