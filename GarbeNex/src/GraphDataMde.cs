@@ -616,7 +616,7 @@ namespace GarbeNex
                     double tcgNightDuration = Convert.ToDouble(dataSet.Tables[0].Rows[i]["NIGHTTCGDURATION"]);
 
                     // Calculate TN, TF & TNQ.
-                    this.GetBaseStateTimes(t1, t51, trsConfiguration, trsConfiguration.BonusNightProd, tcmDuration, tcgDuration, tcmNightDuration, tcgNightDuration, badPce, goodPce, out tn, out tnq, out tf);
+                    this.GetBaseStateTimes(t1, t51, trsConfiguration, trsConfiguration.BonusNightProd || trsConfiguration.NightTrs, tcmDuration, tcgDuration, tcmNightDuration, tcgNightDuration, badPce, goodPce, out tn, out tnq, out tf);
                     // Add calc values
                     this.tnTimeWeekDict[selWeek] += tn;
                     this.tnqTimeWeekDict[selWeek] += tnq;
