@@ -364,11 +364,15 @@ namespace GarbeNex
                             // The icon index is actualCode - 1, so code 1 maps to entry 0.
                             // actualCode is known to be above 0 here, so index 0 is the lowest
                             // index used.
-                            tcpAskForStateChange(machine.Name, actualCode.ToString(), machine.StatusLog[3], restxt, actUser, motif, machine.Server.SrvParams.GetColorMde(actualCode), machine.Server.SrvParams.IcoImgButtonTem[actualCode - 1]);
-
-                            if (btnChecked) btn.Check();
-                            titleState = string.Format("{0} {1}", actualCode, machine.Server.SrvParams.GetCodeMde(actualCode));
-                            titleCause = restxt;
+                            // A change not sent (server unreachable, confirmation cancelled) leaves the button
+                            // as the machine's state shows it.
+                            if (tcpAskForStateChange(machine.Name, actualCode.ToString(), machine.StatusLog[3], restxt, actUser, motif, machine.Server.SrvParams.GetColorMde(actualCode), machine.Server.SrvParams.IcoImgButtonTem[actualCode - 1]))
+                            {
+                                if (btnChecked) btn.Check();
+                                titleState = string.Format("{0} {1}", actualCode, machine.Server.SrvParams.GetCodeMde(actualCode));
+                                titleCause = restxt;
+                            }
+                            else btnChecked = machine.StatusLog[1].Equals(codeT.ToString());
 
                         }
                         else btnChecked = !btnChecked;
@@ -378,7 +382,7 @@ namespace GarbeNex
             return btnChecked;
         }
 
-        private static void tcpAskForStateChange(string machine, string codeT, string article, string stateDetail,
+        private static bool tcpAskForStateChange(string machine, string codeT, string article, string stateDetail,
                                           string actUser, string title, Color colorState, Image imageState)
         {
             if (machine == null) machine = "";
@@ -416,10 +420,10 @@ namespace GarbeNex
                 }
                 tcpStateMessage += ")";
             }
-            if (!string.IsNullOrEmpty(tcpStateMessage)) sendStateChangeWithMoreInfo(codeT, stateDetailIndex, actUser, title, colorState, imageState, tcpStateMessage);
+            return !string.IsNullOrEmpty(tcpStateMessage) && sendStateChangeWithMoreInfo(codeT, stateDetailIndex, actUser, title, colorState, imageState, tcpStateMessage);
         }
 
-        private static void sendStateChangeWithMoreInfo(string codeT, string stateDetailIndex, string actUser, string title, Color colorState, Image imageState, string tcpStateMessage)
+        private static bool sendStateChangeWithMoreInfo(string codeT, string stateDetailIndex, string actUser, string title, Color colorState, Image imageState, string tcpStateMessage)
         {
             bool found = false;
             string fullFilePath = CurrentServer.BinDir + @"\MDENET_INI\StateChangeMoreInfo.ini";
@@ -454,16 +458,16 @@ namespace GarbeNex
                     if (reader != null) reader.Close();
                 }
 
-                if (found) showStateChangeMoreInfoGui(codeT, actUser, colorState, line.Substring(searchedContent.Length), imageState, title, tcpStateMessage);
+                if (found) return showStateChangeMoreInfoGui(codeT, actUser, colorState, line.Substring(searchedContent.Length), imageState, title, tcpStateMessage);
             }
 
             // When there is no matching ini line, the message is sent directly with no
             // confirmation. When a line matches, the message is sent only if the operator confirms
             // with OK.
-            if (!found) sendTcpStateChangeMessage(tcpStateMessage);
+            return sendTcpStateChangeMessage(tcpStateMessage);
         }
 
-        internal static void showStateChangeMoreInfoGui(string codeT, string actUser, Color colorState, string stateChangeMoreInfoLine, Image stateImage, string title, string tcpStateMessage)
+        internal static bool showStateChangeMoreInfoGui(string codeT, string actUser, Color colorState, string stateChangeMoreInfoLine, Image stateImage, string title, string tcpStateMessage)
         {
             using (FormTEMConfirm gConfirm = new FormTEMConfirm())
             {
@@ -483,9 +487,10 @@ namespace GarbeNex
                         sendTcpStateChangeMessage("°" + currentMachine.Name + "-CHANGECURRENTRESERVE1-ON-" + currentMachine.StatusLog[3] + "\t" + gConfirm.UserName + ")");
                         System.Threading.Thread.Sleep(200);
                     }
-                    sendTcpStateChangeMessage(tcpStateMessage);
+                    return sendTcpStateChangeMessage(tcpStateMessage);
                 }
             }
+            return false;
         }
 
         private static bool sendTcpStateChangeMessage(string tcpMsg)
@@ -500,6 +505,7 @@ namespace GarbeNex
             }
             else
             {
+                MessageBox.Show(errMsg, Lang.GetMsg("msg_33"), MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
                 return false;
             }
         }

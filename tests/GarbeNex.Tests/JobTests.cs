@@ -182,6 +182,28 @@ namespace GarbeNex.Tests
         }
 
         /// <summary>
+        /// A TEM button (code 7) whose change cannot reach the plant server (nothing listens on its MDE port): the error is
+        /// shown, and the button and the titles stay as for a change not made.
+        /// </summary>
+        [Fact]
+        public void TemButtonChangeNotSentIsShown()
+        {
+            Server server = new Server(host.Serveur);
+            var listener = new System.Net.Sockets.TcpListener(System.Net.IPAddress.Loopback, 0);
+            listener.Start();
+            server.SrvParams.GetType().GetField("fPort", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).SetValue(server.SrvParams, ((System.Net.IPEndPoint)listener.LocalEndpoint).Port - 60);
+            listener.Stop();
+            Machine m01 = new Machine(host.Entreprise.MachineList.First(m => m.Name == "M01")) { Server = server };
+            m01.GetStatusLog();
+            string error = null;
+            PlantFixtureBase.OnDialog(f => { error = f.Text; f.Close(); });
+            bool executable; string state, cause;
+            Assert.False(Globals.temButton_Click(null, server, m01, true, 7, 0, new TEMButton(7, 0, System.Drawing.Color.Red), out executable, out state, out cause));
+            Assert.Equal("", state);
+            Assert.Equal("Changement d'état", error);
+        }
+
+        /// <summary>
         /// A state whose change StateChangeMoreInfo.ini (server's MDENET_INI) asks more about: FormTEMConfirm offers
         /// the users of users.txt, and Cancel sends nothing.
         /// </summary>
