@@ -135,9 +135,9 @@ namespace GarbeNex
             var text = string.Empty;
             // Only the rows that pass the list's current filter are exported.
             text = new OLVExporter(this.olvProductionDate, this.olvProductionDate.FilteredObjects).ExportTo(OLVExporter.ExportFormat.CSV);
-            // Every comma in the exported text becomes a semicolon, giving a semicolon-separated
-            // file.
-            text = text.Replace(",", ";");
+            // Every comma between fields becomes a semicolon, giving a semicolon-separated file;
+            // commas inside the quoted fields are data and stay.
+            text = System.Text.RegularExpressions.Regex.Replace(text, "(\"[^\"]*\")|,", m => m.Groups[1].Success ? m.Value : ";");
 
             var saveFileDialog = new SaveFileDialog();
             saveFileDialog.FileName = "TCM_Export.csv";

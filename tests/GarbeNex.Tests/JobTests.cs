@@ -312,26 +312,33 @@ namespace GarbeNex.Tests
 
         /// <summary>
         /// Search production by article: a row per day and machine with the sum of its good pieces
-        /// (SUM of an int column), and the graph and CSV buttons then enabled.
+        /// (SUM of an int column), and the graph and CSV buttons then enabled; the CSV saves the rows
+        /// separated by semicolons, an article holding a comma staying one quoted field.
         /// </summary>
         [Fact]
         public void SearchByArticleSumsThePieces()
         {
             DateTime day = new DateTime(2026, 3, 11);
             host.Log(new object[] { day.AddHours(7), "T01", 1, 0, 0 }, new object[] { day.AddHours(8), "T01", 4, 0, 30 }, new object[] { day.AddHours(9), "T01", 3, 0, 12 });
+            host.Mde.SqlNonQuery("UPDATE [MDE_LOG_2026] SET [ARTICLE] = 'A,1' WHERE [THEDATE] >= @d AND [THEDATE] < @e", new[] { "@d", "@e" }, new[] { System.Data.DbType.DateTime, System.Data.DbType.DateTime }, new object[] { day, day.AddDays(1) });
+            string csv = Path.Combine(host.Root, "TCM_Export.csv");
             using (FormSearchLogsOnArticle form = new FormSearchLogsOnArticle((Server)host.Server))
             {
                 form.Show();
                 ((DateTimePicker)form.Controls.Find("dtpDateBegin", true).Single()).Value = day;
                 ((DateTimePicker)form.Controls.Find("dtpDateEnd", true).Single()).Value = day.AddDays(1);
-                form.Controls.Find("tblbArticlePart1", true).Single().Text = "A1";
+                form.Controls.Find("tblbArticlePart1", true).Single().Text = "A,1";
                 ((CheckBox)form.Controls.Find("checkBoxTCMmin", true).Single()).Checked = false;
                 ((Button)form.Controls.Find("btnSearch", true).Single()).PerformClick();
                 var list = (BrightIdeasSoftware.ObjectListView)form.Controls.Find("olvProductionDate", true).Single();
                 object day1 = list.Objects.Cast<object>().Single();
                 Assert.Equal(42L, day1.GetType().GetProperty("NbrPieces").GetValue(day1));
                 Assert.True(form.Controls.Find("btnShowGraph", true).Single().Enabled);
+                // Mono's save dialog: the file name box, then Save.
+                PlantFixtureBase.OnDialog(f => { All(f).OfType<ComboBox>().Single(c => c.Text == "TCM_Export.csv").Text = csv; ((Button)All(f).Single(c => c.Text == "Save")).PerformClick(); });
+                ((Button)form.Controls.Find("btnExcelReport", true).Single()).PerformClick();
             }
+            Assert.Contains(";\"A,1\";", File.ReadAllLines(csv)[1]);
         }
 
         /// <summary>
@@ -452,6 +459,9 @@ namespace GarbeNex.Tests
         {
             typeof(Control).GetMethod("OnClick", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).Invoke(parent.Controls.Find(button, true).Single(), new object[] { EventArgs.Empty });
         }
+
+        /// <summary>The controls inside the control, at every depth.</summary>
+        static System.Collections.Generic.IEnumerable<Control> All(Control c) { return c.Controls.Cast<Control>().SelectMany(x => new[] { x }.Concat(All(x))); }
 
         static T Find<T>(Control parent) where T : Control
         {
