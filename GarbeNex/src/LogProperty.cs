@@ -20,7 +20,7 @@ namespace GarbeNex
 
         /// <summary>
         /// Parses into the type the current Obj already holds, so Obj must not be null and types
-        /// other than the four shown are left unchanged.
+        /// other than the five shown are left unchanged.
         /// </summary>
         public void ParseNSetValue(string value)
         {
@@ -45,6 +45,11 @@ namespace GarbeNex
             else if (t == typeof(long))
             {
                 this.Obj = long.Parse(value);
+            }
+            else if (t == typeof(double))
+            {
+                // The cycle time box shows "seconds (hh:mm:ss)"; the seconds are read.
+                this.Obj = double.Parse(value.Split('(')[0]);
             }
             else if (t == typeof(DateTime))
             {

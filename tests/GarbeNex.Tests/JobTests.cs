@@ -73,6 +73,29 @@ namespace GarbeNex.Tests
         }
 
         /// <summary>
+        /// A scrap point's details (FormDetails) with its cycle time edited: Modify saves the new cycle time to MDE_LOG.
+        /// </summary>
+        [Fact]
+        public void PointDetailsSaveTheEditedCycleTime()
+        {
+            DateTime day = new DateTime(2026, 3, 13);
+            host.Log(new object[] { day.AddHours(6), "M01", 1, 0, 0 }, new object[] { day.AddHours(7), "M01", 2, 1, 0 });
+            // A view of Server1 of its own knowing M01, as the timeline's is.
+            Server server = new Server(host.Serveur);
+            Machine m01 = new Machine(host.Entreprise.MachineList.First(m => m.Name == "M01"));
+            server.AddMachine(m01);
+            PointLog point = new DbData(new[] { m01 }, day, day.AddHours(12), server).ListPointLogs.First(p => p.Code == 2);
+            using (FormDetails form = new FormDetails(new MdeDesigner { Serveur = server }))
+            {
+                form.ShowDialog(point);
+                form.Controls.Find("time_of_cycle_seconds", true).OfType<TextBox>().Single().Text = 2.5 + " (00:00:02)";
+                PlantFixtureBase.OnDialog(f => f.Close());
+                PlantFixtureBase.Call(form, "btnModif_Click", null, EventArgs.Empty);
+            }
+            Assert.Equal(2.5, Convert.ToDouble(host.Mde.SqlSelect("SELECT [TIME_OF_CYCLE_SECONDS] FROM [MDE_LOG_2026] WHERE [NR] = " + point.Nr).Tables[0].Rows[0][0]));
+        }
+
+        /// <summary>
         /// Selecting the workshop in the plant tree shows its plan with its MDE machines in the state the
         /// plant server wrote in &lt;machine&gt;-Status.log (M01 broken down with cause 102, T01 producing).
         /// </summary>
