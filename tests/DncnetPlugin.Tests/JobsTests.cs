@@ -196,6 +196,7 @@ namespace DncnetPlugin.Tests
                 dialog.Close();
             });
             Assert.True(WaitFor(() => File.Exists(program)), "recovered into Dncnet_I and filed back by the server stand-in");
+            Assert.True(WaitFor(() => Listed().Contains("M01-PART3")), "listed again once the server tells of it");
         }
 
         /// <summary>
