@@ -77,10 +77,10 @@ namespace syreTix
 
 		public bool WriteLog(string aFileName, string aString, bool WithDate)
 		{
-			// Trimming happens before the write, so the file may exceed the maximum by one entry.
-			ReduceFile(aFileName);
 			try
 			{
+				// Trimming happens before the write, so the file may exceed the maximum by one entry.
+				ReduceFile(aFileName);
 				string lString;
 				if (WithDate)
 				{
@@ -102,9 +102,9 @@ namespace syreTix
 
 		public bool WriteLog(string aString, bool WithDate)
 		{
-			ReduceFile(fDefaultFilePath);
 			try
 			{
+				ReduceFile(fDefaultFilePath);
 				string lString;
 				string dirName = Path.GetDirectoryName(fDefaultFilePath);
 				// Only the default-path overload creates the missing folder; the other one fails

@@ -95,6 +95,21 @@ namespace syreTix.Tests
             Assert.Equal(Path.Combine(dir, "P2_a.jpg"), data.Path);
             Assert.Equal(8, data.Size);
         }
+
+        [Fact]
+        public void LogSystem_WriteLog_ReturnsFalseWhileAFullLogIsLocked_AndTrimsItAfterwards()
+        {
+            string path = Path.Combine(dir, "app.log");
+            File.WriteAllText(path, new string('x', 3 * 1024));
+            LogSystem log = new LogSystem(path, 1, 2);
+            using (new FileStream(path, FileMode.Open, FileAccess.ReadWrite, FileShare.None))
+            {
+                Assert.False(log.WriteLog(path, "held", false));
+                Assert.False(log.WriteLog("held", false));
+            }
+            Assert.True(log.WriteLog("free", false));
+            Assert.True(new FileInfo(path).Length < 2 * 1024);
+        }
     }
 
     public class SocketTests
