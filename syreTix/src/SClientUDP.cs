@@ -277,36 +277,36 @@ namespace syreTix
 
         private static void Send_complete(IAsyncResult ar)
         {
+            // The client of this send; the field may already hold a newer one if this send was dropped.
+            UdpClient sender = (UdpClient)ar.AsyncState;
             try
             {
                 // Any exception from ending or closing the send is reported through SockError
                 // instead of escaping the callback thread.
-                client.EndSend(ar);
-                client.Close();
+                sender.EndSend(ar);
+                sender.Close();
                 fSendCompleted = true;
 
                 if (DataSent != null)
                 {
                     // The client is already closed at this point, so handlers receive a closed
                     // client and its closed socket.
-                    DataSent(client, new EventArgsDataSent("", client.Client));
+                    DataSent(sender, new EventArgsDataSent("", sender.Client));
                 }
             }
             catch (Exception e)
             {
                 if (SockError != null)
                 {
-                    // The client passed here may already be null if the send failed before the
-                    // finally block of an earlier callback ran.
-                    SockError(client, new EventArgsSockError("Error on SClientUDP.Send_complete : "
+                    SockError(sender, new EventArgsSockError("Error on SClientUDP.Send_complete : "
                         + e.Message));
                 }
             }
             finally
             {
                 // Clearing the client here, on success or failure, is what lets the next send
-                // start.
-                if (client != null)
+                // start; a dropped send leaves the newer client alone.
+                if (client == sender)
                 {
                     client.Close();
                     client = null;

@@ -256,6 +256,57 @@ namespace syreTix.Tests
         }
 
         [Fact]
+        public void SClientUdp_ADroppedSendLeavesTheNextSendAlone()
+        {
+            using (UdpClient listener = new UdpClient(new IPEndPoint(IPAddress.Loopback, 0)))
+            {
+                int port = ((IPEndPoint)listener.Client.LocalEndPoint).Port;
+                CountdownEvent callbacks = new CountdownEvent(2);
+                bool sent = false;
+                DataSentHandler onSent = (s, e) => { sent = true; callbacks.Signal(); };
+                SockErrorHandler onError = (s, e) => callbacks.Signal();
+                SClientUDP.DataSent += onSent;
+                SClientUDP.SockError += onError;
+                // Sends and their callbacks run on pool workers. With every worker held but one, they run one
+                // at a time in queue order, so the callback of the dropped A comes after C starts, before C's send.
+                ThreadPool.GetMaxThreads(out int maxWorkers, out int maxIo);
+                ThreadPool.GetMinThreads(out int minWorkers, out int minIo);
+                ManualResetEvent release = new ManualResetEvent(false), go = new ManualResetEvent(false);
+                SemaphoreSlim started = new SemaphoreSlim(0);
+                bool full = false;
+                ThreadPool.SetMaxThreads(minWorkers, maxIo);
+                try
+                {
+                    ManualResetEvent hold = go;
+                    do
+                    {
+                        ManualResetEvent wait = hold;
+                        ThreadPool.QueueUserWorkItem(_ => { started.Release(); if (!full) wait.WaitOne(); });
+                        hold = release;
+                    }
+                    while (started.Wait(500));
+                    full = true;
+                    Assert.True(SClientUDP.SendString("A", "127.0.0.1", port));
+                    Assert.False(SClientUDP.SendString("B", "127.0.0.1", port));
+                    ThreadPool.QueueUserWorkItem(_ => SClientUDP.SendString("C", "127.0.0.1", port));
+                    go.Set();
+                    Assert.True(callbacks.Wait(5000));
+                }
+                finally
+                {
+                    release.Set();
+                    ThreadPool.SetMaxThreads(maxWorkers, maxIo);
+                    SClientUDP.DataSent -= onSent;
+                    SClientUDP.SockError -= onError;
+                }
+                listener.Client.ReceiveTimeout = 5000;
+                IPEndPoint from = null;
+                Assert.Equal("C", Encoding.Default.GetString(listener.Receive(ref from)));
+                Assert.True(sent);
+            }
+        }
+
+        [Fact]
         public void ServerUdp_ReceivesADatagram_AndClientTcpReportsARefusedConnection()
         {
             int port = FreePort();
