@@ -4,6 +4,7 @@ using System.Collections.Generic;
 using System.ComponentModel;
 using System.Linq;
 using System.Windows.Forms;
+using syreTix;
 
 namespace LorroTro
 {
@@ -249,9 +250,9 @@ namespace LorroTro
                     }
                 }
             }
-            catch
+            catch (Exception exc)
             {
-
+                ExceptionDialog.Show(this, exc);
             }
         }
 

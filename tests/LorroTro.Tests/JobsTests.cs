@@ -66,7 +66,8 @@ namespace LorroTro.Tests
             Assert.Equal(1, Int("SELECT UserID FROM WorkOrder WHERE WorkOrderName = 'Coolant leak'"));
         }
 
-        /// <summary>Consumables (simple store mode): 3 units added then 2 removed leave 1 in the default locker, with both movements in the history.</summary>
+        /// <summary>Consumables (simple store mode): a quantity above Int32.MaxValue is reported and stores nothing; 3 units added then 2
+        /// removed leave 1 in the default locker, with both movements in the history.</summary>
         [Fact]
         public void StockAddedThenRemovedUpdatesLockerAndHistory()
         {
@@ -79,6 +80,17 @@ namespace LorroTro.Tests
                 Assert.True(PlantFixture.WaitFor(() => list.Items.Count > 0));
                 list.SelectedObject = list.Objects.Cast<object>().First(o => (int)o.GetType().GetProperty("ConsumableID").GetValue(o) == 2);
                 PlantFixture.Call(ctl, "CmsConsumable_Opening", null, new System.ComponentModel.CancelEventArgs());
+                string told = null;
+                PlantFixture.OnDialog(form =>
+                {
+                    // TextChanged parses the box too; typed, its OverflowException goes to WinForms' unhandled-exception dialog.
+                    try { form.Controls.Find("TxtQuantityToAdd", true)[0].Text = "99999999999"; } catch (OverflowException) { }
+                    PlantFixture.OnDialog(error => { told = error.Text; error.DialogResult = DialogResult.OK; });
+                    ((Button)form.Controls.Find("BtnOk", true)[0]).PerformClick();
+                });
+                PlantFixture.Call(ctl, "MnuConsumableAddToStock_Click", null, EventArgs.Empty);
+                Assert.Equal("OverflowException", told);
+                list.SelectedObject = list.Objects.Cast<object>().First(o => (int)o.GetType().GetProperty("ConsumableID").GetValue(o) == 2);
                 PlantFixture.OnDialogOk("TxtQuantityToAdd", "3");
                 PlantFixture.Call(ctl, "MnuConsumableAddToStock_Click", null, EventArgs.Empty);
                 const string inDefault = "SELECT Quantity FROM Locker_Consumable lc JOIN Locker l ON l.LockerID = lc.LockerID WHERE l.LockerName = 'DefaultLocker' AND lc.ConsumableID = 2";
