@@ -140,6 +140,16 @@ Public Class EditorTests
     End Sub
 
     <Fact>
+    Public Sub SpacesFilterKeepsTheEncodingOfAFileWithAByteOrderMark()
+        Dim f As String = Path.Combine(tempDir(), "u.nc")
+        File.WriteAllText(f, "%" & vbCrLf & "O1 (Ä€)" & vbCrLf & "G1 X 1" & vbCrLf, System.Text.Encoding.Unicode)
+        Dim main As frmMain = openEditor(f, "-DncNetCall", "true")
+        main.getActiveDocument().fileTransformation(New LineTransformerSpacesFilter)
+        Assert.Equal(System.Text.Encoding.Unicode.GetPreamble().Concat(System.Text.Encoding.Unicode.GetBytes("%" & vbCrLf & "O1 (Ä€)" & vbCrLf & "G1X1" & vbCrLf)).ToArray, File.ReadAllBytes(f))
+        main.Dispose()
+    End Sub
+
+    <Fact>
     Public Sub QuickRenumberUsesTheTemplateNamedOnTheCommandLine()
         Dim dir As String = tempDir()
         Dim templates As String = Path.Combine(dir, "templates")

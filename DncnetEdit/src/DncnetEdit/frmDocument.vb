@@ -776,10 +776,11 @@ MyErrorHandler:
             Dim theTmpName As String = getPath() + ".tmp"
 
             'load Any File
-            myFileStream = New IO.StreamReader(getPath(), True)
-            ' The reader detects the encoding from a byte-order mark. The writer uses the
-            ' StreamWriter default, which is UTF-8.
-            myFileTmpStream = New IO.StreamWriter(theTmpName, False)
+            myFileStream = New IO.StreamReader(getPath(), System.Text.Encoding.Default, True)
+            myFileStream.Peek()
+            ' The reader detects the encoding from a byte-order mark, else uses the system's default
+            ' ANSI code page; the writer writes the file back in the encoding it was read with.
+            myFileTmpStream = New IO.StreamWriter(theTmpName, False, myFileStream.CurrentEncoding)
             myFileTmpStream.NewLine = vbCrLf
 
             Dim theLine, theTransformedLine As String
